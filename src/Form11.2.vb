@@ -1,6 +1,14 @@
 Partial Public Class Form11
     Inherits System.Windows.Forms.Form
 
+    ''' <summary>
+    ''' Counts bytes as Shift_JIS would store them, so full-width kana and kanji count 2 and ASCII
+    ''' counts 1. For example, "aあ" gives 3 although its Length is 2.
+    ''' </summary>
+    Public Shared Function LenB(ByVal stTarget As String) As Integer
+        Return System.Text.Encoding.GetEncoding("Shift_JIS").GetByteCount(stTarget)
+    End Function
+
     '入力ページ　二行
     Sub Gyou2(ByVal xx As Integer, ByVal yy As Integer, ByVal st As String, ByVal su As Integer)
         Dim kankaku As Integer, WW As Integer, wSpace As Integer

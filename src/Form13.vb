@@ -182,19 +182,19 @@ Public Class Form13
         For i = 1 To st.Length
             ' "Þ" and "Ý" draw nothing and do not move ox or bi. They only switch root, which
             ' decides whether later fraction denominators are drawn 4 px lower.
-            If Left(st, 1) = "Þ" Then
+            If Strings.Left(st, 1) = "Þ" Then
                 root = True
-            ElseIf Left(st, 1) = "Ý" Then
+            ElseIf Strings.Left(st, 1) = "Ý" Then
                 root = False
-            ElseIf Left(st, 1) >= "a" And Left(st, i) < "{" Then
-                g.DrawString(Left(st, 1), fonttype3, Brushes.Black, xx + ox, yy - 6 + 2)
-                If Left(st, 1) = "m" Or Left(st, 1) = "w" Then
+            ElseIf Strings.Left(st, 1) >= "a" And Strings.Left(st, i) < "{" Then
+                g.DrawString(Strings.Left(st, 1), fonttype3, Brushes.Black, xx + ox, yy - 6 + 2)
+                If Strings.Left(st, 1) = "m" Or Strings.Left(st, 1) = "w" Then
                     ox = ox + 22
                 Else
                     ox = ox + 15
                 End If
                 bi = bi + 1
-            ElseIf Left(st, 1) = "$" Then
+            ElseIf Strings.Left(st, 1) = "$" Then
                 ' "$text$" token. After the opening marker is dropped and three spaces added, st
                 ' is cut so it begins at the closing marker, which the Remove at the end of the
                 ' pass discards. The moj1.Length + 2 appended spaces keep the fixed loop count
@@ -202,7 +202,7 @@ Public Class Form13
                 ' throws.
                 st = st.Remove(0, 1) + "   "
                 mol2 = st.IndexOf("$")
-                moj1 = Left(st, mol2)
+                moj1 = Strings.Left(st, mol2)
                 mons = ""
                 For k = 1 To moj1.Length + 2
                     mons = mons & " "
@@ -211,25 +211,25 @@ Public Class Form13
                 g.DrawString(moj1, fnti, Brushes.Black, xx + ox + 3, yy)
                 ox = ox + moj1.Length * 32
                 bi = bi + moj1.Length
-            ElseIf Left(st, 1) = "Ò" Then
+            ElseIf Strings.Left(st, 1) = "Ò" Then
                 ' "Ò" and "Ó" are exponents drawn 12 px above the line. "^", "~" and "¡" draw
                 ' their small 2, 3 and 4 on the line itself.
                 g.DrawString("2", fonttype2, Brushes.Black, xx + ox + 3, yy - 12)
                 ox = ox + 12
                 bi = bi + 1
-            ElseIf Left(st, 1) = "Ó" Then
+            ElseIf Strings.Left(st, 1) = "Ó" Then
                 g.DrawString("3", fonttype2, Brushes.Black, xx + ox + 3, yy - 12)
                 ox = ox + 12
                 bi = bi + 1
-            ElseIf Left(st, 1) = "~" Then
+            ElseIf Strings.Left(st, 1) = "~" Then
                 g.DrawString("3", fonttype2, Brushes.Black, xx + ox + 3, yy)
                 ox = ox + 12
                 bi = bi + 1
-            ElseIf Left(st, 1) = "¡" Then
+            ElseIf Strings.Left(st, 1) = "¡" Then
                 g.DrawString("4", fonttype2, Brushes.Black, xx + ox + 3, yy)
                 ox = ox + 12
                 bi = bi + 1
-            ElseIf Left(st, 1) = "Í" Then
+            ElseIf Strings.Left(st, 1) = "Í" Then
                 ' Bracket markers render the glyph into the 50x100 buffer gg and draw it stretched
                 ' to 50x200. Doubling the height lets the bracket span both rows of a fraction.
                 ' The buffer is reused, so it is cleared first, and its white background also
@@ -239,28 +239,28 @@ Public Class Form13
                 g.DrawImage(gg, xx + ox + 5, yy - 12, 50, 200)
                 ox = ox + 11
                 bi = bi + 1
-            ElseIf Left(st, 1) = "Ì" Then
+            ElseIf Strings.Left(st, 1) = "Ì" Then
                 gu.FillRectangle(Brushes.White, 0, 0, 50, 100) 'top頂点は0,left左上は0、右下幅、高さ
                 gu.DrawString(")", fonttype1, Brushes.Black, -4, 0)
                 g.DrawImage(gg, xx + ox + 3, yy - 12, 50, 200)
                 ox = ox + 14 - 5 + 3
                 bi = bi + 1
-            ElseIf Left(st, 1) = "Ú" Then
+            ElseIf Strings.Left(st, 1) = "Ú" Then
                 gu.FillRectangle(Brushes.White, 0, 0, 50, 100) 'top頂点は0,left左上は0、右下幅、高さ
                 gu.DrawString("{", fonttype1, Brushes.Black, -7, 0)
                 g.DrawImage(gg, xx + ox + 5, yy - 12, 50, 200)
                 ox = ox + 11
                 bi = bi + 1
-            ElseIf Left(st, 1) = "Ù" Then
+            ElseIf Strings.Left(st, 1) = "Ù" Then
                 gu.FillRectangle(Brushes.White, 0, 0, 50, 100) 'top頂点は0,left左上は0、右下幅、高さ
                 gu.DrawString("}", fonttype1, Brushes.Black, -4, 0)
                 g.DrawImage(gg, xx + ox + 3, yy - 12, 50, 200)
                 ox = ox + 14 - 5 + 3
                 bi = bi + 1
-            ElseIf Left(st, 1) = "&" Then
+            ElseIf Strings.Left(st, 1) = "&" Then
                 st = st.Remove(0, 1) + "   "
                 mol2 = st.IndexOf("&")
-                moj1 = Left(st, mol2)
+                moj1 = Strings.Left(st, mol2)
                 mons = ""
                 For k = 1 To moj1.Length + 2
                     mons = mons & " "
@@ -273,34 +273,34 @@ Public Class Form13
                 bi = bi + 1
                 mons1 = moj1
                 For k = 1 To moj1.Length
-                    If Left(mons1, 1) >= "a" And Left(mons1, i) < "{" Then
-                        g.DrawString(Left(mons1, 1), fonttype3, Brushes.Black, xx + ox, yy - 6 + 3)
-                        If Left(mons1, 1) = "m" Or Left(st, 1) = "w" Then
+                    If Strings.Left(mons1, 1) >= "a" And Strings.Left(mons1, i) < "{" Then
+                        g.DrawString(Strings.Left(mons1, 1), fonttype3, Brushes.Black, xx + ox, yy - 6 + 3)
+                        If Strings.Left(mons1, 1) = "m" Or Strings.Left(st, 1) = "w" Then
                             ox = ox + 18
                         Else
                             ox = ox + 18
                         End If
                         bi = bi + 1
-                    ElseIf Left(mons1, 1) = "^" Then
+                    ElseIf Strings.Left(mons1, 1) = "^" Then
                         g.DrawString("2", fntt, Brushes.Black, xx + ox, yy)
                         ox = ox + 10
                         bi = bi + 1
-                    ElseIf Left(mons1, 1) >= "'" And Left(mons1, 1) < ":" Then
-                        g.DrawString(Left(mons1, 1), fonttype1, Brushes.Black, xx + ox, yy - 6 + 7)
+                    ElseIf Strings.Left(mons1, 1) >= "'" And Strings.Left(mons1, 1) < ":" Then
+                        g.DrawString(Strings.Left(mons1, 1), fonttype1, Brushes.Black, xx + ox, yy - 6 + 7)
                         ox = ox + 15
                         bi = bi + 1
                     Else
-                        g.DrawString(Left(mons1, 1), fonttype1, Brushes.Black, xx + ox, yy - 6 + 7)
+                        g.DrawString(Strings.Left(mons1, 1), fonttype1, Brushes.Black, xx + ox, yy - 6 + 7)
                         ox = ox + 23
                         bi = bi + 1
                     End If
                     mons1 = mons1.Remove(0, 1)
                 Next
                 g.DrawLine(pen1b, xx + ox - moj1.Length * 16 + 10, yy + 1, xx + ox + 5, yy + 1)
-            ElseIf Left(st, 1) = "@" Then
+            ElseIf Strings.Left(st, 1) = "@" Then
                 st = st.Remove(0, 1) + "   "
                 mol2 = st.IndexOf("@")
-                moj1 = Left(st, mol2)
+                moj1 = Strings.Left(st, mol2)
                 mons = ""
                 For k = 1 To moj1.Length + 2
                     mons = mons & " "
@@ -309,10 +309,10 @@ Public Class Form13
                 g.DrawString(moj1, fonttype1, Brushes.Black, xx + ox + 3, yy)
                 ox = ox + moj1.Length * 16
                 bi = bi + moj1.Length
-            ElseIf Left(st, 1) = "¢" Then
+            ElseIf Strings.Left(st, 1) = "¢" Then
                 st = st.Remove(0, 1) + "   "
                 mol2 = st.IndexOf("¢")
-                moj1 = Left(st, mol2)
+                moj1 = Strings.Left(st, mol2)
                 mons = ""
                 For k = 1 To moj1.Length + 2
                     mons = mons & " "
@@ -326,35 +326,35 @@ Public Class Form13
                 End If
                 ox = ox + moj1.Length * 16
                 bi = bi + moj1.Length
-            ElseIf Left(st, 1) = "Æ" Then
+            ElseIf Strings.Left(st, 1) = "Æ" Then
                 ' The plus and minus are drawn 10 px apart in the same cell to form one stacked
                 ' sign.
                 g.DrawString("+", fonttype1, Brushes.Black, xx + ox + 3, yy - 2)
                 g.DrawString("-", fonttype1, Brushes.Black, xx + ox + 3, yy + 8)
                 ox = ox + 17
                 bi = bi + 1
-            ElseIf Left(st, 1) = "^" Then
+            ElseIf Strings.Left(st, 1) = "^" Then
                 g.DrawString("2", fonttype2, Brushes.Black, xx + ox + 3, yy)
                 ox = ox + 12
                 bi = bi + 1
-            ElseIf Left(st, 1) = "Ò" Then
+            ElseIf Strings.Left(st, 1) = "Ò" Then
                 g.DrawString("2", fonttype2, Brushes.Black, xx + ox + 3, yy - 12)
                 ox = ox + 12
                 bi = bi + 1
-            ElseIf Left(st, 1) = "Ó" Then
+            ElseIf Strings.Left(st, 1) = "Ó" Then
                 g.DrawString("3", fonttype2, Brushes.Black, xx + ox + 3, yy - 12)
                 ox = ox + 12
                 bi = bi + 1
-            ElseIf Left(st, 1) = "#" Then
+            ElseIf Strings.Left(st, 1) = "#" Then
                 ' "#num/den#" fraction token. The numerator runs up to "/" and the denominator up
                 ' to the closing "#", and both separators are required. The long space padding
                 ' restores the length the fixed loop count expects.
                 st = st.Remove(0, 1) + "  "
                 mol2 = st.IndexOf("/")
-                mons1 = Left(st, mol2)
+                mons1 = Strings.Left(st, mol2)
                 st = st.Remove(0, mol2 + 1) + "                   　  "
                 mol2 = st.IndexOf("#")
-                mons2 = Left(st, mol2)
+                mons2 = Strings.Left(st, mol2)
                 st = st.Remove(0, mol2) + "                    　 "
                 ox = ox + 2
                 ' A numerator of "0" prints only 0, and a denominator of "1" prints only the
@@ -513,15 +513,15 @@ Public Class Form13
                     End If
                 End If
             Else
-                g.DrawString(Left(st, 1), fonttype1, Brushes.Black, xx + ox, yy)
+                g.DrawString(Strings.Left(st, 1), fonttype1, Brushes.Black, xx + ox, yy)
                 ' LenB is 1 for half-width and 2 for full-width characters, so full-width glyphs
                 ' advance 28 px and count 2 units. The degree sign takes the two-byte path but
                 ' advances only 12 px.
-                If Left(st, 1).Length = LenB(Left(st, 1)) Then
+                If Strings.Left(st, 1).Length = LenB(Strings.Left(st, 1)) Then
                     ox = ox + 14
                     bi = bi + 1
                 Else
-                    If Left(st, 1) = "°" Then
+                    If Strings.Left(st, 1) = "°" Then
                         ox = ox + 12
                     Else
                         ox = ox + 28
@@ -569,18 +569,18 @@ Public Class Form13
         For i = 1 To st.Length
             ' Letters use fonttype3 drawn 4 px higher, and "m" and "w" get the wider 22 px
             ' advance.
-            If Left(st, 1) >= "a" And Left(st, i) <= "z" Then
-                g3.DrawString(Left(st, 1), fonttype3, Brushes.Black, xx + ox, yy - 6 + 2)
-                If Left(st, 1) = "m" Or Left(st, 1) = "w" Then
+            If Strings.Left(st, 1) >= "a" And Strings.Left(st, i) <= "z" Then
+                g3.DrawString(Strings.Left(st, 1), fonttype3, Brushes.Black, xx + ox, yy - 6 + 2)
+                If Strings.Left(st, 1) = "m" Or Strings.Left(st, 1) = "w" Then
                     ox = ox + 22
                 Else
                     ox = ox + 15
                 End If
                 bi = bi + 1
-            ElseIf Left(st, 1) = "$" Then
+            ElseIf Strings.Left(st, 1) = "$" Then
                 st = st.Remove(0, 1) + "   "
                 mol2 = st.IndexOf("$")
-                moj1 = Left(st, mol2)
+                moj1 = Strings.Left(st, mol2)
                 mons = ""
                 For k = 1 To moj1.Length + 2
                     mons = mons & " "
@@ -589,50 +589,50 @@ Public Class Form13
                 g.DrawString(moj1, fnti, Brushes.Black, xx + ox + 3, yy)
                 ox = ox + moj1.Length * 32
                 bi = bi + moj1.Length
-            ElseIf Left(st, 1) = "Ò" Then
+            ElseIf Strings.Left(st, 1) = "Ò" Then
                 g.DrawString("2", fonttype2, Brushes.Black, xx + ox + 3, yy - 12)
                 ox = ox + 12
                 bi = bi + 1
-            ElseIf Left(st, 1) = "Ó" Then
+            ElseIf Strings.Left(st, 1) = "Ó" Then
                 g.DrawString("3", fonttype2, Brushes.Black, xx + ox + 3, yy - 12)
                 ox = ox + 12
                 bi = bi + 1
-            ElseIf Left(st, 1) = "~" Then
+            ElseIf Strings.Left(st, 1) = "~" Then
                 g3.DrawString("3", fonttype2, Brushes.Black, xx + ox + 3, yy)
                 ox = ox + 12
                 bi = bi + 1
-            ElseIf Left(st, 1) = "¡" Then
+            ElseIf Strings.Left(st, 1) = "¡" Then
                 g3.DrawString("4", fonttype2, Brushes.Black, xx + ox + 3, yy)
                 ox = ox + 12
                 bi = bi + 1
-            ElseIf Left(st, 1) = "Í" Then
+            ElseIf Strings.Left(st, 1) = "Í" Then
                 gu.FillRectangle(Brushes.White, 0, 0, 50, 100) 'top頂点は0,left左上は0、右下幅、高さ
                 gu.DrawString("(", fonttype1, Brushes.Black, -7, 0)
                 g3.DrawImage(gg, xx + ox + 5, yy - 12, 50, 200)
                 ox = ox + 11
                 bi = bi + 1
-            ElseIf Left(st, 1) = "Ì" Then
+            ElseIf Strings.Left(st, 1) = "Ì" Then
                 gu.FillRectangle(Brushes.White, 0, 0, 50, 100) 'top頂点は0,left左上は0、右下幅、高さ
                 gu.DrawString(")", fonttype1, Brushes.Black, -4, 0)
                 g3.DrawImage(gg, xx + ox + 3, yy - 12, 50, 200)
                 ox = ox + 14 - 5 + 3
                 bi = bi + 1
-            ElseIf Left(st, 1) = "Ú" Then
+            ElseIf Strings.Left(st, 1) = "Ú" Then
                 gu.FillRectangle(Brushes.White, 0, 0, 50, 100) 'top頂点は0,left左上は0、右下幅、高さ
                 gu.DrawString("{", fonttype1, Brushes.Black, -7, 0)
                 g3.DrawImage(gg, xx + ox + 5, yy - 12, 50, 200)
                 ox = ox + 11
                 bi = bi + 1
-            ElseIf Left(st, 1) = "Ù" Then
+            ElseIf Strings.Left(st, 1) = "Ù" Then
                 gu.FillRectangle(Brushes.White, 0, 0, 50, 100) 'top頂点は0,left左上は0、右下幅、高さ
                 gu.DrawString("}", fonttype1, Brushes.Black, -4, 0)
                 g3.DrawImage(gg, xx + ox + 3, yy - 12, 50, 200)
                 ox = ox + 14 - 5 + 3
                 bi = bi + 1
-            ElseIf Left(st, 1) = "&" Then
+            ElseIf Strings.Left(st, 1) = "&" Then
                 st = st.Remove(0, 1) + "   "
                 mol2 = st.IndexOf("&")
-                moj1 = Left(st, mol2)
+                moj1 = Strings.Left(st, mol2)
                 mons = ""
                 For k = 1 To moj1.Length + 2
                     mons = mons & " "
@@ -643,34 +643,34 @@ Public Class Form13
                 bi = bi + 1
                 mons1 = moj1
                 For k = 1 To moj1.Length
-                    If Left(mons1, 1) >= "a" And Left(mons1, i) < "{" Then
-                        g3.DrawString(Left(mons1, 1), fntcc, Brushes.Black, xx + ox, yy - 6 + 3)
-                        If Left(mons1, 1) = "m" Or Left(st, 1) = "w" Then
+                    If Strings.Left(mons1, 1) >= "a" And Strings.Left(mons1, i) < "{" Then
+                        g3.DrawString(Strings.Left(mons1, 1), fntcc, Brushes.Black, xx + ox, yy - 6 + 3)
+                        If Strings.Left(mons1, 1) = "m" Or Strings.Left(st, 1) = "w" Then
                             ox = ox + 18
                         Else
                             ox = ox + 18
                         End If
                         bi = bi + 1
-                    ElseIf Left(mons1, 1) = "^" Then
+                    ElseIf Strings.Left(mons1, 1) = "^" Then
                         g3.DrawString("2", fntt, Brushes.Black, xx + ox, yy)
                         ox = ox + 10
                         bi = bi + 1
-                    ElseIf Left(mons1, 1) >= "'" And Left(mons1, 1) < ":" Then
-                        g3.DrawString(Left(mons1, 1), fnt, Brushes.Black, xx + ox, yy - 6 + 7)
+                    ElseIf Strings.Left(mons1, 1) >= "'" And Strings.Left(mons1, 1) < ":" Then
+                        g3.DrawString(Strings.Left(mons1, 1), fnt, Brushes.Black, xx + ox, yy - 6 + 7)
                         ox = ox + 15
                         bi = bi + 1
                     Else
-                        g3.DrawString(Left(mons1, 1), fnt, Brushes.Black, xx + ox, yy - 6 + 7)
+                        g3.DrawString(Strings.Left(mons1, 1), fnt, Brushes.Black, xx + ox, yy - 6 + 7)
                         ox = ox + 23
                         bi = bi + 1
                     End If
                     mons1 = mons1.Remove(0, 1)
                 Next
                 g3.DrawLine(pen1b, xx + ox - moj1.Length * 16 + 10, yy + 1, xx + ox + 5, yy + 1)
-            ElseIf Left(st, 1) = "@" Then
+            ElseIf Strings.Left(st, 1) = "@" Then
                 st = st.Remove(0, 1) + "   "
                 mol2 = st.IndexOf("@")
-                moj1 = Left(st, mol2)
+                moj1 = Strings.Left(st, mol2)
                 mons = ""
                 For k = 1 To moj1.Length + 2
                     mons = mons & " "
@@ -679,10 +679,10 @@ Public Class Form13
                 g3.DrawString(moj1, fonttype1, Brushes.Black, xx + ox + 3, yy)
                 ox = ox + moj1.Length * 16
                 bi = bi + moj1.Length
-            ElseIf Left(st, 1) = "¢" Then
+            ElseIf Strings.Left(st, 1) = "¢" Then
                 st = st.Remove(0, 1) + "   "
                 mol2 = st.IndexOf("¢")
-                moj1 = Left(st, mol2)
+                moj1 = Strings.Left(st, mol2)
                 mons = ""
                 For k = 1 To moj1.Length + 2
                     mons = mons & " "
@@ -696,30 +696,30 @@ Public Class Form13
                 End If
                 ox = ox + moj1.Length * 16
                 bi = bi + moj1.Length
-            ElseIf Left(st, 1) = "Æ" Then
+            ElseIf Strings.Left(st, 1) = "Æ" Then
                 g3.DrawString("+", fonttype1, Brushes.Black, xx + ox + 3, yy - 2)
                 g3.DrawString("-", fonttype1, Brushes.Black, xx + ox + 3, yy + 8)
                 ox = ox + 17
                 bi = bi + 1
-            ElseIf Left(st, 1) = "^" Then
+            ElseIf Strings.Left(st, 1) = "^" Then
                 g3.DrawString("2", fonttype2, Brushes.Black, xx + ox + 3, yy)
                 ox = ox + 12
                 bi = bi + 1
-            ElseIf Left(st, 1) = "Ò" Then
+            ElseIf Strings.Left(st, 1) = "Ò" Then
                 g3.DrawString("2", fonttype2, Brushes.Black, xx + ox + 3, yy - 12)
                 ox = ox + 12
                 bi = bi + 1
-            ElseIf Left(st, 1) = "Ó" Then
+            ElseIf Strings.Left(st, 1) = "Ó" Then
                 g3.DrawString("3", fonttype2, Brushes.Black, xx + ox + 3, yy - 12)
                 ox = ox + 12
                 bi = bi + 1
-            ElseIf Left(st, 1) = "#" Then
+            ElseIf Strings.Left(st, 1) = "#" Then
                 st = st.Remove(0, 1) + "  "
                 mol2 = st.IndexOf("/")
-                mons1 = Left(st, mol2)
+                mons1 = Strings.Left(st, mol2)
                 st = st.Remove(0, mol2 + 1) + "                   　  "
                 mol2 = st.IndexOf("#")
-                mons2 = Left(st, mol2)
+                mons2 = Strings.Left(st, mol2)
                 st = st.Remove(0, mol2) + "                    　 "
                 ox = ox + 2
                 If mons1 = "0" Then
@@ -830,12 +830,12 @@ Public Class Form13
                     End If
                 End If
             Else
-                g3.DrawString(Left(st, 1), fonttype1, Brushes.Black, xx + ox, yy)
-                If Left(st, 1).Length = LenB(Left(st, 1)) Then
+                g3.DrawString(Strings.Left(st, 1), fonttype1, Brushes.Black, xx + ox, yy)
+                If Strings.Left(st, 1).Length = LenB(Strings.Left(st, 1)) Then
                     ox = ox + 14
                     bi = bi + 1
                 Else
-                    If Left(st, 1) = "°" Then
+                    If Strings.Left(st, 1) = "°" Then
                         ox = ox + 12
                     Else
                         ox = ox + 28

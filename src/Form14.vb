@@ -211,20 +211,20 @@ Public Class Form14
 
             ' "Þ" and "Ý" only switch sei on and off; they draw nothing and do not move the pen.
             ' sei lowers plain denominator characters by 4 px.
-            If Left(st, 1) = "Þ" Then
+            If Strings.Left(st, 1) = "Þ" Then
                 sei = True
             Else
-                If Left(st, 1) = "Ý" Then
+                If Strings.Left(st, 1) = "Ý" Then
                     sei = False
                 Else
 
                     ' Lower-case letters use the italic fonttype3: m and w get 22 px, the rest 15.
-                    If Left(st, 1) >= "a" And Left(st, gg) < "{" Then
+                    If Strings.Left(st, 1) >= "a" And Strings.Left(st, gg) < "{" Then
 
 
-                        Me.g.DrawString(Left(st, 1), fonttype3, Brushes.Black, xx + x, yy - 6 + 2)
+                        Me.g.DrawString(Strings.Left(st, 1), fonttype3, Brushes.Black, xx + x, yy - 6 + 2)
 
-                        If Left(st, 1) = "m" Or Left(st, 1) = "w" Then
+                        If Strings.Left(st, 1) = "m" Or Strings.Left(st, 1) = "w" Then
                             x = x + 22
                         Else
                             x = x + 15
@@ -232,7 +232,7 @@ Public Class Form14
 
                         bb = bb + 1
 
-                    ElseIf Left(st, 1) = "$" Then
+                    ElseIf Strings.Left(st, 1) = "$" Then
 
                         ' Each token below uses up its whole body in a single pass, while the For
                         ' count was fixed from the starting length. So spaces are appended to keep
@@ -245,7 +245,7 @@ Public Class Form14
                         ' throws.
                         le = st.IndexOf("$")
 
-                        st1 = Left(st, le)
+                        st1 = Strings.Left(st, le)
                         stue = ""
 
                         For o = 1 To st1.Length + 2
@@ -260,27 +260,27 @@ Public Class Form14
                         x = x + st1.Length * 32
                         bb = bb + st1.Length
 
-                    ElseIf Left(st, 1) = "Ò" Then
+                    ElseIf Strings.Left(st, 1) = "Ò" Then
                         Me.g.DrawString("2", fonttype2, Brushes.Black, xx + x + 3, yy - 12)
                         x = x + 12
                         bb = bb + 1
 
-                    ElseIf Left(st, 1) = "Ó" Then
+                    ElseIf Strings.Left(st, 1) = "Ó" Then
                         Me.g.DrawString("3", fonttype2, Brushes.Black, xx + x + 3, yy - 12)
                         x = x + 12
                         bb = bb + 1
 
-                    ElseIf Left(st, 1) = "~" Then
+                    ElseIf Strings.Left(st, 1) = "~" Then
                         Me.g.DrawString("3", fonttype2, Brushes.Black, xx + x + 3, yy)
                         x = x + 12
                         bb = bb + 1
 
-                    ElseIf Left(st, 1) = "¡" Then
+                    ElseIf Strings.Left(st, 1) = "¡" Then
                         Me.g.DrawString("4", fonttype2, Brushes.Black, xx + x + 3, yy)
                         x = x + 12
                         bb = bb + 1
 
-                    ElseIf Left(st, 1) = "Í" Then
+                    ElseIf Strings.Left(st, 1) = "Í" Then
 
                         ' Bracket glyphs are drawn into a 50×100 scratch image and stretched to
                         ' 50×200 so they reach past a stacked fraction. The scratch image is
@@ -293,7 +293,7 @@ Public Class Form14
                         x = x + 11
                         bb = bb + 1
 
-                    ElseIf Left(st, 1) = "Ì" Then
+                    ElseIf Strings.Left(st, 1) = "Ì" Then
 
 
                         g3.FillRectangle(Brushes.White, 0, 0, 50, 100)
@@ -302,7 +302,7 @@ Public Class Form14
                         x = x + 14 - 5 + 3
                         bb = bb + 1
 
-                    ElseIf Left(st, 1) = "Ú" Then
+                    ElseIf Strings.Left(st, 1) = "Ú" Then
 
 
                         g3.FillRectangle(Brushes.White, 0, 0, 50, 100)
@@ -312,7 +312,7 @@ Public Class Form14
                         x = x + 11
                         bb = bb + 1
 
-                    ElseIf Left(st, 1) = "Ù" Then
+                    ElseIf Strings.Left(st, 1) = "Ù" Then
 
 
                         g3.FillRectangle(Brushes.White, 0, 0, 50, 100)
@@ -322,12 +322,12 @@ Public Class Form14
                         x = x + 14 - 5 + 3
                         bb = bb + 1
 
-                    ElseIf Left(st, 1) = "&" Then
+                    ElseIf Strings.Left(st, 1) = "&" Then
 
                         st = st.Remove(0, 1) + "   "
                         le = st.IndexOf("&")
 
-                        st1 = Left(st, le)
+                        st1 = Strings.Left(st, le)
                         stue = ""
 
                         For o = 1 To st1.Length + 2
@@ -348,10 +348,10 @@ Public Class Form14
 
 
                         For o = 1 To st1.Length
-                            If Left(stshita, 1) >= "a" And Left(stshita, gg) < "{" Then
+                            If Strings.Left(stshita, 1) >= "a" And Strings.Left(stshita, gg) < "{" Then
 
-                                Me.g.DrawString(Left(stshita, 1), fonttype3, Brushes.Black, xx + x, yy - 6 + 3)
-                                If Left(stshita, 1) = "m" Or Left(st, 1) = "w" Then
+                                Me.g.DrawString(Strings.Left(stshita, 1), fonttype3, Brushes.Black, xx + x, yy - 6 + 3)
+                                If Strings.Left(stshita, 1) = "m" Or Strings.Left(st, 1) = "w" Then
                                     x = x + 18
                                 Else
                                     x = x + 18
@@ -359,18 +359,18 @@ Public Class Form14
 
 
                                 bb = bb + 1
-                            ElseIf Left(stshita, 1) = "^" Then
+                            ElseIf Strings.Left(stshita, 1) = "^" Then
                                 Me.g.DrawString("2", fntt, Brushes.Black, xx + x, yy)
                                 x = x + 10
                                 bb = bb + 1
-                            ElseIf Left(stshita, 1) >= "'" And Left(stshita, 1) < ":" Then
-                                Me.g.DrawString(Left(stshita, 1), fonttype1, Brushes.Black, xx + x, yy - 6 + 7)
+                            ElseIf Strings.Left(stshita, 1) >= "'" And Strings.Left(stshita, 1) < ":" Then
+                                Me.g.DrawString(Strings.Left(stshita, 1), fonttype1, Brushes.Black, xx + x, yy - 6 + 7)
                                 x = x + 15
                                 bb = bb + 1
                             Else
 
 
-                                Me.g.DrawString(Left(stshita, 1), fonttype1, Brushes.Black, xx + x, yy - 6 + 7)
+                                Me.g.DrawString(Strings.Left(stshita, 1), fonttype1, Brushes.Black, xx + x, yy - 6 + 7)
                                 x = x + 23
                                 bb = bb + 1
                             End If
@@ -379,11 +379,11 @@ Public Class Form14
 
                         Me.g.DrawLine(pen1b, xx + x - st1.Length * 16 + 10, yy + 1, xx + x + 5, yy + 1)
 
-                    ElseIf Left(st, 1) = "@" Then
+                    ElseIf Strings.Left(st, 1) = "@" Then
                         st = st.Remove(0, 1) + "   "
                         le = st.IndexOf("@")
 
-                        st1 = Left(st, le)
+                        st1 = Strings.Left(st, le)
                         stue = ""
 
                         For o = 1 To st1.Length + 2
@@ -396,11 +396,11 @@ Public Class Form14
                         Me.g.DrawString(st1, fonttype1, Brushes.Black, xx + x + 3, yy)
                         x = x + st1.Length * 16
                         bb = bb + st1.Length
-                    ElseIf Left(st, 1) = "¢" Then
+                    ElseIf Strings.Left(st, 1) = "¢" Then
                         st = st.Remove(0, 1) + "   "
                         le = st.IndexOf("¢")
 
-                        st1 = Left(st, le)
+                        st1 = Strings.Left(st, le)
                         stue = ""
 
                         For o = 1 To st1.Length + 2
@@ -423,39 +423,39 @@ Public Class Form14
 
                         x = x + st1.Length * 16
                         bb = bb + st1.Length
-                    ElseIf Left(st, 1) = "Æ" Then
+                    ElseIf Strings.Left(st, 1) = "Æ" Then
                         ' "Æ" stacks + over - as a ± sign, 17 px wide.
                         Me.g.DrawString("+", fonttype1, Brushes.Black, xx + x + 3, yy - 2)
                         Me.g.DrawString("-", fonttype1, Brushes.Black, xx + x + 3, yy + 8)
                         x = x + 17
                         bb = bb + 1
 
-                    ElseIf Left(st, 1) = "^" Then
+                    ElseIf Strings.Left(st, 1) = "^" Then
                         Me.g.DrawString("2", fonttype2, Brushes.Black, xx + x + 3, yy)
                         x = x + 12
                         bb = bb + 1
-                    ElseIf Left(st, 1) = "Ò" Then
+                    ElseIf Strings.Left(st, 1) = "Ò" Then
                         Me.g.DrawString("2", fonttype2, Brushes.Black, xx + x + 3, yy - 12)
                         x = x + 12
                         bb = bb + 1
 
 
-                    ElseIf Left(st, 1) = "Ó" Then
+                    ElseIf Strings.Left(st, 1) = "Ó" Then
                         Me.g.DrawString("3", fonttype2, Brushes.Black, xx + x + 3, yy - 12)
                         x = x + 12
                         bb = bb + 1
 
-                    ElseIf Left(st, 1) = "#" Then
+                    ElseIf Strings.Left(st, 1) = "#" Then
                         ' Fraction token "#numerator/denominator#". Both the "/" and the closing
                         ' "#" are required, or Left gets -1 and throws. The numerator is cut out
                         ' first and everything through "/" is dropped. The closing "#" is left for
                         ' the Remove at the end of the pass.
                         st = st.Remove(0, 1) + "  "
                         le = st.IndexOf("/")
-                        stsi = Left(st, le)
+                        stsi = Strings.Left(st, le)
                         st = st.Remove(0, le + 1) + "                   　  "
                         le = st.IndexOf("#")
-                        stsisi = Left(st, le)
+                        stsisi = Strings.Left(st, le)
                         st = st.Remove(0, le) + "                    　 "
 
                         x = x + 2
@@ -667,15 +667,15 @@ Public Class Form14
                         End If
 
                     Else
-                        Me.g.DrawString(Left(st, 1), fonttype1, Brushes.Black, xx + x, yy)
+                        Me.g.DrawString(Strings.Left(st, 1), fonttype1, Brushes.Black, xx + x, yy)
                         ' The Shift_JIS byte count tells half-width (1 byte) from full-width (2
                         ' bytes): 14 px and one unit versus 28 px and two units. "°" counts as two
                         ' units but moves only 12 px.
-                        If Left(st, 1).Length = LenB(Left(st, 1)) Then
+                        If Strings.Left(st, 1).Length = LenB(Strings.Left(st, 1)) Then
                             x = x + 14
                             bb = bb + 1                            '半角
                         Else
-                            If Left(st, 1) = "°" Then
+                            If Strings.Left(st, 1) = "°" Then
                                 x = x + 12
                             Else
 
@@ -751,12 +751,12 @@ Public Class Form14
         Dim i As Integer
         i = st.Length
         For gg = 1 To i
-            If Left(st, 1) >= "a" And Left(st, gg) <= "z" Then
+            If Strings.Left(st, 1) >= "a" And Strings.Left(st, gg) <= "z" Then
 
 
-                Me.g3.DrawString(Left(st, 1), fonttype3, Brushes.Black, xx + x, yy - 6 + 2)
+                Me.g3.DrawString(Strings.Left(st, 1), fonttype3, Brushes.Black, xx + x, yy - 6 + 2)
 
-                If Left(st, 1) = "m" Or Left(st, 1) = "w" Then
+                If Strings.Left(st, 1) = "m" Or Strings.Left(st, 1) = "w" Then
                     x = x + 22
                 Else
                     x = x + 15
@@ -764,12 +764,12 @@ Public Class Form14
 
                 bb = bb + 1
 
-            ElseIf Left(st, 1) = "$" Then
+            ElseIf Strings.Left(st, 1) = "$" Then
 
                 st = st.Remove(0, 1) + "   "
                 le = st.IndexOf("$")
 
-                st1 = Left(st, le)
+                st1 = Strings.Left(st, le)
                 stue = ""
 
                 For o = 1 To st1.Length + 2
@@ -783,26 +783,26 @@ Public Class Form14
                 x = x + st1.Length * 32
                 bb = bb + st1.Length
 
-            ElseIf Left(st, 1) = "Ò" Then
+            ElseIf Strings.Left(st, 1) = "Ò" Then
                 Me.g.DrawString("2", fonttype2, Brushes.Black, xx + x + 3, yy - 12)
                 x = x + 12
                 bb = bb + 1
 
-            ElseIf Left(st, 1) = "Ó" Then
+            ElseIf Strings.Left(st, 1) = "Ó" Then
                 Me.g.DrawString("3", fonttype2, Brushes.Black, xx + x + 3, yy - 12)
                 x = x + 12
                 bb = bb + 1
-            ElseIf Left(st, 1) = "~" Then
+            ElseIf Strings.Left(st, 1) = "~" Then
                 Me.g3.DrawString("3", fonttype2, Brushes.Black, xx + x + 3, yy)
                 x = x + 12
                 bb = bb + 1
 
-            ElseIf Left(st, 1) = "¡" Then
+            ElseIf Strings.Left(st, 1) = "¡" Then
                 Me.g3.DrawString("4", fonttype2, Brushes.Black, xx + x + 3, yy)
                 x = x + 12
                 bb = bb + 1
 
-            ElseIf Left(st, 1) = "Í" Then
+            ElseIf Strings.Left(st, 1) = "Í" Then
 
                 g3.FillRectangle(Brushes.White, 0, 0, 50, 100)
                 g3.DrawString("(", fonttype1, Brushes.Black, -7, 0)
@@ -810,7 +810,7 @@ Public Class Form14
                 x = x + 11
                 bb = bb + 1
 
-            ElseIf Left(st, 1) = "Ì" Then
+            ElseIf Strings.Left(st, 1) = "Ì" Then
 
 
                 g3.FillRectangle(Brushes.White, 0, 0, 50, 100)
@@ -819,7 +819,7 @@ Public Class Form14
                 x = x + 14 - 5 + 3
                 bb = bb + 1
 
-            ElseIf Left(st, 1) = "Ú" Then
+            ElseIf Strings.Left(st, 1) = "Ú" Then
 
 
                 g3.FillRectangle(Brushes.White, 0, 0, 50, 100)
@@ -828,7 +828,7 @@ Public Class Form14
                 x = x + 11
                 bb = bb + 1
 
-            ElseIf Left(st, 1) = "Ù" Then
+            ElseIf Strings.Left(st, 1) = "Ù" Then
 
 
                 g3.FillRectangle(Brushes.White, 0, 0, 50, 100)
@@ -837,12 +837,12 @@ Public Class Form14
                 x = x + 14 - 5 + 3
                 bb = bb + 1
 
-            ElseIf Left(st, 1) = "&" Then
+            ElseIf Strings.Left(st, 1) = "&" Then
 
                 st = st.Remove(0, 1) + "   "
                 le = st.IndexOf("&")
 
-                st1 = Left(st, le)
+                st1 = Strings.Left(st, le)
                 stue = ""
 
                 For o = 1 To st1.Length + 2
@@ -859,10 +859,10 @@ Public Class Form14
 
 
                 For o = 1 To st1.Length
-                    If Left(stshita, 1) >= "a" And Left(stshita, gg) < "{" Then
+                    If Strings.Left(stshita, 1) >= "a" And Strings.Left(stshita, gg) < "{" Then
 
-                        Me.g3.DrawString(Left(stshita, 1), fntcc, Brushes.Black, xx + x, yy - 6 + 3)
-                        If Left(stshita, 1) = "m" Or Left(st, 1) = "w" Then
+                        Me.g3.DrawString(Strings.Left(stshita, 1), fntcc, Brushes.Black, xx + x, yy - 6 + 3)
+                        If Strings.Left(stshita, 1) = "m" Or Strings.Left(st, 1) = "w" Then
                             x = x + 18
                         Else
 
@@ -871,16 +871,16 @@ Public Class Form14
 
 
                         bb = bb + 1
-                    ElseIf Left(stshita, 1) = "^" Then
+                    ElseIf Strings.Left(stshita, 1) = "^" Then
                         Me.g3.DrawString("2", fntt, Brushes.Black, xx + x, yy)
                         x = x + 10
                         bb = bb + 1
-                    ElseIf Left(stshita, 1) >= "'" And Left(stshita, 1) < ":" Then
-                        Me.g3.DrawString(Left(stshita, 1), fnt, Brushes.Black, xx + x, yy - 6 + 7)
+                    ElseIf Strings.Left(stshita, 1) >= "'" And Strings.Left(stshita, 1) < ":" Then
+                        Me.g3.DrawString(Strings.Left(stshita, 1), fnt, Brushes.Black, xx + x, yy - 6 + 7)
                         x = x + 15
                         bb = bb + 1
                     Else
-                        Me.g3.DrawString(Left(stshita, 1), fnt, Brushes.Black, xx + x, yy - 6 + 7)
+                        Me.g3.DrawString(Strings.Left(stshita, 1), fnt, Brushes.Black, xx + x, yy - 6 + 7)
                         x = x + 23
                         bb = bb + 1
                     End If
@@ -888,11 +888,11 @@ Public Class Form14
                 Next
 
                 Me.g3.DrawLine(pen1b, xx + x - st1.Length * 16 + 10, yy + 1, xx + x + 5, yy + 1)
-            ElseIf Left(st, 1) = "@" Then
+            ElseIf Strings.Left(st, 1) = "@" Then
                 st = st.Remove(0, 1) + "   "
                 le = st.IndexOf("@")
 
-                st1 = Left(st, le)
+                st1 = Strings.Left(st, le)
                 stue = ""
 
                 For o = 1 To st1.Length + 2
@@ -904,11 +904,11 @@ Public Class Form14
                 Me.g3.DrawString(st1, fonttype1, Brushes.Black, xx + x + 3, yy)
                 x = x + st1.Length * 16
                 bb = bb + st1.Length
-            ElseIf Left(st, 1) = "¢" Then
+            ElseIf Strings.Left(st, 1) = "¢" Then
                 st = st.Remove(0, 1) + "   "
                 le = st.IndexOf("¢")
 
-                st1 = Left(st, le)
+                st1 = Strings.Left(st, le)
                 stue = ""
 
                 For o = 1 To st1.Length + 2
@@ -928,33 +928,33 @@ Public Class Form14
 
                 x = x + st1.Length * 16
                 bb = bb + st1.Length
-            ElseIf Left(st, 1) = "Æ" Then
+            ElseIf Strings.Left(st, 1) = "Æ" Then
                 Me.g3.DrawString("+", fonttype1, Brushes.Black, xx + x + 3, yy - 2)
                 Me.g3.DrawString("-", fonttype1, Brushes.Black, xx + x + 3, yy + 8)
                 x = x + 17
                 bb = bb + 1
 
-            ElseIf Left(st, 1) = "^" Then
+            ElseIf Strings.Left(st, 1) = "^" Then
                 Me.g3.DrawString("2", fonttype2, Brushes.Black, xx + x + 3, yy)
                 x = x + 12
                 bb = bb + 1
-            ElseIf Left(st, 1) = "Ò" Then
+            ElseIf Strings.Left(st, 1) = "Ò" Then
                 Me.g3.DrawString("2", fonttype2, Brushes.Black, xx + x + 3, yy - 12)
                 x = x + 12
                 bb = bb + 1
 
 
-            ElseIf Left(st, 1) = "Ó" Then
+            ElseIf Strings.Left(st, 1) = "Ó" Then
                 Me.g3.DrawString("3", fonttype2, Brushes.Black, xx + x + 3, yy - 12)
                 x = x + 12
                 bb = bb + 1
-            ElseIf Left(st, 1) = "#" Then
+            ElseIf Strings.Left(st, 1) = "#" Then
                 st = st.Remove(0, 1) + "  "
                 le = st.IndexOf("/")
-                stsi = Left(st, le)
+                stsi = Strings.Left(st, le)
                 st = st.Remove(0, le + 1) + "                   　  "
                 le = st.IndexOf("#")
-                stsisi = Left(st, le)
+                stsisi = Strings.Left(st, le)
                 st = st.Remove(0, le) + "                    　 "
 
                 x = x + 2
@@ -1100,12 +1100,12 @@ Public Class Form14
 
 
             Else
-                Me.g3.DrawString(Left(st, 1), fonttype1, Brushes.Black, xx + x, yy)
-                If Left(st, 1).Length = LenB(Left(st, 1)) Then
+                Me.g3.DrawString(Strings.Left(st, 1), fonttype1, Brushes.Black, xx + x, yy)
+                If Strings.Left(st, 1).Length = LenB(Strings.Left(st, 1)) Then
                     x = x + 14
                     bb = bb + 1                            '半角
                 Else
-                    If Left(st, 1) = "°" Then
+                    If Strings.Left(st, 1) = "°" Then
                         x = x + 12
                     Else
 

@@ -173,19 +173,19 @@ Public Class Form17
             ' Þ sets rut and Ý clears it, and the flag holds for the rest of the call. While it is
             ' set, plain denominator characters are drawn 4 px lower. ß and á in a denominator
             ' also set it.
-            If Left(st, 1) = "Þ" Then	'角括弧{のときふち
+            If Strings.Left(st, 1) = "Þ" Then	'角括弧{のときふち
                 rut = True
-            ElseIf Left(st, 1) = "Ý" Then
+            ElseIf Strings.Left(st, 1) = "Ý" Then
                 rut = False
-            ElseIf Left(st, 1) >= "a" And Left(st, n) < "{" Then		'英単語の表示なら
-                g.DrawString(Left(st, 1), fonttype3, Brushes.Black, xx + i, yy - 6 + 2)
-                If Left(st, 1) = "m" Or Left(st, 1) = "w" Then
+            ElseIf Strings.Left(st, 1) >= "a" And Strings.Left(st, n) < "{" Then		'英単語の表示なら
+                g.DrawString(Strings.Left(st, 1), fonttype3, Brushes.Black, xx + i, yy - 6 + 2)
+                If Strings.Left(st, 1) = "m" Or Strings.Left(st, 1) = "w" Then
                     i = i + 22
                 Else
                     i = i + 15
                 End If
                 su3 = su3 + 1
-            ElseIf Left(st, 1) = "$" Then		'英単語なら
+            ElseIf Strings.Left(st, 1) = "$" Then		'英単語なら
                 ' The For bound is taken once from the original length, so after the whole $...$
                 ' token is cut out, the string is padded with spaces. Without the padding, the
                 ' Remove at the bottom of the loop would run off the end and throw. The spare
@@ -193,7 +193,7 @@ Public Class Form17
                 ' "$ab$x" leaves "x" plus seven spaces after this pass.
                 st = st.Remove(0, 1) + "   "
                 ich = st.IndexOf("$")
-                w = Left(st, ich)
+                w = Strings.Left(st, ich)
                 rrp = ""
                 For ini As Integer = 1 To w.Length + 2
                     rrp = rrp + " "
@@ -203,23 +203,23 @@ Public Class Form17
                 ' Italic words advance 32 px per character.
                 i = i + w.Length * 32
                 su3 = su3 + w.Length
-            ElseIf Left(st, 1) = "Ò" Then		'数学の太指数表示なら
+            ElseIf Strings.Left(st, 1) = "Ò" Then		'数学の太指数表示なら
                 g.DrawString("2", fonttype2, Brushes.Black, xx + i + 3, yy - 12)
                 i = i + 12
                 su3 = su3 + 1
-            ElseIf Left(st, 1) = "Ó" Then		'数学の太指数表示なら
+            ElseIf Strings.Left(st, 1) = "Ó" Then		'数学の太指数表示なら
                 g.DrawString("3", fonttype2, Brushes.Black, xx + i + 3, yy - 12)
                 i = i + 12
                 su3 = su3 + 1
-            ElseIf Left(st, 1) = "~" Then		'数学の下付指数表示なら
+            ElseIf Strings.Left(st, 1) = "~" Then		'数学の下付指数表示なら
                 g.DrawString("3", fonttype2, Brushes.Black, xx + i + 3, yy)
                 i = i + 12
                 su3 = su3 + 1
-            ElseIf Left(st, 1) = "¡" Then		'数学の下付指数表示なら
+            ElseIf Strings.Left(st, 1) = "¡" Then		'数学の下付指数表示なら
                 g.DrawString("4", fonttype2, Brushes.Black, xx + i + 3, yy)
                 i = i + 12
                 su3 = su3 + 1
-            ElseIf Left(st, 1) = "Í" Then		'左の丸カッコなら
+            ElseIf Strings.Left(st, 1) = "Í" Then		'左の丸カッコなら
                 g4.FillRectangle(Brushes.White, 0, 0, 50, 100)
                 g4.DrawString("(", fonttype1, Brushes.Black, -7, 0)
                 ' The bracket glyph is drawn into the 50×100 scratch bitmap and stretched to
@@ -228,28 +228,28 @@ Public Class Form17
                 g.DrawImage(img4, xx + i + 5, yy - 12, 50, 200)
                 i = i + 11
                 su3 = su3 + 1
-            ElseIf Left(st, 1) = "Ì" Then		'右の丸カッコなら
+            ElseIf Strings.Left(st, 1) = "Ì" Then		'右の丸カッコなら
                 g4.FillRectangle(Brushes.White, 0, 0, 50, 100)
                 g4.DrawString(")", fonttype1, Brushes.Black, -4, 0)
                 g.DrawImage(img4, xx + i + 3, yy - 12, 50, 200)
                 i = i + 14 - 5 + 3
                 su3 = su3 + 1
-            ElseIf Left(st, 1) = "Ú" Then		'左のみカッコなら
+            ElseIf Strings.Left(st, 1) = "Ú" Then		'左のみカッコなら
                 g4.FillRectangle(Brushes.White, 0, 0, 50, 100)
                 g4.DrawString("{", fonttype1, Brushes.Black, -7, 0)
                 g.DrawImage(img4, xx + i + 5, yy - 12, 50, 200)
                 i = i + 11
                 su3 = su3 + 1
-            ElseIf Left(st, 1) = "Ù" Then		'右のみカッコなら
+            ElseIf Strings.Left(st, 1) = "Ù" Then		'右のみカッコなら
                 g4.FillRectangle(Brushes.White, 0, 0, 50, 100)
                 g4.DrawString("}", fonttype1, Brushes.Black, -4, 0)
                 g.DrawImage(img4, xx + i + 3, yy - 12, 50, 200)
                 i = i + 14 - 5 + 3
                 su3 = su3 + 1
-            ElseIf Left(st, 1) = "&" Then		'数学の表示なら
+            ElseIf Strings.Left(st, 1) = "&" Then		'数学の表示なら
                 st = st.Remove(0, 1) + "   "
                 ich = st.IndexOf("&")
-                w = Left(st, ich)
+                w = Strings.Left(st, ich)
                 rrp = ""
                 For ini As Integer = 1 To w.Length + 2
                     rrp = rrp + " "
@@ -262,24 +262,24 @@ Public Class Form17
                 For ini As Integer = 1 To w.Length
                     ' Inside a root, letters advance 18, a "^" draws a small 2 and advances 10,
                     ' characters from "'" up to "9" advance 15, and anything else advances 23.
-                    If Left(st2, 1) >= "a" And Left(st2, n) < "{" Then		'英単語の表示なら
-                        g.DrawString(Left(st2, 1), fonttype3, Brushes.Black, xx + i, yy - 6 + 3)
-                        If Left(st2, 1) = "m" Or Left(st, 1) = "w" Then
+                    If Strings.Left(st2, 1) >= "a" And Strings.Left(st2, n) < "{" Then		'英単語の表示なら
+                        g.DrawString(Strings.Left(st2, 1), fonttype3, Brushes.Black, xx + i, yy - 6 + 3)
+                        If Strings.Left(st2, 1) = "m" Or Strings.Left(st, 1) = "w" Then
                             i = i + 18
                         Else
                             i = i + 18
                         End If
                         su3 = su3 + 1
-                    ElseIf Left(st2, 1) = "^" Then
+                    ElseIf Strings.Left(st2, 1) = "^" Then
                         g.DrawString("2", fntt, Brushes.Black, xx + i, yy)
                         i = i + 10
                         su3 = su3 + 1
-                    ElseIf Left(st2, 1) >= "'" And Left(st2, 1) < ":" Then		'記家の亜数なら
-                        g.DrawString(Left(st2, 1), fonttype1, Brushes.Black, xx + i, yy - 6 + 7)
+                    ElseIf Strings.Left(st2, 1) >= "'" And Strings.Left(st2, 1) < ":" Then		'記家の亜数なら
+                        g.DrawString(Strings.Left(st2, 1), fonttype1, Brushes.Black, xx + i, yy - 6 + 7)
                         i = i + 15
                         su3 = su3 + 1
                     Else
-                        g.DrawString(Left(st2, 1), fonttype1, Brushes.Black, xx + i, yy - 6 + 7)
+                        g.DrawString(Strings.Left(st2, 1), fonttype1, Brushes.Black, xx + i, yy - 6 + 7)
                         i = i + 23
                         su3 = su3 + 1
                     End If
@@ -288,10 +288,10 @@ Public Class Form17
                 ' The overline starts 16 px per radicand character back from the current x, plus
                 ' 10, and ends 5 px past the last character.
                 g.DrawLine(pen1b, xx + i - w.Length * 16 + 10, yy + 1, xx + i + 5, yy + 1)
-            ElseIf Left(st, 1) = "@" Then		'数学の表示なら
+            ElseIf Strings.Left(st, 1) = "@" Then		'数学の表示なら
                 st = st.Remove(0, 1) + "   "
                 ich = st.IndexOf("@")
-                w = Left(st, ich)
+                w = Strings.Left(st, ich)
                 rrp = ""
                 For ini As Integer = 1 To w.Length + 2
                     rrp = rrp + " "
@@ -300,10 +300,10 @@ Public Class Form17
                 g.DrawString(w, fonttype1, Brushes.Black, xx + i + 3, yy)
                 i = i + w.Length * 16
                 su3 = su3 + w.Length
-            ElseIf Left(st, 1) = "¢" Then		'下線つきなら
+            ElseIf Strings.Left(st, 1) = "¢" Then		'下線つきなら
                 st = st.Remove(0, 1) + "   "
                 ich = st.IndexOf("¢")
-                w = Left(st, ich)
+                w = Strings.Left(st, ich)
                 rrp = ""
                 For ini As Integer = 1 To w.Length + 2
                     rrp = rrp + " "
@@ -318,35 +318,35 @@ Public Class Form17
                 End If
                 i = i + w.Length * 16
                 su3 = su3 + w.Length
-            ElseIf Left(st, 1) = "Æ" Then		'プラスマイナスなら
+            ElseIf Strings.Left(st, 1) = "Æ" Then		'プラスマイナスなら
                 ' ± is a "+" drawn 10 px above a "-".
                 g.DrawString("+", fonttype1, Brushes.Black, xx + i + 3, yy - 2)
                 g.DrawString("-", fonttype1, Brushes.Black, xx + i + 3, yy + 8)
                 i = i + 17
                 su3 = su3 + 1
-            ElseIf Left(st, 1) = "^" Then		'数学の指数表示なら
+            ElseIf Strings.Left(st, 1) = "^" Then		'数学の指数表示なら
                 g.DrawString("2", fonttype2, Brushes.Black, xx + i + 3, yy)
                 i = i + 12
                 su3 = su3 + 1
-            ElseIf Left(st, 1) = "Ò" Then		'数学の太指数表示なら
+            ElseIf Strings.Left(st, 1) = "Ò" Then		'数学の太指数表示なら
                 g.DrawString("2", fonttype2, Brushes.Black, xx + i + 3, yy - 12)
                 i = i + 12
                 su3 = su3 + 1
-            ElseIf Left(st, 1) = "Ó" Then		'数学の太指数表示なら
+            ElseIf Strings.Left(st, 1) = "Ó" Then		'数学の太指数表示なら
                 g.DrawString("3", fonttype2, Brushes.Black, xx + i + 3, yy - 12)
                 i = i + 12
                 su3 = su3 + 1
-            ElseIf Left(st, 1) = "#" Then	'数学の分数表示なら
+            ElseIf Strings.Left(st, 1) = "#" Then	'数学の分数表示なら
                 ' "#w/e#": w is the text before "/" and e is the text up to the closing "#".
                 ' Example: "#1/12#" gives w = "1" and e = "12". The long space padding keeps
                 ' enough characters for the fixed loop count. Without a "/", IndexOf returns -1
                 ' and Left throws.
                 st = st.Remove(0, 1) + "  "
                 ich = st.IndexOf("/")
-                w = Left(st, ich)
+                w = Strings.Left(st, ich)
                 st = st.Remove(0, ich + 1) + "                   　  "
                 ich = st.IndexOf("#")
-                e = Left(st, ich)
+                e = Strings.Left(st, ich)
                 st = st.Remove(0, ich) + "                    　 "
                 i = i + 2
                 ' A numerator of "0" draws a bare 0, and a denominator of "1" draws the numerator
@@ -514,15 +514,15 @@ Public Class Form17
                     End If
                 End If
             Else		'通常の表示なら
-                g.DrawString(Left(st, 1), fonttype1, Brushes.Black, xx + i, yy)
+                g.DrawString(Strings.Left(st, 1), fonttype1, Brushes.Black, xx + i, yy)
                 ' The Shift_JIS byte count equals the character count only for half-width
                 ' characters, so this separates 14 px half-width glyphs from 28 px full-width
                 ' ones. "°" takes two bytes but is narrow, so it advances only 12.
-                If Left(st, 1).Length = LenB(Left(st, 1)) Then
+                If Strings.Left(st, 1).Length = LenB(Strings.Left(st, 1)) Then
                     i = i + 14
                     su3 = su3 + 1
                 Else
-                    If Left(st, 1) = "°" Then
+                    If Strings.Left(st, 1) = "°" Then
                         i = i + 12
                     Else
                         i = i + 28
@@ -567,18 +567,18 @@ Public Class Form17
         i = 0
         su3 = 0
         For n = 1 To st.Length
-            If Left(st, 1) >= "a" And Left(st, n) <= "z" Then		'英単語の表示なら
-                g3.DrawString(Left(st, 1), fonttype3, Brushes.Black, xx + i, yy - 6 + 2)
-                If Left(st, 1) = "m" Or Left(st, 1) = "w" Then
+            If Strings.Left(st, 1) >= "a" And Strings.Left(st, n) <= "z" Then		'英単語の表示なら
+                g3.DrawString(Strings.Left(st, 1), fonttype3, Brushes.Black, xx + i, yy - 6 + 2)
+                If Strings.Left(st, 1) = "m" Or Strings.Left(st, 1) = "w" Then
                     i = i + 22
                 Else
                     i = i + 15
                 End If
                 su3 = su3 + 1
-            ElseIf Left(st, 1) = "$" Then		'英単語なら
+            ElseIf Strings.Left(st, 1) = "$" Then		'英単語なら
                 st = st.Remove(0, 1) + "   "
                 ich = st.IndexOf("$")
-                w = Left(st, ich)
+                w = Strings.Left(st, ich)
                 rrp = ""
                 For ini As Integer = 1 To w.Length + 2
                     rrp = rrp + " "
@@ -587,50 +587,50 @@ Public Class Form17
                 g.DrawString(w, fnti, Brushes.Black, xx + i + 3, yy)
                 i = i + w.Length * 32
                 su3 = su3 + w.Length
-            ElseIf Left(st, 1) = "Ò" Then		'数学の太指数表示なら
+            ElseIf Strings.Left(st, 1) = "Ò" Then		'数学の太指数表示なら
                 g.DrawString("2", fonttype2, Brushes.Black, xx + i + 3, yy - 12)
                 i = i + 12
                 su3 = su3 + 1
-            ElseIf Left(st, 1) = "Ó" Then		'数学の太指数表示なら
+            ElseIf Strings.Left(st, 1) = "Ó" Then		'数学の太指数表示なら
                 g.DrawString("3", fonttype2, Brushes.Black, xx + i + 3, yy - 12)
                 i = i + 12
                 su3 = su3 + 1
-            ElseIf Left(st, 1) = "~" Then		'数学の下付指数表示なら
+            ElseIf Strings.Left(st, 1) = "~" Then		'数学の下付指数表示なら
                 g3.DrawString("3", fonttype2, Brushes.Black, xx + i + 3, yy)
                 i = i + 12
                 su3 = su3 + 1
-            ElseIf Left(st, 1) = "¡" Then		'数学の下付指数表示なら
+            ElseIf Strings.Left(st, 1) = "¡" Then		'数学の下付指数表示なら
                 g3.DrawString("4", fonttype2, Brushes.Black, xx + i + 3, yy)
                 i = i + 12
                 su3 = su3 + 1
-            ElseIf Left(st, 1) = "Í" Then		'左の丸カッコなら
+            ElseIf Strings.Left(st, 1) = "Í" Then		'左の丸カッコなら
                 g4.FillRectangle(Brushes.White, 0, 0, 50, 100)
                 g4.DrawString("(", fonttype1, Brushes.Black, -7, 0)
                 g3.DrawImage(img4, xx + i + 5, yy - 12, 50, 200)
                 i = i + 11
                 su3 = su3 + 1
-            ElseIf Left(st, 1) = "Ì" Then		'右の丸カッコなら
+            ElseIf Strings.Left(st, 1) = "Ì" Then		'右の丸カッコなら
                 g4.FillRectangle(Brushes.White, 0, 0, 50, 100)
                 g4.DrawString(")", fonttype1, Brushes.Black, -4, 0)
                 g3.DrawImage(img4, xx + i + 3, yy - 12, 50, 200)
                 i = i + 14 - 5 + 3
                 su3 = su3 + 1
-            ElseIf Left(st, 1) = "Ú" Then		'左のみカッコなら
+            ElseIf Strings.Left(st, 1) = "Ú" Then		'左のみカッコなら
                 g4.FillRectangle(Brushes.White, 0, 0, 50, 100)
                 g4.DrawString("{", fonttype1, Brushes.Black, -7, 0)
                 g3.DrawImage(img4, xx + i + 5, yy - 12, 50, 200)
                 i = i + 11
                 su3 = su3 + 1
-            ElseIf Left(st, 1) = "Ù" Then		'右のみカッコなら
+            ElseIf Strings.Left(st, 1) = "Ù" Then		'右のみカッコなら
                 g4.FillRectangle(Brushes.White, 0, 0, 50, 100)
                 g4.DrawString("}", fonttype1, Brushes.Black, -4, 0)
                 g3.DrawImage(img4, xx + i + 3, yy - 12, 50, 200)
                 i = i + 14 - 5 + 3
                 su3 = su3 + 1
-            ElseIf Left(st, 1) = "&" Then		'数学の表示なら
+            ElseIf Strings.Left(st, 1) = "&" Then		'数学の表示なら
                 st = st.Remove(0, 1) + "   "
                 ich = st.IndexOf("&")
-                w = Left(st, ich)
+                w = Strings.Left(st, ich)
                 rrp = ""
                 For ini As Integer = 1 To w.Length + 2
                     rrp = rrp + " "
@@ -641,35 +641,35 @@ Public Class Form17
                 su3 = su3 + 1
                 st2 = w
                 For ini As Integer = 1 To w.Length
-                    If Left(st2, 1) >= "a" And Left(st2, n) < "{" Then		'英単語の表示なら
-                        g3.DrawString(Left(st2, 1), fntcc, Brushes.Black, xx + i, yy - 6 + 3)
-                        If Left(st2, 1) = "m" Or Left(st, 1) = "w" Then
+                    If Strings.Left(st2, 1) >= "a" And Strings.Left(st2, n) < "{" Then		'英単語の表示なら
+                        g3.DrawString(Strings.Left(st2, 1), fntcc, Brushes.Black, xx + i, yy - 6 + 3)
+                        If Strings.Left(st2, 1) = "m" Or Strings.Left(st, 1) = "w" Then
                             i = i + 18
                         Else
                             i = i + 18
                         End If
                         su3 = su3 + 1
-                    ElseIf Left(st2, 1) = "^" Then
+                    ElseIf Strings.Left(st2, 1) = "^" Then
                         g3.DrawString("2", fntt, Brushes.Black, xx + i, yy)
                         i = i + 10
                         su3 = su3 + 1
-                    ElseIf Left(st2, 1) >= "'" And Left(st2, 1) < ":" Then		'記家の亜数なら
-                        g3.DrawString(Left(st2, 1), fnt, Brushes.Black, xx + i, yy - 6 + 7)
+                    ElseIf Strings.Left(st2, 1) >= "'" And Strings.Left(st2, 1) < ":" Then		'記家の亜数なら
+                        g3.DrawString(Strings.Left(st2, 1), fnt, Brushes.Black, xx + i, yy - 6 + 7)
                         i = i + 15
                         su3 = su3 + 1
                     Else
-                        g3.DrawString(Left(st2, 1), fnt, Brushes.Black, xx + i, yy - 6 + 7)
+                        g3.DrawString(Strings.Left(st2, 1), fnt, Brushes.Black, xx + i, yy - 6 + 7)
                         i = i + 23
                         su3 = su3 + 1
                     End If
                     st2 = st2.Remove(0, 1)
                 Next ini
                 g3.DrawLine(pen1b, xx + i - w.Length * 16 + 10, yy + 1, xx + i + 5, yy + 1)
-            ElseIf Left(st, 1) = "@" Then		'数学の表示なら
+            ElseIf Strings.Left(st, 1) = "@" Then		'数学の表示なら
 
                 st = st.Remove(0, 1) + "   "
                 ich = st.IndexOf("@")
-                w = Left(st, ich)
+                w = Strings.Left(st, ich)
                 rrp = ""
                 For ini As Integer = 1 To w.Length + 2
                     rrp = rrp + " "
@@ -678,10 +678,10 @@ Public Class Form17
                 g3.DrawString(w, fonttype1, Brushes.Black, xx + i + 3, yy)
                 i = i + w.Length * 16
                 su3 = su3 + w.Length
-            ElseIf Left(st, 1) = "¢" Then		'下線つきなら
+            ElseIf Strings.Left(st, 1) = "¢" Then		'下線つきなら
                 st = st.Remove(0, 1) + "   "
                 ich = st.IndexOf("¢")
-                w = Left(st, ich)
+                w = Strings.Left(st, ich)
                 rrp = ""
                 For ini As Integer = 1 To w.Length + 2
                     rrp = rrp + " "
@@ -695,30 +695,30 @@ Public Class Form17
                 End If
                 i = i + w.Length * 16
                 su3 = su3 + w.Length
-            ElseIf Left(st, 1) = "Æ" Then		'プラスマイナスなら
+            ElseIf Strings.Left(st, 1) = "Æ" Then		'プラスマイナスなら
                 g3.DrawString("+", fonttype1, Brushes.Black, xx + i + 3, yy - 2)
                 g3.DrawString("-", fonttype1, Brushes.Black, xx + i + 3, yy + 8)
                 i = i + 17
                 su3 = su3 + 1
-            ElseIf Left(st, 1) = "^" Then		'数学の指数表示なら
+            ElseIf Strings.Left(st, 1) = "^" Then		'数学の指数表示なら
                 g3.DrawString("2", fonttype2, Brushes.Black, xx + i + 3, yy)
                 i = i + 12
                 su3 = su3 + 1
-            ElseIf Left(st, 1) = "Ò" Then		'数学の太指数表示なら
+            ElseIf Strings.Left(st, 1) = "Ò" Then		'数学の太指数表示なら
                 g3.DrawString("2", fonttype2, Brushes.Black, xx + i + 3, yy - 12)
                 i = i + 12
                 su3 = su3 + 1
-            ElseIf Left(st, 1) = "Ó" Then		'数学の太指数表示なら
+            ElseIf Strings.Left(st, 1) = "Ó" Then		'数学の太指数表示なら
                 g3.DrawString("3", fonttype2, Brushes.Black, xx + i + 3, yy - 12)
                 i = i + 12
                 su3 = su3 + 1
-            ElseIf Left(st, 1) = "#" Then	'数学の分数表示なら
+            ElseIf Strings.Left(st, 1) = "#" Then	'数学の分数表示なら
                 st = st.Remove(0, 1) + "  "
                 ich = st.IndexOf("/")
-                w = Left(st, ich)
+                w = Strings.Left(st, ich)
                 st = st.Remove(0, ich + 1) + "                   　  "
                 ich = st.IndexOf("#")
-                e = Left(st, ich)
+                e = Strings.Left(st, ich)
                 st = st.Remove(0, ich) + "                    　 "
                 i = i + 2
                 If w = "0" Then
@@ -834,12 +834,12 @@ Public Class Form17
                     End If
                 End If
             Else		'通常の表示なら
-                g3.DrawString(Left(st, 1), fonttype1, Brushes.Black, xx + i, yy)
-                If Left(st, 1).Length = LenB(Left(st, 1)) Then
+                g3.DrawString(Strings.Left(st, 1), fonttype1, Brushes.Black, xx + i, yy)
+                If Strings.Left(st, 1).Length = LenB(Strings.Left(st, 1)) Then
                     i = i + 14
                     su3 = su3 + 1
                 Else
-                    If Left(st, 1) = "°" Then
+                    If Strings.Left(st, 1) = "°" Then
                         i = i + 12
                     Else
                         i = i + 28

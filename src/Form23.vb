@@ -181,16 +181,16 @@ Public Class Form23
         For lll = 1 To st.Length
             ' "Þ" and "Ý" only switch the lowered denominator mode. They draw nothing and do not
             ' move x.
-            If Left(st, 1) = "Þ" Then hanno = True : GoTo yyy
-            If Left(st, 1) = "Ý" Then hanno = False : GoTo yyy
+            If Strings.Left(st, 1) = "Þ" Then hanno = True : GoTo yyy
+            If Strings.Left(st, 1) = "Ý" Then hanno = False : GoTo yyy
             '説明文字
-            If Left(st, 1) >= "a" And Left(st, lll) < "{" Then
-                g.DrawString(Left(st, 1), fonttype3, Brushes.Black, xx + x, yy - 6 + 2)
-                If Left(st, 1) = "m" Or Left(st, 1) = "w" Then x += 22 Else x += 15
+            If Strings.Left(st, 1) >= "a" And Strings.Left(st, lll) < "{" Then
+                g.DrawString(Strings.Left(st, 1), fonttype3, Brushes.Black, xx + x, yy - 6 + 2)
+                If Strings.Left(st, 1) = "m" Or Strings.Left(st, 1) = "w" Then x += 22 Else x += 15
                 y += 1
                 GoTo yyy
             End If
-            If Left(st, 1) = "$" Then
+            If Strings.Left(st, 1) = "$" Then
                 ' The span needs a closing "$". Without one, IndexOf returns -1 and Left throws on
                 ' the negative length. Afterwards st is padded with Length + 2 spaces and starts
                 ' at the closing mark, which the removal at the end of the pass drops. For
@@ -198,7 +198,7 @@ Public Class Form23
                 ' padding spaces on the rest.
                 st = st.Remove(0, 1) & "   "
                 i2 = st.IndexOf("$")
-                bun_kari = Left(st, i2)
+                bun_kari = Strings.Left(st, i2)
                 Dim smp As String = "" : For i = 1 To bun_kari.Length + 2 : smp &= " " : Next
                 st = st.Remove(0, i2) & smp
                 g.DrawString(bun_kari, fnti, Brushes.Black, xx + x + 3, yy)
@@ -207,7 +207,7 @@ Public Class Form23
                 y += bun_kari.Length
                 GoTo yyy
             End If
-            If Left(st, 1) = "Ò" Then
+            If Strings.Left(st, 1) = "Ò" Then
                 ' "Ò" and "Ó" draw a small 2 or 3 raised 12 px. "^", "~" and "¡" draw theirs on
                 ' the baseline.
                 g.DrawString("2", fonttype2, Brushes.Black, xx + x + 3, yy - 12)
@@ -215,19 +215,19 @@ Public Class Form23
                 y += 1
                 GoTo yyy
             End If
-            If Left(st, 1) = "Ó" Then
+            If Strings.Left(st, 1) = "Ó" Then
                 g.DrawString("3", fonttype2, Brushes.Black, xx + x + 3, yy - 12)
                 x += 12
                 y += 1
                 GoTo yyy
             End If
-            If Left(st, 1) = "~" Then
+            If Strings.Left(st, 1) = "~" Then
                 g.DrawString("3", fonttype2, Brushes.Black, xx + x + 3, yy)
                 x += 12
                 y += 1
                 GoTo yyy
             End If
-            If Left(st, 1) = "¡" Then
+            If Strings.Left(st, 1) = "¡" Then
                 g.DrawString("4", fonttype2, Brushes.Black, xx + x + 3, yy)
                 x += 12
                 y += 1
@@ -236,7 +236,7 @@ Public Class Form23
             ' The bracket is drawn on an opaque white 50x100 scratch image and stretched to 50x200
             ' to make it tall enough to span a fraction. It paints over anything already drawn in
             ' that area, so the order of drawing matters.
-            If Left(st, 1) = "Í" Then
+            If Strings.Left(st, 1) = "Í" Then
                 g3.FillRectangle(Brushes.White, 0, 0, 50, 100)
                 g3.DrawString("(", fonttype1, Brushes.Black, -7, 0)
                 g.DrawImage(img3, xx + x + 5, yy - 12, 50, 200)
@@ -244,7 +244,7 @@ Public Class Form23
                 y += 1
                 GoTo yyy
             End If
-            If Left(st, 1) = "Ì" Then
+            If Strings.Left(st, 1) = "Ì" Then
                 g3.FillRectangle(Brushes.White, 0, 0, 50, 100)
                 g3.DrawString(")", fonttype1, Brushes.Black, -4, 0)
                 g.DrawImage(img3, xx + x + 3, yy - 12, 50, 200)
@@ -252,7 +252,7 @@ Public Class Form23
                 y += 1
                 GoTo yyy
             End If
-            If Left(st, 1) = "Ú" Then
+            If Strings.Left(st, 1) = "Ú" Then
                 g3.FillRectangle(Brushes.White, 0, 0, 50, 100)
                 g3.DrawString("{", fonttype1, Brushes.Black, -7, 0)
                 g.DrawImage(img3, xx + x + 5, yy - 12, 50, 200)
@@ -260,7 +260,7 @@ Public Class Form23
                 y += 1
                 GoTo yyy
             End If
-            If Left(st, 1) = "Ù" Then
+            If Strings.Left(st, 1) = "Ù" Then
                 g3.FillRectangle(Brushes.White, 0, 0, 50, 100)
                 g3.DrawString("}", fonttype1, Brushes.Black, -4, 0)
                 g.DrawImage(img3, xx + x + 3, yy - 12, 50, 200)
@@ -269,10 +269,10 @@ Public Class Form23
                 GoTo yyy
             End If
             'ルート
-            If Left(st, 1) = "&" Then
+            If Strings.Left(st, 1) = "&" Then
                 st = st.Remove(0, 1) & "   "
                 i2 = st.IndexOf("&")
-                bun_kari = Left(st, i2)
+                bun_kari = Strings.Left(st, i2)
                 Dim smp As String = "" : For i = 1 To bun_kari.Length + 2 : smp &= " " : Next
                 st = st.Remove(0, i2) & smp
                 ' "&...&" draws √ followed by its contents one character at a time, with
@@ -282,20 +282,20 @@ Public Class Form23
                 y += 1
                 messyo = bun_kari
                 For j = 1 To bun_kari.Length
-                    If Left(messyo, 1) >= "a" And Left(messyo, lll) < "{" Then
-                        g.DrawString(Left(messyo, 1), fonttype3, Brushes.Black, xx + x, yy - 6 + 3)
-                        If Left(messyo, 1) = "m" Or Left(st, 1) = "w" Then x += 18 Else x += 18
+                    If Strings.Left(messyo, 1) >= "a" And Strings.Left(messyo, lll) < "{" Then
+                        g.DrawString(Strings.Left(messyo, 1), fonttype3, Brushes.Black, xx + x, yy - 6 + 3)
+                        If Strings.Left(messyo, 1) = "m" Or Strings.Left(st, 1) = "w" Then x += 18 Else x += 18
                         y += 1
-                    ElseIf Left(messyo, 1) = "^" Then
+                    ElseIf Strings.Left(messyo, 1) = "^" Then
                         g.DrawString("2", fntt, Brushes.Black, xx + x, yy)
                         x += 10
                         y += 1
-                    ElseIf Left(messyo, 1) >= "'" And Left(messyo, 1) < ":" Then
-                        g.DrawString(Left(messyo, 1), fonttype1, Brushes.Black, xx + x, yy - 6 + 7)
+                    ElseIf Strings.Left(messyo, 1) >= "'" And Strings.Left(messyo, 1) < ":" Then
+                        g.DrawString(Strings.Left(messyo, 1), fonttype1, Brushes.Black, xx + x, yy - 6 + 7)
                         x += 15
                         y += 1
                     Else
-                        g.DrawString(Left(messyo, 1), fonttype1, Brushes.Black, xx + x, yy - 6 + 7)
+                        g.DrawString(Strings.Left(messyo, 1), fonttype1, Brushes.Black, xx + x, yy - 6 + 7)
                         x += 23
                         y += 1
                     End If
@@ -306,10 +306,10 @@ Public Class Form23
                 g.DrawLine(pen1b, xx + x - bun_kari.Length * 16 + 10, yy + 1, xx + x + 5, yy + 1)
                 GoTo yyy
             End If
-            If Left(st, 1) = "@" Then
+            If Strings.Left(st, 1) = "@" Then
                 st = st.Remove(0, 1) & "   "
                 i2 = st.IndexOf("@")
-                bun_kari = Left(st, i2)
+                bun_kari = Strings.Left(st, i2)
                 Dim smp As String = "" : For i = 1 To bun_kari.Length + 2 : smp &= " " : Next
                 st = st.Remove(0, i2) & smp
                 g.DrawString(bun_kari, fonttype1, Brushes.Black, xx + x + 3, yy)
@@ -317,10 +317,10 @@ Public Class Form23
                 y += bun_kari.Length
                 GoTo yyy
             End If
-            If Left(st, 1) = "¢" Then
+            If Strings.Left(st, 1) = "¢" Then
                 st = st.Remove(0, 1) & "   "
                 i2 = st.IndexOf("¢")
-                bun_kari = Left(st, i2)
+                bun_kari = Strings.Left(st, i2)
                 Dim smp As String = "" : For i = 1 To bun_kari.Length + 2 : smp &= " " : Next
                 st = st.Remove(0, i2) & smp
                 g.DrawString(bun_kari, fonttype1, Brushes.Black, xx + x + 3, yy)
@@ -336,37 +336,37 @@ Public Class Form23
                 GoTo yyy
             End If
             ' Stacks a "+" 10 px above a "-" in one 17 px cell.
-            If Left(st, 1) = "Æ" Then
+            If Strings.Left(st, 1) = "Æ" Then
                 g.DrawString("+", fonttype1, Brushes.Black, xx + x + 3, yy - 2)
                 g.DrawString("-", fonttype1, Brushes.Black, xx + x + 3, yy + 8)
                 x += 17
                 y += 1
                 GoTo yyy
             End If
-            If Left(st, 1) = "^" Then
+            If Strings.Left(st, 1) = "^" Then
                 g.DrawString("2", fonttype2, Brushes.Black, xx + x + 3, yy)
                 x += 12
                 y += 1
                 GoTo yyy
             End If
-            If Left(st, 1) = "Ò" Then
+            If Strings.Left(st, 1) = "Ò" Then
                 g.DrawString("2", fonttype2, Brushes.Black, xx + x + 3, yy - 12)
                 x += 12
                 y += 1
                 GoTo yyy
             End If
 
-            If Left(st, 1) = "Ó" Then
+            If Strings.Left(st, 1) = "Ó" Then
                 g.DrawString("3", fonttype2, Brushes.Black, xx + x + 3, yy - 12)
                 x += 12
                 y += 1
                 GoTo yyy
             End If
-            If Left(st, 1) = "#" Then
+            If Strings.Left(st, 1) = "#" Then
                 ' Parses "#numerator/denominator#" into bun1 and bun2. Both the "/" and the
                 ' closing "#" must be present, or Left gets -1 and throws. The long pads keep the
                 ' pass count satisfied, because the whole fraction is used up in one pass.
-                st = st.Remove(0, 1) & "  " : i2 = st.IndexOf("/") : bun1 = Left(st, i2) : st = st.Remove(0, i2 + 1) & "                   　  " : i2 = st.IndexOf("#") : bun2 = Left(st, i2) : st = st.Remove(0, i2) & "                    　 "
+                st = st.Remove(0, 1) & "  " : i2 = st.IndexOf("/") : bun1 = Strings.Left(st, i2) : st = st.Remove(0, i2 + 1) & "                   　  " : i2 = st.IndexOf("#") : bun2 = Strings.Left(st, i2) : st = st.Remove(0, i2) & "                    　 "
 
                 x += 2
 
@@ -516,16 +516,16 @@ Public Class Form23
                 End If
                 GoTo yyy
             End If
-            g.DrawString(Left(st, 1), fonttype1, Brushes.Black, xx + x, yy)
+            g.DrawString(Strings.Left(st, 1), fonttype1, Brushes.Black, xx + x, yy)
             ' Shift_JIS byte count decides the width. One byte per character is half-width: 14 px
             ' and 1 unit. Otherwise it is full-width: 28 px and 2 units.
-            If Left(st, 1).Length = LenB(Left(st, 1)) Then
+            If Strings.Left(st, 1).Length = LenB(Strings.Left(st, 1)) Then
                 x += 14
                 y += 1
                 GoTo yyy
             Else
                 ' "°" is two bytes in Shift_JIS but is drawn narrow, so it gets 12 px.
-                If Left(st, 1) = "°" Then
+                If Strings.Left(st, 1) = "°" Then
                     x += 12
                 Else
                     x += 28
@@ -572,16 +572,16 @@ yyy:
         y = 0
         For lll = 1 To st.Length
             '説明文字
-            If Left(st, 1) >= "a" And Left(st, lll) <= "z" Then
-                g3.DrawString(Left(st, 1), fonttype3, Brushes.Black, xx + x, yy - 6 + 2)
-                If Left(st, 1) = "m" Or Left(st, 1) = "w" Then x += 22 Else x += 15
+            If Strings.Left(st, 1) >= "a" And Strings.Left(st, lll) <= "z" Then
+                g3.DrawString(Strings.Left(st, 1), fonttype3, Brushes.Black, xx + x, yy - 6 + 2)
+                If Strings.Left(st, 1) = "m" Or Strings.Left(st, 1) = "w" Then x += 22 Else x += 15
                 y += 1
                 GoTo yyy
             End If
-            If Left(st, 1) = "$" Then
+            If Strings.Left(st, 1) = "$" Then
                 st = st.Remove(0, 1) & "   "
                 i2 = st.IndexOf("$")
-                bun_kari = Left(st, i2)
+                bun_kari = Strings.Left(st, i2)
                 Dim smp As String = "" : For i = 1 To bun_kari.Length + 2 : smp &= " " : Next
                 st = st.Remove(0, i2) & smp
                 g.DrawString(bun_kari, fnti, Brushes.Black, xx + x + 3, yy)
@@ -589,31 +589,31 @@ yyy:
                 y += bun_kari.Length
                 GoTo yyy
             End If
-            If Left(st, 1) = "Ò" Then
+            If Strings.Left(st, 1) = "Ò" Then
                 g.DrawString("2", fonttype2, Brushes.Black, xx + x + 3, yy - 12)
                 x += 12
                 y += 1
                 GoTo yyy
             End If
-            If Left(st, 1) = "Ó" Then
+            If Strings.Left(st, 1) = "Ó" Then
                 g.DrawString("3", fonttype2, Brushes.Black, xx + x + 3, yy - 12)
                 x += 12
                 y += 1
                 GoTo yyy
             End If
-            If Left(st, 1) = "~" Then
+            If Strings.Left(st, 1) = "~" Then
                 g3.DrawString("3", fonttype2, Brushes.Black, xx + x + 3, yy)
                 x += 12
                 y += 1
                 GoTo yyy
             End If
-            If Left(st, 1) = "¡" Then
+            If Strings.Left(st, 1) = "¡" Then
                 g3.DrawString("4", fonttype2, Brushes.Black, xx + x + 3, yy)
                 x += 12
                 y += 1
                 GoTo yyy
             End If
-            If Left(st, 1) = "Í" Then
+            If Strings.Left(st, 1) = "Í" Then
                 g4.FillRectangle(Brushes.White, 0, 0, 50, 100)
                 g4.DrawString("(", fonttype1, Brushes.Black, -7, 0)
                 g3.DrawImage(img4, xx + x + 5, yy - 12, 50, 200)
@@ -621,7 +621,7 @@ yyy:
                 y += 1
                 GoTo yyy
             End If
-            If Left(st, 1) = "Ì" Then
+            If Strings.Left(st, 1) = "Ì" Then
                 g4.FillRectangle(Brushes.White, 0, 0, 50, 100)
                 g4.DrawString(")", fonttype1, Brushes.Black, -4, 0)
                 g3.DrawImage(img4, xx + x + 3, yy - 12, 50, 200)
@@ -629,7 +629,7 @@ yyy:
                 y += 1
                 GoTo yyy
             End If
-            If Left(st, 1) = "Ú" Then
+            If Strings.Left(st, 1) = "Ú" Then
                 g4.FillRectangle(Brushes.White, 0, 0, 50, 100)
                 g4.DrawString("{", fonttype1, Brushes.Black, -7, 0)
                 g3.DrawImage(img4, xx + x + 5, yy - 12, 50, 200)
@@ -637,7 +637,7 @@ yyy:
                 y += 1
                 GoTo yyy
             End If
-            If Left(st, 1) = "Ù" Then
+            If Strings.Left(st, 1) = "Ù" Then
                 g4.FillRectangle(Brushes.White, 0, 0, 50, 100)
                 g4.DrawString("}", fonttype1, Brushes.Black, -4, 0)
                 g3.DrawImage(img4, xx + x + 3, yy - 12, 50, 200)
@@ -646,10 +646,10 @@ yyy:
                 GoTo yyy
             End If
             'ルート
-            If Left(st, 1) = "&" Then
+            If Strings.Left(st, 1) = "&" Then
                 st = st.Remove(0, 1) & "   "
                 i2 = st.IndexOf("&")
-                bun_kari = Left(st, i2)
+                bun_kari = Strings.Left(st, i2)
                 Dim smp As String = "" : For i = 1 To bun_kari.Length + 2 : smp &= " " : Next
                 st = st.Remove(0, i2) & smp
                 g3.DrawString("√", fnt, Brushes.Black, xx + x + 3, yy)
@@ -657,20 +657,20 @@ yyy:
                 y += 1
                 messyo = bun_kari
                 For j = 1 To bun_kari.Length
-                    If Left(messyo, 1) >= "a" And Left(messyo, lll) < "{" Then
-                        g3.DrawString(Left(messyo, 1), fntcc, Brushes.Black, xx + x, yy - 6 + 3)
-                        If Left(messyo, 1) = "m" Or Left(st, 1) = "w" Then x += 18 Else x += 18
+                    If Strings.Left(messyo, 1) >= "a" And Strings.Left(messyo, lll) < "{" Then
+                        g3.DrawString(Strings.Left(messyo, 1), fntcc, Brushes.Black, xx + x, yy - 6 + 3)
+                        If Strings.Left(messyo, 1) = "m" Or Strings.Left(st, 1) = "w" Then x += 18 Else x += 18
                         y += 1
-                    ElseIf Left(messyo, 1) = "^" Then
+                    ElseIf Strings.Left(messyo, 1) = "^" Then
                         g3.DrawString("2", fntt, Brushes.Black, xx + x, yy)
                         x += 10
                         y += 1
-                    ElseIf Left(messyo, 1) >= "'" And Left(messyo, 1) < ":" Then
-                        g3.DrawString(Left(messyo, 1), fnt, Brushes.Black, xx + x, yy - 6 + 7)
+                    ElseIf Strings.Left(messyo, 1) >= "'" And Strings.Left(messyo, 1) < ":" Then
+                        g3.DrawString(Strings.Left(messyo, 1), fnt, Brushes.Black, xx + x, yy - 6 + 7)
                         x += 15
                         y += 1
                     Else
-                        g3.DrawString(Left(messyo, 1), fnt, Brushes.Black, xx + x, yy - 6 + 7)
+                        g3.DrawString(Strings.Left(messyo, 1), fnt, Brushes.Black, xx + x, yy - 6 + 7)
                         x += 23
                         y += 1
                     End If
@@ -680,10 +680,10 @@ yyy:
                 g3.DrawLine(pen1b, xx + x - bun_kari.Length * 16 + 10, yy + 1, xx + x + 5, yy + 1)
                 GoTo yyy
             End If
-            If Left(st, 1) = "@" Then
+            If Strings.Left(st, 1) = "@" Then
                 st = st.Remove(0, 1) & "   "
                 i2 = st.IndexOf("@")
-                bun_kari = Left(st, i2)
+                bun_kari = Strings.Left(st, i2)
                 Dim smp As String = "" : For i = 1 To bun_kari.Length + 2 : smp &= " " : Next
                 st = st.Remove(0, i2) & smp
                 g3.DrawString(bun_kari, fonttype1, Brushes.Black, xx + x + 3, yy)
@@ -691,10 +691,10 @@ yyy:
                 y += bun_kari.Length
                 GoTo yyy
             End If
-            If Left(st, 1) = "¢" Then
+            If Strings.Left(st, 1) = "¢" Then
                 st = st.Remove(0, 1) & "   "
                 i2 = st.IndexOf("¢")
-                bun_kari = Left(st, i2)
+                bun_kari = Strings.Left(st, i2)
                 Dim smp As String = "" : For i = 1 To bun_kari.Length + 2 : smp &= " " : Next
                 st = st.Remove(0, i2) & smp
                 g3.DrawString(bun_kari, fonttype1, Brushes.Black, xx + x + 3, yy)
@@ -707,34 +707,34 @@ yyy:
                 y += bun_kari.Length
                 GoTo yyy
             End If
-            If Left(st, 1) = "Æ" Then
+            If Strings.Left(st, 1) = "Æ" Then
                 g3.DrawString("+", fonttype1, Brushes.Black, xx + x + 3, yy - 2)
                 g3.DrawString("-", fonttype1, Brushes.Black, xx + x + 3, yy + 8)
                 x += 17
                 y += 1
                 GoTo yyy
             End If
-            If Left(st, 1) = "^" Then
+            If Strings.Left(st, 1) = "^" Then
                 g3.DrawString("2", fonttype2, Brushes.Black, xx + x + 3, yy)
                 x += 12
                 y += 1
                 GoTo yyy
             End If
-            If Left(st, 1) = "Ò" Then
+            If Strings.Left(st, 1) = "Ò" Then
                 g3.DrawString("2", fonttype2, Brushes.Black, xx + x + 3, yy - 12)
                 x += 12
                 y += 1
                 GoTo yyy
             End If
 
-            If Left(st, 1) = "Ó" Then
+            If Strings.Left(st, 1) = "Ó" Then
                 g3.DrawString("3", fonttype2, Brushes.Black, xx + x + 3, yy - 12)
                 x += 12
                 y += 1
                 GoTo yyy
             End If
-            If Left(st, 1) = "#" Then
-                st = st.Remove(0, 1) & "  " : i2 = st.IndexOf("/") : bun1 = Left(st, i2) : st = st.Remove(0, i2 + 1) & "                   　  " : i2 = st.IndexOf("#") : bun2 = Left(st, i2) : st = st.Remove(0, i2) & "                    　 "
+            If Strings.Left(st, 1) = "#" Then
+                st = st.Remove(0, 1) & "  " : i2 = st.IndexOf("/") : bun1 = Strings.Left(st, i2) : st = st.Remove(0, i2 + 1) & "                   　  " : i2 = st.IndexOf("#") : bun2 = Strings.Left(st, i2) : st = st.Remove(0, i2) & "                    　 "
 
                 x += 2
 
@@ -831,13 +831,13 @@ yyy:
                 End If
                 GoTo yyy
             End If
-            g3.DrawString(Left(st, 1), fonttype1, Brushes.Black, xx + x, yy)
-            If Left(st, 1).Length = LenB(Left(st, 1)) Then
+            g3.DrawString(Strings.Left(st, 1), fonttype1, Brushes.Black, xx + x, yy)
+            If Strings.Left(st, 1).Length = LenB(Strings.Left(st, 1)) Then
                 x += 14
                 y += 1
                 GoTo yyy
             Else
-                If Left(st, 1) = "°" Then
+                If Strings.Left(st, 1) = "°" Then
                     x += 12
                 Else
                     x += 28

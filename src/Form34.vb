@@ -171,13 +171,13 @@ Public Class Form34
         For sk = 1 To vvl
             ' "Þ" and "Ý" draw nothing; they switch waru on and off. waru only moves fraction
             ' denominator characters 4 px lower.
-            If Left(st, 1) = "Þ" Then
+            If Strings.Left(st, 1) = "Þ" Then
                 waru = True
-            ElseIf Left(st, 1) = "Ý" Then
+            ElseIf Strings.Left(st, 1) = "Ý" Then
                 waru = False
-            ElseIf Left(st, 1) >= "a" And Left(st, sk) < "{" Then
-                g.DrawString(Left(st, 1), fonttype3, Brushes.Black, xx + i, yy - 6 + 2)
-                If Left(st, 1) = "m" Or Left(st, 1) = "w" Then
+            ElseIf Strings.Left(st, 1) >= "a" And Strings.Left(st, sk) < "{" Then
+                g.DrawString(Strings.Left(st, 1), fonttype3, Brushes.Black, xx + i, yy - 6 + 2)
+                If Strings.Left(st, 1) = "m" Or Strings.Left(st, 1) = "w" Then
                     i += 22
                 Else
                     i += 15
@@ -185,11 +185,11 @@ Public Class Form34
 
                 k += 1
 
-            ElseIf Left(st, 1) = "$" Then
+            ElseIf Strings.Left(st, 1) = "$" Then
                 ' A missing closing "$" makes kok -1, and Left then throws.
                 st = st.Remove(0, 1) & "   "
                 kok = st.IndexOf("$")
-                fbun2blank1 = Left(st, kok)
+                fbun2blank1 = Strings.Left(st, kok)
                 fbun2blank2 = ""
                 For l = 1 To fbun2blank1.Length + 2
                     fbun2blank2 &= " "
@@ -203,25 +203,25 @@ Public Class Form34
                 ' character as one unit.
                 i += fbun2blank1.Length * 32 'fnti
                 k += fbun2blank1.Length
-            ElseIf Left(st, 1) = "Ò" Then
+            ElseIf Strings.Left(st, 1) = "Ò" Then
                 ' "Ò" and "Ó" draw a small 2 or 3 raised 12 px. "^", "~" and "¡" draw 2, 3 and 4
                 ' in the same small font on the baseline.
                 g.DrawString("2", fonttype2, Brushes.Black, xx + i + 3, yy - 12)
                 i += 12
                 k += 1
-            ElseIf Left(st, 1) = "Ó" Then
+            ElseIf Strings.Left(st, 1) = "Ó" Then
                 g.DrawString("3", fonttype2, Brushes.Black, xx + i + 3, yy - 12)
                 i += 12
                 k += 1
-            ElseIf Left(st, 1) = "~" Then
+            ElseIf Strings.Left(st, 1) = "~" Then
                 g.DrawString("3", fonttype2, Brushes.Black, xx + i + 3, yy)
                 i += 12
                 k += 1
-            ElseIf Left(st, 1) = "¡" Then
+            ElseIf Strings.Left(st, 1) = "¡" Then
                 g.DrawString("4", fonttype2, Brushes.Black, xx + i + 3, yy)
                 i += 12
                 k += 1
-            ElseIf Left(st, 1) = "Í" Then
+            ElseIf Strings.Left(st, 1) = "Í" Then
                 ' The bracket is drawn into the 50x100 tile and stretched to 50x200 so it spans
                 ' both rows of a fraction. The tile is cleared first because it is reused within
                 ' this call. It is opaque, so it paints white over its whole 50x200 area on g.
@@ -230,29 +230,29 @@ Public Class Form34
                 g.DrawImage(img4, xx + i + 5, yy - 12, 50, 200)
                 i += 11
                 k += 1
-            ElseIf Left(st, 1) = "Ì" Then
+            ElseIf Strings.Left(st, 1) = "Ì" Then
                 g4.FillRectangle(System.Drawing.Brushes.White, 0, 0, 50, 100)
                 g4.DrawString(")", fonttype1, Brushes.Black, -4, 0)
                 g.DrawImage(img4, xx + i + 3, yy - 12, 50, 200)
                 ' A closing bracket advances 14 - 5 + 3 = 12 px; an opening one advances 11.
                 i += 14 - 5 + 3
                 k += 1
-            ElseIf Left(st, 1) = "Ú" Then
+            ElseIf Strings.Left(st, 1) = "Ú" Then
                 g4.FillRectangle(System.Drawing.Brushes.White, 0, 0, 50, 100)
                 g4.DrawString("{", fonttype1, Brushes.Black, -7, 0)
                 g.DrawImage(img4, xx + i + 5, yy - 12, 50, 200)
                 i += 11
                 k += 1
-            ElseIf Left(st, 1) = "Ù" Then
+            ElseIf Strings.Left(st, 1) = "Ù" Then
                 g4.FillRectangle(System.Drawing.Brushes.White, 0, 0, 50, 100)
                 g4.DrawString("}", fonttype1, Brushes.Black, -4, 0)
                 g.DrawImage(img4, xx + i + 3, yy - 12, 50, 200)
                 i += 14 - 5 + 3
                 k += 1
-            ElseIf Left(st, 1) = "&" Then
+            ElseIf Strings.Left(st, 1) = "&" Then
                 st = st.Remove(0, 1) & "   "
                 kok = st.IndexOf("&")
-                fbun2blank1 = Left(st, kok)
+                fbun2blank1 = Strings.Left(st, kok)
                 fbun2blank2 = ""
                 For l = 1 To fbun2blank1.Length + 2
                     fbun2blank2 &= " "
@@ -266,24 +266,24 @@ Public Class Form34
                 Dim TT1 As String
                 TT1 = fbun2blank1
                 For l = 1 To fbun2blank1.Length
-                    If Left(TT1, 1) >= "a" And Left(TT1, sk) < "{" Then
-                        g.DrawString(Left(TT1, 1), fonttype3, Brushes.Black, xx + i, yy - 6 + 3)
-                        If Left(TT1, 1) = "m" Or Left(st, 1) = "w" Then
+                    If Strings.Left(TT1, 1) >= "a" And Strings.Left(TT1, sk) < "{" Then
+                        g.DrawString(Strings.Left(TT1, 1), fonttype3, Brushes.Black, xx + i, yy - 6 + 3)
+                        If Strings.Left(TT1, 1) = "m" Or Strings.Left(st, 1) = "w" Then
                             i += 18
                         Else
                             i += 18
                         End If
                         k += 1
-                    ElseIf Left(TT1, 1) = "^" Then
+                    ElseIf Strings.Left(TT1, 1) = "^" Then
                         g.DrawString("2", fntt, Brushes.Black, xx + i, yy)
                         i += 10
                         k += 1
-                    ElseIf Left(TT1, 1) >= "'" And Left(TT1, 1) < ":" Then
-                        g.DrawString(Left(TT1, 1), fonttype1, Brushes.Black, xx + i, yy - 6 + 7)
+                    ElseIf Strings.Left(TT1, 1) >= "'" And Strings.Left(TT1, 1) < ":" Then
+                        g.DrawString(Strings.Left(TT1, 1), fonttype1, Brushes.Black, xx + i, yy - 6 + 7)
                         i += 15
                         k += 1
                     Else
-                        g.DrawString(Left(TT1, 1), fonttype1, Brushes.Black, xx + i, yy - 6 + 7)
+                        g.DrawString(Strings.Left(TT1, 1), fonttype1, Brushes.Black, xx + i, yy - 6 + 7)
                         i += 23
                         k += 1
                     End If
@@ -293,10 +293,10 @@ Public Class Form34
                 ' not from the widths actually added above. It ends 5 px past the last character,
                 ' 1 px below yy. Example "12": it runs from 22 px before i to 5 px after it.
                 g.DrawLine(pen1b, xx + i - fbun2blank1.Length * 16 + 10, yy + 1, xx + i + 5, yy + 1)
-            ElseIf Left(st, 1) = "@" Then
+            ElseIf Strings.Left(st, 1) = "@" Then
                 st = st.Remove(0, 1) & "   "
                 kok = st.IndexOf("@")
-                fbun2blank1 = Left(st, kok)
+                fbun2blank1 = Strings.Left(st, kok)
                 fbun2blank2 = ""
                 For l = 1 To fbun2blank1.Length + 2
                     fbun2blank2 &= " "
@@ -308,10 +308,10 @@ Public Class Form34
                 i += fbun2blank1.Length * 16
                 k += fbun2blank1.Length
 
-            ElseIf Left(st, 1) = "¢" Then
+            ElseIf Strings.Left(st, 1) = "¢" Then
                 st = st.Remove(0, 1) & "   "
                 kok = st.IndexOf("¢")
-                fbun2blank1 = Left(st, kok)
+                fbun2blank1 = Strings.Left(st, kok)
                 fbun2blank2 = ""
                 For l = 1 To fbun2blank1.Length + 2
                     fbun2blank2 &= " "
@@ -330,35 +330,35 @@ Public Class Form34
                 k += fbun2blank1.Length
 
 
-            ElseIf Left(st, 1) = "Æ" Then
+            ElseIf Strings.Left(st, 1) = "Æ" Then
                 ' "+" is drawn over "-", 10 px apart, to form a plus-minus sign.
                 g.DrawString("+", fonttype1, Brushes.Black, xx + i + 3, yy - 2)
                 g.DrawString("-", fonttype1, Brushes.Black, xx + i + 3, yy + 8)
                 i += 17
                 k += 1
-            ElseIf Left(st, 1) = "^" Then
+            ElseIf Strings.Left(st, 1) = "^" Then
                 g.DrawString("2", fonttype2, Brushes.Black, xx + i + 3, yy)
                 i += 12
                 k += 1
-            ElseIf Left(st, 1) = "Ò" Then
+            ElseIf Strings.Left(st, 1) = "Ò" Then
                 g.DrawString("2", fonttype2, Brushes.Black, xx + i + 3, yy - 12)
                 i += 12
                 k += 1
-            ElseIf Left(st, 1) = "Ó" Then
+            ElseIf Strings.Left(st, 1) = "Ó" Then
                 g.DrawString("3", fonttype2, Brushes.Black, xx + i + 3, yy - 12)
                 i += 12
                 k += 1
-            ElseIf Left(st, 1) = "#" Then
+            ElseIf Strings.Left(st, 1) = "#" Then
                 ' A fraction is written "#numerator/denominator#". fbun1 is the text before "/",
                 ' and fbun2 is the text up to the closing "#". Both markers must be present, or
                 ' kok is -1 and Left throws. The closing "#" stays at the front for the Remove at
                 ' the end of the loop.
                 st = st.Remove(0, 1) & "  "
                 kok = st.IndexOf("/")
-                fbun1 = Left(st, kok) '  / より前は=   １つめの文字列
+                fbun1 = Strings.Left(st, kok) '  / より前は=   １つめの文字列
                 st = st.Remove(0, kok + 1) & "                   　  "
                 kok = st.IndexOf("#")
-                fbun2 = Left(st, kok) ' / より後ろの文字列（fbun2）
+                fbun2 = Strings.Left(st, kok) ' / より後ろの文字列（fbun2）
                 st = st.Remove(0, kok) & "                    　 "
                 i += 2
                 ' A numerator of "0" draws a plain 0. A denominator of "1" draws the numerator
@@ -541,15 +541,15 @@ Public Class Form34
 
             Else
 
-                g.DrawString(Left(st, 1), fonttype1, Brushes.Black, xx + i, yy)
+                g.DrawString(Strings.Left(st, 1), fonttype1, Brushes.Black, xx + i, yy)
                 ' LenB equal to Length means one Shift_JIS byte, i.e. a half-width character: 14
                 ' px and one unit. A full-width character takes 28 px and two units. "°" is
                 ' double-byte in Shift_JIS but narrow, so it advances only 12 px.
-                If Left(st, 1).Length = LenB(Left(st, 1)) Then '全角半角 確認 
+                If Strings.Left(st, 1).Length = LenB(Strings.Left(st, 1)) Then '全角半角 確認 
                     i += 14
                     k += 1
                 Else
-                    If Left(st, 1) = "°" Then
+                    If Strings.Left(st, 1) = "°" Then
                         i += 12
                     Else
                         i += 28
@@ -597,10 +597,10 @@ Public Class Form34
         Dim vvl As Integer = st.Length
         For sk = 1 To vvl
             ' Only a–z count as letters here.
-            If Left(st, 1) >= "a" And Left(st, 1) <= "z" Then
-                g3.DrawString(Left(st, 1), fonttype3, Brushes.Black, xx + i, yy - 6 + 2)
+            If Strings.Left(st, 1) >= "a" And Strings.Left(st, 1) <= "z" Then
+                g3.DrawString(Strings.Left(st, 1), fonttype3, Brushes.Black, xx + i, yy - 6 + 2)
 
-                If Left(st, 1) = "m" Or Left(st, 1) = "w" Then
+                If Strings.Left(st, 1) = "m" Or Strings.Left(st, 1) = "w" Then
                     i += 22
                 Else
                     i += 15
@@ -608,10 +608,10 @@ Public Class Form34
 
                 k += 1
 
-            ElseIf Left(st, 1) = "$" Then
+            ElseIf Strings.Left(st, 1) = "$" Then
                 st = st.Remove(0, 1) & "   "
                 kok = st.IndexOf("$")
-                fbun2blank1 = Left(st, kok)
+                fbun2blank1 = Strings.Left(st, kok)
                 fbun2blank2 = ""
                 For l = 1 To fbun2blank1.Length + 2
                     fbun2blank2 &= " "
@@ -620,50 +620,50 @@ Public Class Form34
                 g.DrawString(fbun2blank1, fnti, Brushes.Black, xx + i + 3, yy)
                 i += fbun2blank1.Length * 32 'fnti
                 k += fbun2blank1.Length
-            ElseIf Left(st, 1) = "Ò" Then
+            ElseIf Strings.Left(st, 1) = "Ò" Then
                 g.DrawString("2", fonttype2, Brushes.Black, xx + i + 3, yy - 12)
                 i += 12
                 k += 1
-            ElseIf Left(st, 1) = "Ó" Then
+            ElseIf Strings.Left(st, 1) = "Ó" Then
                 g.DrawString("3", fonttype2, Brushes.Black, xx + i + 3, yy - 12)
                 i += 12
                 k += 1
-            ElseIf Left(st, 1) = "~" Then
+            ElseIf Strings.Left(st, 1) = "~" Then
                 g3.DrawString("3", fonttype2, Brushes.Black, xx + i + 3, yy)
                 i += 12
                 k += 1
-            ElseIf Left(st, 1) = "¡" Then
+            ElseIf Strings.Left(st, 1) = "¡" Then
                 g3.DrawString("4", fonttype2, Brushes.Black, xx + i + 3, yy)
                 i += 12
                 k += 1
-            ElseIf Left(st, 1) = "Í" Then
+            ElseIf Strings.Left(st, 1) = "Í" Then
                 g4.FillRectangle(System.Drawing.Brushes.White, 0, 0, 50, 100)
                 g4.DrawString("(", fonttype1, Brushes.Black, -7, 0)
                 g3.DrawImage(img4, xx + i + 5, yy - 12, 50, 200)
                 i += 11
                 k += 1
-            ElseIf Left(st, 1) = "Ì" Then
+            ElseIf Strings.Left(st, 1) = "Ì" Then
                 g4.FillRectangle(System.Drawing.Brushes.White, 0, 0, 50, 100)
                 g4.DrawString(")", fonttype1, Brushes.Black, -4, 0)
                 g3.DrawImage(img4, xx + i + 3, yy - 12, 50, 200)
                 i += 14 - 5 + 3
                 k += 1
-            ElseIf Left(st, 1) = "Ú" Then
+            ElseIf Strings.Left(st, 1) = "Ú" Then
                 g4.FillRectangle(System.Drawing.Brushes.White, 0, 0, 50, 100)
                 g4.DrawString("{", fonttype1, Brushes.Black, -7, 0)
                 g3.DrawImage(img4, xx + i + 5, yy - 12, 50, 200)
                 i += 11
                 k += 1
-            ElseIf Left(st, 1) = "Ù" Then
+            ElseIf Strings.Left(st, 1) = "Ù" Then
                 g4.FillRectangle(System.Drawing.Brushes.White, 0, 0, 50, 100)
                 g4.DrawString("}", fonttype1, Brushes.Black, -4, 0)
                 g3.DrawImage(img4, xx + i + 3, yy - 12, 50, 200)
                 i += 14 - 5 + 3
                 k += 1
-            ElseIf Left(st, 1) = "&" Then
+            ElseIf Strings.Left(st, 1) = "&" Then
                 st = st.Remove(0, 1) & "   "
                 kok = st.IndexOf("&")
-                fbun2blank1 = Left(st, kok)
+                fbun2blank1 = Strings.Left(st, kok)
                 fbun2blank2 = ""
                 For l = 1 To fbun2blank1.Length + 2
                     fbun2blank2 &= " "
@@ -675,34 +675,34 @@ Public Class Form34
                 Dim TT1 As String
                 TT1 = fbun2blank1
                 For l = 1 To fbun2blank1.Length
-                    If Left(TT1, 1) >= "a" And Left(TT1, sk) < "{" Then
-                        g3.DrawString(Left(TT1, 1), fntcc, Brushes.Black, xx + i, yy - 6 + 3)
-                        If Left(TT1, 1) = "m" Or Left(st, 1) = "w" Then
+                    If Strings.Left(TT1, 1) >= "a" And Strings.Left(TT1, sk) < "{" Then
+                        g3.DrawString(Strings.Left(TT1, 1), fntcc, Brushes.Black, xx + i, yy - 6 + 3)
+                        If Strings.Left(TT1, 1) = "m" Or Strings.Left(st, 1) = "w" Then
                             i += 18
                         Else
                             i += 18
                         End If
                         k += 1
-                    ElseIf Left(TT1, 1) = "^" Then
+                    ElseIf Strings.Left(TT1, 1) = "^" Then
                         g3.DrawString("2", fntt, Brushes.Black, xx + i, yy)
                         i += 10
                         k += 1
-                    ElseIf Left(TT1, 1) >= "'" And Left(TT1, 1) < ":" Then
-                        g3.DrawString(Left(TT1, 1), fnt, Brushes.Black, xx + i, yy - 6 + 7)
+                    ElseIf Strings.Left(TT1, 1) >= "'" And Strings.Left(TT1, 1) < ":" Then
+                        g3.DrawString(Strings.Left(TT1, 1), fnt, Brushes.Black, xx + i, yy - 6 + 7)
                         i += 15
                         k += 1
                     Else
-                        g3.DrawString(Left(TT1, 1), fnt, Brushes.Black, xx + i, yy - 6 + 7)
+                        g3.DrawString(Strings.Left(TT1, 1), fnt, Brushes.Black, xx + i, yy - 6 + 7)
                         i += 23
                         k += 1
                     End If
                     TT1 = TT1.Remove(0, 1)
                 Next
                 g3.DrawLine(pen1b, xx + i - fbun2blank1.Length * 16 + 10, yy + 1, xx + i + 5, yy + 1)
-            ElseIf Left(st, 1) = "@" Then
+            ElseIf Strings.Left(st, 1) = "@" Then
                 st = st.Remove(0, 1) & "   "
                 kok = st.IndexOf("@")
-                fbun2blank1 = Left(st, kok)
+                fbun2blank1 = Strings.Left(st, kok)
                 fbun2blank2 = ""
                 For l = 1 To fbun2blank1.Length + 2
                     fbun2blank2 &= " "
@@ -712,10 +712,10 @@ Public Class Form34
                 i += fbun2blank1.Length * 16
                 k += fbun2blank1.Length
 
-            ElseIf Left(st, 1) = "¢" Then
+            ElseIf Strings.Left(st, 1) = "¢" Then
                 st = st.Remove(0, 1) & "   "
                 kok = st.IndexOf("¢")
-                fbun2blank1 = Left(st, kok)
+                fbun2blank1 = Strings.Left(st, kok)
                 fbun2blank2 = ""
                 For l = 1 To fbun2blank1.Length + 2
                     fbun2blank2 &= " "
@@ -731,30 +731,30 @@ Public Class Form34
                 k += fbun2blank1.Length
 
 
-            ElseIf Left(st, 1) = "Æ" Then
+            ElseIf Strings.Left(st, 1) = "Æ" Then
                 g3.DrawString("+", fonttype1, Brushes.Black, xx + i + 3, yy - 2)
                 g3.DrawString("-", fonttype1, Brushes.Black, xx + i + 3, yy + 8)
                 i += 17
                 k += 1
-            ElseIf Left(st, 1) = "^" Then
+            ElseIf Strings.Left(st, 1) = "^" Then
                 g3.DrawString("2", fonttype2, Brushes.Black, xx + i + 3, yy)
                 i += 12
                 k += 1
-            ElseIf Left(st, 1) = "Ò" Then
+            ElseIf Strings.Left(st, 1) = "Ò" Then
                 g3.DrawString("2", fonttype2, Brushes.Black, xx + i + 3, yy - 12)
                 i += 12
                 k += 1
-            ElseIf Left(st, 1) = "Ó" Then
+            ElseIf Strings.Left(st, 1) = "Ó" Then
                 g3.DrawString("3", fonttype2, Brushes.Black, xx + i + 3, yy - 12)
                 i += 12
                 k += 1
-            ElseIf Left(st, 1) = "#" Then
+            ElseIf Strings.Left(st, 1) = "#" Then
                 st = st.Remove(0, 1) & "  "
                 kok = st.IndexOf("/")
-                fbun1 = Left(st, kok)
+                fbun1 = Strings.Left(st, kok)
                 st = st.Remove(0, kok + 1) & "                   　  "
                 kok = st.IndexOf("#")
-                fbun2 = Left(st, kok)
+                fbun2 = Strings.Left(st, kok)
                 st = st.Remove(0, kok) & "                    　 "
                 i += 2
                 If fbun1 = "0" Then
@@ -877,12 +877,12 @@ Public Class Form34
                 End If
             Else
 
-                g3.DrawString(Left(st, 1), fonttype1, Brushes.Black, xx + i, yy)
-                If Left(st, 1).Length = LenB(Left(st, 1)) Then
+                g3.DrawString(Strings.Left(st, 1), fonttype1, Brushes.Black, xx + i, yy)
+                If Strings.Left(st, 1).Length = LenB(Strings.Left(st, 1)) Then
                     i += 14
                     k += 1
                 Else
-                    If Left(st, 1) = "°" Then
+                    If Strings.Left(st, 1) = "°" Then
                         i += 12
                     Else
                         i += 28

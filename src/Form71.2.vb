@@ -2,6 +2,14 @@ Partial Public Class Form71
     Inherits System.Windows.Forms.Form
 
     ''' <summary>
+    ''' Counts bytes as Shift_JIS would store them, so full-width kana and kanji count 2 and ASCII
+    ''' counts 1. For example, "aあ" gives 3 although its Length is 2.
+    ''' </summary>
+    Public Shared Function LenB(ByVal stTarget As String) As Integer
+        Return System.Text.Encoding.GetEncoding("Shift_JIS").GetByteCount(stTarget)
+    End Function
+
+    ''' <summary>
     ''' Draws one quiz line from (xx, yy). Marker characters in st are drawn as notation rather than
     ''' as text. Text wraps after su full-width characters or 27 px per su. Paired markers (&amp;,
     ''' $, @, ¢ and #...#) must each have their closing partner in st, and a fraction needs its "/".
@@ -58,17 +66,17 @@ Partial Public Class Form71
         For ii = 1 To st.Length
             ' "Þ" and "Ý" draw nothing and take no width. They only switch jj1, which changes
             ' where plain denominator characters of later fractions are placed.
-            If Left(st, 1) = "Þ" Then
+            If Strings.Left(st, 1) = "Þ" Then
                 jj1 = True
             Else
-                If Left(st, 1) = "Ý" Then
+                If Strings.Left(st, 1) = "Ý" Then
                     jj1 = False
                 Else
                     ' Lower-case letters a to z use fntcc, 3 px above the text row. Each advances
                     ' 15 px, m and w 22 px, and counts one cell.
-                    If Left(st, 1) >= "a"c And Left(st, ii) < "{" Then
-                        g.DrawString(Left(st, 1), fntcc, Brushes.Black, xx + i, yy - 6 + 2)
-                        If Left(st, 1) = "m" Or Left(st, 1) = "w" Then
+                    If Strings.Left(st, 1) >= "a"c And Strings.Left(st, ii) < "{" Then
+                        g.DrawString(Strings.Left(st, 1), fntcc, Brushes.Black, xx + i, yy - 6 + 2)
+                        If Strings.Left(st, 1) = "m" Or Strings.Left(st, 1) = "w" Then
                             i = i + 22
                         Else
                             i = i + 15
@@ -77,7 +85,7 @@ Partial Public Class Form71
                     Else
                         ' "$...$" draws the enclosed run in fnti as one string, allotting 32 px
                         ' and one cell per character.
-                        If Left(st, 1) = "$" Then
+                        If Strings.Left(st, 1) = "$" Then
                             ' Cut pattern shared by $, &, @ and ¢. Drop the opening marker and
                             ' take everything up to the closing marker as r. Then remove r so st
                             ' starts with the closing marker, which the removal at the end of the
@@ -87,7 +95,7 @@ Partial Public Class Form71
                             ' negative length.
                             st = st.Remove(0, 1) + "   "
                             p4 = st.IndexOf("$")
-                            r = Left(st, p4)
+                            r = Strings.Left(st, p4)
                             s = ""
                             For l = 1 To r.Length + 2
                                 s = s + " "
@@ -101,27 +109,27 @@ Partial Public Class Form71
                             ' "Ò" and "Ó" draw a 2 or 3 in fntt raised 12 px above the text row.
                             ' "~" and "¡" draw a 3 or 4 in fntt on the row. Each takes 12 px and
                             ' one cell.
-                            If Left(st, 1) = "Ò" Then
+                            If Strings.Left(st, 1) = "Ò" Then
                                 g.DrawString("2", fntt, Brushes.Black, xx + i + 3, yy - 12)
                                 i = i + 12
                                 j = j + 1
                             Else
-                                If Left(st, 1) = "Ó" Then
+                                If Strings.Left(st, 1) = "Ó" Then
                                     g.DrawString("3", fntt, Brushes.Black, xx + i + 3, yy - 12)
                                     i = i + 12
                                     j = j + 1
                                 Else
-                                    If Left(st, 1) = "~" Then
+                                    If Strings.Left(st, 1) = "~" Then
                                         g.DrawString("3", fntt, Brushes.Black, xx + i + 3, yy)
                                         i = i + 12
                                         j = j + 1
                                     Else
-                                        If Left(st, 1) = "¡" Then
+                                        If Strings.Left(st, 1) = "¡" Then
                                             g.DrawString("4", fntt, Brushes.Black, xx + i + 3, yy)
                                             i = i + 12
                                             j = j + 1
                                         Else
-                                            If Left(st, 1) = "Í" Then
+                                            If Strings.Left(st, 1) = "Í" Then
                                                 c_g.FillRectangle(Brushes.White, 0, 0, 50, 100)
                                                 ' Opening brackets are drawn 7 px left inside the
                                                 ' bitmap and copied at xx + i + 5. Closing brackets
@@ -136,7 +144,7 @@ Partial Public Class Form71
                                                 i = i + 11
                                                 j = j + 1
                                             Else
-                                                If Left(st, 1) = "Ì" Then
+                                                If Strings.Left(st, 1) = "Ì" Then
                                                     c_g.FillRectangle(Brushes.White, 0, 0, 50, 100)
                                                     c_g.DrawString(")", fnt, Brushes.Black, -4, 0)
                                                     g.DrawImage(c_bmp, xx + i + 3, yy - 12, 50, 200)
@@ -145,14 +153,14 @@ Partial Public Class Form71
                                                     i = i + 14 - 5 + 3
                                                     j = j + 1
                                                 Else
-                                                    If Left(st, 1) = "Ú" Then
+                                                    If Strings.Left(st, 1) = "Ú" Then
                                                         c_g.FillRectangle(Brushes.White, 0, 0, 50, 100)
                                                         c_g.DrawString("{", fnt, Brushes.Black, -7, 0)
                                                         g.DrawImage(c_bmp, xx + i + 5, yy - 12, 50, 200)
                                                         i = i + 11
                                                         j = j + 1
                                                     Else
-                                                        If Left(st, 1) = "Ù" Then
+                                                        If Strings.Left(st, 1) = "Ù" Then
                                                             c_g.FillRectangle(Brushes.White, 0, 0, 50, 100)
                                                             c_g.DrawString("}", fnt, Brushes.Black, -4, 0)
                                                             g.DrawImage(c_bmp, xx + i + 3, yy - 12, 50, 200)
@@ -161,10 +169,10 @@ Partial Public Class Form71
                                                         Else
                                                             ' "&...&" draws √ followed by its radicand. f keeps
                                                             ' the x just after the √, where the overline starts.
-                                                            If Left(st, 1) = "&" Then
+                                                            If Strings.Left(st, 1) = "&" Then
                                                                 st = st.Remove(0, 1) + "   "
                                                                 p4 = st.IndexOf("&")
-                                                                r = Left(st, p4)
+                                                                r = Strings.Left(st, p4)
                                                                 s = ""
                                                                 For l = 1 To r.Length + 2
                                                                     s = s + " "
@@ -179,22 +187,22 @@ Partial Public Class Form71
                                                                 ' characters "(" through "9" take 14 px, and
                                                                 ' anything else takes 28 px. Each counts one cell.
                                                                 For ix = 1 To r.Length
-                                                                    If Left(r, 1) >= "a"c And Left(r, ii) < "{" Then
-                                                                        g.DrawString(Left(r, 1), fntcc, Brushes.Black, xx + i, yy - 6 + 2)
-                                                                        If Left(r, 1) = "m" Or Left(r, 1) = "w" Then
+                                                                    If Strings.Left(r, 1) >= "a"c And Strings.Left(r, ii) < "{" Then
+                                                                        g.DrawString(Strings.Left(r, 1), fntcc, Brushes.Black, xx + i, yy - 6 + 2)
+                                                                        If Strings.Left(r, 1) = "m" Or Strings.Left(r, 1) = "w" Then
                                                                             i = i + 22
                                                                         Else
                                                                             i = i + 15
                                                                         End If
                                                                         j = j + 1
                                                                     Else
-                                                                        If Left(r, 1) = "^" Then
+                                                                        If Strings.Left(r, 1) = "^" Then
                                                                             g.DrawString("2", fntt, Brushes.Black, xx + i + 3, yy)
                                                                             i = i + 12
                                                                             j = j + 1
                                                                         Else
-                                                                            g.DrawString(Left(r, 1), fnt, Brushes.Black, xx + i, yy)
-                                                                            If Left(r, 1) >= "("c And Left(r, ii) < ":" Then
+                                                                            g.DrawString(Strings.Left(r, 1), fnt, Brushes.Black, xx + i, yy)
+                                                                            If Strings.Left(r, 1) >= "("c And Strings.Left(r, ii) < ":" Then
                                                                                 i = i + 14
                                                                                 j = j + 1
                                                                             Else
@@ -212,10 +220,10 @@ Partial Public Class Form71
                                                             Else
                                                                 ' "@...@" draws the run in fnt as one string,
                                                                 ' allotting 16 px and one cell per character.
-                                                                If Left(st, 1) = "@" Then
+                                                                If Strings.Left(st, 1) = "@" Then
                                                                     st = st.Remove(0, 1) + "   "
                                                                     p4 = st.IndexOf("@")
-                                                                    r = Left(st, p4)
+                                                                    r = Strings.Left(st, p4)
                                                                     s = ""
                                                                     For l = 1 To r.Length + 2
                                                                         s = s + " "
@@ -230,10 +238,10 @@ Partial Public Class Form71
                                                                     ' axis, so a 185° start with a 170° sweep traces the
                                                                     ' upper half of the ellipse. A two-character run
                                                                     ' gets a 24 px wide arc, any other length 36 px.
-                                                                    If Left(st, 1) = "¢" Then
+                                                                    If Strings.Left(st, 1) = "¢" Then
                                                                         st = st.Remove(0, 1) + "   "
                                                                         p4 = st.IndexOf("¢")
-                                                                        r = Left(st, p4)
+                                                                        r = Strings.Left(st, p4)
                                                                         s = ""
                                                                         For l = 1 To r.Length + 2
                                                                             s = s + " "
@@ -252,7 +260,7 @@ Partial Public Class Form71
                                                                     Else
                                                                         ' "Æ" draws a plus-minus sign as + stacked 10 px
                                                                         ' above -, taking 17 px and one cell.
-                                                                        If Left(st, 1) = "Æ" Then
+                                                                        If Strings.Left(st, 1) = "Æ" Then
                                                                             g.DrawString("+", fnt, Brushes.Black, xx + i + 3, yy - 2)
                                                                             g.DrawString("-", fnt, Brushes.Black, xx + i + 3, yy + 8)
                                                                             i = i + 17
@@ -260,27 +268,27 @@ Partial Public Class Form71
                                                                         Else
                                                                             ' Outside fractions and roots, "^" draws a 2 in fntt
                                                                             ' on the text row, 12 px wide.
-                                                                            If Left(st, 1) = "^" Then
+                                                                            If Strings.Left(st, 1) = "^" Then
                                                                                 g.DrawString("2", fntt, Brushes.Black, xx + i + 3, yy)
                                                                                 i = i + 12
                                                                                 j = j + 1
                                                                             Else
-                                                                                If Left(st, 1) = "Ò" Then
+                                                                                If Strings.Left(st, 1) = "Ò" Then
                                                                                     g.DrawString("2", fntt, Brushes.Black, xx + i + 3, yy - 12)
                                                                                     i = i + 12
                                                                                     j = j + 1
                                                                                 Else
-                                                                                    If Left(st, 1) = "Ó" Then
+                                                                                    If Strings.Left(st, 1) = "Ó" Then
                                                                                         g.DrawString("3", fntt, Brushes.Black, xx + i + 3, yy - 12)
                                                                                         i = i + 12
                                                                                         j = j + 1
                                                                                     Else
                                                                                         ' Fraction marker "#p/q#" draws p over q with a bar
                                                                                         ' between them.
-                                                                                        If Left(st, 1) = "#" Then
+                                                                                        If Strings.Left(st, 1) = "#" Then
                                                                                             st = st.Remove(0, 1) + "  "
                                                                                             p4 = st.IndexOf("/")
-                                                                                            p = Left(st, p4)
+                                                                                            p = Strings.Left(st, p4)
 
                                                                                             ' After the numerator and the slash are cut off, the
                                                                                             ' spaces appended here and below fill the passes the
@@ -288,7 +296,7 @@ Partial Public Class Form71
                                                                                             ' "#".
                                                                                             st = st.Remove(0, p4 + 1) + "                   　  "
                                                                                             p4 = st.IndexOf("#")
-                                                                                            q = Left(st, p4)
+                                                                                            q = Strings.Left(st, p4)
                                                                                             st = st.Remove(0, p4) + "                    　 "
                                                                                             ' Every fraction form, including the bare 0 and
                                                                                             ' whole-number cases, starts 2 px further right.
@@ -665,12 +673,12 @@ Partial Public Class Form71
                                                                                             ' 14 px and one cell. Otherwise it is wide: 28 px
                                                                                             ' and two cells, except "°", which takes 12 px but
                                                                                             ' still two cells.
-                                                                                            g.DrawString(Left(st, 1), fnt, Brushes.Black, xx + i, yy)
-                                                                                            If Left(st, 1).Length = LenB(Left(st, 1)) Then
+                                                                                            g.DrawString(Strings.Left(st, 1), fnt, Brushes.Black, xx + i, yy)
+                                                                                            If Strings.Left(st, 1).Length = LenB(Strings.Left(st, 1)) Then
                                                                                                 i = i + 14
                                                                                                 j = j + 1
                                                                                             Else
-                                                                                                If Left(st, 1) = "°" Then
+                                                                                                If Strings.Left(st, 1) = "°" Then
                                                                                                     i = i + 12
                                                                                                 Else
                                                                                                     i = i + 28

@@ -35,7 +35,7 @@ Partial Public Class Form71
 
         For x = 1 To w
 
-            If Left(st, 1) = "Þ" Then '＊はじまり
+            If Strings.Left(st, 1) = "Þ" Then '＊はじまり
 
                 ' Þ and Ý only switch flg3. They draw nothing and do not move the pen. flg3
                 ' changes only the height of denominator characters in fractions.
@@ -45,7 +45,7 @@ Partial Public Class Form71
             Else
 
 
-                If Left(st, 1) = "Ý" Then   ''＊おわり
+                If Strings.Left(st, 1) = "Ý" Then   ''＊おわり
 
                     flg3 = False
 
@@ -54,10 +54,10 @@ Partial Public Class Form71
 
                     ' Lowercase letters are drawn in the italic font fntcc, 4 px higher. m and w
                     ' advance 22 px and the other letters 15 px.
-                    If Left(st, 1) >= "a" And Left(st, x) < "{" Then 'かな＆斜体文字
-                        g3.DrawString(Left(st, 1), fntcc, Brushes.Black, xx + q1, yy - 6 + 2)
+                    If Strings.Left(st, 1) >= "a" And Strings.Left(st, x) < "{" Then 'かな＆斜体文字
+                        g3.DrawString(Strings.Left(st, 1), fntcc, Brushes.Black, xx + q1, yy - 6 + 2)
 
-                        If Left(st, 1) = "m" Or Left(st, 1) = "w" Then
+                        If Strings.Left(st, 1) = "m" Or Strings.Left(st, 1) = "w" Then
                             q1 = q1 + 22
                         Else
                             q1 = q1 + 15
@@ -68,7 +68,7 @@ Partial Public Class Form71
                     Else
 
 
-                        If Left(st, 1) = "$" Then '下線つき文字
+                        If Strings.Left(st, 1) = "$" Then '下線つき文字
                             ' The opening $ and the text are removed, and spaces are appended so
                             ' st stays at least as long as the passes left. The closing $ stays at
                             ' the front and is removed at the end of the pass. If the closing $ is
@@ -78,7 +78,7 @@ Partial Public Class Form71
 
                             e1 = st.IndexOf("$")
 
-                            bb = Left(st, e1)
+                            bb = Strings.Left(st, e1)
 
                             ca = ""
                             For i = 1 To bb.Length + 2
@@ -98,7 +98,7 @@ Partial Public Class Form71
 
                         Else
 
-                            If Left(st, 1) = "Ò" Then ' 上付き文字２
+                            If Strings.Left(st, 1) = "Ò" Then ' 上付き文字２
 
                                 g.DrawString("2", fntt, Brushes.Black, xx + q1 + 3, yy - 12)
                                 q1 = q1 + 12
@@ -106,7 +106,7 @@ Partial Public Class Form71
 
                             Else
 
-                                If Left(st, 1) = "Ó" Then ' 上付き文字３
+                                If Strings.Left(st, 1) = "Ó" Then ' 上付き文字３
 
                                     g.DrawString("3", fntt, Brushes.Black, xx + q1 + 3, yy - 12)
                                     q1 = q1 + 12
@@ -118,7 +118,7 @@ Partial Public Class Form71
                                     ' ~ and ¡ draw 3 and 4 at the baseline, while Ò and Ó draw 2
                                     ' and 3 12 px higher. All of them advance 12 px and count one
                                     ' unit.
-                                    If Left(st, 1) = "~" Then ' 下付き文字３
+                                    If Strings.Left(st, 1) = "~" Then ' 下付き文字３
 
                                         g3.DrawString("3", fntt, Brushes.Black, xx + q1 + 3, yy)
                                         q1 = q1 + 12
@@ -127,7 +127,7 @@ Partial Public Class Form71
 
                                     Else
 
-                                        If Left(st, 1) = "¡" Then ' 下付き文字４
+                                        If Strings.Left(st, 1) = "¡" Then ' 下付き文字４
 
                                             g3.DrawString("4", fntt, Brushes.Black, xx + q1 + 3, yy)
                                             q1 = q1 + 12
@@ -136,7 +136,7 @@ Partial Public Class Form71
                                         Else
 
 
-                                            If Left(st, 1) = "Í" Then '左大括弧
+                                            If Strings.Left(st, 1) = "Í" Then '左大括弧
 
                                                 g31.FillRectangle(Brushes.White, 0, 0, 50, 100)
                                                 ' The offsets -7 for opening brackets and -4 for
@@ -151,7 +151,7 @@ Partial Public Class Form71
 
                                             Else
 
-                                                If Left(st, 1) = "Ì" Then '右大括弧
+                                                If Strings.Left(st, 1) = "Ì" Then '右大括弧
 
                                                     g31.FillRectangle(Brushes.White, 0, 0, 50, 100)
                                                     g31.DrawString(")", fnt, Brushes.Black, -4, 0)
@@ -165,7 +165,7 @@ Partial Public Class Form71
 
                                                 Else
 
-                                                    If Left(st, 1) = "Ú" Then '左カーブ括弧
+                                                    If Strings.Left(st, 1) = "Ú" Then '左カーブ括弧
 
                                                         g31.FillRectangle(Brushes.White, 0, 0, 50, 100)
                                                         g31.DrawString("{", fnt, Brushes.Black, -7, 0)
@@ -177,7 +177,7 @@ Partial Public Class Form71
 
                                                     Else
 
-                                                        If Left(st, 1) = "Ù" Then '右カーブ括弧
+                                                        If Strings.Left(st, 1) = "Ù" Then '右カーブ括弧
 
                                                             g31.FillRectangle(Brushes.White, 0, 0, 50, 100)
                                                             g31.DrawString("}", fnt, Brushes.Black, -4, 0)
@@ -193,13 +193,13 @@ Partial Public Class Form71
                                                             ' that takes 22 px. It is overlined at yy + 1, from
                                                             ' k, where the radicand starts, to the pen position
                                                             ' after its last character.
-                                                            If Left(st, 1) = "&" Then 'up_ルート
+                                                            If Strings.Left(st, 1) = "&" Then 'up_ルート
                                                                 st = st.Remove(0, 1)
                                                                 st = st + "   "
 
                                                                 e1 = st.IndexOf("&")
 
-                                                                bb = Left(st, e1)
+                                                                bb = Strings.Left(st, e1)
 
                                                                 ca = ""
                                                                 For i = 1 To bb.Length + 2
@@ -216,10 +216,10 @@ Partial Public Class Form71
                                                                 z = bb.Length
                                                                 For ii = 1 To z
 
-                                                                    If Left(bb, 1) >= "a" And Left(bb, x) < "{" Then
-                                                                        g3.DrawString(Left(bb, 1), fntcc, Brushes.Black, xx + q1, yy - 6 + 2)
+                                                                    If Strings.Left(bb, 1) >= "a" And Strings.Left(bb, x) < "{" Then
+                                                                        g3.DrawString(Strings.Left(bb, 1), fntcc, Brushes.Black, xx + q1, yy - 6 + 2)
 
-                                                                        If Left(bb, 1) = "m" Or Left(bb, 1) = "w" Then
+                                                                        If Strings.Left(bb, 1) = "m" Or Strings.Left(bb, 1) = "w" Then
                                                                             q1 = q1 + 22
                                                                         Else
                                                                             q1 = q1 + 15
@@ -231,7 +231,7 @@ Partial Public Class Form71
 
                                                                         ' Inside the radicand, ^ becomes a 2 at the baseline
                                                                         ' and advances 12 px.
-                                                                        If Left(bb, 1) = "^" Then '上付き文字2
+                                                                        If Strings.Left(bb, 1) = "^" Then '上付き文字2
                                                                             g3.DrawString("2", fntt, Brushes.Black, xx + q1 + 3, yy)
 
                                                                             q1 = q1 + 12
@@ -239,12 +239,12 @@ Partial Public Class Form71
 
                                                                         Else
 
-                                                                            g3.DrawString(Left(bb, 1), fnt, Brushes.Black, xx + q1, yy)
+                                                                            g3.DrawString(Strings.Left(bb, 1), fnt, Brushes.Black, xx + q1, yy)
 
                                                                             ' Characters from "(" up to but not including ":"
                                                                             ' advance 14 px, and all others in the radicand
                                                                             ' advance 28 px. Both count one unit of w1.
-                                                                            If Left(bb, 1) >= "(" And Left(bb, x) < ":" Then
+                                                                            If Strings.Left(bb, 1) >= "(" And Strings.Left(bb, x) < ":" Then
                                                                                 q1 = q1 + 14
                                                                                 w1 = w1 + 1
                                                                             Else
@@ -268,13 +268,13 @@ Partial Public Class Form71
                                                                 ' call and advances 16 px per character, which is
                                                                 ' less than the 28 px given to a single wide
                                                                 ' character.
-                                                                If Left(st, 1) = "@" Then '規定フォント
+                                                                If Strings.Left(st, 1) = "@" Then '規定フォント
                                                                     st = st.Remove(0, 1)
                                                                     st = st + "   "
 
                                                                     e1 = st.IndexOf("@")
 
-                                                                    bb = Left(st, e1)
+                                                                    bb = Strings.Left(st, e1)
 
                                                                     ca = ""
                                                                     For i = 1 To bb.Length + 2
@@ -297,13 +297,13 @@ Partial Public Class Form71
                                                                     ' starting at 185° and sweeping 170°. It is 24 px
                                                                     ' wide for two characters and 36 px for any other
                                                                     ' length. Each enclosed character advances 16 px.
-                                                                    If Left(st, 1) = "¢" Then '＊丸
+                                                                    If Strings.Left(st, 1) = "¢" Then '＊丸
                                                                         st = st.Remove(0, 1)
                                                                         st = st + "   "
 
                                                                         e1 = st.IndexOf("¢")
 
-                                                                        bb = Left(st, e1)
+                                                                        bb = Strings.Left(st, e1)
 
                                                                         ca = ""
                                                                         For i = 1 To bb.Length + 2
@@ -329,7 +329,7 @@ Partial Public Class Form71
 
                                                                         ' ± is a + drawn 2 px higher and a - drawn 8 px
                                                                         ' lower at the same x. Together they advance 17 px.
-                                                                        If Left(st, 1) = "Æ" Then '±
+                                                                        If Strings.Left(st, 1) = "Æ" Then '±
                                                                             g3.DrawString("+", fnt, Brushes.Black, xx + q1 + 3, yy - 2)
                                                                             g3.DrawString("-", fnt, Brushes.Black, xx + q1 + 3, yy + 8)
 
@@ -340,7 +340,7 @@ Partial Public Class Form71
 
                                                                             ' ^ draws a 2 at the baseline in fntt, whereas Ò
                                                                             ' draws it 12 px higher.
-                                                                            If Left(st, 1) = "^" Then '上付き文字2
+                                                                            If Strings.Left(st, 1) = "^" Then '上付き文字2
                                                                                 g3.DrawString("2", fntt, Brushes.Black, xx + q1 + 3, yy)
 
                                                                                 q1 = q1 + 12
@@ -348,21 +348,21 @@ Partial Public Class Form71
 
                                                                             Else
 
-                                                                                If Left(st, 1) = "Ò" Then '上付き文字2
+                                                                                If Strings.Left(st, 1) = "Ò" Then '上付き文字2
                                                                                     g3.DrawString("2", fntt, Brushes.Black, xx + q1 + 3, yy - 12)
                                                                                     q1 = q1 + 12
                                                                                     w1 = w1 + 1
 
                                                                                 Else
 
-                                                                                    If Left(st, 1) = "Ó" Then '上付き文字3
+                                                                                    If Strings.Left(st, 1) = "Ó" Then '上付き文字3
                                                                                         g3.DrawString("3", fntt, Brushes.Black, xx + q1 + 3, yy - 12)
                                                                                         q1 = q1 + 12
                                                                                         w1 = w1 + 1
 
                                                                                     Else
 
-                                                                                        If Left(st, 1) = "#" Then
+                                                                                        If Strings.Left(st, 1) = "#" Then
                                                                                             st = st.Remove(0, 1)
                                                                                             st = st + "  "
 
@@ -373,13 +373,13 @@ Partial Public Class Form71
                                                                                             ' remove.
                                                                                             e1 = st.IndexOf("/")
 
-                                                                                            bbb = Left(st, e1)
+                                                                                            bbb = Strings.Left(st, e1)
                                                                                             st = st.Remove(0, e1 + 1)
                                                                                             st = st + "                                       　  "
 
                                                                                             e1 = st.IndexOf("#")
 
-                                                                                            bbb2 = Left(st, e1)
+                                                                                            bbb2 = Strings.Left(st, e1)
                                                                                             st = st.Remove(0, e1)
                                                                                             st = st + "                                    　 "
 
@@ -675,7 +675,7 @@ Partial Public Class Form71
                                                                                             End If
                                                                                         Else
 
-                                                                                            g3.DrawString(Left(st, 1), fnt, Brushes.Black, xx + q1, yy)
+                                                                                            g3.DrawString(Strings.Left(st, 1), fnt, Brushes.Black, xx + q1, yy)
 
                                                                                             ' A character whose LenB equals its Length is
                                                                                             ' treated as narrow: it advances 14 px and counts
@@ -683,14 +683,14 @@ Partial Public Class Form71
                                                                                             ' advances 28 px (12 px for °) and counts two units,
                                                                                             ' which matches the two-per-wide-character count
                                                                                             ' used for wrapping.
-                                                                                            If Left(st, 1).Length = LenB(Left(st, 1)) Then
+                                                                                            If Strings.Left(st, 1).Length = LenB(Strings.Left(st, 1)) Then
 
                                                                                                 q1 = q1 + 14
                                                                                                 w1 = w1 + 1
                                                                                             Else
 
 
-                                                                                                If Left(st, 1) = "°" Then
+                                                                                                If Strings.Left(st, 1) = "°" Then
                                                                                                     q1 = q1 + 12
                                                                                                 Else
                                                                                                     q1 = q1 + 28

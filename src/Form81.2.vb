@@ -2,6 +2,28 @@ Partial Public Class Form81
     Inherits System.Windows.Forms.Form
 
     ''' <summary>
+    ''' Counts bytes as Shift_JIS would store them, so full-width kana and kanji count 2 and ASCII
+    ''' counts 1. For example, "aあ" gives 3 although its Length is 2.
+    ''' </summary>
+    Public Shared Function LenB(ByVal stTarget As String) As Integer
+        Return System.Text.Encoding.GetEncoding("Shift_JIS").GetByteCount(stTarget)
+    End Function
+    ''' <summary>
+    ''' Draws a tall "{" on g, stretched to height bai at a fixed 30 width, shifted up-left by (10, 13).
+    ''' </summary>
+    Public Sub Gkakko(ByVal xx As Integer, ByVal yy As Integer, ByVal bai As Integer)
+
+        Dim bmp As Bitmap
+        bmp = New Bitmap(30, 60)
+        Dim g2 As Graphics
+        g2 = Graphics.FromImage(bmp)
+        g2.FillRectangle(Brushes.White, 0, 0, 30, 60)
+        g2.DrawString("{", fntc, Brushes.Black, 0, 0)
+        g.DrawImage(bmp, xx - 10, yy - 13, 30, bai)
+
+    End Sub
+
+    ''' <summary>
     ''' Draws st on g from (xx, yy), 40 px between lines, and wraps as described below. An empty st
     ''' returns before anything is drawn. Marker characters switch to roots, fractions, powers, arcs
     ''' and tall brackets.
@@ -43,19 +65,19 @@ Partial Public Class Form81
         j = 0
         For k = 1 To st.Length
             ' Þ and Ý only switch fugo. They draw nothing and add nothing to i or j.
-            If Left(st, 1) = "Þ" Then
+            If Strings.Left(st, 1) = "Þ" Then
                 fugo = True
-            ElseIf Left(st, 1) = "Ý" Then
+            ElseIf Strings.Left(st, 1) = "Ý" Then
                 fugo = False
-            ElseIf Left(st, 1) >= "a" And Left(st, k) < "{" Then
-                g.DrawString(Left(st, 1), fntcc, Brushes.Black, xx + i, yy - 6 + 2)
-                If Left(st, 1) = "m" Or Left(st, 1) = "w" Then
+            ElseIf Strings.Left(st, 1) >= "a" And Strings.Left(st, k) < "{" Then
+                g.DrawString(Strings.Left(st, 1), fntcc, Brushes.Black, xx + i, yy - 6 + 2)
+                If Strings.Left(st, 1) = "m" Or Strings.Left(st, 1) = "w" Then
                     i = i + 22
                 Else
                     i = i + 15
                 End If
                 j = j + 1
-            ElseIf Left(st, 1) = "$" Then
+            ElseIf Strings.Left(st, 1) = "$" Then
                 ' Each marker segment is consumed in a single pass but still uses only one turn of
                 ' the loop, whose count was fixed from the starting length. The spaces appended
                 ' here keep st long enough that the Remove(0, 1) at the bottom never runs on an
@@ -65,7 +87,7 @@ Partial Public Class Form81
                 ' ArgumentException. The closing $ stays at the front of st and is removed by the
                 ' Remove(0, 1) at the end of the loop.
                 i1 = st.IndexOf("$")
-                rt = Left(st, i1)
+                rt = Strings.Left(st, i1)
                 xst = ""
                 For x = 1 To rt.Length + 2
                     xst += " "
@@ -74,23 +96,23 @@ Partial Public Class Form81
                 g.DrawString(rt, fnti, Brushes.Black, xx + i + 3, yy)
                 i = i + rt.Length * 32
                 j = j + rt.Length
-            ElseIf Left(st, 1) = "Ò" Then
+            ElseIf Strings.Left(st, 1) = "Ò" Then
                 g.DrawString("2", fntt, Brushes.Black, xx + i + 3, yy - 12)
                 i = i + 12
                 j = j + 1
-            ElseIf Left(st, 1) = "Ó" Then
+            ElseIf Strings.Left(st, 1) = "Ó" Then
                 g.DrawString("3", fntt, Brushes.Black, xx + i + 3, yy - 12)
                 i = i + 12
                 j = j + 1
-            ElseIf Left(st, 1) = "~" Then
+            ElseIf Strings.Left(st, 1) = "~" Then
                 g.DrawString("3", fntt, Brushes.Black, xx + i + 3, yy)
                 i = i + 12
                 j = j + 1
-            ElseIf Left(st, 1) = "¡" Then
+            ElseIf Strings.Left(st, 1) = "¡" Then
                 g.DrawString("4", fntt, Brushes.Black, xx + i + 3, yy)
                 i = i + 12
                 j = j + 1
-            ElseIf Left(st, 1) = "Í" Then
+            ElseIf Strings.Left(st, 1) = "Í" Then
                 ' The bitmap is reused, so it is painted white before each bracket. It is drawn 50
                 ' wide by 200 tall, which doubles only the height and gives a bracket tall enough
                 ' to span a fraction.
@@ -99,28 +121,28 @@ Partial Public Class Form81
                 g.DrawImage(bp, xx + i + 5, yy - 12, 50, 200)
                 i = i + 11
                 j = j + 1
-            ElseIf Left(st, 1) = "Ì" Then
+            ElseIf Strings.Left(st, 1) = "Ì" Then
                 gp.FillRectangle(Brushes.White, 0, 0, 50, 100)
                 gp.DrawString(")", fnt, Brushes.Black, -4, 0)
                 g.DrawImage(bp, xx + i + 3, yy - 12, 50, 200)
                 i = i + 14 - 5 + 3
                 j = j + 1
-            ElseIf Left(st, 1) = "Ú" Then
+            ElseIf Strings.Left(st, 1) = "Ú" Then
                 gp.FillRectangle(Brushes.White, 0, 0, 50, 100)
                 gp.DrawString("{", fnt, Brushes.Black, -7, 0)
                 g.DrawImage(bp, xx + i + 5, yy - 12, 50, 200)
                 i = i + 11
                 j = j + 1
-            ElseIf Left(st, 1) = "Ù" Then
+            ElseIf Strings.Left(st, 1) = "Ù" Then
                 gp.FillRectangle(Brushes.White, 0, 0, 50, 100)
                 gp.DrawString("}", fnt, Brushes.Black, -4, 0)
                 g.DrawImage(bp, xx + i + 3, yy - 12, 50, 200)
                 i = i + 14 - 5 + 3
                 j = j + 1
-            ElseIf Left(st, 1) = "&" Then
+            ElseIf Strings.Left(st, 1) = "&" Then
                 st = st.Remove(0, 1) + "   "
                 i1 = st.IndexOf("&")
-                rt = Left(st, i1)
+                rt = Strings.Left(st, i1)
                 xst = ""
                 For x = 1 To rt.Length + 2
                     xst += " "
@@ -132,21 +154,21 @@ Partial Public Class Form81
                 i = i + 22
                 x3 = i
                 For x = 1 To rt.Length
-                    If Left(rt, 1) >= "a" And Left(rt, k) < "{" Then
-                        g.DrawString(Left(rt, 1), fntcc, Brushes.Black, xx + i, yy - 6 + 2)
-                        If Left(rt, 1) = "m" Or Left(rt, 1) = "w" Then
+                    If Strings.Left(rt, 1) >= "a" And Strings.Left(rt, k) < "{" Then
+                        g.DrawString(Strings.Left(rt, 1), fntcc, Brushes.Black, xx + i, yy - 6 + 2)
+                        If Strings.Left(rt, 1) = "m" Or Strings.Left(rt, 1) = "w" Then
                             i = i + 22
                         Else
                             i = i + 15
                         End If
                         j = j + 1
-                    ElseIf Left(rt, 1) = "^" Then
+                    ElseIf Strings.Left(rt, 1) = "^" Then
                         g.DrawString("2", fntt, Brushes.Black, xx + i + 3, yy)
                         i = i + 12
                         j = j + 1
                     Else
-                        g.DrawString(Left(rt, 1), fnt, Brushes.Black, xx + i, yy)
-                        If Left(rt, 1) >= "(" And Left(rt, k) < ":" Then
+                        g.DrawString(Strings.Left(rt, 1), fnt, Brushes.Black, xx + i, yy)
+                        If Strings.Left(rt, 1) >= "(" And Strings.Left(rt, k) < ":" Then
                             i = i + 14
                             j = j + 1
                         Else
@@ -157,11 +179,11 @@ Partial Public Class Form81
                     rt = rt.Remove(0, 1)
                 Next
                 g.DrawLine(pen1b, xx + x3, yy + 1, xx + i, yy + 1)
-            ElseIf Left(st, 1) = "@" Then
+            ElseIf Strings.Left(st, 1) = "@" Then
 
                 st = st.Remove(0, 1) + "   "
                 i1 = st.IndexOf("@")
-                rt = Left(st, i1)
+                rt = Strings.Left(st, i1)
                 xst = ""
                 For x = 1 To rt.Length + 2
                     xst += " "
@@ -170,11 +192,11 @@ Partial Public Class Form81
                 g.DrawString(rt, fnt, Brushes.Black, xx + i + 3, yy)
                 i = i + rt.Length * 16
                 j = j + rt.Length
-            ElseIf Left(st, 1) = "¢" Then
+            ElseIf Strings.Left(st, 1) = "¢" Then
 
                 st = st.Remove(0, 1) + "   "
                 i1 = st.IndexOf("¢")
-                rt = Left(st, i1)
+                rt = Strings.Left(st, i1)
                 xst = ""
                 For x = 1 To rt.Length + 2
                     xst += " "
@@ -192,35 +214,35 @@ Partial Public Class Form81
                 End If
                 i = i + rt.Length * 16
                 j = j + rt.Length
-            ElseIf Left(st, 1) = "Æ" Then
+            ElseIf Strings.Left(st, 1) = "Æ" Then
                 ' ± is built from + raised 2 px and - lowered 8 px at the same x.
                 g.DrawString("+", fnt, Brushes.Black, xx + i + 3, yy - 2)
                 g.DrawString("-", fnt, Brushes.Black, xx + i + 3, yy + 8)
                 i = i + 17
                 j = j + 1
-            ElseIf Left(st, 1) = "^" Then
+            ElseIf Strings.Left(st, 1) = "^" Then
                 g.DrawString("2", fntt, Brushes.Black, xx + i + 3, yy)
                 i = i + 12
                 j = j + 1
-            ElseIf Left(st, 1) = "Ò" Then
+            ElseIf Strings.Left(st, 1) = "Ò" Then
                 g.DrawString("2", fntt, Brushes.Black, xx + i + 3, yy - 12)
                 i = i + 12
                 j = j + 1
-            ElseIf Left(st, 1) = "Ó" Then
+            ElseIf Strings.Left(st, 1) = "Ó" Then
                 g.DrawString("3", fntt, Brushes.Black, xx + i + 3, yy - 12)
                 i = i + 12
                 j = j + 1
-            ElseIf Left(st, 1) = "#" Then
+            ElseIf Strings.Left(st, 1) = "#" Then
                 ' "#numerator/denominator#" is split at the first "/" and the next "#". The
                 ' numerator is kp and the denominator is ks. Both removals are padded for the same
                 ' length reason as the $ segment. The closing "#" is left for the Remove(0, 1) at
                 ' the end of the loop.
                 st = st.Remove(0, 1) + "  "
                 i1 = st.IndexOf("/")
-                kp = Left(st, i1)
+                kp = Strings.Left(st, i1)
                 st = st.Remove(0, i1 + 1) + "                   　  "
                 i2 = st.IndexOf("#")
-                ks = Left(st, i2)
+                ks = Strings.Left(st, i2)
                 st = st.Remove(0, i2) + "                    　 "
                 i = i + 2
                 If kp = "0" Then
@@ -405,14 +427,14 @@ Partial Public Class Form81
                     End If
                 End If
             Else
-                g.DrawString(Left(st, 1), fnt, Brushes.Black, xx + i, yy)
+                g.DrawString(Strings.Left(st, 1), fnt, Brushes.Black, xx + i, yy)
 
                 ' A character whose Length equals its LenB takes 14 px and one unit. ° takes 12 px
                 ' but still two units. Any other character takes 28 px and two units.
-                If Left(st, 1).Length = LenB(Left(st, 1)) Then
+                If Strings.Left(st, 1).Length = LenB(Strings.Left(st, 1)) Then
                     i = i + 14
                     j = j + 1
-                ElseIf Left(st, 1) = "°" Then
+                ElseIf Strings.Left(st, 1) = "°" Then
                     i = i + 12
                     j = j + 2
                 Else

@@ -1,7 +1,28 @@
 Partial Public Class Form91
     Inherits Form
 
-    Dim fnt, fnti, fntcc, fntt As Font
+    ''' <summary>
+    ''' Counts bytes as Shift_JIS would store them, so full-width kana and kanji count 2 and ASCII
+    ''' counts 1. For example, "aあ" gives 3 although its Length is 2.
+    ''' </summary>
+    Public Shared Function LenB(ByVal stTarget As String) As Integer
+        Return System.Text.Encoding.GetEncoding("Shift_JIS").GetByteCount(stTarget)
+    End Function
+    ''' <summary>
+    ''' Draws a tall "{" on g, stretched to height bai at a fixed 30 width, shifted up-left by (10, 13).
+    ''' </summary>
+    Public Sub Gkakko(ByVal xx As Integer, ByVal yy As Integer, ByVal bai As Integer)
+
+        Dim bmp As Bitmap
+        bmp = New Bitmap(30, 60)
+        Dim g2 As Graphics
+        g2 = Graphics.FromImage(bmp)
+        g2.FillRectangle(Brushes.White, 0, 0, 30, 60)
+        g2.DrawString("{", fntc, Brushes.Black, 0, 0)
+        g.DrawImage(bmp, xx - 10, yy - 13, 30, bai)
+
+    End Sub
+
 
     ''' <summary>
     ''' Draws st at (xx, yy) with inline markup, moving 40 px down once a line is full; su sets the

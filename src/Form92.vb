@@ -186,28 +186,28 @@ Public Class Form92
         For i = 1 To st.Length
             ' Þ turns rubi on and Ý turns it off. Neither is drawn nor advances t or j. rubi only
             ' changes the height of plain denominator characters.
-            If Left(st, 1) = "Þ" Then
+            If Strings.Left(st, 1) = "Þ" Then
                 rubi = True
-            ElseIf Left(st, 1) = "Ý" Then
+            ElseIf Strings.Left(st, 1) = "Ý" Then
                 rubi = False
-            ElseIf Left(st, 1) >= "a" And Left(st, i) < "{" Then
+            ElseIf Strings.Left(st, 1) >= "a" And Strings.Left(st, i) < "{" Then
                 ' Lowercase letters go in fonttype3, which Load sets to an italic Times New Roman.
                 ' m and w get 22 px and other letters 15 px.
-                g.DrawString(Left(st, 1), Me.fonttype3, Brushes.Black, xx + t, yy - 6 + 2)
+                g.DrawString(Strings.Left(st, 1), Me.fonttype3, Brushes.Black, xx + t, yy - 6 + 2)
 
-                If Left(st, 1) = "m" Or Left(st, 1) = "w" Then
+                If Strings.Left(st, 1) = "m" Or Strings.Left(st, 1) = "w" Then
                     t = t + 22
                 Else
                     t = t + 15
                 End If
                 j = j + 1
-            ElseIf Left(st, 1) = "$" Then
+            ElseIf Strings.Left(st, 1) = "$" Then
                 ' The loop bound was read once from the original length, so the span's characters
                 ' removed here must be replaced with padding spaces. Without it, st would run out
                 ' before the loop ends and Remove(0, 1) would throw on an empty string.
                 st = st.Remove(0, 1) + "   "
                 t1 = st.IndexOf("$")
-                s1 = Left(st, t1)
+                s1 = Strings.Left(st, t1)
                 s2 = ""
                 For k = 1 To s1.Length + 2
                     s2 = s2 + " "
@@ -218,24 +218,24 @@ Public Class Form92
                 g.DrawString(s1, Me.fnti, Brushes.Black, xx + t + 3, yy)
                 t = t + s1.Length * 32
                 j = j + s1.Length
-            ElseIf Left(st, 1) = "Ò" Then ' 2乗
+            ElseIf Strings.Left(st, 1) = "Ò" Then ' 2乗
                 ' The exponent is drawn in the small fonttype2, 12 px above the line.
                 g.DrawString("2", Me.fonttype2, Brushes.Black, xx + t + 3, yy - 12)
                 t = t + 12
                 j = j + 1
-            ElseIf Left(st, 1) = "Ó" Then ' 3乗
+            ElseIf Strings.Left(st, 1) = "Ó" Then ' 3乗
                 g.DrawString("3", Me.fonttype2, Brushes.Black, xx + t + 3, yy - 12)
                 t = t + 12
                 j = j + 1
-            ElseIf Left(st, 1) = "~" Then ' 3乗の×
+            ElseIf Strings.Left(st, 1) = "~" Then ' 3乗の×
                 g.DrawString("3", Me.fonttype2, Brushes.Black, xx + t + 3, yy)
                 t = t + 12
                 j = j + 1
-            ElseIf Left(st, 1) = "¡" Then '4乗
+            ElseIf Strings.Left(st, 1) = "¡" Then '4乗
                 g.DrawString("4", Me.fonttype2, Brushes.Black, xx + t + 3, yy)
                 t = t + 12
                 j = j + 1
-            ElseIf Left(st, 1) = "Í" Then '(
+            ElseIf Strings.Left(st, 1) = "Í" Then '(
                 ' The tile is reused for every bracket, so it is cleared before each glyph is
                 ' drawn.
                 subg4.FillRectangle(Brushes.White, 0, 0, 50, 100)
@@ -248,7 +248,7 @@ Public Class Form92
 
                 t = t + 11
                 j = j + 1
-            ElseIf Left(st, 1) = "Ì" Then
+            ElseIf Strings.Left(st, 1) = "Ì" Then
                 subg4.FillRectangle(Brushes.White, 0, 0, 50, 100)
                 subg4.DrawString(")", Me.fonttype1, Brushes.Black, -4, 0)
                 g.DrawImage(subimg4, xx + t + 3, yy - 12, 50, 200)
@@ -256,7 +256,7 @@ Public Class Form92
                 ' 14 - 5 + 3 gives a 12 px advance for a closing bracket.
                 t = t + 14 - 5 + 3
                 j = j + 1
-            ElseIf Left(st, 1) = "Ú" Then '{
+            ElseIf Strings.Left(st, 1) = "Ú" Then '{
                 subg4.FillRectangle(Brushes.White, 0, 0, 50, 100)
                 subg4.DrawString("{", fonttype1, Brushes.Black, -7, 0)
 
@@ -264,17 +264,17 @@ Public Class Form92
 
                 t = t + 11
                 j = j + 1
-            ElseIf Left(st, 1) = "Ù" Then
+            ElseIf Strings.Left(st, 1) = "Ù" Then
                 subg4.FillRectangle(Brushes.White, 0, 0, 50, 100)
                 subg4.DrawString("}", fonttype1, Brushes.Black, -4, 0)
                 g.DrawImage(subimg4, xx + t + 3, yy - 12, 50, 200)
 
                 t = t + 14 - 5 + 3
                 j = j + 1
-            ElseIf Left(st, 1) = "&" Then
+            ElseIf Strings.Left(st, 1) = "&" Then
                 st = st.Remove(0, 1) + "   "
                 t1 = st.IndexOf("&")
-                s1 = Left(st, t1)
+                s1 = Strings.Left(st, t1)
                 s2 = ""
                 For k = 1 To s1.Length + 2
                     s2 = s2 + " "
@@ -288,25 +288,25 @@ Public Class Form92
                 j = j + 1
                 s3 = s1
                 For k = 1 To s1.Length
-                    If Left(s3, 1) >= "a" And Left(s3, i) < "{" Then
+                    If Strings.Left(s3, 1) >= "a" And Strings.Left(s3, i) < "{" Then
 
-                        g.DrawString(Left(s3, 1), Me.fonttype3, Brushes.Black, xx + t, yy - 6 + 3)
-                        If Left(s3, 1) = "m" Or Left(st, 1) = "w" Then
+                        g.DrawString(Strings.Left(s3, 1), Me.fonttype3, Brushes.Black, xx + t, yy - 6 + 3)
+                        If Strings.Left(s3, 1) = "m" Or Strings.Left(st, 1) = "w" Then
                             t = t + 18
                         Else
                             t = t + 18
                         End If
                         j = j + 1
-                    ElseIf Left(s3, 1) = "^" Then ' 2乗
+                    ElseIf Strings.Left(s3, 1) = "^" Then ' 2乗
                         g.DrawString("2", Me.fntt, Brushes.Black, xx + t, yy)
                         t = t + 10
                         j = j + 1
-                    ElseIf Left(s3, 1) >= "'" And Left(s3, 1) < ":" Then
-                        g.DrawString(Left(s3, 1), Me.fonttype1, Brushes.Black, xx + t, yy - 6 + 7)
+                    ElseIf Strings.Left(s3, 1) >= "'" And Strings.Left(s3, 1) < ":" Then
+                        g.DrawString(Strings.Left(s3, 1), Me.fonttype1, Brushes.Black, xx + t, yy - 6 + 7)
                         t = t + 15
                         j = j + 1
                     Else
-                        g.DrawString(Left(s3, 1), Me.fonttype1, Brushes.Black, xx + t, yy - 6 + 7)
+                        g.DrawString(Strings.Left(s3, 1), Me.fonttype1, Brushes.Black, xx + t, yy - 6 + 7)
                         t = t + 23
                         j = j + 1
                     End If
@@ -316,10 +316,10 @@ Public Class Form92
                 ' The bar's left end is estimated at 16 px per character back from the end, not
                 ' from the real advances, so it only fits spans of typical width.
                 g.DrawLine(Me.pen1b, xx + t - s1.Length * 16 + 10, yy + 1, xx + t + 5, yy + 1)
-            ElseIf Left(st, 1) = "@" Then ' _
+            ElseIf Strings.Left(st, 1) = "@" Then ' _
                 st = st.Remove(0, 1) + "   "
                 t1 = st.IndexOf("@")
-                s1 = Left(st, t1)
+                s1 = Strings.Left(st, t1)
                 s2 = ""
                 For k = 1 To s1.Length + 2
                     s2 = s2 + " "
@@ -329,10 +329,10 @@ Public Class Form92
                 g.DrawString(s1, Me.fonttype1, Brushes.Black, xx + t + 3, yy)
                 t = t + s1.Length * 16
                 j = j + s1.Length
-            ElseIf Left(st, 1) = "¢" Then ' _
+            ElseIf Strings.Left(st, 1) = "¢" Then ' _
                 st = st.Remove(0, 1) + "   "
                 t1 = st.IndexOf("¢")
-                s1 = Left(st, t1)
+                s1 = Strings.Left(st, t1)
                 s2 = ""
                 For k = 1 To s1.Length + 2
                     s2 = s2 + " "
@@ -351,35 +351,35 @@ Public Class Form92
 
                 t = t + s1.Length * 16
                 j = j + s1.Length
-            ElseIf Left(st, 1) = "Æ" Then
+            ElseIf Strings.Left(st, 1) = "Æ" Then
                 ' The minus is drawn 10 px below the plus, which stacks the two into a plus-minus
                 ' sign.
                 g.DrawString("+", Me.fonttype1, Brushes.Black, xx + t + 3, yy - 2)
                 g.DrawString("-", Me.fonttype1, Brushes.Black, xx + t + 3, yy + 8)
                 t = t + 17
                 j = j + 1
-            ElseIf Left(st, 1) = "^" Then ' 2乗
+            ElseIf Strings.Left(st, 1) = "^" Then ' 2乗
                 g.DrawString("2", Me.fonttype2, Brushes.Black, xx + t + 3, yy)
                 t = t + 12
                 j = j + 1
-            ElseIf Left(st, 1) = "Ò" Then ' 2乗
+            ElseIf Strings.Left(st, 1) = "Ò" Then ' 2乗
                 g.DrawString("2", Me.fonttype2, Brushes.Black, xx + t + 3, yy - 12)
                 t = t + 12
                 j = j + 1
-            ElseIf Left(st, 1) = "Ó" Then ' 3乗
+            ElseIf Strings.Left(st, 1) = "Ó" Then ' 3乗
                 g.DrawString("3", Me.fonttype2, Brushes.Black, xx + t + 3, yy - 12)
                 t = t + 12
                 j = j + 1
-            ElseIf Left(st, 1) = "#" Then
+            ElseIf Strings.Left(st, 1) = "#" Then
                 ' A fraction is written "#numerator/denominator#". A missing "/" or closing "#"
                 ' makes IndexOf return -1, and Left then throws. The long padding strings replace
                 ' the numerator and denominator characters for the loop count.
                 st = st.Remove(0, 1) + "  "
                 t1 = st.IndexOf("/")
-                s1 = Left(st, t1)
+                s1 = Strings.Left(st, t1)
                 st = st.Remove(0, t1 + 1) + "                   　  "
                 t1 = st.IndexOf("#")
-                s2 = Left(st, t1)
+                s2 = Strings.Left(st, t1)
                 st = st.Remove(0, t1) + "                    　 "
 
                 t = t + 2
@@ -565,16 +565,16 @@ Public Class Form92
                     j = j + s1.ToString.Length + 1
                 End If
             Else
-                g.DrawString(Left(st, 1), Me.fonttype1, Brushes.Black, xx + t, yy)
+                g.DrawString(Strings.Left(st, 1), Me.fonttype1, Brushes.Black, xx + t, yy)
                 ' A character whose Shift_JIS byte count equals its length is half-width: 14 px
                 ' and 1 unit. Anything else counts 2 units and takes 28 px.
-                If Left(st, 1).Length = Me.LenB(Left(st, 1)) Then
+                If Strings.Left(st, 1).Length = Me.LenB(Strings.Left(st, 1)) Then
                     t = t + 14
                     j = j + 1
                 Else
                     ' The degree sign is two bytes in Shift_JIS but is drawn narrow, so it gets 12
                     ' px while still counting 2 units.
-                    If Left(st, 1) = "°" Then
+                    If Strings.Left(st, 1) = "°" Then
                         t = t + 12
                     Else
                         t = t + 28
@@ -619,19 +619,19 @@ Public Class Form92
         t = 0
         j = 0
         For i = 1 To st.Length
-            If Left(st, 1) >= "a" And Left(st, i) <= "z" Then
-                g3.DrawString(Left(st, 1), Me.fonttype3, Brushes.Black, xx + t, yy - 6 + 2)
+            If Strings.Left(st, 1) >= "a" And Strings.Left(st, i) <= "z" Then
+                g3.DrawString(Strings.Left(st, 1), Me.fonttype3, Brushes.Black, xx + t, yy - 6 + 2)
 
-                If Left(st, 1) = "m" Or Left(st, 1) = "w" Then
+                If Strings.Left(st, 1) = "m" Or Strings.Left(st, 1) = "w" Then
                     t = t + 22
                 Else
                     t = t + 15
                 End If
                 j = j + 1
-            ElseIf Left(st, 1) = "$" Then
+            ElseIf Strings.Left(st, 1) = "$" Then
                 st = st.Remove(0, 1) + "   "
                 t1 = st.IndexOf("$")
-                s1 = Left(st, t1)
+                s1 = Strings.Left(st, t1)
                 s2 = ""
                 For k = 1 To s1.Length + 2
                     s2 = s2 + " "
@@ -640,37 +640,37 @@ Public Class Form92
                 g.DrawString(s1, Me.fnti, Brushes.Black, xx + t + 3, yy)
                 t = t + s1.Length * 32
                 j = j + s1.Length
-            ElseIf Left(st, 1) = "Ò" Then ' 2乗
+            ElseIf Strings.Left(st, 1) = "Ò" Then ' 2乗
                 g.DrawString("2", Me.fonttype2, Brushes.Black, xx + t + 3, yy - 12)
                 t = t + 12
                 j = j + 1
-            ElseIf Left(st, 1) = "Ó" Then ' 3乗
+            ElseIf Strings.Left(st, 1) = "Ó" Then ' 3乗
                 g.DrawString("3", Me.fonttype2, Brushes.Black, xx + t + 3, yy - 12)
                 t = t + 12
                 j = j + 1
-            ElseIf Left(st, 1) = "~" Then ' 3乗の×
+            ElseIf Strings.Left(st, 1) = "~" Then ' 3乗の×
                 g3.DrawString("3", Me.fonttype2, Brushes.Black, xx + t + 3, yy)
                 t = t + 12
                 j = j + 1
-            ElseIf Left(st, 1) = "¡" Then '4乗
+            ElseIf Strings.Left(st, 1) = "¡" Then '4乗
                 g3.DrawString("4", Me.fonttype2, Brushes.Black, xx + t + 3, yy)
                 t = t + 12
                 j = j + 1
-            ElseIf Left(st, 1) = "Í" Then '(
+            ElseIf Strings.Left(st, 1) = "Í" Then '(
                 subg4.FillRectangle(Brushes.White, 0, 0, 50, 100)
                 subg4.DrawString("(", fonttype1, Brushes.Black, -7, 0)
                 g3.DrawImage(subimg4, xx + t + 5, yy - 12, 50, 200)
 
                 t = t + 11
                 j = j + 1
-            ElseIf Left(st, 1) = "Ì" Then
+            ElseIf Strings.Left(st, 1) = "Ì" Then
                 subg4.FillRectangle(Brushes.White, 0, 0, 50, 100)
                 subg4.DrawString(")", fonttype1, Brushes.Black, -4, 0)
                 g3.DrawImage(subimg4, xx + t + 3, yy - 12, 50, 200)
 
                 t = t + 14 - 5 + 3
                 j = j + 1
-            ElseIf Left(st, 1) = "Ú" Then '{
+            ElseIf Strings.Left(st, 1) = "Ú" Then '{
                 subg4.FillRectangle(Brushes.White, 0, 0, 50, 100)
                 subg4.DrawString("{", fonttype1, Brushes.Black, -7, 0)
 
@@ -678,17 +678,17 @@ Public Class Form92
 
                 t = t + 11
                 j = j + 1
-            ElseIf Left(st, 1) = "Ù" Then
+            ElseIf Strings.Left(st, 1) = "Ù" Then
                 subg4.FillRectangle(Brushes.White, 0, 0, 50, 100)
                 subg4.DrawString("}", fonttype1, Brushes.Black, -4, 0)
                 g3.DrawImage(subimg4, xx + t + 3, yy - 12, 50, 200)
 
                 t = t + 14 - 5 + 3
                 j = j + 1
-            ElseIf Left(st, 1) = "&" Then
+            ElseIf Strings.Left(st, 1) = "&" Then
                 st = st.Remove(0, 1) + "   "
                 t1 = st.IndexOf("&")
-                s1 = Left(st, t1)
+                s1 = Strings.Left(st, t1)
                 s2 = ""
                 For k = 1 To s1.Length + 2
                     s2 = s2 + " "
@@ -699,24 +699,24 @@ Public Class Form92
                 j = j + 1
                 s3 = s1
                 For k = 1 To s1.Length
-                    If Left(s3, 1) >= "a" And Left(s3, i) < "{" Then
-                        g3.DrawString(Left(s3, 1), Me.fntcc, Brushes.Black, xx + t, yy - 6 + 3)
-                        If Left(s3, 1) = "m" Or Left(st, 1) = "w" Then
+                    If Strings.Left(s3, 1) >= "a" And Strings.Left(s3, i) < "{" Then
+                        g3.DrawString(Strings.Left(s3, 1), Me.fntcc, Brushes.Black, xx + t, yy - 6 + 3)
+                        If Strings.Left(s3, 1) = "m" Or Strings.Left(st, 1) = "w" Then
                             t = t + 18
                         Else
                             t = t + 18
                         End If
                         j = j + 1
-                    ElseIf Left(s3, 1) = "^" Then ' 2乗
+                    ElseIf Strings.Left(s3, 1) = "^" Then ' 2乗
                         g3.DrawString("2", Me.fntt, Brushes.Black, xx + t, yy)
                         t = t + 10
                         j = j + 1
-                    ElseIf Left(s3, 1) >= "'" And Left(s3, 1) < ":" Then
-                        g3.DrawString(Left(s3, 1), Me.fnt, Brushes.Black, xx + t, yy - 6 + 7)
+                    ElseIf Strings.Left(s3, 1) >= "'" And Strings.Left(s3, 1) < ":" Then
+                        g3.DrawString(Strings.Left(s3, 1), Me.fnt, Brushes.Black, xx + t, yy - 6 + 7)
                         t = t + 15
                         j = j + 1
                     Else
-                        g3.DrawString(Left(s3, 1), Me.fnt, Brushes.Black, xx + t, yy - 6 + 7)
+                        g3.DrawString(Strings.Left(s3, 1), Me.fnt, Brushes.Black, xx + t, yy - 6 + 7)
                         t = t + 23
                         j = j + 1
                     End If
@@ -724,10 +724,10 @@ Public Class Form92
                     s3 = s3.Remove(0, 1)
                 Next
                 g3.DrawLine(Me.pen1b, xx + t - s1.Length * 16 + 10, yy + 1, xx + t + 5, yy + 1)
-            ElseIf Left(st, 1) = "@" Then ' _
+            ElseIf Strings.Left(st, 1) = "@" Then ' _
                 st = st.Remove(0, 1) + "   "
                 t1 = st.IndexOf("@")
-                s1 = Left(st, t1)
+                s1 = Strings.Left(st, t1)
                 s2 = ""
                 For k = 1 To s1.Length + 2
                     s2 = s2 + " "
@@ -736,10 +736,10 @@ Public Class Form92
                 g3.DrawString(s1, Me.fonttype1, Brushes.Black, xx + t + 3, yy)
                 t = t + s1.Length * 16
                 j = j + s1.Length
-            ElseIf Left(st, 1) = "¢" Then ' _
+            ElseIf Strings.Left(st, 1) = "¢" Then ' _
                 st = st.Remove(0, 1) + "   "
                 t1 = st.IndexOf("¢")
-                s1 = Left(st, t1)
+                s1 = Strings.Left(st, t1)
                 s2 = ""
                 For k = 1 To s1.Length + 2
                     s2 = s2 + " "
@@ -755,30 +755,30 @@ Public Class Form92
 
                 t = t + s1.Length * 16
                 j = j + s1.Length
-            ElseIf Left(st, 1) = "Æ" Then
+            ElseIf Strings.Left(st, 1) = "Æ" Then
                 g3.DrawString("+", Me.fonttype1, Brushes.Black, xx + t + 3, yy - 2)
                 g3.DrawString("-", Me.fonttype1, Brushes.Black, xx + t + 3, yy + 8)
                 t = t + 17
                 j = j + 1
-            ElseIf Left(st, 1) = "^" Then ' 2乗
+            ElseIf Strings.Left(st, 1) = "^" Then ' 2乗
                 g3.DrawString("2", Me.fonttype2, Brushes.Black, xx + t + 3, yy)
                 t = t + 12
                 j = j + 1
-            ElseIf Left(st, 1) = "Ò" Then ' 2乗
+            ElseIf Strings.Left(st, 1) = "Ò" Then ' 2乗
                 g3.DrawString("2", Me.fonttype2, Brushes.Black, xx + t + 3, yy - 12)
                 t = t + 12
                 j = j + 1
-            ElseIf Left(st, 1) = "Ó" Then ' 3乗
+            ElseIf Strings.Left(st, 1) = "Ó" Then ' 3乗
                 g3.DrawString("3", Me.fonttype2, Brushes.Black, xx + t + 3, yy - 12)
                 t = t + 12
                 j = j + 1
-            ElseIf Left(st, 1) = "#" Then
+            ElseIf Strings.Left(st, 1) = "#" Then
                 st = st.Remove(0, 1) + "  "
                 t1 = st.IndexOf("/")
-                s1 = Left(st, t1)
+                s1 = Strings.Left(st, t1)
                 st = st.Remove(0, t1 + 1) + "                   　  "
                 t1 = st.IndexOf("#")
-                s2 = Left(st, t1)
+                s2 = Strings.Left(st, t1)
                 st = st.Remove(0, t1) + "                    　 "
 
                 t = t + 2
@@ -896,12 +896,12 @@ Public Class Form92
                     j = j + s1.ToString.Length + 1
                 End If
             Else
-                g3.DrawString(Left(st, 1), Me.fonttype1, Brushes.Black, xx + t, yy)
-                If Left(st, 1).Length = Me.LenB(Left(st, 1)) Then
+                g3.DrawString(Strings.Left(st, 1), Me.fonttype1, Brushes.Black, xx + t, yy)
+                If Strings.Left(st, 1).Length = Me.LenB(Strings.Left(st, 1)) Then
                     t = t + 14
                     j = j + 1
                 Else
-                    If Left(st, 1) = "°" Then
+                    If Strings.Left(st, 1) = "°" Then
                         t = t + 12
                     Else
                         t = t + 28
@@ -943,26 +943,26 @@ Public Class Form92
         t = 0
         j = 0
         For i = 1 To st.Length
-            If Left(st, 1) = "Þ" Then
+            If Strings.Left(st, 1) = "Þ" Then
                 rubi = True
-            ElseIf Left(st, 1) = "Ý" Then
+            ElseIf Strings.Left(st, 1) = "Ý" Then
                 rubi = False
-            ElseIf Left(st, 1) >= "a" And Left(st, i) < "{" Then
+            ElseIf Strings.Left(st, 1) >= "a" And Strings.Left(st, i) < "{" Then
 
-                If Left(st, 1) = "m" Or Left(st, 1) = "w" Then
+                If Strings.Left(st, 1) = "m" Or Strings.Left(st, 1) = "w" Then
                     t = t + 22
                 Else
                     t = t + 15
                 End If
                 j = j + 1
-            ElseIf Left(st, 1) = "=" Then
+            ElseIf Strings.Left(st, 1) = "=" Then
                 ' The "=" itself adds no advance here. The value is the offset just before it, and
                 ' any later "=" overwrites it.
                 GyouIti = t
-            ElseIf Left(st, 1) = "$" Then
+            ElseIf Strings.Left(st, 1) = "$" Then
                 st = st.Remove(0, 1) + "   "
                 t1 = st.IndexOf("$")
-                s1 = Left(st, t1)
+                s1 = Strings.Left(st, t1)
                 s2 = ""
                 For k = 1 To s1.Length + 2
                     s2 = s2 + " "
@@ -970,43 +970,43 @@ Public Class Form92
                 st = st.Remove(0, t1) + s2
                 t = t + s1.Length * 32
                 j = j + s1.Length
-            ElseIf Left(st, 1) = "Ò" Then ' 2乗
+            ElseIf Strings.Left(st, 1) = "Ò" Then ' 2乗
                 t = t + 12
                 j = j + 1
-            ElseIf Left(st, 1) = "Ó" Then ' 3乗
+            ElseIf Strings.Left(st, 1) = "Ó" Then ' 3乗
                 t = t + 12
                 j = j + 1
-            ElseIf Left(st, 1) = "~" Then ' 3
+            ElseIf Strings.Left(st, 1) = "~" Then ' 3
                 t = t + 12
                 j = j + 1
-            ElseIf Left(st, 1) = "¡" Then '4
+            ElseIf Strings.Left(st, 1) = "¡" Then '4
                 t = t + 12
                 j = j + 1
-            ElseIf Left(st, 1) = "Í" Then '(
+            ElseIf Strings.Left(st, 1) = "Í" Then '(
                 subg4.FillRectangle(Brushes.White, 0, 0, 50, 100)
                 subg4.DrawString("(", Me.fonttype1, Brushes.Black, -7, 0)
                 t = t + 11
                 j = j + 1
-            ElseIf Left(st, 1) = "Ì" Then
+            ElseIf Strings.Left(st, 1) = "Ì" Then
                 subg4.FillRectangle(Brushes.White, 0, 0, 50, 100)
                 subg4.DrawString(")", Me.fonttype1, Brushes.Black, -4, 0)
                 t = t + 14 - 5 + 3
                 j = j + 1
-            ElseIf Left(st, 1) = "Ú" Then '{
+            ElseIf Strings.Left(st, 1) = "Ú" Then '{
                 subg4.FillRectangle(Brushes.White, 0, 0, 50, 100)
                 subg4.DrawString("{", fonttype1, Brushes.Black, -7, 0)
 
                 t = t + 11
                 j = j + 1
-            ElseIf Left(st, 1) = "Ù" Then
+            ElseIf Strings.Left(st, 1) = "Ù" Then
                 subg4.FillRectangle(Brushes.White, 0, 0, 50, 100)
                 subg4.DrawString("}", fonttype1, Brushes.Black, -4, 0)
                 t = t + 14 - 5 + 3
                 j = j + 1
-            ElseIf Left(st, 1) = "&" Then
+            ElseIf Strings.Left(st, 1) = "&" Then
                 st = st.Remove(0, 1) + "   "
                 t1 = st.IndexOf("&")
-                s1 = Left(st, t1)
+                s1 = Strings.Left(st, t1)
                 s2 = ""
                 For k = 1 To s1.Length + 2
                     s2 = s2 + " "
@@ -1016,17 +1016,17 @@ Public Class Form92
                 j = j + 1
                 s3 = s1
                 For k = 1 To s1.Length
-                    If Left(s3, 1) >= "a" And Left(s3, i) < "{" Then
-                        If Left(s3, 1) = "m" Or Left(st, 1) = "w" Then
+                    If Strings.Left(s3, 1) >= "a" And Strings.Left(s3, i) < "{" Then
+                        If Strings.Left(s3, 1) = "m" Or Strings.Left(st, 1) = "w" Then
                             t = t + 18
                         Else
                             t = t + 18
                         End If
                         j = j + 1
-                    ElseIf Left(s3, 1) = "^" Then ' 2乗
+                    ElseIf Strings.Left(s3, 1) = "^" Then ' 2乗
                         t = t + 10
                         j = j + 1
-                    ElseIf Left(s3, 1) >= "'" And Left(s3, 1) < ":" Then
+                    ElseIf Strings.Left(s3, 1) >= "'" And Strings.Left(s3, 1) < ":" Then
                         t = t + 15
                         j = j + 1
                     Else
@@ -1036,10 +1036,10 @@ Public Class Form92
 
                     s3 = s3.Remove(0, 1)
                 Next
-            ElseIf Left(st, 1) = "@" Then ' _
+            ElseIf Strings.Left(st, 1) = "@" Then ' _
                 st = st.Remove(0, 1) + "   "
                 t1 = st.IndexOf("@")
-                s1 = Left(st, t1)
+                s1 = Strings.Left(st, t1)
                 s2 = ""
                 For k = 1 To s1.Length + 2
                     s2 = s2 + " "
@@ -1047,10 +1047,10 @@ Public Class Form92
                 st = st.Remove(0, t1) + s2
                 t = t + s1.Length * 16
                 j = j + s1.Length
-            ElseIf Left(st, 1) = "¢" Then ' _
+            ElseIf Strings.Left(st, 1) = "¢" Then ' _
                 st = st.Remove(0, 1) + "   "
                 t1 = st.IndexOf("¢")
-                s1 = Left(st, t1)
+                s1 = Strings.Left(st, t1)
                 s2 = ""
                 For k = 1 To s1.Length + 2
                     s2 = s2 + " "
@@ -1064,25 +1064,25 @@ Public Class Form92
                 End If
                 t = t + s1.Length * 16
                 j = j + s1.Length
-            ElseIf Left(st, 1) = "Æ" Then
+            ElseIf Strings.Left(st, 1) = "Æ" Then
                 t = t + 17
                 j = j + 1
-            ElseIf Left(st, 1) = "^" Then ' 2乗
+            ElseIf Strings.Left(st, 1) = "^" Then ' 2乗
                 t = t + 12
                 j = j + 1
-            ElseIf Left(st, 1) = "Ò" Then ' 2乗
+            ElseIf Strings.Left(st, 1) = "Ò" Then ' 2乗
                 t = t + 12
                 j = j + 1
-            ElseIf Left(st, 1) = "Ó" Then ' 3乗
+            ElseIf Strings.Left(st, 1) = "Ó" Then ' 3乗
                 t = t + 12
                 j = j + 1
-            ElseIf Left(st, 1) = "#" Then
+            ElseIf Strings.Left(st, 1) = "#" Then
                 st = st.Remove(0, 1) + "  "
                 t1 = st.IndexOf("/")
-                s1 = Left(st, t1)
+                s1 = Strings.Left(st, t1)
                 st = st.Remove(0, t1 + 1) + "                   　  "
                 t1 = st.IndexOf("#")
-                s2 = Left(st, t1)
+                s2 = Strings.Left(st, t1)
                 st = st.Remove(0, t1) + "                    　 "
 
                 t = t + 2
@@ -1222,11 +1222,11 @@ Public Class Form92
                 End If
             Else
 
-                If Left(st, 1).Length = Me.LenB(Left(st, 1)) Then
+                If Strings.Left(st, 1).Length = Me.LenB(Strings.Left(st, 1)) Then
                     t = t + 14
                     j = j + 1
                 Else
-                    If Left(st, 1) = "°" Then
+                    If Strings.Left(st, 1) = "°" Then
                         t = t + 12
                     Else
                         t = t + 28
