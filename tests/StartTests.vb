@@ -16,4 +16,11 @@ Public Class StartTests
         Assert.Equal("1～10の数字を入力して下さい。", msg)
         Assert.Equal("", f.TextBox3.Text)
     End Sub
+
+    <Fact>
+    Public Sub ExampleTilesLoadAndMakeProblems()
+        Dim f = _2年小テスト.My.MyProject.Forms.Form15
+        f.Show()
+        Assert.NotNull(f.PictureBox1.Image)
+    End Sub
 End Class
