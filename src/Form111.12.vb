@@ -12,8 +12,6 @@ Partial Public Class Form111
         Dim monsta, monstb, monstc, monstd As String
         Dim mbunbo, mbunsi, mhaite, haiteb, haitec, mbuns As String
         Dim stb, stc As String
-        ' The two writes below need monst to have index 0 and miti to have index 1 once syoki has
-        ' run.
         Call syoki()
         miti(1) = 1
         monst(0) = "次の計算をしなさい。"

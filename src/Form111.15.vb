@@ -633,7 +633,7 @@ Partial Public Class Form111
             End If
 
         End If
-        mkota0 = sst0 & sx1 & sy1 & "^" & sy2 & "^"
+        mkota0 = sst0 & sx1 & sy1 & "^" & sy2 & "~"
 
         '以下、答えをかっこ内に表示場合
 
@@ -737,10 +737,10 @@ Partial Public Class Form111
                 sst2 = "1"
             End If
         End If
-        stkota0 = "#" & sst1 & sv1 & sv0 & "/" & sst2 & sv2 & sv3 & "#" & "×" & sx1 & sy1 & "^" & sy2 & "^"
+        stkota0 = "#" & sst1 & sv1 & sv0 & "/" & sst2 & sv2 & sv3 & "#" & "×" & sx1 & sy1 & "^" & sy2 & "~"
 
         If spow2 = 1 And spow4 = 1 And spow6 = 1 Then
-            stkota0 = sst1 & sv1 & sv0 & "×" & sx1 & sy1 & "^" & sy2 & "^"
+            stkota0 = sst1 & sv1 & sv0 & "×" & sx1 & sy1 & "^" & sy2 & "~"
         End If
 
         stkota1 = mkota0

@@ -8,8 +8,6 @@ Partial Public Class Form111
     ''' times the second letter squared.
     ''' </summary>
     Sub Siki70()
-        ' syoki runs first, and monst and miti are indexed straight after, so they must be
-        ' allocated by then.
         Call syoki()
         miti(1) = 1
         monst(0) = "次の計算をしなさい。"

@@ -35,22 +35,22 @@ Partial Public Class Form111
         ' end of the loop, and every markup branch removes a whole span but appends spaces, so st
         ' never runs out before the loop ends. The extra spaces are drawn as blanks.
         For idx As Integer = 1 To st.Length
-            If Left(st, 1) = "Þ" Then
+            If Strings.Left(st, 1) = "Þ" Then
                 ' japanf is read only when drawing denominator characters. Þ and Ý switch it, and
                 ' a root in a denominator also sets it.
                 japanf = True
-            ElseIf Left(st, 1) = "Ý" Then
+            ElseIf Strings.Left(st, 1) = "Ý" Then
                 japanf = False
-            ElseIf (Left(st, 1) >= "a") And (Left(st, idx) < "{") Then
-                g.DrawString(Left(st, 1), fntcc, Brushes.Black, xx + a, yy - 6 + 2)
-                If Left(st, 1) = "m" Or Left(st, 1) = "w" Then
+            ElseIf (Strings.Left(st, 1) >= "a") And (Strings.Left(st, idx) < "{") Then
+                g.DrawString(Strings.Left(st, 1), fntcc, Brushes.Black, xx + a, yy - 6 + 2)
+                If Strings.Left(st, 1) = "m" Or Strings.Left(st, 1) = "w" Then
                     a = a + 22
                 Else
                     a = a + 15
                 End If
                 b = b + 1
 
-            ElseIf Left(st, 1) = "$" Then
+            ElseIf Strings.Left(st, 1) = "$" Then
                 ' Worked example: "$ab$c" has 5 passes. This line leaves "ab$c   ", the span is
                 ' cut back to "$c   " plus 4 spaces, and the closing "$" is dropped at the end of
                 ' the pass.
@@ -58,7 +58,7 @@ Partial Public Class Form111
                 ' Each opening marker needs its closing marker. Without it IndexOf returns -1, and
                 ' Left with a negative length throws.
                 e = st.IndexOf("$")
-                r = Left(st, e)
+                r = Strings.Left(st, e)
                 s = ""
                 For j = 1 To r.Length + 2
                     s = s + " "
@@ -69,29 +69,29 @@ Partial Public Class Form111
                 a = a + r.Length * 32
                 b = b + r.Length
 
-            ElseIf Left(st, 1) = "Ò" Then
+            ElseIf Strings.Left(st, 1) = "Ò" Then
                 ' Ò and Ó are raised squares and cubes. The "~", "¡" and "^" marks draw a small 3,
                 ' 4 or 2 on the baseline.
                 g.DrawString("2", fntt, Brushes.Black, xx + a + 3, yy - 12)
                 a = a + 12
                 b = b + 1
 
-            ElseIf Left(st, 1) = "Ó" Then
+            ElseIf Strings.Left(st, 1) = "Ó" Then
                 g.DrawString("3", fntt, Brushes.Black, xx + a + 3, yy - 12)
                 a = a + 12
                 b = b + 1
 
-            ElseIf Left(st, 1) = "~" Then
+            ElseIf Strings.Left(st, 1) = "~" Then
                 g.DrawString("3", fntt, Brushes.Black, xx + a + 3, yy)
                 a = a + 12
                 b = b + 1
 
-            ElseIf Left(st, 1) = "¡" Then
+            ElseIf Strings.Left(st, 1) = "¡" Then
                 g.DrawString("4", fntt, Brushes.Black, xx + a + 3, yy)
                 a = a + 12
                 b = b + 1
 
-            ElseIf Left(st, 1) = "Í" Then
+            ElseIf Strings.Left(st, 1) = "Í" Then
                 g1.FillRectangle(Brushes.White, 0, 0, 50, 100)
                 ' The negative x trims the glyph's left bearing inside the bitmap.
                 g1.DrawString("(", fnt, Brushes.Black, -7, 0)
@@ -101,31 +101,31 @@ Partial Public Class Form111
                 a = a + 11
                 b = b + 1
 
-            ElseIf Left(st, 1) = "Ì" Then
+            ElseIf Strings.Left(st, 1) = "Ì" Then
                 g1.FillRectangle(Brushes.White, 0, 0, 50, 100)
                 g1.DrawString(")", fnt, Brushes.Black, -4, 0)
                 g.DrawImage(bm, xx + a + 3, yy - 12, 50, 200)
                 a = a + 14 - 5 + 3
                 b = b + 1
 
-            ElseIf Left(st, 1) = "Ú" Then
+            ElseIf Strings.Left(st, 1) = "Ú" Then
                 g1.FillRectangle(Brushes.White, 0, 0, 50, 100)
                 g1.DrawString("{", fnt, Brushes.Black, -7, 0)
                 g.DrawImage(bm, xx + a + 5, yy - 12, 50, 200)
                 a = a + 11
                 b = b + 1
 
-            ElseIf Left(st, 1) = "Ù" Then
+            ElseIf Strings.Left(st, 1) = "Ù" Then
                 g1.FillRectangle(Brushes.White, 0, 0, 50, 100)
                 g1.DrawString("}", fnt, Brushes.Black, -4, 0)
                 g.DrawImage(bm, xx + a + 3, yy - 12, 50, 200)
                 a = a + 14 - 5 + 3
                 b = b + 1
 
-            ElseIf Left(st, 1) = "&" Then
+            ElseIf Strings.Left(st, 1) = "&" Then
                 st = st.Remove(0, 1) + "   "
                 e = st.IndexOf("&")
-                r = Left(st, e)
+                r = Strings.Left(st, e)
                 s = ""
                 For m = 1 To r.Length + 2
                     s = s + " "
@@ -135,23 +135,23 @@ Partial Public Class Form111
                 a = a + 22
                 o = a
                 For j = 1 To r.Length
-                    If (Left(r, 1) >= "a") And (Left(r, idx) < "{") Then
-                        g.DrawString(Left(r, 1), fntcc, Brushes.Black, xx + a, yy - 6 + 2)
-                        If Left(r, 1) = "m" Or Left(r, 1) = "w" Then
+                    If (Strings.Left(r, 1) >= "a") And (Strings.Left(r, idx) < "{") Then
+                        g.DrawString(Strings.Left(r, 1), fntcc, Brushes.Black, xx + a, yy - 6 + 2)
+                        If Strings.Left(r, 1) = "m" Or Strings.Left(r, 1) = "w" Then
                             a = a + 22
                         Else
                             a = a + 15
                         End If
                         b = b + 1
 
-                    ElseIf Left(r, 1) = "^" Then
+                    ElseIf Strings.Left(r, 1) = "^" Then
                         g.DrawString("2", fntt, Brushes.Black, xx + a + 3, yy)
                         a = a + 12
                         b = b + 1
 
                     Else
-                        g.DrawString(Left(r, 1), fnt, Brushes.Black, xx + a, yy)
-                        If Left(r, 1) >= "(" And Left(r, idx) < ":" Then
+                        g.DrawString(Strings.Left(r, 1), fnt, Brushes.Black, xx + a, yy)
+                        If Strings.Left(r, 1) >= "(" And Strings.Left(r, idx) < ":" Then
                             a = a + 14
                             b = b + 1
                         Else
@@ -164,10 +164,10 @@ Partial Public Class Form111
                 Next j
                 g.DrawLine(pen1b, xx + o, yy + 1, xx + a, yy + 1)
 
-            ElseIf Left(st, 1) = "@" Then
+            ElseIf Strings.Left(st, 1) = "@" Then
                 st = st.Remove(0, 1) + "   "
                 e = st.IndexOf("@")
-                r = Left(st, e)
+                r = Strings.Left(st, e)
                 s = ""
                 For j = 1 To r.Length + 2
                     s = s + " "
@@ -178,10 +178,10 @@ Partial Public Class Form111
                 a = a + r.Length * 16
                 b = b + r.Length
 
-            ElseIf Left(st, 1) = "¢" Then
+            ElseIf Strings.Left(st, 1) = "¢" Then
                 st = st.Remove(0, 1) + "   "
                 e = st.IndexOf("¢")
-                r = Left(st, e)
+                r = Strings.Left(st, e)
                 s = ""
                 For j = 1 To r.Length + 2
                     s = s + " "
@@ -198,39 +198,39 @@ Partial Public Class Form111
                 a = a + r.Length * 16
                 b = b + r.Length
 
-            ElseIf Left(st, 1) = "Æ" Then
+            ElseIf Strings.Left(st, 1) = "Æ" Then
                 ' Plus-minus is drawn as a + stacked 10 px above a -.
                 g.DrawString("+", fnt, Brushes.Black, xx + a + 3, yy - 2)
                 g.DrawString("-", fnt, Brushes.Black, xx + a + 3, yy + 8)
                 a = a + 17
                 b = b + 1
 
-            ElseIf Left(st, 1) = "^" Then
+            ElseIf Strings.Left(st, 1) = "^" Then
                 g.DrawString("2", fntt, Brushes.Black, xx + a + 3, yy)
                 a = a + 12
                 b = b + 1
 
-            ElseIf Left(st, 1) = "Ò" Then
+            ElseIf Strings.Left(st, 1) = "Ò" Then
                 g.DrawString("2", fntt, Brushes.Black, xx + a + 3, yy - 12)
                 a = a + 12
                 b = b + 1
 
-            ElseIf Left(st, 1) = "Ó" Then
+            ElseIf Strings.Left(st, 1) = "Ó" Then
                 g.DrawString("3", fntt, Brushes.Black, xx + a + 3, yy - 12)
                 a = a + 12
                 b = b + 1
 
-            ElseIf Left(st, 1) = "#" Then
+            ElseIf Strings.Left(st, 1) = "#" Then
                 ' Fraction markup is "#numerator/denominator#". The numerator is drawn 12 px above
                 ' the baseline and the denominator 11 px below it.
                 st = st.Remove(0, 1) + "  "
                 e = st.IndexOf("/")
 
-                p = Left(st, e)
+                p = Strings.Left(st, e)
                 st = st.Remove(0, e + 1) + "                   　  "
                 e = st.IndexOf("#")
 
-                q = Left(st, e)
+                q = Strings.Left(st, e)
                 ' The closing "#" is left at the front so the removal at the end of the pass
                 ' consumes it.
                 st = st.Remove(0, e) + "                    　 "
@@ -400,14 +400,14 @@ Partial Public Class Form111
                     b = b + p.ToString.Length + 1
 
                 End If
-            Else : g.DrawString(Left(st, 1), fnt, Brushes.Black, xx + a, yy)
+            Else : g.DrawString(Strings.Left(st, 1), fnt, Brushes.Black, xx + a, yy)
                 ' Characters where both lengths agree advance 14 px and count one column. Others
                 ' count two columns and advance 28 px, except "°", which advances 12 px.
-                If Left(st, 1).Length = LenB(Left(st, 1)) Then
+                If Strings.Left(st, 1).Length = LenB(Strings.Left(st, 1)) Then
                     a = a + 14
                     b = b + 1
                 Else
-                    If Left(st, 1) = "°" Then
+                    If Strings.Left(st, 1) = "°" Then
                         a = a + 12
                     Else
                         a = a + 28

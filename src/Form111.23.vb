@@ -4,8 +4,6 @@ Partial Public Class Form111
 
     '------------------------------------------
     Public Sub HoSiki6()
-        ' Called before miti and monst are written, since both arrays are declared here without
-        ' bounds.
         Call syoki()
         miti(1) = 6
         g.FillRectangle(Brushes.White, 0, 0, 600, 610)

@@ -4,8 +4,7 @@ Partial Public Class Form111
     '3元1次
     ''' <summary>
     ''' Fills monst(0), monst0 (the two equations), mkota0 (the answers), stkota0 and stkota1 (the
-    ''' two worked solutions) and stkota2. rnd, monst and miti must be allocated once syoki()
-    ''' returns.
+    ''' two worked solutions) and stkota2.
     ''' </summary>
     Sub HoSiki11()
         syoki()

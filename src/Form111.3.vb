@@ -25,18 +25,18 @@ Partial Public Class Form111
         ' once pad st with spaces, so later removals never run past its end.
         For i = 1 To st.Length
             '点滅開始
-            If Left(st, 1) = "Þ" Then
+            If Strings.Left(st, 1) = "Þ" Then
                 flag = True
 
                 '点滅終了
-            ElseIf Left(st, 1) = "Ý" Then
+            ElseIf Strings.Left(st, 1) = "Ý" Then
                 flag = False
                 'A～バの半角文字
-            ElseIf Left(st, 1) >= "a" And Left(st, i) < "{" Then
+            ElseIf Strings.Left(st, 1) >= "a" And Strings.Left(st, i) < "{" Then
 
-                g3.DrawString(Left(st, 1), fntcc, Brushes.Black, xx + sa, yy - 6 + 2)
+                g3.DrawString(Strings.Left(st, 1), fntcc, Brushes.Black, xx + sa, yy - 6 + 2)
                 ' "m" and "w" advance 22 px instead of 15.
-                If Left(st, 1) = "m" Or Left(st, 1) = "w" Then
+                If Strings.Left(st, 1) = "m" Or Strings.Left(st, 1) = "w" Then
                     sa = sa + 22
                 Else
                     sa = sa + 15
@@ -45,7 +45,7 @@ Partial Public Class Form111
 
                 'ルビ$ ' see前にＯＮ。$see$ 最後の$はＯＦＦ　あとに設定した文字分の距離を加える
 
-            ElseIf Left(st, 1) = "$" Then
+            ElseIf Strings.Left(st, 1) = "$" Then
 
                 st = st.Remove(0, 1) & "   "
 
@@ -53,7 +53,7 @@ Partial Public Class Form111
                 ' raises an error. Removing only si characters leaves the closing marker at the
                 ' front, and the removal at the end of the pass drops it.
                 si = st.IndexOf("$")
-                bar = Left(st, si)
+                bar = Strings.Left(st, si)
                 zyo = ""
 
                 For a = 1 To bar.Length + 2
@@ -66,35 +66,35 @@ Partial Public Class Form111
                 sa = sa + bar.Length * 32
                 s = s + bar.Length
                 'x2　 setubunsu×２の文字前にＯＮ
-            ElseIf Left(st, 1) = "Ò" Then
+            ElseIf Strings.Left(st, 1) = "Ò" Then
 
                 g.DrawString("2", fntt, Brushes.Black, xx + sa + 3, yy - 12)
 
                 sa = sa + 12
                 s = s + 1
                 'x3　 setubunsu×３の文字前にＯＮ
-            ElseIf Left(st, 1) = "Ó" Then
+            ElseIf Strings.Left(st, 1) = "Ó" Then
 
                 g.DrawString("3", fntt, Brushes.Black, xx + sa + 3, yy - 12)
 
                 sa = sa + 12
                 s = s + 1
                 'x3s　 setubunsu×３の文字前にＯＮ
-            ElseIf Left(st, 1) = "~" Then
+            ElseIf Strings.Left(st, 1) = "~" Then
 
                 g3.DrawString("3", fntt, Brushes.Black, xx + sa + 3, yy)
 
                 sa = sa + 12
                 s = s + 1
                 'x4s　 setubunsu×3の文字前にＯＮ
-            ElseIf Left(st, 1) = "¡" Then
+            ElseIf Strings.Left(st, 1) = "¡" Then
 
                 g3.DrawString("4", fntt, Brushes.Black, xx + sa + 3, yy)
 
                 sa = sa + 12
                 s = s + 1
                 'あみかけ(　前にＯＮそしの)の前にＯＦＦ
-            ElseIf Left(st, 1) = "Í" Then
+            ElseIf Strings.Left(st, 1) = "Í" Then
                 ' bmp1 is reused, so it is cleared to white first. It is then stretched to twice
                 ' its height so the bracket spans both rows of a fraction. The copy is opaque, so
                 ' it has to be drawn before anything to its right, which the left-to-right order
@@ -106,7 +106,7 @@ Partial Public Class Form111
                 sa = sa + 11
                 s = s + 1
 
-            ElseIf Left(st, 1) = "Ì" Then
+            ElseIf Strings.Left(st, 1) = "Ì" Then
                 g1.FillRectangle(Brushes.White, 0, 0, 50, 100)
                 g1.DrawString(")", fnt, Brushes.Black, -4, 0)
                 g3.DrawImage(bmp1, xx + sa + 3, yy - 12, 50, 200)
@@ -115,7 +115,7 @@ Partial Public Class Form111
                 s = s + 1
 
                 'あみかけ{　前にＯＮそしの}の前にＯＦＦ
-            ElseIf Left(st, 1) = "Ú" Then
+            ElseIf Strings.Left(st, 1) = "Ú" Then
                 g1.FillRectangle(Brushes.White, 0, 0, 50, 100)
                 g1.DrawString("{", fnt, Brushes.Black, -7, 0)
 
@@ -123,7 +123,7 @@ Partial Public Class Form111
                 sa = sa + 11
                 s = s + 1
 
-            ElseIf Left(st, 1) = "Ù" Then
+            ElseIf Strings.Left(st, 1) = "Ù" Then
                 g1.FillRectangle(Brushes.White, 0, 0, 50, 100)
                 g1.DrawString("}", fnt, Brushes.Black, -4, 0)
 
@@ -131,13 +131,13 @@ Partial Public Class Form111
                 sa = sa + 14 - 5 + 3
                 s = s + 1
                 '√前の..............その次の&の前にＯＦＦ
-            ElseIf Left(st, 1) = "&" Then
+            ElseIf Strings.Left(st, 1) = "&" Then
 
                 ' This uses the same segment scheme as "$", so the closing "&" must follow.
                 st = st.Remove(0, 1) & "   "
 
                 si = st.IndexOf("&")
-                bar = Left(st, si)
+                bar = Strings.Left(st, si)
                 zyo = ""
 
                 For a = 1 To bar.Length + 2
@@ -156,26 +156,26 @@ Partial Public Class Form111
                 For a = 1 To bar.Length
 
 
-                    If Left(bar, 1) >= "a" And Left(bar, i) < "{" Then
+                    If Strings.Left(bar, 1) >= "a" And Strings.Left(bar, i) < "{" Then
 
-                        g3.DrawString(Left(bar, 1), fntcc, Brushes.Black, xx + sa, yy - 6 + 2)
-                        If Left(bar, 1) = "m" Or Left(bar, 1) = "w" Then
+                        g3.DrawString(Strings.Left(bar, 1), fntcc, Brushes.Black, xx + sa, yy - 6 + 2)
+                        If Strings.Left(bar, 1) = "m" Or Strings.Left(bar, 1) = "w" Then
                             sa = sa + 22
                         Else
                             sa = sa + 15
                         End If
                         s = s + 1
 
-                    ElseIf Left(bar, 1) = "^" Then
+                    ElseIf Strings.Left(bar, 1) = "^" Then
 
                         g3.DrawString("2", fntt, Brushes.Black, xx + sa + 3, yy)
                         sa = sa + 12
                         s = s + 1
 
                     Else
-                        g3.DrawString(Left(bar, 1), fnt, Brushes.Black, xx + sa, yy)
+                        g3.DrawString(Strings.Left(bar, 1), fnt, Brushes.Black, xx + sa, yy)
 
-                        If Left(bar, 1) >= "(" And Left(bar, i) < ":" Then
+                        If Strings.Left(bar, 1) >= "(" And Strings.Left(bar, i) < ":" Then
                             sa = sa + 14
                             s = s + 1
 
@@ -191,11 +191,11 @@ Partial Public Class Form111
                 g3.DrawLine(pen1b, xx + so, yy + 1, xx + sa, yy + 1)
 
 
-            ElseIf Left(st, 1) = "@" Then
+            ElseIf Strings.Left(st, 1) = "@" Then
                 st = st.Remove(0, 1) & "   "
 
                 si = st.IndexOf("@")
-                bar = Left(st, si)
+                bar = Strings.Left(st, si)
                 zyo = ""
 
                 For a = 1 To bar.Length + 2
@@ -209,11 +209,11 @@ Partial Public Class Form111
                 s = s + bar.Length
 
 
-            ElseIf Left(st, 1) = "¢" Then
+            ElseIf Strings.Left(st, 1) = "¢" Then
                 st = st.Remove(0, 1) & "   "
 
                 si = st.IndexOf("¢")
-                bar = Left(st, si)
+                bar = Strings.Left(st, si)
                 zyo = ""
 
                 For a = 1 To bar.Length + 2
@@ -236,7 +236,7 @@ Partial Public Class Form111
                 s = s + bar.Length
 
                 ' cos 8 前にＯＮ
-            ElseIf Left(st, 1) = "Æ" Then
+            ElseIf Strings.Left(st, 1) = "Æ" Then
                 ' A "+" over a "-" forms one ± sign, counted as one column.
                 g3.DrawString("+", fnt, Brushes.Black, xx + sa + 3, yy - 2)
                 g3.DrawString("-", fnt, Brushes.Black, xx + sa + 3, yy + 8)
@@ -244,37 +244,37 @@ Partial Public Class Form111
                 sa = sa + 17
                 s = s + 1
 
-            ElseIf Left(st, 1) = "^" Then
+            ElseIf Strings.Left(st, 1) = "^" Then
 
                 g3.DrawString("2", fntt, Brushes.Black, xx + sa + 3, yy)
                 sa = sa + 12
                 s = s + 1
 
                 '指数　前にＯＮ
-            ElseIf Left(st, 1) = "Ò" Then
+            ElseIf Strings.Left(st, 1) = "Ò" Then
 
                 g3.DrawString("2", fntt, Brushes.Black, xx + sa + 3, yy - 12)
 
                 sa = sa + 12
                 s = s + 1
-            ElseIf Left(st, 1) = "Ó" Then
+            ElseIf Strings.Left(st, 1) = "Ó" Then
 
                 g3.DrawString("3", fntt, Brushes.Black, xx + sa + 3, yy - 12)
 
                 sa = sa + 12
                 s = s + 1
                 '√前の........../の後ろの文字列＃の分数の前にON
-            ElseIf Left(st, 1) = "#" Then
+            ElseIf Strings.Left(st, 1) = "#" Then
                 st = st.Remove(0, 1) & "  "
 
                 ' The format is "#numerator/denominator#", and both the "/" and the closing "#"
                 ' must be present.
                 si = st.IndexOf("/")
-                bun1 = Left(st, si)
+                bun1 = Strings.Left(st, si)
                 st = st.Remove(0, si + 1) & "                                       　  "
 
                 si = st.IndexOf("#")
-                bun2 = Left(st, si)
+                bun2 = Strings.Left(st, si)
                 st = st.Remove(0, si) & "                                    　 "
 
 
@@ -495,15 +495,15 @@ Partial Public Class Form111
                 End If
 
             Else
-                g3.DrawString(Left(st, 1), fnt, Brushes.Black, xx + sa, yy)
+                g3.DrawString(Strings.Left(st, 1), fnt, Brushes.Black, xx + sa, yy)
 
                 ' When LenB equals Length the character takes one column and 14 px; otherwise it
                 ' takes two columns and 28 px, except "°" at 12 px.
-                If Left(st, 1).Length = LenB(Left(st, 1)) Then
+                If Strings.Left(st, 1).Length = LenB(Strings.Left(st, 1)) Then
                     sa = sa + 14
                     s = s + 1
                 Else
-                    If Left(st, 1) = "°" Then
+                    If Strings.Left(st, 1) = "°" Then
 
                         sa = sa + 12
                     Else

@@ -3,15 +3,15 @@ Partial Public Class Form111
     Inherits System.Windows.Forms.Form
 
     ''' <summary>
-    ''' Shared result arrays. Button1_Click writes indices 1 to 81, so each array needs an upper
-    ''' bound of at least 81.
+    ''' Shared result arrays, indices 0 to 120. Button1_Click writes indices 1 to 81, and
+    ''' Form112-114 copy from them.
     ''' </summary>
-    Public moniti() As Integer
-    Public monkotas() As String
-    Public mondai() As String
-    Public monstkota0() As String
-    Public monstkota1() As String
-    Public monstkota2() As String
+    Public moniti(120) As Integer
+    Public monkotas(120) As String
+    Public mondai(120) As String
+    Public monstkota0(120) As String
+    Public monstkota1(120) As String
+    Public monstkota2(120) As String
 
     ''' <summary>
     ''' Builds two lines y = ix + k and y = jx + m with integer coefficients, then records their

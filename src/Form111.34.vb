@@ -316,9 +316,9 @@ Partial Public Class Form111
         Loop Until cnt2 <= 0
 
         '1～max↓
-        n = rnd.Next(1, max + 1)   '乱数1～maxの整数を１つ発生
-        ' Random.Next's upper bound is exclusive, so n lies in 1..max. With max 0 it returns 1,
-        ' and a negative max throws ArgumentOutOfRangeException.
+        n = rnd.Next(1, max + 2)   '乱数1～max+1の整数を１つ発生
+        ' Random.Next's upper bound is exclusive, so n lies in 1..max+1: the box lists max+1
+        ' values. With max 0 it returns 1, and a max below -1 throws ArgumentOutOfRangeException.
         max001(1) = arr1(n)
 
         st0 = ""
@@ -396,7 +396,7 @@ Partial Public Class Form111
         Loop Until cnt2 <= 0
 
         '1～max↓
-        n = rnd.Next(1, max + 1)   '乱数1～maxの整数を１つ発生
+        n = rnd.Next(1, max + 2)   '乱数1～max+1の整数を１つ発生
         max001(2) = arr1(n)
 
         st0 = ""
@@ -476,7 +476,7 @@ Partial Public Class Form111
         Loop Until cnt2 <= 0
 
         '1～max↓
-        n = rnd.Next(1, max + 1)   '乱数1～maxの整数を１つ発生
+        n = rnd.Next(1, max + 2)   '乱数1～max+1の整数を１つ発生
         max001(3) = arr1(n)
 
         st0 = ""
@@ -553,7 +553,7 @@ Partial Public Class Form111
         Loop Until cnt2 <= 0
 
         '1～max↓
-        n = rnd.Next(1, max + 1)   '乱数1～maxの整数を１つ発生
+        n = rnd.Next(1, max + 2)   '乱数1～max+1の整数を１つ発生
         max001(4) = arr1(n)
 
         st0 = ""
@@ -632,7 +632,7 @@ Partial Public Class Form111
         Loop Until cnt2 <= 0
 
         '1～max↓
-        n = rnd.Next(1, max + 1)   '乱数1～maxの整数を１つ発生
+        n = rnd.Next(1, max + 2)   '乱数1～max+1の整数を１つ発生
         max001(5) = arr1(n)
 
         st0 = ""
@@ -709,7 +709,7 @@ Partial Public Class Form111
         Loop Until cnt2 <= 0
 
         '1～max↓
-        n = rnd.Next(1, max + 1)   '乱数1～maxの整数を１つ発生
+        n = rnd.Next(1, max + 2)   '乱数1～max+1の整数を１つ発生
         max001(6) = arr1(n)
 
         ' Shows the six drawn numbers. Any key pressed in TextBox9-14 clears them again.

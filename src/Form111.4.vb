@@ -2,18 +2,17 @@ Partial Public Class Form111
     Inherits Form
 
     ''' <summary>
-    ''' Must be assigned before any Siki method runs. Every choice of symbols, coefficients and
-    ''' operator draws from it.
+    ''' Created with the form. Every choice of symbols, coefficients and operator draws from it.
     ''' </summary>
-    Private rnd As Random
+    Private rnd As New Random()
 
     ''' <summary>
-    ''' The caller must allocate both arrays. Each Siki method writes the instruction text to
+    ''' Both arrays hold indices 0 to 20. Each Siki method writes the instruction text to
     ''' monst(0) and a number to miti(1): 1 for the four inline kinds, 4 for the column kind in
     ''' Siki5.
     ''' </summary>
-    Public monst As String()
-    Public miti As Integer()
+    Public monst(20) As String
+    Public miti(20) As Integer
 
     ''' <summary>
     ''' Results of the last Siki call: monst0 holds the question and mkota0 the expected answer.

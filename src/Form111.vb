@@ -40,7 +40,8 @@ Partial Public Class Form111
             Return stTarget
         End If
     End Function
-    Dim g As Graphics
+    Dim img As New Bitmap(600, 610)
+    Dim g As Graphics = Graphics.FromImage(img)
     Dim g3 As Graphics
     Dim fntc As Font
     ''' <summary>
