@@ -1,4 +1,3 @@
-
 Public Class Form111Tests
     Private Shared Function Inked(bmp As Bitmap, x0 As Integer, y0 As Integer, x1 As Integer, y1 As Integer) As Boolean
         For y = y0 To Math.Min(y1, bmp.Height - 1) Step 2
