@@ -471,7 +471,7 @@ Partial Public Class Form101
                     kx = "#" & Math.Abs(g).ToString & "/" & m.ToString & "#"
                 End If
         End Select
-        mkota0 = kx & mx & my & "^" & mz & "^"
+        mkota0 = kx & mx & my & "^" & mz & "~"
         Select Case y
             Case 1
                 Select Case x '係数
@@ -567,9 +567,9 @@ Partial Public Class Form101
             kyz = y.ToString
             If y = 1 Then : kyz = "1" : End If
         End If
-        stkota0 = "#" & kxy & kyx & kxz & "/" & kyz & kzx & kzz & "#×" & mx & my & "^" & mz & "^"
+        stkota0 = "#" & kxy & kyx & kxz & "/" & kyz & kzx & kzz & "#×" & mx & my & "^" & mz & "~"
         If y = 1 And b = 1 And d = 1 Then
-            stkota0 = kxy & kyx & kxz & "×" & mx & my & "^" & mz & "^"
+            stkota0 = kxy & kyx & kxz & "×" & mx & my & "^" & mz & "~"
         End If
         stkota1 = mkota0
         stkota2 = ""

@@ -5,14 +5,14 @@ Partial Public Class Form101
 
     ''' <summary>
     ''' Per-question arrays indexed by the number passed to SikiAtai. Button1_Click writes indexes 1
-    ''' to 81, so each array must reach index 81; index 0 is never written there.
+    ''' to 81; they hold 0 to 120 because Form103 copies that many. Index 0 is never written there.
     ''' </summary>
-    Public moniti() As Integer
-    Public monkotas() As String
-    Public mondai() As String
-    Public monstkota0() As String
-    Public monstkota1() As String
-    Public monstkota2() As String
+    Public moniti(120) As Integer
+    Public monkotas(120) As String
+    Public mondai(120) As String
+    Public monstkota0(120) As String
+    Public monstkota1(120) As String
+    Public monstkota2(120) As String
 
     ''' <summary>
     ''' Builds one problem from the lines y=nA x+nC and y=nB x+nD, solved by setting them equal.

@@ -178,8 +178,7 @@ Partial Public Class Form101
             miti(10) = 0
             If miti(1) = 3 Then Eqnum += 1 '方程式がある場合、個数カウント。
 
-            ' mondai, moniti and the other per-question arrays are indexed 1..6 and must already
-            ' be allocated to that size; miti must reach index 10.
+            ' mondai, moniti and the other per-question arrays are indexed 1..6.
             mondai(igo) = monst0
             moniti(igo) = miti(1) '"moniti(igo)"に値を代入
             monstkota0(igo) = stkota0
@@ -310,9 +309,9 @@ Partial Public Class Form101
 
         Loop Until lb2 <= 0
 
-        ' Random.Next excludes its upper bound and returns min when min equals max. A single value
-        ' "5" gives lq1 = 0 and Next(1, 1) = 1, which picks slot 1.
-        rsu = rnd.Next(1, lq1 + 1)
+        ' Random.Next excludes its upper bound, so lq1 + 2 lets every slot 1 to lq1 + 1 come. A
+        ' single value "5" gives lq1 = 0 and Next(1, 2) = 1, which picks slot 1.
+        rsu = rnd.Next(1, lq1 + 2)
         taka(1) = srsu(rsu)
 
 
@@ -401,7 +400,7 @@ Partial Public Class Form101
 
         Loop Until lb2 <= 0
 
-        rsu = rnd.Next(1, lq1 + 1)
+        rsu = rnd.Next(1, lq1 + 2)
         taka(2) = srsu(rsu)
 
         '____3_目式＋________________________________________________________________________________________________
@@ -486,7 +485,7 @@ Partial Public Class Form101
 
         Loop Until lb2 <= 0
 
-        rsu = rnd.Next(1, lq1 + 1)
+        rsu = rnd.Next(1, lq1 + 2)
         taka(3) = srsu(rsu)
 
         '____4_目式＋________________________________________________________________________________________________
@@ -571,7 +570,7 @@ Partial Public Class Form101
 
         Loop Until lb2 <= 0
 
-        rsu = rnd.Next(1, lq1 + 1)
+        rsu = rnd.Next(1, lq1 + 2)
         taka(4) = srsu(rsu)
 
         '____5_目式＋________________________________________________________________________________________________
@@ -656,7 +655,7 @@ Partial Public Class Form101
 
         Loop Until lb2 <= 0
 
-        rsu = rnd.Next(1, lq1 + 1)
+        rsu = rnd.Next(1, lq1 + 2)
         taka(5) = srsu(rsu)
 
         '____6_目式＋________________________________________________________________________________________________
@@ -741,7 +740,7 @@ Partial Public Class Form101
 
         Loop Until lb2 <= 0
 
-        rsu = rnd.Next(1, lq1 + 1)
+        rsu = rnd.Next(1, lq1 + 2)
         taka(6) = srsu(rsu)
 
 

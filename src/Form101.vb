@@ -15,7 +15,8 @@ Partial Public Class Form101
     Friend WithEvents RadioButton7 As RadioButton
     Friend WithEvents RadioButton5 As RadioButton
 
-    Dim g As Graphics
+    Dim img As New Bitmap(600, 610)
+    Dim g As Graphics = Graphics.FromImage(img)
     Dim g3 As Graphics
     Dim fntc As Font
     ''' <summary>
