@@ -160,7 +160,7 @@ Partial Class Form101
         Me.Label23.Location = New System.Drawing.Point(15, 20)
         Me.Label23.Name = "Label23"
         Me.Label23.TabIndex = 4
-        Me.Label23.Text = "問題番号 (1～81, 201～208, 301～319)"
+        Me.Label23.Text = "問題番号 (1～81)"
         '
         'Label2
         '
