@@ -538,7 +538,7 @@ Partial Public Class Form105
                 aa4 = "#" + Math.Abs(d).ToString + "/" + i.ToString + "#"
             End If
         End If
-        mkota0 = aa4 + mozi + mozi2 + "^" + mozi3 + "^"
+        mkota0 = aa4 + mozi + mozi2 + "^" + mozi3 + "~"
         If e = 1 Then
             Select Case a
                 Case Is < -1
@@ -633,9 +633,9 @@ Partial Public Class Form105
                 mozi5 = "1"
             End If
         End If
-        stkota0 = "#" + mozi4 + mozi6 + mozi8 + "/" + mozi5 + mozi7 + mozi9 + "#×" + mozi + mozi2 + "^" + mozi3 + "^"
+        stkota0 = "#" + mozi4 + mozi6 + mozi8 + "/" + mozi5 + mozi7 + mozi9 + "#×" + mozi + mozi2 + "^" + mozi3 + "~"
         If e = 1 And f = 1 And h = 1 Then
-            stkota0 = mozi4 + mozi6 + mozi8 + "×" + mozi + mozi2 + "^" + mozi3 + "^"
+            stkota0 = mozi4 + mozi6 + mozi8 + "×" + mozi + mozi2 + "^" + mozi3 + "~"
         End If
         stkota1 = mkota0 : stkota2 = ""
     End Sub

@@ -10,7 +10,7 @@ Partial Public Class Form105
         Call syoki()
         miti(1) = 22
         monst(0) = "次の計算をしなさい。"
-        Dim x, a, y, b, z, c As Integer
+        Dim x, a, y, b, z, c, m, n As Integer
         Dim ks$ = ""
         Dim kt$ = ""
         Dim ku$ = ""
@@ -51,8 +51,8 @@ Partial Public Class Form105
             If rnd.Next(0, 2) < 1 Then z = -1 * z
             c = rnd.Next(1, 10)
             ' Unreduced answer coefficient. Each part is at most 9·9·9 = 729 in magnitude.
-            Dim m As Integer = x * z * b
-            Dim n As Integer = a * c * y
+            m = x * z * b
+            n = a * c * y
             Dim r As Integer = 1
             ' 1000 is above 729, so the last sho that divides both is their greatest common
             ' divisor. m and n are never zero, so sho = 1 always matches.
@@ -245,7 +245,7 @@ Partial Public Class Form105
         Call syoki()
         miti(1) = 22
         monst(0) = "次の計算をしなさい。"
-        Dim x, a, y, b, z, c As Integer
+        Dim x, a, y, b, z, c, m, n As Integer
         Dim ks$ = ""
         Dim kt$ = ""
         Dim ku$ = ""
@@ -281,8 +281,8 @@ Partial Public Class Form105
             If rnd.Next(0, 2) < 1 Then z = -1 * z
             c = rnd.Next(1, 10)
             ' Same coefficient as Siki66: x·b·z over a·y·c, because kt$ is still the divisor.
-            Dim m As Integer = x * z * b
-            Dim n As Integer = a * c * y
+            m = x * z * b
+            n = a * c * y
             Dim r As Integer = 1
             For sho = 1 To 1000 '約分のステップ
                 If m Mod sho = 0 And n Mod sho = 0 Then r = sho
@@ -448,7 +448,7 @@ Partial Public Class Form105
         Call syoki()
         miti(1) = 22
         monst(0) = "次の計算をしなさい。"
-        Dim x, a, y, b, z, c As Integer
+        Dim x, a, y, b, z, c, m, n As Integer
         Dim ks$ = ""
         Dim kt$ = ""
         Dim ku$ = ""
@@ -485,8 +485,8 @@ Partial Public Class Form105
             c = rnd.Next(1, 10)
             ' The numerator and denominator are swapped roles compared with the other generators,
             ' because z/c is the divided term.
-            Dim m As Integer = x * y * c
-            Dim n As Integer = a * b * z
+            m = x * y * c
+            n = a * b * z
             Dim r As Integer = 1
             For sho = 1 To 1000 '約分のステップ
                 If m Mod sho = 0 And n Mod sho = 0 Then r = sho
@@ -655,7 +655,7 @@ Partial Public Class Form105
         Call syoki()
         miti(1) = 22
         monst(0) = "次の計算をしなさい。"
-        Dim x, a, y, b, z, c As Integer
+        Dim x, a, y, b, z, c, m, n As Integer
         Dim ks$ = ""
         Dim kt$ = ""
         Dim ku$ = ""
@@ -690,8 +690,8 @@ Partial Public Class Form105
             z = rnd.Next(1, 10)
             If rnd.Next(0, 2) < 1 Then z = -1 * z
             c = rnd.Next(1, 10)
-            Dim m As Integer = x * z * b
-            Dim n As Integer = a * c * y
+            m = x * z * b
+            n = a * c * y
             Dim r As Integer = 1
             For sho = 1 To 1000 '約分のステップ
                 If m Mod sho = 0 And n Mod sho = 0 Then r = sho

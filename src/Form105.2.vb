@@ -37,22 +37,22 @@ Partial Public Class Form105
         ' the padding above to keep st long enough for all passes.
         For ii = 1 To st.Length
             '######### LINE ##########################################
-            If Left(st, 1) = "Þ" Then
+            If Strings.Left(st, 1) = "Þ" Then
                 ' "Þ" and "Ý" draw nothing and only switch fflg. They still take one pass and one
                 ' character of st.
                 fflg = True
             Else
-                If Left(st, 1) = "Ý" Then
+                If Strings.Left(st, 1) = "Ý" Then
                     fflg = False
                 Else
 
                     '######### SMALL CC char ######################################
-                    If Left(st, 1) >= "a" And Left(st, ii) < "{" Then
+                    If Strings.Left(st, 1) >= "a" And Strings.Left(st, ii) < "{" Then
                         ' Single lowercase letters are drawn 4 px above yy in fntcc. "m" and "w"
                         ' get 22 px, and every other letter gets 15.
-                        g.DrawString(Left(st, 1), fntcc, Brushes.Black, xx + GETX, yy - 6 + 2)
+                        g.DrawString(Strings.Left(st, 1), fntcc, Brushes.Black, xx + GETX, yy - 6 + 2)
 
-                        If Left(st, 1) = "m" Or Left(st, 1) = "w" Then
+                        If Strings.Left(st, 1) = "m" Or Strings.Left(st, 1) = "w" Then
                             GETX = GETX + 22
                         Else
                             GETX = GETX + 15
@@ -62,7 +62,7 @@ Partial Public Class Form105
 
                     Else
                         '######### LOAD DESIGNATION ##########################################
-                        If Left(st, 1) = "$" Then
+                        If Strings.Left(st, 1) = "$" Then
                             ' The loop count was fixed from the original length of st, but this
                             ' token uses several characters in one pass. So the text between the
                             ' markers is cut out and st is padded with spaces. For "$ab$" one pass
@@ -72,7 +72,7 @@ Partial Public Class Form105
                             ' A closing "$" must follow later in st, because y becomes the length
                             ' of the label that is drawn.
                             y = st.IndexOf("$")
-                            stna = Left(st, y)
+                            stna = Strings.Left(st, y)
                             sting = ""
                             For rr = 1 To stna.Length + 2
                                 sting = sting + " "
@@ -89,19 +89,19 @@ Partial Public Class Form105
                         Else
 
                             '######### LARGE ( NUMBER ##########################################
-                            If Left(st, 1) = "Ò" Then
+                            If Strings.Left(st, 1) = "Ò" Then
                                 ' "Ò" and "Ó" draw a raised 2 and 3, 12 px above yy.
                                 g.DrawString("2", fntt, Brushes.Black, xx + GETX + 3, yy - 12)
                                 GETX = GETX + 12
                                 s = s + 1
                             Else
-                                If Left(st, 1) = "Ó" Then
+                                If Strings.Left(st, 1) = "Ó" Then
                                     g.DrawString("3", fntt, Brushes.Black, xx + GETX + 3, yy - 12)
                                     GETX = GETX + 12
                                     s = s + 1
                                 Else
                                     '######### SMALL up NUMBER ##########################################
-                                    If Left(st, 1) = "~" Then
+                                    If Strings.Left(st, 1) = "~" Then
                                         ' "~" and "¡" draw 3 and 4 in fntt on the baseline, not
                                         ' raised.
                                         g.DrawString("3", fntt, Brushes.Black, xx + GETX + 3, yy)
@@ -109,13 +109,13 @@ Partial Public Class Form105
                                         s = s + 1
                                     Else
                                         '######### SMALL up NUMBER ##########################################
-                                        If Left(st, 1) = "¡" Then
+                                        If Strings.Left(st, 1) = "¡" Then
                                             g.DrawString("4", fntt, Brushes.Black, xx + GETX + 3, yy)
                                             GETX = GETX + 12
                                             s = s + 1
                                         Else
                                             '############## RL() Kako2 ###########################
-                                            If Left(st, 1) = "Í" Then
+                                            If Strings.Left(st, 1) = "Í" Then
                                                 ' The bracket is drawn into the 50 × 100 bitmap,
                                                 ' then copied at 50 × 200, so it is twice as tall
                                                 ' and reaches from the numerator down past the
@@ -131,7 +131,7 @@ Partial Public Class Form105
                                                 s = s + 1
 
                                             Else
-                                                If Left(st, 1) = "Ì" Then
+                                                If Strings.Left(st, 1) = "Ì" Then
                                                     gr.FillRectangle(Brushes.White, 0, 0, 50, 100)
                                                     ' The closing bracket sits at -4 in the bitmap and
                                                     ' is placed at +3, while the opening one uses -7 and
@@ -144,7 +144,7 @@ Partial Public Class Form105
                                                     GETX = GETX + 14 - 5 + 3
                                                     s = s + 1
                                                 Else
-                                                    If Left(st, 1) = "Ú" Then
+                                                    If Strings.Left(st, 1) = "Ú" Then
                                                         gr.FillRectangle(Brushes.White, 0, 0, 50, 100)
                                                         gr.DrawString("{", fnt, Brushes.Black, -7, 0)
                                                         g.DrawImage(gp, xx + GETX + 5, yy - 12, 50, 200)
@@ -152,7 +152,7 @@ Partial Public Class Form105
                                                         GETX = GETX + 11
                                                         s = s + 1
                                                     Else
-                                                        If Left(st, 1) = "Ù" Then
+                                                        If Strings.Left(st, 1) = "Ù" Then
                                                             gr.FillRectangle(Brushes.White, 0, 0, 50, 100)
                                                             gr.DrawString("}", fnt, Brushes.Black, -4, 0)
                                                             g.DrawImage(gp, xx + GETX + 3, yy - 12, 50, 200)
@@ -160,10 +160,10 @@ Partial Public Class Form105
                                                             s = s + 1
                                                         Else
                                                             '############# RL() ###########################
-                                                            If Left(st, 1) = "&" Then
+                                                            If Strings.Left(st, 1) = "&" Then
                                                                 st = st.Remove(0, 1) & "   "
                                                                 y = st.IndexOf("&")
-                                                                stna = Left(st, y)
+                                                                stna = Strings.Left(st, y)
                                                                 sting = ""
                                                                 For rr = 1 To stna.Length + 2
                                                                     sting = sting + " "
@@ -183,10 +183,10 @@ Partial Public Class Form105
                                                                 For rr = 1 To stna.Length
 
                                                                     '######### SMALL CC CHAR ######################################
-                                                                    If Left(stna, 1) >= "a" And Left(stna, ii) < "{" Then
-                                                                        g.DrawString(Left(stna, 1), fntcc, Brushes.Black, xx + GETX, yy - 6 + 2)
+                                                                    If Strings.Left(stna, 1) >= "a" And Strings.Left(stna, ii) < "{" Then
+                                                                        g.DrawString(Strings.Left(stna, 1), fntcc, Brushes.Black, xx + GETX, yy - 6 + 2)
 
-                                                                        If Left(stna, 1) = "m" Or Left(stna, 1) = "w" Then
+                                                                        If Strings.Left(stna, 1) = "m" Or Strings.Left(stna, 1) = "w" Then
                                                                             GETX = GETX + 22
                                                                         Else
                                                                             GETX = GETX + 15
@@ -197,7 +197,7 @@ Partial Public Class Form105
 
                                                                     Else
                                                                         '################## LARGE (2) ### G() ######################
-                                                                        If Left(stna, 1) = "^" Then
+                                                                        If Strings.Left(stna, 1) = "^" Then
 
                                                                             ' Inside a root, "^" stands for a "2" in fntt drawn
                                                                             ' on the baseline.
@@ -205,10 +205,10 @@ Partial Public Class Form105
                                                                             GETX = GETX + 12
                                                                             s = s + 1
                                                                         Else
-                                                                            g.DrawString(Left(stna, 1), fnt, Brushes.Black, xx + GETX, yy)
+                                                                            g.DrawString(Strings.Left(stna, 1), fnt, Brushes.Black, xx + GETX, yy)
 
                                                                             '########## small K ###############################################
-                                                                            If Left(stna, 1) >= "(" And Left(stna, ii) < ":" Then
+                                                                            If Strings.Left(stna, 1) >= "(" And Strings.Left(stna, ii) < ":" Then
                                                                                 ' Characters from "(" up to "9" take 14 px inside a
                                                                                 ' root. All other characters take 28 px.
                                                                                 GETX = GETX + 14
@@ -230,10 +230,10 @@ Partial Public Class Form105
                                                                 g.DrawLine(pen1b, xx + GETXRT, yy + 1, xx + GETX, yy + 1)
                                                             Else
                                                                 '######### RL() ##########################################
-                                                                If Left(st, 1) = "@" Then
+                                                                If Strings.Left(st, 1) = "@" Then
                                                                     st = st.Remove(0, 1) & "   "
                                                                     y = st.IndexOf("@")
-                                                                    stna = Left(st, y)
+                                                                    stna = Strings.Left(st, y)
                                                                     sting = ""
                                                                     For rr = 1 To stna.Length + 2
                                                                         sting = sting + " "
@@ -248,10 +248,10 @@ Partial Public Class Form105
 
                                                                 Else
                                                                     '######## PARALE ##########################################################
-                                                                    If Left(st, 1) = "¢" Then
+                                                                    If Strings.Left(st, 1) = "¢" Then
                                                                         st = st.Remove(0, 1) & "   "
                                                                         y = st.IndexOf("¢")
-                                                                        stna = Left(st, y)
+                                                                        stna = Strings.Left(st, y)
                                                                         sting = ""
                                                                         For rr = 1 To stna.Length + 2
                                                                             sting = sting + " "
@@ -273,7 +273,7 @@ Partial Public Class Form105
                                                                         s = s + stna.Length
                                                                     Else
                                                                         '################## PM ##################################
-                                                                        If Left(st, 1) = "Æ" Then
+                                                                        If Strings.Left(st, 1) = "Æ" Then
                                                                             ' Plus-minus is built from "+" drawn 2 px up and "-"
                                                                             ' drawn 8 px down at the same x, then advances 17
                                                                             ' px.
@@ -283,36 +283,36 @@ Partial Public Class Form105
                                                                             s = s + 1
                                                                         Else
                                                                             '################## LARGE (2) ##################################
-                                                                            If Left(st, 1) = "^" Then
+                                                                            If Strings.Left(st, 1) = "^" Then
                                                                                 g.DrawString("2", fntt, Brushes.Black, xx + GETX + 3, yy)
                                                                                 GETX = GETX + 12
                                                                                 s = s + 1
                                                                             Else
-                                                                                If Left(st, 1) = "Ò" Then
+                                                                                If Strings.Left(st, 1) = "Ò" Then
                                                                                     g.DrawString("2", fntt, Brushes.Black, xx + GETX + 3, yy - 12)
                                                                                     GETX = GETX + 12
                                                                                     s = s + 1
                                                                                 Else
-                                                                                    If Left(st, 1) = "Ó" Then
+                                                                                    If Strings.Left(st, 1) = "Ó" Then
                                                                                         g.DrawString("3", fntt, Brushes.Black, xx + GETX + 3, yy - 12)
                                                                                         GETX = GETX + 12
                                                                                         s = s + 1
                                                                                     Else
                                                                                         '################  Z() ##################################
-                                                                                        If Left(st, 1) = "#" Then    'Z()
+                                                                                        If Strings.Left(st, 1) = "#" Then    'Z()
                                                                                             ' Fraction token "#numerator/denominator#". The "/"
                                                                                             ' and the closing "#" must both be present, or the
                                                                                             ' cut lengths are wrong.
                                                                                             st = st.Remove(0, 1) & "  "
                                                                                             y = st.IndexOf("/")
-                                                                                            stMAE = Left(st, y)
+                                                                                            stMAE = Strings.Left(st, y)
                                                                                             ' The numerator and the "/" are cut out here. The
                                                                                             ' padding, which includes a full-width space,
                                                                                             ' outnumbers the characters removed and keeps the
                                                                                             ' fixed loop count inside st.
                                                                                             st = st.Remove(0, y + 1) & "                   　  "
                                                                                             y = st.IndexOf("#")
-                                                                                            stAT = Left(st, y)
+                                                                                            stAT = Strings.Left(st, y)
                                                                                             ' Only the closing "#" is left at the front of st,
                                                                                             ' and the end of the pass removes it.
                                                                                             st = st.Remove(0, y) & "                    　 "
@@ -584,19 +584,19 @@ Partial Public Class Form105
                                                                                             End If
                                                                                         Else
                                                                                             '################### Normal ( ) #########################################################
-                                                                                            g.DrawString(Left(st, 1), fnt, Brushes.Black, xx + GETX, yy)
+                                                                                            g.DrawString(Strings.Left(st, 1), fnt, Brushes.Black, xx + GETX, yy)
 
                                                                                             ' When the character length equals the LenB result,
                                                                                             ' the character is treated as half width: 14 px and
                                                                                             ' 1 unit. Otherwise it is full width: 2 units and 28
                                                                                             ' px, except "°", which takes 12 px.
-                                                                                            If Left(st, 1).Length = LenB(Left(st, 1)) Then
+                                                                                            If Strings.Left(st, 1).Length = LenB(Strings.Left(st, 1)) Then
                                                                                                 GETX = GETX + 14
                                                                                                 s = s + 1
                                                                                             Else
 
                                                                                                 '################### Normal ( ) #########################################################
-                                                                                                If Left(st, 1) = "°" Then
+                                                                                                If Strings.Left(st, 1) = "°" Then
                                                                                                     GETX = GETX + 12
                                                                                                 Else
                                                                                                     GETX = GETX + 28

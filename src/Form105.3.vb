@@ -29,19 +29,19 @@ Partial Public Class Form105
         For i = 1 To st.Length
             ' hab keeps its value until the next marker. While it is True, plain denominator
             ' characters sit 4 px lower (yy - 8 instead of yy - 12).
-            If Left(st, 1) = "Þ" Then '←'回転
+            If Strings.Left(st, 1) = "Þ" Then '←'回転
                 hab = True
                 GoTo jump
             End If
-            If Left(st, 1) = "Ý" Then '→'回転
+            If Strings.Left(st, 1) = "Ý" Then '→'回転
                 hab = False
                 GoTo jump
             End If
             ' Lowercase letters use fntcc, 4 px higher than body text. m and w get 22 px, all
             ' others 15 px.
-            If Left(st, 1) >= "a" And Left(st, i) < "{" Then
-                g3.DrawString(Left(st, 1), fntcc, Brushes.Black, xx + m, yy - 6 + 2)
-                If Left(st, 1) = "m" Or Left(st, 1) = "w" Then '英小文字
+            If Strings.Left(st, 1) >= "a" And Strings.Left(st, i) < "{" Then
+                g3.DrawString(Strings.Left(st, 1), fntcc, Brushes.Black, xx + m, yy - 6 + 2)
+                If Strings.Left(st, 1) = "m" Or Strings.Left(st, 1) = "w" Then '英小文字
                     m = m + 22
                 Else
                     m = m + 15
@@ -52,10 +52,10 @@ Partial Public Class Form105
             End If
             ' $text$ is drawn on g in fnti at 32 px per character. The closing $ must be present:
             ' without it IndexOf returns -1 and Left raises an error.
-            If Left(st, 1) = "$" Then 'VL,2√,n√
+            If Strings.Left(st, 1) = "$" Then 'VL,2√,n√
                 st = st.Remove(0, 1) & "   "
                 x = st.IndexOf("$")
-                st2 = Left(st, x)
+                st2 = Strings.Left(st, x)
                 suu = st2.Length + 2
                 st3 = ""
                 For j = 1 To suu
@@ -70,26 +70,26 @@ Partial Public Class Form105
                 GoTo jump
             End If
             ' These two superscripts are drawn on g, 12 px above the baseline.
-            If Left(st, 1) = "Ò" Then
+            If Strings.Left(st, 1) = "Ò" Then
                 g.DrawString("2", fntt, Brushes.Black, xx + m + 3, yy - 12)
                 m = m + 12
                 n = n + 1
                 GoTo jump
             End If
-            If Left(st, 1) = "Ó" Then
+            If Strings.Left(st, 1) = "Ó" Then
                 g.DrawString("3", fntt, Brushes.Black, xx + m + 3, yy - 12)
                 m = m + 12
                 n = n + 1
                 GoTo jump
             End If
             ' ~ and ¡ draw a small 3 or 4 at body height.
-            If Left(st, 1) = "~" Then
+            If Strings.Left(st, 1) = "~" Then
                 g3.DrawString("3", fntt, Brushes.Black, xx + m + 3, yy)
                 m = m + 12
                 n = n + 1
                 GoTo jump
             End If
-            If Left(st, 1) = "¡" Then
+            If Strings.Left(st, 1) = "¡" Then
                 g3.DrawString("4", fntt, Brushes.Black, xx + m + 3, yy)
                 m = m + 12
                 n = n + 1
@@ -97,7 +97,7 @@ Partial Public Class Form105
             End If
             ' The bracket is drawn at 50x100 and stretched to 50x200, doubling its height so it
             ' can span a fraction's two rows.
-            If Left(st, 1) = "Í" Then
+            If Strings.Left(st, 1) = "Í" Then
                 g4.FillRectangle(Brushes.White, 0, 0, 50, 100)
                 g4.DrawString("(", fnt, Brushes.Black, -7, 0)
                 g3.DrawImage(bmp, xx + m + 5, yy - 12, 50, 200)
@@ -105,7 +105,7 @@ Partial Public Class Form105
                 n = n + 1
                 GoTo jump
             End If
-            If Left(st, 1) = "Ì" Then
+            If Strings.Left(st, 1) = "Ì" Then
                 g4.FillRectangle(Brushes.White, 0, 0, 50, 100)
                 g4.DrawString(")", fnt, Brushes.Black, -4, 0)
                 g3.DrawImage(bmp, xx + m + 3, yy - 12, 50, 200)
@@ -114,7 +114,7 @@ Partial Public Class Form105
                 n = n + 1
                 GoTo jump
             End If
-            If Left(st, 1) = "Ú" Then
+            If Strings.Left(st, 1) = "Ú" Then
                 g4.FillRectangle(Brushes.White, 0, 0, 50, 100)
                 g4.DrawString("{", fnt, Brushes.Black, -7, 0)
                 g3.DrawImage(bmp, xx + m + 5, yy - 12, 50, 200)
@@ -122,7 +122,7 @@ Partial Public Class Form105
                 n = n + 1
                 GoTo jump
             End If
-            If Left(st, 1) = "Ù" Then
+            If Strings.Left(st, 1) = "Ù" Then
                 g4.FillRectangle(Brushes.White, 0, 0, 50, 100)
                 g4.DrawString("}", fnt, Brushes.Black, -4, 0)
                 g3.DrawImage(bmp, xx + m + 3, yy - 12, 50, 200)
@@ -132,10 +132,10 @@ Partial Public Class Form105
             End If
             ' &radicand& draws √ followed by the radicand, then an overline from kk (just after
             ' the sign) to the end of the radicand.
-            If Left(st, 1) = "&" Then
+            If Strings.Left(st, 1) = "&" Then
                 st = st.Remove(0, 1) & "   "
                 x = st.IndexOf("&")
-                st2 = Left(st, x)
+                st2 = Strings.Left(st, x)
                 suu = st2.Length + 2
                 st3 = ""
                 For j = 1 To suu
@@ -146,9 +146,9 @@ Partial Public Class Form105
                 m = m + 22
                 kk = m
                 For j = 1 To st2.Length
-                    If Left(st2, 1) >= "a" And Left(st2, i) < "{" Then
-                        g3.DrawString(Left(st2, 1), fntcc, Brushes.Black, xx + m, yy - 6 + 2)
-                        If Left(st2, 1) = "m" Or Left(st2, 1) = "w" Then '英小文字
+                    If Strings.Left(st2, 1) >= "a" And Strings.Left(st2, i) < "{" Then
+                        g3.DrawString(Strings.Left(st2, 1), fntcc, Brushes.Black, xx + m, yy - 6 + 2)
+                        If Strings.Left(st2, 1) = "m" Or Strings.Left(st2, 1) = "w" Then '英小文字
                             m = m + 22
                         Else
                             m = m + 15
@@ -156,15 +156,15 @@ Partial Public Class Form105
 
                         n = n + 1
                     Else
-                        If Left(st2, 1) = "^" Then
+                        If Strings.Left(st2, 1) = "^" Then
                             g3.DrawString("2", fntt, Brushes.Black, xx + m + 3, yy)
                             m = m + 12
                             n = n + 1
                         Else
-                            g3.DrawString(Left(st2, 1), fnt, Brushes.Black, xx + m, yy)
+                            g3.DrawString(Strings.Left(st2, 1), fnt, Brushes.Black, xx + m, yy)
                             ' Characters from "(" through "9" count as narrow (14 px), and
                             ' anything else gets 28 px.
-                            If Left(st2, 1) >= "(" And Left(st2, i) < ":" Then
+                            If Strings.Left(st2, 1) >= "(" And Strings.Left(st2, i) < ":" Then
                                 m = m + 14
                                 n = n + 1
                             Else
@@ -180,10 +180,10 @@ Partial Public Class Form105
             End If
 
             ' @text@ is drawn in the body font at 16 px per character.
-            If Left(st, 1) = "@" Then
+            If Strings.Left(st, 1) = "@" Then
                 st = st.Remove(0, 1) & "   "
                 x = st.IndexOf("@")
-                st2 = Left(st, x)
+                st2 = Strings.Left(st, x)
                 suu = st2.Length + 2
                 st3 = ""
                 For j = 1 To suu
@@ -197,10 +197,10 @@ Partial Public Class Form105
             End If
             ' ¢text¢ draws the text with an upper-half arc above it (185° start, 170° sweep). The
             ' arc is 24 px wide for two characters and 36 px otherwise.
-            If Left(st, 1) = "¢" Then
+            If Strings.Left(st, 1) = "¢" Then
                 st = st.Remove(0, 1) & "   "
                 x = st.IndexOf("¢")
-                st2 = Left(st, x)
+                st2 = Strings.Left(st, x)
                 suu = st2.Length + 2
                 st3 = ""
                 For j = 1 To suu
@@ -218,7 +218,7 @@ Partial Public Class Form105
                 GoTo jump
             End If
             ' Plus-minus is built from "+" drawn 10 px above "-".
-            If Left(st, 1) = "Æ" Then
+            If Strings.Left(st, 1) = "Æ" Then
                 g3.DrawString("+", fnt, Brushes.Black, xx + m + 3, yy - 2)
                 g3.DrawString("-", fnt, Brushes.Black, xx + m + 3, yy + 8)
                 m = m + 17
@@ -226,19 +226,19 @@ Partial Public Class Form105
                 GoTo jump
             End If
 
-            If Left(st, 1) = "^" Then
+            If Strings.Left(st, 1) = "^" Then
                 g3.DrawString("2", fntt, Brushes.Black, xx + m + 3, yy)
                 m = m + 12
                 n = n + 1
                 GoTo jump
             End If
-            If Left(st, 1) = "Ò" Then
+            If Strings.Left(st, 1) = "Ò" Then
                 g3.DrawString("2", fntt, Brushes.Black, xx + m + 3, yy - 12)
                 m = m + 12
                 n = n + 1
                 GoTo jump
             End If
-            If Left(st, 1) = "Ó" Then
+            If Strings.Left(st, 1) = "Ó" Then
                 g3.DrawString("3", fntt, Brushes.Black, xx + m + 3, yy - 12)
                 m = m + 12
                 n = n + 1
@@ -246,13 +246,13 @@ Partial Public Class Form105
             End If
             ' #numerator/denominator# is a stacked fraction. Both "/" and the closing "#" must be
             ' present. st2 is the numerator and st3 the denominator.
-            If Left(st, 1) = "#" Then
+            If Strings.Left(st, 1) = "#" Then
                 st = st.Remove(0, 1) & "  "
                 x = st.IndexOf("/")
-                st2 = Left(st, x)
+                st2 = Strings.Left(st, x)
                 st = st.Remove(0, x + 1) & "                                       　  "
                 x = st.IndexOf("#")
-                st3 = Left(st, x)
+                st3 = Strings.Left(st, x)
                 st = st.Remove(0, x) & "                                    　 "
                 m = m + 2
 
@@ -440,14 +440,14 @@ Partial Public Class Form105
                 n = n + st2.ToString.Length + 1
                 GoTo jump
             End If
-            g3.DrawString(Left(st, 1), fnt, Brushes.Black, xx + m, yy)
+            g3.DrawString(Strings.Left(st, 1), fnt, Brushes.Black, xx + m, yy)
             ' When LenB equals Length, the character counts 1 unit and advances 14 px. Otherwise
             ' it counts 2 units and advances 28 px, except ° at 12 px.
-            If Left(st, 1).Length = LenB(Left(st, 1)) Then
+            If Strings.Left(st, 1).Length = LenB(Strings.Left(st, 1)) Then
                 m = m + 14
                 n = n + 1
             Else
-                If Left(st, 1) = "°" Then
+                If Strings.Left(st, 1) = "°" Then
                     m = m + 12
                 Else
                     m = m + 28

@@ -12,7 +12,8 @@ Partial Public Class Form105
     Friend WithEvents RadioButton7 As System.Windows.Forms.RadioButton
     Friend WithEvents RadioButton5 As System.Windows.Forms.RadioButton
 
-    Dim g As Graphics
+    Dim img As New Bitmap(600, 610)
+    Dim g As Graphics = Graphics.FromImage(img)
     Dim g3 As Graphics
     Dim fntc As Font
 
