@@ -1,0 +1,142 @@
+Public Class Form105Tests
+    ' Dark pixels in the sheet's title strip (left of the name box).
+    Private Shared Function TitleInk(bmp As Bitmap) As Integer
+        Dim n As Integer = 0
+        For x = 100 To 699
+            For y = 10 To 59
+                If bmp.GetPixel(x, y).GetBrightness() < 0.5 Then n += 1
+            Next
+        Next
+        Return n
+    End Function
+
+    <Fact>
+    Public Sub Button2FillsForm107WithSystemsSolutionsAndTitle()
+        Dim f = _2年小テスト.My.MyProject.Forms.Form105
+        f.Show()
+        f.TextBox1.Text = "301" : f.TextBox2.Text = "303" : f.TextBox3.Text = "305"
+        f.TextBox4.Text = "307" : f.TextBox5.Text = "318" : f.TextBox6.Text = "319"
+        f.RadioButton40.Checked = True
+        f.TextBox8.Text = "No.7"
+        f.Button2.PerformClick()
+        Dim s = _2年小テスト.My.MyProject.Forms.Form107
+        Assert.Equal({5, 5, 6, 7, 9, 9}, s.moniti.Skip(1).Take(6).ToArray())
+        For i = 1 To 6
+            Assert.Equal(f.mondai(i), s.mondai(i))
+            Assert.Contains("=", s.mondai(i).Split("\"c)(1))
+            Assert.StartsWith("x=", s.monkotas(i))
+            Assert.Contains("\y=", s.monkotas(i))
+        Next
+        Assert.True(TitleInk(CType(s.PictureBox1.Image, Bitmap)) > 0)
+
+        ' 変更 with an empty free title leaves the title strip blank.
+        f.RadioButton39.Checked = True
+        f.TextBox7.Text = ""
+        f.Button2.PerformClick()
+        Assert.Equal(0, TitleInk(CType(_2年小テスト.My.MyProject.Forms.Form107.PictureBox1.Image, Bitmap)))
+        f.RadioButton40.Checked = True
+    End Sub
+
+    <Fact>
+    Public Sub Button7DrawsEveryListedTypeIncludingTheLast()
+        Dim f = _2年小テスト.My.MyProject.Forms.Form105
+        f.Show()
+        Dim boxes = {f.TextBox9, f.TextBox10, f.TextBox11, f.TextBox12, f.TextBox13, f.TextBox14}
+        Dim labels = {f.Label16, f.Label17, f.Label18, f.Label19, f.Label20, f.Label21}
+        For Each b In boxes
+            b.Text = "301,318"
+        Next
+        Dim seen = labels.Select(Function(x) New HashSet(Of String)).ToArray()
+        For run = 1 To 20
+            f.Button7.PerformClick()
+            Dim s = _2年小テスト.My.MyProject.Forms.Form107
+            For i = 1 To 6
+                Dim drawn = labels(i - 1).Text
+                Assert.Contains(drawn, {"301", "318"})
+                seen(i - 1).Add(drawn)
+                ' 301 is an addition-method system (layout 5), 318 two lines set equal (layout 9).
+                Assert.Equal(If(drawn = "301", 5, 9), s.moniti(i))
+                Assert.Equal(f.mondai(i), s.mondai(i))
+            Next
+        Next
+        Assert.All(seen, Sub(h) Assert.Contains("318", h))
+    End Sub
+
+    <Fact>
+    Public Sub Button1FillsForm106WithTheNineteenTypes()
+        Dim f = _2年小テスト.My.MyProject.Forms.Form105
+        f.Show()
+        f.Button1.PerformClick()
+        Dim l = _2年小テスト.My.MyProject.Forms.Form106
+        Assert.Equal({5, 5, 5, 5, 6, 6, 7, 7, 7, 7, 7, 7, 7, 7, 8, 8, 8, 9, 9}, l.moniti.Skip(1).Take(19).ToArray())
+        For i = 1 To 19
+            Assert.Equal(f.mondai(i), l.mondai(i))
+            Assert.Contains("\", l.mondai(i))
+            Assert.Contains("y=", l.monkotas(i))
+        Next
+        Assert.NotNull(l.PictureBox1.Image)
+    End Sub
+
+    <Fact>
+    Public Sub RangesSaveAndLoadThroughData2RRmon()
+        Dim f = _2年小テスト.My.MyProject.Forms.Form105
+        f.Show()
+        Dim boxes = {f.TextBox9, f.TextBox10, f.TextBox11, f.TextBox12, f.TextBox13, f.TextBox14}
+        Dim lists = {"301", "302^305", "306,307", "308", "309^311,319", "318"}
+        For i = 0 To 5
+            boxes(i).Text = lists(i)
+        Next
+        f.ComboBox3.Text = "i6ranges"
+        CatchMessage(Sub() f.Button5.PerformClick())
+        Dim path = System.IO.Path.GetFullPath(".\data\2RRmon\i6ranges")
+        Assert.True(File.Exists(path))
+        For Each b In boxes
+            b.Text = ""
+        Next
+        f.ComboBox4.Text = "i6ranges"
+        f.Button6.PerformClick()
+        Assert.Equal(lists, boxes.Select(Function(b) b.Text).ToArray())
+        File.Delete(path)
+    End Sub
+
+    <Fact>
+    Public Sub EmptyFileNameGetsItsMessage()
+        Dim f = _2年小テスト.My.MyProject.Forms.Form105
+        f.Show()
+        f.ComboBox3.Text = ""
+        Assert.Equal("ファイル名がありません。", CatchMessage(Sub() f.Button5.PerformClick()))
+        f.TextBox9.Text = "301"
+        f.ComboBox4.Text = ""
+        Assert.Equal("ファイル名が選択されていません。", CatchMessage(Sub() f.Button6.PerformClick()))
+        Assert.Equal("301", f.TextBox9.Text)
+    End Sub
+
+    <Fact>
+    Public Sub SolutionSatisfiesItsSystem()
+        Dim f = _2年小テスト.My.MyProject.Forms.Form105
+        Dim eq As New System.Text.RegularExpressions.Regex("^(-?\d*)x([+-]\d*)y=(-?\d+)$")
+        Dim coef = Function(t As String) If(t = "" Or t = "+", 1, If(t = "-", -1, CInt(t)))
+        For n = 301 To 304
+            For k = 1 To 5
+                f.SikiAtai(n)
+                Dim sol = f.mkota0.Split("\"c)
+                Dim x = CInt(sol(0).Substring(2)), y = CInt(sol(1).Substring(2))
+                For Each line In f.monst0.Split("\"c)
+                    Dim m = eq.Match(line)
+                    Assert.True(m.Success, line)
+                    Assert.Equal(CInt(m.Groups(3).Value), coef(m.Groups(1).Value) * x + coef(m.Groups(2).Value) * y)
+                Next
+            Next
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub Siki56AnswerHasTheThirdLetterCubed()
+        Dim f = _2年小テスト.My.MyProject.Forms.Form105
+        ' x × (yz)² × z: the third letter comes once squared and once alone.
+        f.SikiAtai(56)
+        Dim z = If(f.monst0.Contains("z"), "z", "c")
+        Assert.EndsWith(z & "~", f.mkota0)
+        Assert.EndsWith(z & "~", f.stkota0)
+    End Sub
+End Class
