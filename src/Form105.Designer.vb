@@ -353,14 +353,14 @@ Partial Public Class Form105
         'ComboBox3
         '
         Me.ComboBox3.FormattingEnabled = True
-        Me.ComboBox3.Location = New System.Drawing.Point(240, 134)
+        Me.ComboBox3.Location = New System.Drawing.Point(270, 134)
         Me.ComboBox3.Name = "ComboBox3"
         Me.ComboBox3.Size = New System.Drawing.Size(120, 20)
         Me.ComboBox3.TabIndex = 34
         '
         'Button5
         '
-        Me.Button5.Location = New System.Drawing.Point(366, 132)
+        Me.Button5.Location = New System.Drawing.Point(396, 132)
         Me.Button5.Name = "Button5"
         Me.Button5.Size = New System.Drawing.Size(75, 23)
         Me.Button5.TabIndex = 35
@@ -370,14 +370,14 @@ Partial Public Class Form105
         'ComboBox4
         '
         Me.ComboBox4.FormattingEnabled = True
-        Me.ComboBox4.Location = New System.Drawing.Point(240, 164)
+        Me.ComboBox4.Location = New System.Drawing.Point(270, 164)
         Me.ComboBox4.Name = "ComboBox4"
         Me.ComboBox4.Size = New System.Drawing.Size(120, 20)
         Me.ComboBox4.TabIndex = 36
         '
         'Button6
         '
-        Me.Button6.Location = New System.Drawing.Point(366, 162)
+        Me.Button6.Location = New System.Drawing.Point(396, 162)
         Me.Button6.Name = "Button6"
         Me.Button6.Size = New System.Drawing.Size(75, 23)
         Me.Button6.TabIndex = 37
@@ -386,7 +386,7 @@ Partial Public Class Form105
         '
         'Button1
         '
-        Me.Button1.Location = New System.Drawing.Point(240, 12)
+        Me.Button1.Location = New System.Drawing.Point(270, 12)
         Me.Button1.Name = "Button1"
         Me.Button1.Size = New System.Drawing.Size(201, 28)
         Me.Button1.TabIndex = 38
@@ -400,7 +400,7 @@ Partial Public Class Form105
         Me.GroupBox5.Controls.Add(Me.TextBox8)
         Me.GroupBox5.Controls.Add(Me.RadioButton39)
         Me.GroupBox5.Controls.Add(Me.TextBox7)
-        Me.GroupBox5.Location = New System.Drawing.Point(240, 200)
+        Me.GroupBox5.Location = New System.Drawing.Point(270, 200)
         Me.GroupBox5.Name = "GroupBox5"
         Me.GroupBox5.Size = New System.Drawing.Size(201, 61)
         Me.GroupBox5.TabIndex = 39
@@ -458,7 +458,7 @@ Partial Public Class Form105
         '
         Me.GroupBox4.Controls.Add(Me.RadioButton1)
         Me.GroupBox4.Controls.Add(Me.RadioButton2)
-        Me.GroupBox4.Location = New System.Drawing.Point(460, 12)
+        Me.GroupBox4.Location = New System.Drawing.Point(490, 12)
         Me.GroupBox4.Name = "GroupBox4"
         Me.GroupBox4.Size = New System.Drawing.Size(90, 60)
         Me.GroupBox4.TabIndex = 40
@@ -491,7 +491,7 @@ Partial Public Class Form105
         '
         Me.GroupBox3.Controls.Add(Me.RadioButton3)
         Me.GroupBox3.Controls.Add(Me.RadioButton4)
-        Me.GroupBox3.Location = New System.Drawing.Point(460, 78)
+        Me.GroupBox3.Location = New System.Drawing.Point(490, 78)
         Me.GroupBox3.Name = "GroupBox3"
         Me.GroupBox3.Size = New System.Drawing.Size(90, 60)
         Me.GroupBox3.TabIndex = 41
@@ -525,9 +525,9 @@ Partial Public Class Form105
         Me.GroupBox7.Controls.Add(Me.RadioButton5)
         Me.GroupBox7.Controls.Add(Me.RadioButton6)
         Me.GroupBox7.Controls.Add(Me.RadioButton7)
-        Me.GroupBox7.Location = New System.Drawing.Point(460, 144)
+        Me.GroupBox7.Location = New System.Drawing.Point(490, 144)
         Me.GroupBox7.Name = "GroupBox7"
-        Me.GroupBox7.Size = New System.Drawing.Size(90, 80)
+        Me.GroupBox7.Size = New System.Drawing.Size(90, 84)
         Me.GroupBox7.TabIndex = 42
         Me.GroupBox7.TabStop = False
         Me.GroupBox7.Text = "問題数"
@@ -568,7 +568,7 @@ Partial Public Class Form105
         '
         Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 12.0!)
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
-        Me.ClientSize = New System.Drawing.Size(562, 330)
+        Me.ClientSize = New System.Drawing.Size(592, 330)
         Me.Controls.Add(Me.Label1)
         Me.Controls.Add(Me.Label2)
         Me.Controls.Add(Me.TextBox1)
