@@ -202,28 +202,28 @@ Public Class Form123
             ' "Þ" sets san and "Ý" clears it. In this method san only changes the vertical offset
             ' of plain denominator characters. Neither marker draws anything or advances the
             ' position.
-            If Left(st, 1) = "Þ" Then                                                                           '文字色が赤色
+            If Strings.Left(st, 1) = "Þ" Then                                                                           '文字色が赤色
                 san = True
-            ElseIf Left(st, 1) = "Ý" Then                                                                       '文字色が赤色 終わり
+            ElseIf Strings.Left(st, 1) = "Ý" Then                                                                       '文字色が赤色 終わり
                 san = False
-            ElseIf Left(st, 1) >= "a" And Left(st, i) < "{" Then                                                '数式文字列
-                g.DrawString(Left(st, 1), fonttype3, Brushes.Black, xx + mjl, yy - 6 + 2)
+            ElseIf Strings.Left(st, 1) >= "a" And Strings.Left(st, i) < "{" Then                                                '数式文字列
+                g.DrawString(Strings.Left(st, 1), fonttype3, Brushes.Black, xx + mjl, yy - 6 + 2)
                 ' "m" and "w" are wider in the italic font, so they advance 22 px instead of 15.
-                If Left(st, 1) = "m" Or Left(st, 1) = "w" Then
+                If Strings.Left(st, 1) = "m" Or Strings.Left(st, 1) = "w" Then
                     mjl = mjl + 22
                 Else
                     mjl = mjl + 15
                 End If
                 mojiline = mojiline + 1
             Else
-                If Left(st, 1) = "$" Then                                                                        '数式2段表示 "$a+b$/1+2"・・a+b/1+2と表示
+                If Strings.Left(st, 1) = "$" Then                                                                        '数式2段表示 "$a+b$/1+2"・・a+b/1+2と表示
                     ' For `$`, `&`, `@` and `¢` the format is marker, body, marker. After this
                     ' step the closing marker is at the front and is dropped by the Remove at the
                     ' end of the pass. If the closing marker is missing, IndexOf gives -1 and Left
                     ' throws on the negative length.
                     st = st.Remove(0, 1) + "   "
                     ista1 = st.IndexOf("$")
-                    stt = Left(st, ista1)
+                    stt = Strings.Left(st, ista1)
                     ot = ""
                     For j = 1 To stt.Length + 2
                         ot = ot + " "
@@ -232,25 +232,25 @@ Public Class Form123
                     g.DrawString(stt, fnti, Brushes.Black, xx + mjl + 3, yy)
                     mjl = mjl + stt.Length * 32
                     mojiline = mojiline + stt.Length
-                ElseIf Left(st, 1) = "Ò" Then                                                                         '２乗式
+                ElseIf Strings.Left(st, 1) = "Ò" Then                                                                         '２乗式
                     ' "Ò" and "Ó" draw a small 2 or 3 raised 12 px. "^", "~" and "¡" draw a small
                     ' 2, 3 or 4 at the row top. Each advances 12 px and counts as one unit.
                     g.DrawString("2", fonttype2, Brushes.Black, xx + mjl + 3, yy - 12)
                     mjl = mjl + 12
                     mojiline = mojiline + 1
-                ElseIf Left(st, 1) = "Ó" Then                                                                         '3乗式
+                ElseIf Strings.Left(st, 1) = "Ó" Then                                                                         '3乗式
                     g.DrawString("3", fonttype2, Brushes.Black, xx + mjl + 3, yy - 12)
                     mjl = mjl + 12
                     mojiline = mojiline + 1
-                ElseIf Left(st, 1) = "~" Then                                                                         '3乗式
+                ElseIf Strings.Left(st, 1) = "~" Then                                                                         '3乗式
                     g.DrawString("3", fonttype2, Brushes.Black, xx + mjl + 3, yy)
                     mjl = mjl + 12
                     mojiline = mojiline + 1
-                ElseIf Left(st, 1) = "¡" Then                                                                         '4乗式
+                ElseIf Strings.Left(st, 1) = "¡" Then                                                                         '4乗式
                     g.DrawString("4", fonttype2, Brushes.Black, xx + mjl + 3, yy)
                     mjl = mjl + 12
                     mojiline = mojiline + 1
-                ElseIf Left(st, 1) = "Í" Then                                                                         '(
+                ElseIf Strings.Left(st, 1) = "Í" Then                                                                         '(
                     ' The bracket glyph is drawn into the 50×100 tile, which is then stretched to
                     ' 50×200. This doubles its height so it spans both rows of a fraction. The
                     ' tile is opaque white, so it blanks a 50×200 area below and to the right.
@@ -260,28 +260,28 @@ Public Class Form123
                     g.DrawImage(imgc, xx + mjl + 5, yy - 12, 50, 200)
                     mjl = mjl + 11
                     mojiline = mojiline + 1
-                ElseIf Left(st, 1) = "Ì" Then                                                                         ')
+                ElseIf Strings.Left(st, 1) = "Ì" Then                                                                         ')
                     gc.FillRectangle(Brushes.White, 0, 0, 50, 100)
                     gc.DrawString(")", fonttype1, Brushes.Black, -4, 0)
                     g.DrawImage(imgc, xx + mjl + 3, yy - 12, 50, 200)
                     mjl = mjl + 14 - 5 + 3
                     mojiline = mojiline + 1
-                ElseIf Left(st, 1) = "Ú" Then                                                                         '{
+                ElseIf Strings.Left(st, 1) = "Ú" Then                                                                         '{
                     gc.FillRectangle(Brushes.White, 0, 0, 50, 100)
                     gc.DrawString("{", fonttype1, Brushes.Black, -7, 0)
                     g.DrawImage(imgc, xx + mjl + 5, yy - 12, 50, 200)
                     mjl = mjl + 11
                     mojiline = mojiline + 1
-                ElseIf Left(st, 1) = "Ù" Then                                                                         '}
+                ElseIf Strings.Left(st, 1) = "Ù" Then                                                                         '}
                     gc.FillRectangle(Brushes.White, 0, 0, 50, 100)
                     gc.DrawString("}", fonttype1, Brushes.Black, -4, 0)
                     g.DrawImage(imgc, xx + mjl + 3, yy - 12, 50, 200)
                     mjl = mjl + 14 - 5 + 3
                     mojiline = mojiline + 1
-                ElseIf Left(st, 1) = "&" Then                                                                        'ルート
+                ElseIf Strings.Left(st, 1) = "&" Then                                                                        'ルート
                     st = st.Remove(0, 1) + "   "
                     ista1 = st.IndexOf("&")
-                    stt = Left(st, ista1)
+                    stt = Strings.Left(st, ista1)
                     ot = ""
                     For j = 1 To stt.Length + 2
                         ot = ot + " "
@@ -295,24 +295,24 @@ Public Class Form123
                     mojiline = mojiline + 1
                     stt2 = stt
                     For j = 1 To stt.Length                                                                             'ルート内の文字
-                        If Left(stt2, 1) >= "a" And Left(stt2, i) < "{" Then                                                '数式文字列
-                            g.DrawString(Left(stt2, 1), fonttype3, Brushes.Black, xx + mjl, yy - 6 + 3)
-                            If Left(stt2, 1) = "m" Or Left(st, 1) = "w" Then
+                        If Strings.Left(stt2, 1) >= "a" And Strings.Left(stt2, i) < "{" Then                                                '数式文字列
+                            g.DrawString(Strings.Left(stt2, 1), fonttype3, Brushes.Black, xx + mjl, yy - 6 + 3)
+                            If Strings.Left(stt2, 1) = "m" Or Strings.Left(st, 1) = "w" Then
                                 mjl = mjl + 18
                             Else
                                 mjl = mjl + 18
                             End If
                             mojiline = mojiline + 1
-                        ElseIf Left(stt2, 1) = "^" Then                                                                                '2乗式
+                        ElseIf Strings.Left(stt2, 1) = "^" Then                                                                                '2乗式
                             g.DrawString("2", fntt, Brushes.Black, xx + mjl, yy)
                             mjl = mjl + 10
                             mojiline = mojiline + 1
-                        ElseIf Left(stt2, 1) >= "'" And Left(stt2, 1) < ":" Then                                 '「：」記号の開始
-                            g.DrawString(Left(stt2, 1), fonttype1, Brushes.Black, xx + mjl, yy - 6 + 7)
+                        ElseIf Strings.Left(stt2, 1) >= "'" And Strings.Left(stt2, 1) < ":" Then                                 '「：」記号の開始
+                            g.DrawString(Strings.Left(stt2, 1), fonttype1, Brushes.Black, xx + mjl, yy - 6 + 7)
                             mjl = mjl + 15
                             mojiline = mojiline + 1
                         Else
-                            g.DrawString(Left(stt2, 1), fonttype1, Brushes.Black, xx + mjl, yy - 6 + 7)
+                            g.DrawString(Strings.Left(stt2, 1), fonttype1, Brushes.Black, xx + mjl, yy - 6 + 7)
                             mjl = mjl + 23
                             mojiline = mojiline + 1
                         End If
@@ -322,10 +322,10 @@ Public Class Form123
                     ' plus 10. It ends 5 px past it. For a two-character body the bar starts 22 px
                     ' left of the end, 1 px below the text row.
                     g.DrawLine(pen1b, xx + mjl - stt.Length * 16 + 10, yy + 1, xx + mjl + 5, yy + 1)
-                ElseIf Left(st, 1) = "@" Then                                                                        'カタカナ文字
+                ElseIf Strings.Left(st, 1) = "@" Then                                                                        'カタカナ文字
                     st = st.Remove(0, 1) + "   "
                     ista1 = st.IndexOf("@")
-                    stt = Left(st, ista1)
+                    stt = Strings.Left(st, ista1)
                     ot = ""
                     For j = 1 To stt.Length + 2
                         ot = ot + " "
@@ -334,10 +334,10 @@ Public Class Form123
                     g.DrawString(stt, fonttype1, Brushes.Black, xx + mjl + 3, yy)
                     mjl = mjl + stt.Length * 16
                     mojiline = mojiline + stt.Length
-                ElseIf Left(st, 1) = "¢" Then                                                                        '弧
+                ElseIf Strings.Left(st, 1) = "¢" Then                                                                        '弧
                     st = st.Remove(0, 1) + "   "
                     ista1 = st.IndexOf("¢")
-                    stt = Left(st, ista1)
+                    stt = Strings.Left(st, ista1)
                     ot = ""
                     For j = 1 To stt.Length + 2
                         ot = ot + " "
@@ -354,38 +354,38 @@ Public Class Form123
                     End If
                     mjl = mjl + stt.Length * 16
                     mojiline = mojiline + stt.Length
-                ElseIf Left(st, 1) = "Æ" Then                                                                        '＋−
+                ElseIf Strings.Left(st, 1) = "Æ" Then                                                                        '＋−
                     ' A "+" drawn 10 px above a "-" forms a plus-minus sign in a 17 px slot.
                     g.DrawString("+", fonttype1, Brushes.Black, xx + mjl + 3, yy - 2)
                     g.DrawString("-", fonttype1, Brushes.Black, xx + mjl + 3, yy + 8)
                     mjl = mjl + 17
                     mojiline = mojiline + 1
-                ElseIf Left(st, 1) = "^" Then                                                                         '2乗式
+                ElseIf Strings.Left(st, 1) = "^" Then                                                                         '2乗式
                     g.DrawString("2", fonttype2, Brushes.Black, xx + mjl + 3, yy)
                     mjl = mjl + 12
                     mojiline = mojiline + 1
-                ElseIf Left(st, 1) = "Ò" Then                                                                         '2乗式
+                ElseIf Strings.Left(st, 1) = "Ò" Then                                                                         '2乗式
                     g.DrawString("2", fonttype2, Brushes.Black, xx + mjl + 3, yy - 12)
                     mjl = mjl + 12
                     mojiline = mojiline + 1
-                ElseIf Left(st, 1) = "Ó" Then                                                                         '3乗式
+                ElseIf Strings.Left(st, 1) = "Ó" Then                                                                         '3乗式
                     g.DrawString("3", fonttype2, Brushes.Black, xx + mjl + 3, yy - 12)
                     mjl = mjl + 12
                     mojiline = mojiline + 1
-                ElseIf Left(st, 1) = "#" Then                                                                       'a/b　または （c\d)/(e\f)
+                ElseIf Strings.Left(st, 1) = "#" Then                                                                       'a/b　または （c\d)/(e\f)
                     '分数処理
                     st = st.Remove(0, 1) + "  "
                     ' Fraction format is `#numerator/denominator#`. Both the "/" and the closing
                     ' "#" must be present, or Left receives -1 and throws. The closing "#" stays
                     ' at the front of st and is removed at the end of the pass.
                     ista1 = st.IndexOf("/")
-                    stt = Left(st, ista1)
+                    stt = Strings.Left(st, ista1)
                     ' The trailing padding includes a full-width space. The loop keeps enough
                     ' characters even after numerator, slash and denominator are all consumed in
                     ' this one pass.
                     st = st.Remove(0, ista1 + 1) + "                   　  "
                     ista1 = st.IndexOf("#")
-                    stw = Left(st, ista1)
+                    stw = Strings.Left(st, ista1)
                     st = st.Remove(0, ista1) + "                    　 "
                     mjl = mjl + 2
                     ' "0" over anything prints just "0", and anything over "1" prints the
@@ -562,15 +562,15 @@ Public Class Form123
                         End If
                     End If
                 Else
-                    g.DrawString(Left(st, 1), fonttype1, Brushes.Black, xx + mjl, yy)
+                    g.DrawString(Strings.Left(st, 1), fonttype1, Brushes.Black, xx + mjl, yy)
                     ' Shift_JIS byte count separates half-width characters (1 byte, 14 px, 1 unit)
                     ' from full-width ones (2 bytes, 28 px, 2 units). "°" counts as 2 units but
                     ' advances only 12 px.
-                    If Left(st, 1).Length = LenB(Left(st, 1)) Then
+                    If Strings.Left(st, 1).Length = LenB(Strings.Left(st, 1)) Then
                         mjl = mjl + 14
                         mojiline = mojiline + 1
                     Else
-                        If Left(st, 1) = "°" Then
+                        If Strings.Left(st, 1) = "°" Then
                             mjl = mjl + 12
                         Else
                             mjl = mjl + 28
@@ -621,19 +621,19 @@ Public Class Form123
         mjl = 0
         mojiline = 0
         For i = 1 To st.Length
-            If Left(st, 1) >= "a" And Left(st, i) <= "z" Then                                                '数式文字列
-                g3.DrawString(Left(st, 1), fonttype3, Brushes.Black, xx + mjl, yy - 6 + 2)
-                If Left(st, 1) = "m" Or Left(st, 1) = "w" Then
+            If Strings.Left(st, 1) >= "a" And Strings.Left(st, i) <= "z" Then                                                '数式文字列
+                g3.DrawString(Strings.Left(st, 1), fonttype3, Brushes.Black, xx + mjl, yy - 6 + 2)
+                If Strings.Left(st, 1) = "m" Or Strings.Left(st, 1) = "w" Then
                     mjl = mjl + 22
                 Else
                     mjl = mjl + 15
                 End If
                 mojiline = mojiline + 1
             Else
-                If Left(st, 1) = "$" Then                                                                        '数式2段表示 "$a+b$/1+2"・・a+b/1+2と表示
+                If Strings.Left(st, 1) = "$" Then                                                                        '数式2段表示 "$a+b$/1+2"・・a+b/1+2と表示
                     st = st.Remove(0, 1) + "   "
                     ista1 = st.IndexOf("$")
-                    stt = Left(st, ista1)
+                    stt = Strings.Left(st, ista1)
                     ot = ""
                     For j = 1 To stt.Length + 2
                         ot = ot + " "
@@ -642,50 +642,50 @@ Public Class Form123
                     g.DrawString(stt, fnti, Brushes.Black, xx + mjl + 3, yy)
                     mjl = mjl + stt.Length * 32
                     mojiline = mojiline + stt.Length
-                ElseIf Left(st, 1) = "Ò" Then                                                                   '２乗式
+                ElseIf Strings.Left(st, 1) = "Ò" Then                                                                   '２乗式
                     g.DrawString("2", fonttype2, Brushes.Black, xx + mjl + 3, yy - 12)
                     mjl = mjl + 12
                     mojiline = mojiline + 1
-                ElseIf Left(st, 1) = "Ó" Then                                                                   '3乗式
+                ElseIf Strings.Left(st, 1) = "Ó" Then                                                                   '3乗式
                     g.DrawString("3", fonttype2, Brushes.Black, xx + mjl + 3, yy - 12)
                     mjl = mjl + 12
                     mojiline = mojiline + 1
-                ElseIf Left(st, 1) = "~" Then                                                                   '3乗式
+                ElseIf Strings.Left(st, 1) = "~" Then                                                                   '3乗式
                     g3.DrawString("3", fonttype2, Brushes.Black, xx + mjl + 3, yy)
                     mjl = mjl + 12
                     mojiline = mojiline + 1
-                ElseIf Left(st, 1) = "¡" Then                                                                   '4乗式
+                ElseIf Strings.Left(st, 1) = "¡" Then                                                                   '4乗式
                     g3.DrawString("4", fonttype2, Brushes.Black, xx + mjl + 3, yy)
                     mjl = mjl + 12
                     mojiline = mojiline + 1
-                ElseIf Left(st, 1) = "Í" Then                                                                   '(
+                ElseIf Strings.Left(st, 1) = "Í" Then                                                                   '(
                     gc.FillRectangle(Brushes.White, 0, 0, 50, 100)
                     gc.DrawString("(", fonttype1, Brushes.Black, -7, 0)
                     g3.DrawImage(imgc, xx + mjl + 5, yy - 12, 50, 200)
                     mjl = mjl + 11
                     mojiline = mojiline + 1
-                ElseIf Left(st, 1) = "Ì" Then                                                                   ')
+                ElseIf Strings.Left(st, 1) = "Ì" Then                                                                   ')
                     gc.FillRectangle(Brushes.White, 0, 0, 50, 100)
                     gc.DrawString(")", fonttype1, Brushes.Black, -4, 0)
                     g3.DrawImage(imgc, xx + mjl + 3, yy - 12, 50, 200)
                     mjl = mjl + 14 - 5 + 3
                     mojiline = mojiline + 1
-                ElseIf Left(st, 1) = "Ú" Then                                                                   '{
+                ElseIf Strings.Left(st, 1) = "Ú" Then                                                                   '{
                     gc.FillRectangle(Brushes.White, 0, 0, 50, 100)
                     gc.DrawString("{", fonttype1, Brushes.Black, -7, 0)
                     g3.DrawImage(imgc, xx + mjl + 5, yy - 12, 50, 200)
                     mjl = mjl + 11
                     mojiline = mojiline + 1
-                ElseIf Left(st, 1) = "Ù" Then                                                                   '}
+                ElseIf Strings.Left(st, 1) = "Ù" Then                                                                   '}
                     gc.FillRectangle(Brushes.White, 0, 0, 50, 100)
                     gc.DrawString("}", fonttype1, Brushes.Black, -4, 0)
                     g3.DrawImage(imgc, xx + mjl + 3, yy - 12, 50, 200)
                     mjl = mjl + 14 - 5 + 3
                     mojiline = mojiline + 1
-                ElseIf Left(st, 1) = "&" Then                                                                  'ルート
+                ElseIf Strings.Left(st, 1) = "&" Then                                                                  'ルート
                     st = st.Remove(0, 1) + "   "
                     ista1 = st.IndexOf("&")
-                    stt = Left(st, ista1)
+                    stt = Strings.Left(st, ista1)
                     ot = ""
                     For j = 1 To stt.Length + 2
                         ot = ot + " "
@@ -696,34 +696,34 @@ Public Class Form123
                     mojiline = mojiline + 1
                     stt2 = stt
                     For j = 1 To stt.Length                                                                                         'ルート内の文字
-                        If Left(stt2, 1) >= "a" And Left(stt2, i) < "{" Then                                                '数式文字列
-                            g3.DrawString(Left(stt2, 1), fntcc, Brushes.Black, xx + mjl, yy - 6 + 3)
-                            If Left(stt2, 1) = "m" Or Left(st, 1) = "w" Then
+                        If Strings.Left(stt2, 1) >= "a" And Strings.Left(stt2, i) < "{" Then                                                '数式文字列
+                            g3.DrawString(Strings.Left(stt2, 1), fntcc, Brushes.Black, xx + mjl, yy - 6 + 3)
+                            If Strings.Left(stt2, 1) = "m" Or Strings.Left(st, 1) = "w" Then
                                 mjl = mjl + 18
                             Else
                                 mjl = mjl + 18
                             End If
                             mojiline = mojiline + 1
-                        ElseIf Left(stt2, 1) = "^" Then                                                                                '2乗式
+                        ElseIf Strings.Left(stt2, 1) = "^" Then                                                                                '2乗式
                             g3.DrawString("2", fntt, Brushes.Black, xx + mjl, yy)
                             mjl = mjl + 10
                             mojiline = mojiline + 1
-                        ElseIf Left(stt2, 1) >= "'" And Left(stt2, 1) < ":" Then                                 '「：」記号の開始
-                            g3.DrawString(Left(stt2, 1), fnt, Brushes.Black, xx + mjl, yy - 6 + 7)
+                        ElseIf Strings.Left(stt2, 1) >= "'" And Strings.Left(stt2, 1) < ":" Then                                 '「：」記号の開始
+                            g3.DrawString(Strings.Left(stt2, 1), fnt, Brushes.Black, xx + mjl, yy - 6 + 7)
                             mjl = mjl + 15
                             mojiline = mojiline + 1
                         Else
-                            g3.DrawString(Left(stt2, 1), fnt, Brushes.Black, xx + mjl, yy - 6 + 7)
+                            g3.DrawString(Strings.Left(stt2, 1), fnt, Brushes.Black, xx + mjl, yy - 6 + 7)
                             mjl = mjl + 23
                             mojiline = mojiline + 1
                         End If
                         stt2 = stt2.Remove(0, 1)
                     Next
                     g3.DrawLine(pen1b, xx + mjl - stt.Length * 16 + 10, yy + 1, xx + mjl + 5, yy + 1)
-                ElseIf Left(st, 1) = "@" Then                                                                                   'カタカナ文字
+                ElseIf Strings.Left(st, 1) = "@" Then                                                                                   'カタカナ文字
                     st = st.Remove(0, 1) + "   "
                     ista1 = st.IndexOf("@")
-                    stt = Left(st, ista1)
+                    stt = Strings.Left(st, ista1)
                     ot = ""
                     For j = 1 To stt.Length + 2
                         ot = ot + " "
@@ -732,10 +732,10 @@ Public Class Form123
                     g3.DrawString(stt, fonttype1, Brushes.Black, xx + mjl + 3, yy)
                     mjl = mjl + stt.Length * 16
                     mojiline = mojiline + stt.Length
-                ElseIf Left(st, 1) = "¢" Then                                                                        '弧
+                ElseIf Strings.Left(st, 1) = "¢" Then                                                                        '弧
                     st = st.Remove(0, 1) + "   "
                     ista1 = st.IndexOf("¢")
-                    stt = Left(st, ista1)
+                    stt = Strings.Left(st, ista1)
                     ot = ""
                     For j = 1 To stt.Length + 2
                         ot = ot + " "
@@ -749,32 +749,32 @@ Public Class Form123
                     End If
                     mjl = mjl + stt.Length * 16
                     mojiline = mojiline + stt.Length
-                ElseIf Left(st, 1) = "Æ" Then                                                                        '＋−
+                ElseIf Strings.Left(st, 1) = "Æ" Then                                                                        '＋−
                     g3.DrawString("+", fonttype1, Brushes.Black, xx + mjl + 3, yy - 2)
                     g3.DrawString("-", fonttype1, Brushes.Black, xx + mjl + 3, yy + 8)
                     mjl = mjl + 17
                     mojiline = mojiline + 1
-                ElseIf Left(st, 1) = "^" Then                                                                         '2乗式
+                ElseIf Strings.Left(st, 1) = "^" Then                                                                         '2乗式
                     g3.DrawString("2", fonttype2, Brushes.Black, xx + mjl + 3, yy)
                     mjl = mjl + 12
                     mojiline = mojiline + 1
-                ElseIf Left(st, 1) = "Ò" Then                                                                         '2乗式
+                ElseIf Strings.Left(st, 1) = "Ò" Then                                                                         '2乗式
                     g3.DrawString("2", fonttype2, Brushes.Black, xx + mjl + 3, yy - 12)
                     mjl = mjl + 12
                     mojiline = mojiline + 1
-                ElseIf Left(st, 1) = "Ó" Then                                                                         '3乗式
+                ElseIf Strings.Left(st, 1) = "Ó" Then                                                                         '3乗式
                     g3.DrawString("3", fonttype2, Brushes.Black, xx + mjl + 3, yy - 12)
                     mjl = mjl + 12
                     mojiline = mojiline + 1
 
-                ElseIf Left(st, 1) = "#" Then                                                                       'a/b　または （c\d)/(e\f)
+                ElseIf Strings.Left(st, 1) = "#" Then                                                                       'a/b　または （c\d)/(e\f)
                     '分数処理
                     st = st.Remove(0, 1) + "  "
                     ista1 = st.IndexOf("/")
-                    stt = Left(st, ista1)
+                    stt = Strings.Left(st, ista1)
                     st = st.Remove(0, ista1 + 1) + "                   　  "
                     ista1 = st.IndexOf("#")
-                    stw = Left(st, ista1)
+                    stw = Strings.Left(st, ista1)
                     st = st.Remove(0, ista1) + "                    　 "
                     mjl = mjl + 2
                     If stt = "0" Then
@@ -889,12 +889,12 @@ Public Class Form123
                         End If
                     End If
                 Else
-                    g3.DrawString(Left(st, 1), fonttype1, Brushes.Black, xx + mjl, yy)
-                    If Left(st, 1).Length = LenB(Left(st, 1)) Then
+                    g3.DrawString(Strings.Left(st, 1), fonttype1, Brushes.Black, xx + mjl, yy)
+                    If Strings.Left(st, 1).Length = LenB(Strings.Left(st, 1)) Then
                         mjl = mjl + 14
                         mojiline = mojiline + 1
                     Else
-                        If Left(st, 1) = "°" Then
+                        If Strings.Left(st, 1) = "°" Then
                             mjl = mjl + 12
                         Else
                             mjl = mjl + 28
@@ -940,12 +940,12 @@ Public Class Form123
         mjl = 0
         mojiline = 0
         For i = 1 To st.Length
-            If Left(st, 1) = "Þ" Then                                                                           '文字色が赤色
+            If Strings.Left(st, 1) = "Þ" Then                                                                           '文字色が赤色
                 san = True
-            ElseIf Left(st, 1) = "Ý" Then                                                                       '文字色が赤色 終わり
+            ElseIf Strings.Left(st, 1) = "Ý" Then                                                                       '文字色が赤色 終わり
                 san = False
-            ElseIf Left(st, 1) >= "a" And Left(st, i) < "{" Then                                                '数式文字列
-                If Left(st, 1) = "m" Or Left(st, 1) = "w" Then
+            ElseIf Strings.Left(st, 1) >= "a" And Strings.Left(st, i) < "{" Then                                                '数式文字列
+                If Strings.Left(st, 1) = "m" Or Strings.Left(st, 1) = "w" Then
                     mjl = mjl + 22
                 Else
                     mjl = mjl + 15
@@ -954,12 +954,12 @@ Public Class Form123
             Else
                 ' A comma records the current offset but adds no width here. Offsets after it are
                 ' measured as if the comma took no space.
-                If Left(st, 1) = "," Then
+                If Strings.Left(st, 1) = "," Then
                     mspace = mjl
-                ElseIf Left(st, 1) = "$" Then                                                                        '数式2段表示 "$a+b$/1+2"・・a+b/1+2と表示
+                ElseIf Strings.Left(st, 1) = "$" Then                                                                        '数式2段表示 "$a+b$/1+2"・・a+b/1+2と表示
                     st = st.Remove(0, 1) + "   "
                     ista1 = st.IndexOf("$")
-                    stt = Left(st, ista1)
+                    stt = Strings.Left(st, ista1)
                     ot = ""
                     For j = 1 To stt.Length + 2
                         ot = ot + " "
@@ -967,42 +967,42 @@ Public Class Form123
                     st = st.Remove(0, ista1) + ot
                     mjl = mjl + stt.Length * 32
                     mojiline = mojiline + stt.Length
-                ElseIf Left(st, 1) = "Ò" Then                                                                         '２乗式
+                ElseIf Strings.Left(st, 1) = "Ò" Then                                                                         '２乗式
                     mjl = mjl + 12
                     mojiline = mojiline + 1
-                ElseIf Left(st, 1) = "Ó" Then                                                                         '3乗式
+                ElseIf Strings.Left(st, 1) = "Ó" Then                                                                         '3乗式
                     mjl = mjl + 12
                     mojiline = mojiline + 1
-                ElseIf Left(st, 1) = "~" Then                                                                         '3乗式
+                ElseIf Strings.Left(st, 1) = "~" Then                                                                         '3乗式
                     mjl = mjl + 12
                     mojiline = mojiline + 1
-                ElseIf Left(st, 1) = "¡" Then                                                                         '4乗式
+                ElseIf Strings.Left(st, 1) = "¡" Then                                                                         '4乗式
                     mjl = mjl + 12
                     mojiline = mojiline + 1
-                ElseIf Left(st, 1) = "Í" Then                                                                         '(
+                ElseIf Strings.Left(st, 1) = "Í" Then                                                                         '(
                     gc.FillRectangle(Brushes.White, 0, 0, 50, 100)
                     gc.DrawString("(", fonttype1, Brushes.Black, -7, 0)
                     mjl = mjl + 11
                     mojiline = mojiline + 1
-                ElseIf Left(st, 1) = "Ì" Then                                                                         ')
+                ElseIf Strings.Left(st, 1) = "Ì" Then                                                                         ')
                     gc.FillRectangle(Brushes.White, 0, 0, 50, 100)
                     gc.DrawString(")", fonttype1, Brushes.Black, -4, 0)
                     mjl = mjl + 14 - 5 + 3
                     mojiline = mojiline + 1
-                ElseIf Left(st, 1) = "Ú" Then                                                                         '{
+                ElseIf Strings.Left(st, 1) = "Ú" Then                                                                         '{
                     gc.FillRectangle(Brushes.White, 0, 0, 50, 100)
                     gc.DrawString("{", fonttype1, Brushes.Black, -7, 0)
                     mjl = mjl + 11
                     mojiline = mojiline + 1
-                ElseIf Left(st, 1) = "Ù" Then                                                                         '}
+                ElseIf Strings.Left(st, 1) = "Ù" Then                                                                         '}
                     gc.FillRectangle(Brushes.White, 0, 0, 50, 100)
                     gc.DrawString("}", fonttype1, Brushes.Black, -4, 0)
                     mjl = mjl + 14 - 5 + 3
                     mojiline = mojiline + 1
-                ElseIf Left(st, 1) = "&" Then                                                                        'ルート
+                ElseIf Strings.Left(st, 1) = "&" Then                                                                        'ルート
                     st = st.Remove(0, 1) + "   "
                     ista1 = st.IndexOf("&")
-                    stt = Left(st, ista1)
+                    stt = Strings.Left(st, ista1)
                     ot = ""
                     For j = 1 To stt.Length + 2
                         ot = ot + " "
@@ -1012,17 +1012,17 @@ Public Class Form123
                     mojiline = mojiline + 1
                     stt2 = stt
                     For j = 1 To stt.Length                                                                             'ルート内の文字
-                        If Left(stt2, 1) >= "a" And Left(stt2, i) < "{" Then                                                '数式文字列
-                            If Left(stt2, 1) = "m" Or Left(st, 1) = "w" Then
+                        If Strings.Left(stt2, 1) >= "a" And Strings.Left(stt2, i) < "{" Then                                                '数式文字列
+                            If Strings.Left(stt2, 1) = "m" Or Strings.Left(st, 1) = "w" Then
                                 mjl = mjl + 18
                             Else
                                 mjl = mjl + 18
                             End If
                             mojiline = mojiline + 1
-                        ElseIf Left(stt2, 1) = "^" Then                                                                                '2乗式
+                        ElseIf Strings.Left(stt2, 1) = "^" Then                                                                                '2乗式
                             mjl = mjl + 10
                             mojiline = mojiline + 1
-                        ElseIf Left(stt2, 1) >= "'" And Left(stt2, 1) < ":" Then                                 '「：」記号の開始
+                        ElseIf Strings.Left(stt2, 1) >= "'" And Strings.Left(stt2, 1) < ":" Then                                 '「：」記号の開始
                             mjl = mjl + 15
                             mojiline = mojiline + 1
                         Else
@@ -1031,10 +1031,10 @@ Public Class Form123
                         End If
                         stt2 = stt2.Remove(0, 1)
                     Next
-                ElseIf Left(st, 1) = "@" Then                                                                        'カタカナ文字
+                ElseIf Strings.Left(st, 1) = "@" Then                                                                        'カタカナ文字
                     st = st.Remove(0, 1) + "   "
                     ista1 = st.IndexOf("@")
-                    stt = Left(st, ista1)
+                    stt = Strings.Left(st, ista1)
                     ot = ""
                     For j = 1 To stt.Length + 2
                         ot = ot + " "
@@ -1042,10 +1042,10 @@ Public Class Form123
                     st = st.Remove(0, ista1) + ot
                     mjl = mjl + stt.Length * 16
                     mojiline = mojiline + stt.Length
-                ElseIf Left(st, 1) = "¢" Then                                                                        '弧
+                ElseIf Strings.Left(st, 1) = "¢" Then                                                                        '弧
                     st = st.Remove(0, 1) + "   "
                     ista1 = st.IndexOf("¢")
-                    stt = Left(st, ista1)
+                    stt = Strings.Left(st, ista1)
                     ot = ""
                     For j = 1 To stt.Length + 2
                         ot = ot + " "
@@ -1056,26 +1056,26 @@ Public Class Form123
                     End If
                     mjl = mjl + stt.Length * 16
                     mojiline = mojiline + stt.Length
-                ElseIf Left(st, 1) = "Æ" Then                                                                        '＋−
+                ElseIf Strings.Left(st, 1) = "Æ" Then                                                                        '＋−
                     mjl = mjl + 17
                     mojiline = mojiline + 1
-                ElseIf Left(st, 1) = "^" Then                                                                         '2乗式
+                ElseIf Strings.Left(st, 1) = "^" Then                                                                         '2乗式
                     mjl = mjl + 12
                     mojiline = mojiline + 1
-                ElseIf Left(st, 1) = "Ò" Then                                                                         '2乗式
+                ElseIf Strings.Left(st, 1) = "Ò" Then                                                                         '2乗式
                     mjl = mjl + 12
                     mojiline = mojiline + 1
-                ElseIf Left(st, 1) = "Ó" Then                                                                         '3乗式
+                ElseIf Strings.Left(st, 1) = "Ó" Then                                                                         '3乗式
                     mjl = mjl + 12
                     mojiline = mojiline + 1
-                ElseIf Left(st, 1) = "#" Then                                                                       'a/b　または （c\d)/(e\f)
+                ElseIf Strings.Left(st, 1) = "#" Then                                                                       'a/b　または （c\d)/(e\f)
                     '分数処理
                     st = st.Remove(0, 1) + "  "
                     ista1 = st.IndexOf("/")
-                    stt = Left(st, ista1)
+                    stt = Strings.Left(st, ista1)
                     st = st.Remove(0, ista1 + 1) + "                   　  "
                     ista1 = st.IndexOf("#")
-                    stw = Left(st, ista1)
+                    stw = Strings.Left(st, ista1)
                     st = st.Remove(0, ista1) + "                    　 "
                     mjl = mjl + 2
                     If stt = "0" Then
@@ -1189,11 +1189,11 @@ Public Class Form123
                         End If
                     End If
                 Else
-                    If Left(st, 1).Length = LenB(Left(st, 1)) Then
+                    If Strings.Left(st, 1).Length = LenB(Strings.Left(st, 1)) Then
                         mjl = mjl + 14
                         mojiline = mojiline + 1
                     Else
-                        If Left(st, 1) = "°" Then
+                        If Strings.Left(st, 1) = "°" Then
                             mjl = mjl + 12
                         Else
                             mjl = mjl + 28

@@ -190,17 +190,17 @@ Public Class Form125
             ' Þ and Ý draw nothing; they only switch jnhj, which moves plain denominator
             ' characters of later fractions 4 pixels lower. The setting lasts across any number of
             ' tokens, until the next Ý or the end of this call.
-            If Left(st, 1) = "Þ" Then
+            If Strings.Left(st, 1) = "Þ" Then
                 jnhj = True
             Else
-                If Left(st, 1) = "Ý" Then
+                If Strings.Left(st, 1) = "Ý" Then
                     jnhj = False
                 Else
                     ' Letters are drawn in fonttype3, 4 pixels above the line's drawing row (yy -
                     ' 6 + 2). m and w take 22 pixels, every other letter 15.
-                    If Left(st, 1) >= "a" And Left(st, i) < "{" Then
-                        g.DrawString(Left(st, 1), fonttype3, Brushes.Black, xx + iti, yy - 6 + 2)
-                        If Left(st, 1) = "m" Or Left(st, 1) = "w" Then
+                    If Strings.Left(st, 1) >= "a" And Strings.Left(st, i) < "{" Then
+                        g.DrawString(Strings.Left(st, 1), fonttype3, Brushes.Black, xx + iti, yy - 6 + 2)
+                        If Strings.Left(st, 1) = "m" Or Strings.Left(st, 1) = "w" Then
                             iti = iti + 22
                         Else
                             iti = iti + 15
@@ -211,7 +211,7 @@ Public Class Form125
                         ' 32 pixels per character, twice the 16 used by @text@. A missing closing
                         ' $ leaves le at -1, and the Remove below then throws. Every opening
                         ' marker therefore needs its partner later in the same string.
-                        If Left(st, 1) = "$" Then
+                        If Strings.Left(st, 1) = "$" Then
                             ' Dropping the opening marker and appending three spaces lets IndexOf
                             ' find the closing one. After the next Remove, st starts at the
                             ' closing marker, which the Remove at the bottom of the loop takes
@@ -219,7 +219,7 @@ Public Class Form125
                             st = st.Remove(0, 1) & "   "
                             Dim le As Integer = st.IndexOf("$")
                             Dim box As String
-                            box = Left(st, le)
+                            box = Strings.Left(st, le)
                             Dim box03 As String = ""
                             ' box.Length + 2 spaces replace the box.Length characters removed
                             ' next. Example: $ab$ loses 4 characters in this pass and gains 3 + 4
@@ -234,24 +234,24 @@ Public Class Form125
                         Else
                             ' Ò and Ó draw a small 2 or 3 in fonttype2, raised 12 pixels above the
                             ' line, in a 12-pixel slot.
-                            If Left(st, 1) = "Ò" Then
+                            If Strings.Left(st, 1) = "Ò" Then
                                 g.DrawString("2", fonttype2, Brushes.Black, xx + iti + 3, yy - 12)
                                 iti = iti + 12
                                 kosuu = kosuu + 1
                             Else
-                                If Left(st, 1) = "Ó" Then
+                                If Strings.Left(st, 1) = "Ó" Then
                                     g.DrawString("3", fonttype2, Brushes.Black, xx + iti + 3, yy - 12)
                                     iti = iti + 12
                                     kosuu = kosuu + 1
                                 Else
                                     ' ~ and ¡ draw a small 3 or 4 in fonttype2 on the line itself,
                                     ' not raised.
-                                    If Left(st, 1) = "~" Then
+                                    If Strings.Left(st, 1) = "~" Then
                                         g.DrawString("3", fonttype2, Brushes.Black, xx + iti + 3, yy)
                                         iti = iti + 12
                                         kosuu = kosuu + 1
                                     Else
-                                        If Left(st, 1) = "¡" Then
+                                        If Strings.Left(st, 1) = "¡" Then
                                             g.DrawString("4", fonttype2, Brushes.Black, xx + iti + 3, yy)
                                             iti = iti + 12
                                             kosuu = kosuu + 1
@@ -265,14 +265,14 @@ Public Class Form125
                                             ' lands on top of it. Changing the order of the calls
                                             ' in Form125_Load can therefore change what stays
                                             ' visible.
-                                            If Left(st, 1) = "Í" Then
+                                            If Strings.Left(st, 1) = "Í" Then
                                                 g22.FillRectangle(Brushes.White, 0, 0, 50, 100)
                                                 g22.DrawString("(", fonttype1, Brushes.Black, -7, 0)
                                                 g.DrawImage(img22, xx + iti + 5, yy - 12, 50, 200)
                                                 iti = iti + 11
                                                 kosuu = kosuu + 1
                                             Else
-                                                If Left(st, 1) = "Ì" Then
+                                                If Strings.Left(st, 1) = "Ì" Then
                                                     g22.FillRectangle(Brushes.White, 0, 0, 50, 100)
                                                     g22.DrawString(")", fonttype1, Brushes.Black, -4, 0)
                                                     g.DrawImage(img22, xx + iti + 3, yy - 12, 50, 200)
@@ -281,14 +281,14 @@ Public Class Form125
                                                     iti = iti + 14 - 5 + 3
                                                     kosuu = kosuu + 1
                                                 Else
-                                                    If Left(st, 1) = "Ú" Then
+                                                    If Strings.Left(st, 1) = "Ú" Then
                                                         g22.FillRectangle(Brushes.White, 0, 0, 50, 100)
                                                         g22.DrawString("{", fonttype1, Brushes.Black, -7, 0)
                                                         g.DrawImage(img22, xx + iti + 5, yy - 12, 50, 200)
                                                         iti = iti + 11
                                                         kosuu = kosuu + 1
                                                     Else
-                                                        If Left(st, 1) = "Ù" Then
+                                                        If Strings.Left(st, 1) = "Ù" Then
                                                             g22.FillRectangle(Brushes.White, 0, 0, 50, 100)
                                                             g22.DrawString("}", fonttype1, Brushes.Black, -4, 0)
                                                             g.DrawImage(img22, xx + iti + 3, yy - 12, 50, 200)
@@ -300,11 +300,11 @@ Public Class Form125
                                                             ' character at a time, then an overline. Finding the
                                                             ' closing & follows the same rules as $, including
                                                             ' the exception when it is missing.
-                                                            If Left(st, 1) = "&" Then
+                                                            If Strings.Left(st, 1) = "&" Then
                                                                 st = st.Remove(0, 1) & "   "
                                                                 Dim le As Integer = st.IndexOf("&")
                                                                 Dim box As String
-                                                                box = Left(st, le)
+                                                                box = Strings.Left(st, le)
                                                                 Dim box03 As String = ""
                                                                 For j = 1 To box.Length + 2
                                                                     box03 &= " "
@@ -321,9 +321,9 @@ Public Class Form125
                                                                     ' small 2 in fntt taking 10. Characters from ' up to
                                                                     ' 9 in code order (digits, brackets, signs and the
                                                                     ' like) take 15, and anything else takes 23.
-                                                                    If Left(strrule, 1) >= "a" And Left(strrule, i) < "{" Then
-                                                                        g.DrawString(Left(strrule, 1), fonttype3, Brushes.Black, xx + iti, yy - 6 + 3)
-                                                                        If Left(strrule, 1) = "m" Or Left(st, 1) = "w" Then
+                                                                    If Strings.Left(strrule, 1) >= "a" And Strings.Left(strrule, i) < "{" Then
+                                                                        g.DrawString(Strings.Left(strrule, 1), fonttype3, Brushes.Black, xx + iti, yy - 6 + 3)
+                                                                        If Strings.Left(strrule, 1) = "m" Or Strings.Left(st, 1) = "w" Then
                                                                             iti = iti + 18
                                                                         Else
                                                                             iti = iti + 18
@@ -331,20 +331,20 @@ Public Class Form125
                                                                         kosuu = kosuu + 1
 
                                                                     Else
-                                                                        If Left(strrule, 1) = "^" Then
+                                                                        If Strings.Left(strrule, 1) = "^" Then
                                                                             g.DrawString("2", fntt, Brushes.Black, xx + iti, yy)
                                                                             iti = iti + 10
                                                                             kosuu = kosuu + 1
                                                                         Else
-                                                                            If Left(strrule, 1) >= "'" And Left(strrule, 1) < ":" Then
+                                                                            If Strings.Left(strrule, 1) >= "'" And Strings.Left(strrule, 1) < ":" Then
                                                                                 ' Radicand digits and signs sit 1 pixel below the
                                                                                 ' drawing row (yy - 6 + 7), lower than radicand
                                                                                 ' letters.
-                                                                                g.DrawString(Left(strrule, 1), fonttype1, Brushes.Black, xx + iti, yy - 6 + 7)
+                                                                                g.DrawString(Strings.Left(strrule, 1), fonttype1, Brushes.Black, xx + iti, yy - 6 + 7)
                                                                                 iti = iti + 15
                                                                                 kosuu = kosuu + 1
                                                                             Else
-                                                                                g.DrawString(Left(strrule, 1), fonttype1, Brushes.Black, xx + iti, yy - 6 + 7)
+                                                                                g.DrawString(Strings.Left(strrule, 1), fonttype1, Brushes.Black, xx + iti, yy - 6 + 7)
                                                                                 iti = iti + 23
                                                                                 kosuu = kosuu + 1
                                                                             End If
@@ -365,11 +365,11 @@ Public Class Form125
                                                                 ' @text@ draws the run in one call in fonttype1 and
                                                                 ' advances 16 pixels per character. It counts one
                                                                 ' unit per character, whatever their byte width.
-                                                                If Left(st, 1) = "@" Then
+                                                                If Strings.Left(st, 1) = "@" Then
                                                                     st = st.Remove(0, 1) & "   "
                                                                     Dim le As Integer = st.IndexOf("@")
                                                                     Dim box As String
-                                                                    box = Left(st, le)
+                                                                    box = Strings.Left(st, le)
                                                                     Dim box03 As String = ""
                                                                     For j = 1 To box.Length + 2
                                                                         box03 &= " "
@@ -382,11 +382,11 @@ Public Class Form125
                                                                     ' ¢text¢ draws the run in fonttype1 and an arc over
                                                                     ' it. The arc is 24 pixels wide for two characters
                                                                     ' and 36 for any other length.
-                                                                    If Left(st, 1) = "¢" Then
+                                                                    If Strings.Left(st, 1) = "¢" Then
                                                                         st = st.Remove(0, 1) & "   "
                                                                         Dim le As Integer = st.IndexOf("¢")
                                                                         Dim box As String
-                                                                        box = Left(st, le)
+                                                                        box = Strings.Left(st, le)
                                                                         Dim box03 As String = ""
                                                                         For j = 1 To box.Length + 2
                                                                             box03 &= " "
@@ -408,7 +408,7 @@ Public Class Form125
                                                                         ' Æ draws a plus 2 pixels up and a minus 8 pixels
                                                                         ' down in one 17-pixel slot, which together read as
                                                                         ' ±.
-                                                                        If Left(st, 1) = "Æ" Then
+                                                                        If Strings.Left(st, 1) = "Æ" Then
                                                                             g.DrawString("+", fonttype1, Brushes.Black, xx + iti + 3, yy - 2)
                                                                             g.DrawString("-", fonttype1, Brushes.Black, xx + iti + 3, yy + 8)
                                                                             iti = iti + 17
@@ -416,17 +416,17 @@ Public Class Form125
                                                                         Else
                                                                             ' At the top level ^ draws a small 2 on the line,
                                                                             ' not raised; Ò gives the raised one.
-                                                                            If Left(st, 1) = "^" Then
+                                                                            If Strings.Left(st, 1) = "^" Then
                                                                                 g.DrawString("2", fonttype2, Brushes.Black, xx + iti + 3, yy)
                                                                                 iti = iti + 12
                                                                                 kosuu = kosuu + 1
                                                                             Else
-                                                                                If Left(st, 1) = "Ò" Then
+                                                                                If Strings.Left(st, 1) = "Ò" Then
                                                                                     g.DrawString("2", fonttype2, Brushes.Black, xx + iti + 3, yy - 12)
                                                                                     iti = iti + 12
                                                                                     kosuu = kosuu + 1
                                                                                 Else
-                                                                                    If Left(st, 1) = "Ó" Then
+                                                                                    If Strings.Left(st, 1) = "Ó" Then
                                                                                         g.DrawString("3", fonttype2, Brushes.Black, xx + iti + 3, yy - 12)
                                                                                         iti = iti + 12
                                                                                         kosuu = kosuu + 1
@@ -436,13 +436,13 @@ Public Class Form125
                                                                                         ' denominator is what lies between / and the closing
                                                                                         ' #. A missing / or closing # leaves the index at
                                                                                         ' -1, and the Remove calls then throw.
-                                                                                        If Left(st, 1) = "#" Then
+                                                                                        If Strings.Left(st, 1) = "#" Then
                                                                                             st = st.Remove(0, 1) & "  "
                                                                                             ' The opening # is already gone, so lee is exactly
                                                                                             ' the numerator's length.
                                                                                             Dim lee As Integer = st.IndexOf("/")
                                                                                             Dim bnox1 As String
-                                                                                            bnox1 = Left(st, lee)
+                                                                                            bnox1 = Strings.Left(st, lee)
                                                                                             ' The padding totals 2 + 22 + 22 = 46 characters,
                                                                                             ' each 22 holding one full-width space. This pass
                                                                                             ' removes num + den + 3 characters, so on its own
@@ -451,7 +451,7 @@ Public Class Form125
                                                                                             st = st.Remove(0, lee + 1) & "                   　  "
                                                                                             lee = st.IndexOf("#")
                                                                                             Dim bnox2 As String
-                                                                                            bnox2 = Left(st, lee)
+                                                                                            bnox2 = Strings.Left(st, lee)
                                                                                             st = st.Remove(0, lee) & "                    　 "
                                                                                             ' Every fraction starts with 2 pixels of space,
                                                                                             ' including the 0 and over-1 shortcuts.
@@ -706,12 +706,12 @@ Public Class Form125
                                                                                             ' unit. A two-byte character takes 28 pixels and 2
                                                                                             ' units, except ° which gets 12 pixels while still
                                                                                             ' counting 2 units.
-                                                                                            g.DrawString(Left(st, 1), fonttype1, Brushes.Black, xx + iti, yy)
-                                                                                            If Left(st, 1).Length = LenB(Left(st, 1)) Then
+                                                                                            g.DrawString(Strings.Left(st, 1), fonttype1, Brushes.Black, xx + iti, yy)
+                                                                                            If Strings.Left(st, 1).Length = LenB(Strings.Left(st, 1)) Then
                                                                                                 iti = iti + 14
                                                                                                 kosuu = kosuu + 1
                                                                                             Else
-                                                                                                If Left(st, 1) = "°" Then
+                                                                                                If Strings.Left(st, 1) = "°" Then
                                                                                                     iti = iti + 12
                                                                                                 Else
                                                                                                     iti = iti + 28
@@ -782,20 +782,20 @@ Public Class Form125
         ' As in gyou2, the loop count is fixed here from the starting length, and the
         ' paired-marker tokens pad st with spaces to keep it supplied.
         For i = 1 To st.Length
-            If Left(st, 1) >= "a" And Left(st, i) <= "z" Then
-                g3.DrawString(Left(st, 1), fonttype3, Brushes.Black, xx + iti, yy - 6 + 2)
-                If Left(st, 1) = "m" Or Left(st, 1) = "w" Then
+            If Strings.Left(st, 1) >= "a" And Strings.Left(st, i) <= "z" Then
+                g3.DrawString(Strings.Left(st, 1), fonttype3, Brushes.Black, xx + iti, yy - 6 + 2)
+                If Strings.Left(st, 1) = "m" Or Strings.Left(st, 1) = "w" Then
                     iti = iti + 22
                 Else
                     iti = iti + 15
                 End If
                 kosuu = kosuu + 1
             Else
-                If Left(st, 1) = "$" Then
+                If Strings.Left(st, 1) = "$" Then
                     st = st.Remove(0, 1) & "   "
                     Dim le As Integer = st.IndexOf("$")
                     Dim box As String
-                    box = Left(st, le)
+                    box = Strings.Left(st, le)
                     Dim box03 As String = ""
                     For j = 1 To box.Length + 2
                         box03 &= " "
@@ -805,48 +805,48 @@ Public Class Form125
                     iti = iti + box.Length * 32
                     kosuu = kosuu + box.Length
                 Else
-                    If Left(st, 1) = "Ò" Then
+                    If Strings.Left(st, 1) = "Ò" Then
                         g.DrawString("2", fonttype2, Brushes.Black, xx + iti + 3, yy - 12)
                         iti = iti + 12
                         kosuu = kosuu + 1
                     Else
-                        If Left(st, 1) = "Ó" Then
+                        If Strings.Left(st, 1) = "Ó" Then
                             g.DrawString("3", fonttype2, Brushes.Black, xx + iti + 3, yy - 12)
                             iti = iti + 12
                             kosuu = kosuu + 1
                         Else
-                            If Left(st, 1) = "~" Then
+                            If Strings.Left(st, 1) = "~" Then
                                 g3.DrawString("3", fonttype2, Brushes.Black, xx + iti + 3, yy)
                                 iti = iti + 12
                                 kosuu = kosuu + 1
                             Else
-                                If Left(st, 1) = "¡" Then
+                                If Strings.Left(st, 1) = "¡" Then
                                     g3.DrawString("4", fonttype2, Brushes.Black, xx + iti + 3, yy)
                                     iti = iti + 12
                                     kosuu = kosuu + 1
                                 Else
-                                    If Left(st, 1) = "Í" Then
+                                    If Strings.Left(st, 1) = "Í" Then
                                         g22.FillRectangle(Brushes.White, 0, 0, 50, 100)
                                         g22.DrawString("(", fonttype1, Brushes.Black, -7, 0)
                                         g3.DrawImage(img22, xx + iti + 5, yy - 12, 50, 200)
                                         iti = iti + 11
                                         kosuu = kosuu + 1
                                     Else
-                                        If Left(st, 1) = "Ì" Then
+                                        If Strings.Left(st, 1) = "Ì" Then
                                             g22.FillRectangle(Brushes.White, 0, 0, 50, 100)
                                             g22.DrawString(")", fonttype1, Brushes.Black, -4, 0)
                                             g3.DrawImage(img22, xx + iti + 3, yy - 12, 50, 200)
                                             iti = iti + 14 - 5 + 3
                                             kosuu = kosuu + 1
                                         Else
-                                            If Left(st, 1) = "Ú" Then
+                                            If Strings.Left(st, 1) = "Ú" Then
                                                 g22.FillRectangle(Brushes.White, 0, 0, 50, 100)
                                                 g22.DrawString("{", fonttype1, Brushes.Black, -7, 0)
                                                 g3.DrawImage(img22, xx + iti + 5, yy - 12, 50, 200)
                                                 iti = iti + 11
                                                 kosuu = kosuu + 1
                                             Else
-                                                If Left(st, 1) = "Ù" Then
+                                                If Strings.Left(st, 1) = "Ù" Then
                                                     g22.FillRectangle(Brushes.White, 0, 0, 50, 100)
                                                     g22.DrawString("}", fonttype1, Brushes.Black, -4, 0)
                                                     g3.DrawImage(img22, xx + iti + 3, yy - 12, 50, 200)
@@ -855,11 +855,11 @@ Public Class Form125
                                                 Else
                                                     ' Root token: same widths and overline rule as
                                                     ' gyou2, drawn into img3.
-                                                    If Left(st, 1) = "&" Then
+                                                    If Strings.Left(st, 1) = "&" Then
                                                         st = st.Remove(0, 1) & "   "
                                                         Dim le As Integer = st.IndexOf("&")
                                                         Dim box As String
-                                                        box = Left(st, le)
+                                                        box = Strings.Left(st, le)
                                                         Dim box03 As String = ""
                                                         For j = 1 To box.Length + 2
                                                             box03 &= " "
@@ -870,9 +870,9 @@ Public Class Form125
                                                         kosuu = kosuu + 1
                                                         Dim strrule As String = box
                                                         For k = 1 To box.Length
-                                                            If Left(strrule, 1) >= "a" And Left(strrule, i) < "{" Then
-                                                                g3.DrawString(Left(strrule, 1), fntcc, Brushes.Black, xx + iti, yy - 6 + 3)
-                                                                If Left(strrule, 1) = "m" Or Left(st, 1) = "w" Then
+                                                            If Strings.Left(strrule, 1) >= "a" And Strings.Left(strrule, i) < "{" Then
+                                                                g3.DrawString(Strings.Left(strrule, 1), fntcc, Brushes.Black, xx + iti, yy - 6 + 3)
+                                                                If Strings.Left(strrule, 1) = "m" Or Strings.Left(st, 1) = "w" Then
                                                                     iti = iti + 18
                                                                 Else
                                                                     iti = iti + 18
@@ -880,17 +880,17 @@ Public Class Form125
                                                                 kosuu = kosuu + 1
 
                                                             Else
-                                                                If Left(strrule, 1) = "^" Then
+                                                                If Strings.Left(strrule, 1) = "^" Then
                                                                     g3.DrawString("2", fntt, Brushes.Black, xx + iti, yy)
                                                                     iti = iti + 10
                                                                     kosuu = kosuu + 1
                                                                 Else
-                                                                    If Left(strrule, 1) >= "'" And Left(strrule, 1) < ":" Then
-                                                                        g3.DrawString(Left(strrule, 1), fnt, Brushes.Black, xx + iti, yy - 6 + 7)
+                                                                    If Strings.Left(strrule, 1) >= "'" And Strings.Left(strrule, 1) < ":" Then
+                                                                        g3.DrawString(Strings.Left(strrule, 1), fnt, Brushes.Black, xx + iti, yy - 6 + 7)
                                                                         iti = iti + 15
                                                                         kosuu = kosuu + 1
                                                                     Else
-                                                                        g3.DrawString(Left(strrule, 1), fnt, Brushes.Black, xx + iti, yy - 6 + 7)
+                                                                        g3.DrawString(Strings.Left(strrule, 1), fnt, Brushes.Black, xx + iti, yy - 6 + 7)
                                                                         iti = iti + 23
                                                                         kosuu = kosuu + 1
                                                                     End If
@@ -900,11 +900,11 @@ Public Class Form125
                                                         Next
                                                         g3.DrawLine(pen1b, xx + iti - box.Length * 16 + 10, yy + 1, xx + iti + 5, yy + 1)
                                                     Else
-                                                        If Left(st, 1) = "@" Then
+                                                        If Strings.Left(st, 1) = "@" Then
                                                             st = st.Remove(0, 1) & "   "
                                                             Dim le As Integer = st.IndexOf("@")
                                                             Dim box As String
-                                                            box = Left(st, le)
+                                                            box = Strings.Left(st, le)
                                                             Dim box03 As String = ""
                                                             For j = 1 To box.Length + 2
                                                                 box03 &= " "
@@ -914,11 +914,11 @@ Public Class Form125
                                                             iti = iti + box.Length * 16
                                                             kosuu = kosuu + box.Length
                                                         Else
-                                                            If Left(st, 1) = "¢" Then
+                                                            If Strings.Left(st, 1) = "¢" Then
                                                                 st = st.Remove(0, 1) & "   "
                                                                 Dim le As Integer = st.IndexOf("¢")
                                                                 Dim box As String
-                                                                box = Left(st, le)
+                                                                box = Strings.Left(st, le)
                                                                 Dim box03 As String = ""
                                                                 For j = 1 To box.Length + 2
                                                                     box03 &= " "
@@ -933,38 +933,38 @@ Public Class Form125
                                                                 iti = iti + box.Length * 16
                                                                 kosuu = kosuu + box.Length
                                                             Else
-                                                                If Left(st, 1) = "Æ" Then
+                                                                If Strings.Left(st, 1) = "Æ" Then
                                                                     g3.DrawString("+", fonttype1, Brushes.Black, xx + iti + 3, yy - 2)
                                                                     g3.DrawString("-", fonttype1, Brushes.Black, xx + iti + 3, yy + 8)
                                                                     iti = iti + 17
                                                                     kosuu = kosuu + 1
                                                                 Else
-                                                                    If Left(st, 1) = "^" Then
+                                                                    If Strings.Left(st, 1) = "^" Then
                                                                         g3.DrawString("2", fonttype2, Brushes.Black, xx + iti + 3, yy)
                                                                         iti = iti + 12
                                                                         kosuu = kosuu + 1
                                                                     Else
-                                                                        If Left(st, 1) = "Ò" Then
+                                                                        If Strings.Left(st, 1) = "Ò" Then
                                                                             g3.DrawString("2", fonttype2, Brushes.Black, xx + iti + 3, yy - 12)
                                                                             iti = iti + 12
                                                                             kosuu = kosuu + 1
                                                                         Else
-                                                                            If Left(st, 1) = "Ó" Then
+                                                                            If Strings.Left(st, 1) = "Ó" Then
                                                                                 g3.DrawString("3", fonttype2, Brushes.Black, xx + iti + 3, yy - 12)
                                                                                 iti = iti + 12
                                                                                 kosuu = kosuu + 1
                                                                             Else
                                                                                 ' Fraction token: same parsing, padding and widths
                                                                                 ' as gyou2. A missing / or closing # throws.
-                                                                                If Left(st, 1) = "#" Then
+                                                                                If Strings.Left(st, 1) = "#" Then
                                                                                     st = st.Remove(0, 1) & "  "
                                                                                     Dim lee As Integer = st.IndexOf("/")
                                                                                     Dim bnox1 As String
-                                                                                    bnox1 = Left(st, lee)
+                                                                                    bnox1 = Strings.Left(st, lee)
                                                                                     st = st.Remove(0, lee + 1) & "                   　  "
                                                                                     lee = st.IndexOf("#")
                                                                                     Dim bnox2 As String
-                                                                                    bnox2 = Left(st, lee)
+                                                                                    bnox2 = Strings.Left(st, lee)
                                                                                     st = st.Remove(0, lee) & "                    　 "
                                                                                     iti = iti + 2
                                                                                     If bnox1 = "0" Then
@@ -1102,12 +1102,12 @@ Public Class Form125
                                                                                         End If
                                                                                     End If
                                                                                 Else
-                                                                                    g3.DrawString(Left(st, 1), fonttype1, Brushes.Black, xx + iti, yy)
-                                                                                    If Left(st, 1).Length = LenB(Left(st, 1)) Then
+                                                                                    g3.DrawString(Strings.Left(st, 1), fonttype1, Brushes.Black, xx + iti, yy)
+                                                                                    If Strings.Left(st, 1).Length = LenB(Strings.Left(st, 1)) Then
                                                                                         iti = iti + 14
                                                                                         kosuu = kosuu + 1
                                                                                     Else
-                                                                                        If Left(st, 1) = "°" Then
+                                                                                        If Strings.Left(st, 1) = "°" Then
                                                                                             iti = iti + 12
                                                                                         Else
                                                                                             iti = iti + 28
@@ -1167,14 +1167,14 @@ Public Class Form125
         ' The loop count is fixed from the starting length, as in gyou2, and the same padding
         ' keeps st supplied.
         For i = 1 To st.Length
-            If Left(st, 1) = "Þ" Then
+            If Strings.Left(st, 1) = "Þ" Then
                 jnhj = True
             Else
-                If Left(st, 1) = "Ý" Then
+                If Strings.Left(st, 1) = "Ý" Then
                     jnhj = False
                 Else
-                    If Left(st, 1) >= "a" And Left(st, i) < "{" Then
-                        If Left(st, 1) = "m" Or Left(st, 1) = "w" Then
+                    If Strings.Left(st, 1) >= "a" And Strings.Left(st, i) < "{" Then
+                        If Strings.Left(st, 1) = "m" Or Strings.Left(st, 1) = "w" Then
                             iti = iti + 22
                         Else
                             iti = iti + 15
@@ -1184,14 +1184,14 @@ Public Class Form125
                         ' The comma is consumed here without adding width or units. gyou2 gives a
                         ' comma 14 pixels and 1 unit, so positions measured past a comma come out
                         ' 14 pixels smaller per comma than where gyou2 draws them.
-                        If Left(st, 1) = "," Then
+                        If Strings.Left(st, 1) = "," Then
                             kinxi = iti
                         Else
-                            If Left(st, 1) = "$" Then
+                            If Strings.Left(st, 1) = "$" Then
                                 st = st.Remove(0, 1) & "   "
                                 Dim le As Integer = st.IndexOf("$")
                                 Dim box As String
-                                box = Left(st, le)
+                                box = Strings.Left(st, le)
                                 Dim box03 As String = ""
                                 For j = 1 To box.Length + 2
                                     box03 &= " "
@@ -1200,41 +1200,41 @@ Public Class Form125
                                 iti = iti + box.Length * 32
                                 kosuu = kosuu + box.Length
                             Else
-                                If Left(st, 1) = "Ò" Then
+                                If Strings.Left(st, 1) = "Ò" Then
                                     iti = iti + 12
                                     kosuu = kosuu + 1
                                 Else
-                                    If Left(st, 1) = "Ó" Then
+                                    If Strings.Left(st, 1) = "Ó" Then
                                         iti = iti + 12
                                         kosuu = kosuu + 1
                                     Else
-                                        If Left(st, 1) = "~" Then
+                                        If Strings.Left(st, 1) = "~" Then
                                             iti = iti + 12
                                             kosuu = kosuu + 1
                                         Else
-                                            If Left(st, 1) = "¡" Then
+                                            If Strings.Left(st, 1) = "¡" Then
                                                 iti = iti + 12
                                                 kosuu = kosuu + 1
                                             Else
-                                                If Left(st, 1) = "Í" Then
+                                                If Strings.Left(st, 1) = "Í" Then
                                                     g22.FillRectangle(Brushes.White, 0, 0, 50, 100)
                                                     g22.DrawString("(", fonttype1, Brushes.Black, -7, 0)
                                                     iti = iti + 11
                                                     kosuu = kosuu + 1
                                                 Else
-                                                    If Left(st, 1) = "Ì" Then
+                                                    If Strings.Left(st, 1) = "Ì" Then
                                                         g22.FillRectangle(Brushes.White, 0, 0, 50, 100)
                                                         g22.DrawString(")", fonttype1, Brushes.Black, -4, 0)
                                                         iti = iti + 14 - 5 + 3
                                                         kosuu = kosuu + 1
                                                     Else
-                                                        If Left(st, 1) = "Ú" Then
+                                                        If Strings.Left(st, 1) = "Ú" Then
                                                             g22.FillRectangle(Brushes.White, 0, 0, 50, 100)
                                                             g22.DrawString("{", fonttype1, Brushes.Black, -7, 0)
                                                             iti = iti + 11
                                                             kosuu = kosuu + 1
                                                         Else
-                                                            If Left(st, 1) = "Ù" Then
+                                                            If Strings.Left(st, 1) = "Ù" Then
                                                                 g22.FillRectangle(Brushes.White, 0, 0, 50, 100)
                                                                 g22.DrawString("}", fonttype1, Brushes.Black, -4, 0)
                                                                 iti = iti + 14 - 5 + 3
@@ -1244,11 +1244,11 @@ Public Class Form125
                                                                 ' The root adds 19 pixels for the sign plus the
                                                                 ' radicand widths used by gyou2; no overline width
                                                                 ' is added.
-                                                                If Left(st, 1) = "&" Then
+                                                                If Strings.Left(st, 1) = "&" Then
                                                                     st = st.Remove(0, 1) & "   "
                                                                     Dim le As Integer = st.IndexOf("&")
                                                                     Dim box As String
-                                                                    box = Left(st, le)
+                                                                    box = Strings.Left(st, le)
                                                                     Dim box03 As String = ""
                                                                     For j = 1 To box.Length + 2
                                                                         box03 &= " "
@@ -1258,8 +1258,8 @@ Public Class Form125
                                                                     kosuu = kosuu + 1
                                                                     Dim strrule As String = box
                                                                     For k = 1 To box.Length
-                                                                        If Left(strrule, 1) >= "a" And Left(strrule, i) < "{" Then
-                                                                            If Left(strrule, 1) = "m" Or Left(st, 1) = "w" Then
+                                                                        If Strings.Left(strrule, 1) >= "a" And Strings.Left(strrule, i) < "{" Then
+                                                                            If Strings.Left(strrule, 1) = "m" Or Strings.Left(st, 1) = "w" Then
                                                                                 iti = iti + 18
                                                                             Else
                                                                                 iti = iti + 18
@@ -1267,11 +1267,11 @@ Public Class Form125
                                                                             kosuu = kosuu + 1
 
                                                                         Else
-                                                                            If Left(strrule, 1) = "^" Then
+                                                                            If Strings.Left(strrule, 1) = "^" Then
                                                                                 iti = iti + 10
                                                                                 kosuu = kosuu + 1
                                                                             Else
-                                                                                If Left(strrule, 1) >= "'" And Left(strrule, 1) < ":" Then
+                                                                                If Strings.Left(strrule, 1) >= "'" And Strings.Left(strrule, 1) < ":" Then
                                                                                     iti = iti + 15
                                                                                     kosuu = kosuu + 1
                                                                                 Else
@@ -1283,11 +1283,11 @@ Public Class Form125
                                                                         strrule = strrule.Remove(0, 1)
                                                                     Next
                                                                 Else
-                                                                    If Left(st, 1) = "@" Then
+                                                                    If Strings.Left(st, 1) = "@" Then
                                                                         st = st.Remove(0, 1) & "   "
                                                                         Dim le As Integer = st.IndexOf("@")
                                                                         Dim box As String
-                                                                        box = Left(st, le)
+                                                                        box = Strings.Left(st, le)
                                                                         Dim box03 As String = ""
                                                                         For j = 1 To box.Length + 2
                                                                             box03 &= " "
@@ -1296,11 +1296,11 @@ Public Class Form125
                                                                         iti = iti + box.Length * 16
                                                                         kosuu = kosuu + box.Length
                                                                     Else
-                                                                        If Left(st, 1) = "¢" Then
+                                                                        If Strings.Left(st, 1) = "¢" Then
                                                                             st = st.Remove(0, 1) & "   "
                                                                             Dim le As Integer = st.IndexOf("¢")
                                                                             Dim box As String
-                                                                            box = Left(st, le)
+                                                                            box = Strings.Left(st, le)
                                                                             Dim box03 As String = ""
                                                                             For j = 1 To box.Length + 2
                                                                                 box03 &= " "
@@ -1312,34 +1312,34 @@ Public Class Form125
                                                                             iti = iti + box.Length * 16
                                                                             kosuu = kosuu + box.Length
                                                                         Else
-                                                                            If Left(st, 1) = "Æ" Then
+                                                                            If Strings.Left(st, 1) = "Æ" Then
                                                                                 iti = iti + 17
                                                                                 kosuu = kosuu + 1
                                                                             Else
-                                                                                If Left(st, 1) = "^" Then
+                                                                                If Strings.Left(st, 1) = "^" Then
                                                                                     iti = iti + 12
                                                                                     kosuu = kosuu + 1
                                                                                 Else
-                                                                                    If Left(st, 1) = "Ò" Then
+                                                                                    If Strings.Left(st, 1) = "Ò" Then
                                                                                         iti = iti + 12
                                                                                         kosuu = kosuu + 1
                                                                                     Else
-                                                                                        If Left(st, 1) = "Ó" Then
+                                                                                        If Strings.Left(st, 1) = "Ó" Then
                                                                                             iti = iti + 12
                                                                                             kosuu = kosuu + 1
                                                                                         Else
                                                                                             ' Fraction widths match gyou2: 2 pixels first, then
                                                                                             ' ygoma + 12 when the numerator is shorter, or ygoma
                                                                                             ' + 7 + gxx otherwise.
-                                                                                            If Left(st, 1) = "#" Then
+                                                                                            If Strings.Left(st, 1) = "#" Then
                                                                                                 st = st.Remove(0, 1) & "  "
                                                                                                 Dim lee As Integer = st.IndexOf("/")
                                                                                                 Dim bnox1 As String
-                                                                                                bnox1 = Left(st, lee)
+                                                                                                bnox1 = Strings.Left(st, lee)
                                                                                                 st = st.Remove(0, lee + 1) & "                   　  "
                                                                                                 lee = st.IndexOf("#")
                                                                                                 Dim bnox2 As String
-                                                                                                bnox2 = Left(st, lee)
+                                                                                                bnox2 = Strings.Left(st, lee)
                                                                                                 st = st.Remove(0, lee) & "                    　 "
                                                                                                 iti = iti + 2
                                                                                                 If bnox1 = "0" Then
@@ -1478,11 +1478,11 @@ Public Class Form125
                                                                                             Else
                                                                                                 ' Plain characters use gyou2's widths: 14 pixels for
                                                                                                 ' one Shift_JIS byte, 28 for two, 12 for °.
-                                                                                                If Left(st, 1).Length = LenB(Left(st, 1)) Then
+                                                                                                If Strings.Left(st, 1).Length = LenB(Strings.Left(st, 1)) Then
                                                                                                     iti = iti + 14
                                                                                                     kosuu = kosuu + 1
                                                                                                 Else
-                                                                                                    If Left(st, 1) = "°" Then
+                                                                                                    If Strings.Left(st, 1) = "°" Then
                                                                                                         iti = iti + 12
                                                                                                     Else
                                                                                                         iti = iti + 28
