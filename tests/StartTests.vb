@@ -3,8 +3,14 @@ Public Class StartTests
     Public Sub MenuOpensEachChapterForm()
         Dim menu As New Form1()
         menu.Show()
-        menu.Button1.PerformClick()
-        Assert.True(_2年小テスト.My.MyProject.Forms.Form11.Visible)
+        Dim opens = {"Form11", "Form21", "Form31", "Form41", "Form71", "Form81", "Form91",
+                     "Form101", "Form105", "Form111", "Form121"}
+        Dim buttons = menu.Controls.OfType(Of Button)().OrderBy(Function(b) b.TabIndex).ToList()
+        Assert.Equal(opens.Length, buttons.Count)
+        For i = 0 To opens.Length - 1
+            buttons(i).PerformClick()
+            Assert.Contains(Application.OpenForms.Cast(Of Form)(), Function(f) f.Name = opens(i) AndAlso f.Visible)
+        Next
     End Sub
 
     <Fact>
