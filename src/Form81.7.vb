@@ -834,7 +834,7 @@ Partial Public Class Form81
                         Gyou2(50 + k + 40, 110 * (j1 - 6) + 55 + 60, mkota(j1), 15)
                     End If
                 Next
-            Case 5
+            Case 5 To 7
                 g.FillRectangle(Brushes.White, 0, 0, 600, 610)
                 Gyou2(0, 0, monst(0), 25)
 

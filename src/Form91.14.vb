@@ -773,7 +773,7 @@ Partial Public Class Form91
                         Gyou2(50 + i + 40, 110 * (o - 6) + 55 + 60, mkota(o), 15)
                     End If
                 Next
-            Case 5
+            Case 5 To 9
                 g.FillRectangle(Brushes.White, 0, 0, 600, 610)
                 Gyou2(0, 0, monst(0), 25)
 

@@ -1,0 +1,23 @@
+Public Class Chapter1Tests
+    Inherits ChapterTests
+
+    Public Sub New()
+        MyBase.New(Function() _2年小テスト.My.MyProject.Forms.Form11, Function() _2年小テスト.My.MyProject.Forms.Form15,
+                   Function() _2年小テスト.My.MyProject.Forms.Form12, Function() _2年小テスト.My.MyProject.Forms.Form13,
+                   Function() _2年小テスト.My.MyProject.Forms.Form14, Function() _2年小テスト.My.MyProject.Forms.Form16,
+                   Function() _2年小テスト.My.MyProject.Forms.Form17)
+    End Sub
+
+    Protected Overrides ReadOnly Property ShapeType As Integer = 1
+    Protected Overrides ReadOnly Property Shape As New Text.RegularExpressions.Regex("^(?:(?<c>[+-]?\d*)(?<v>x\^|[xyab])){4}$")
+
+    ''' <summary>同類項1: kx+my+lx+iy is (k+l)x+(m+i)y.</summary>
+    <Fact>
+    Public Sub LikeTermsAreGathered()
+        For Each p In MakeShapeProblems()
+            Dim c = p.Problem.Groups("c").Captures, v = p.Problem.Groups("v").Captures
+            Assert.Equal(v(0).Value, v(2).Value)
+            Assert.Equal(Poly((Coef(c(0).Value) + Coef(c(2).Value), v(0).Value), (Coef(c(1).Value) + Coef(c(3).Value), v(1).Value)), p.Answer)
+        Next
+    End Sub
+End Class

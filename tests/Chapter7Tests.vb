@@ -1,0 +1,29 @@
+Public Class Chapter7Tests
+    Inherits ChapterTests
+
+    Public Sub New()
+        MyBase.New(Function() _2年小テスト.My.MyProject.Forms.Form71, Function() _2年小テスト.My.MyProject.Forms.Form75,
+                   Function() _2年小テスト.My.MyProject.Forms.Form72, Function() _2年小テスト.My.MyProject.Forms.Form73,
+                   Function() _2年小テスト.My.MyProject.Forms.Form74, Function() _2年小テスト.My.MyProject.Forms.Form76,
+                   Function() _2年小テスト.My.MyProject.Forms.Form77)
+    End Sub
+
+    Protected Overrides ReadOnly Property ShapeType As Integer = 1
+    Protected Overrides ReadOnly Property Shape As New Text.RegularExpressions.Regex("^(?:÷?\(?(?<c>-?\d*)(?<m>(?:[a-z][\^~]?)+)\)?){3}$")
+
+    ''' <summary>複数除法2: a÷b÷c divides the coefficients and subtracts the powers (^ square, ~ cube).</summary>
+    <Fact>
+    Public Sub MonomialsDivide()
+        For Each p In MakeShapeProblems()
+            Dim g = p.Problem.Groups, pow As New SortedDictionary(Of Char, Integer)
+            For i = 0 To 2
+                For Each t As Text.RegularExpressions.Match In Text.RegularExpressions.Regex.Matches(g("m").Captures(i).Value, "[a-z][\^~]?")
+                    If Not pow.ContainsKey(t.Value(0)) Then pow(t.Value(0)) = 0
+                    pow(t.Value(0)) += If(i = 0, 1, -1) * (" ^~".IndexOf(t.Value.PadRight(2)(1)) + 1)
+                Next
+            Next
+            Dim letters = String.Concat(pow.Where(Function(x) x.Value > 0).Select(Function(x) x.Key & {"", "", "^", "~"}(x.Value)))
+            Assert.Equal(Poly((Coef(g("c").Captures(0).Value) \ (Coef(g("c").Captures(1).Value) * Coef(g("c").Captures(2).Value)), letters)), p.Answer)
+        Next
+    End Sub
+End Class

@@ -1,0 +1,192 @@
+''' <summary>
+''' The jobs every chapter form (Form11, Form21, …) shares, through its own handlers: its twelve
+''' problem buttons, 答表示, its print forms FormN2, FormN3, FormN4, FormN6, FormN7 and its tile form
+''' FormN5. Each ChapterNTests gives its forms and checks its own chapter's rule.
+''' </summary>
+Public MustInherit Class ChapterTests
+    ''' <summary>Problem types 1 to 12 in button order: Button11 makes Mon10, Button15 Mon11, Button16 Mon12.</summary>
+    Protected Shared ReadOnly ProblemButtons As String() =
+        {"Button1", "Button2", "Button3", "Button4", "Button5", "Button6", "Button7", "Button8", "Button9", "Button11", "Button15", "Button16"}
+    ''' <summary>The print buttons, for FormN2, FormN3, FormN4, FormN6 and FormN7.</summary>
+    Shared ReadOnly PrintButtons As String() = {"Button10", "Button20", "Button21", "Button13", "Button14"}
+
+    ReadOnly chapter As Func(Of Form)
+    ReadOnly tiles As Func(Of Form)
+    ReadOnly sheets As Func(Of Form)()
+
+    Protected Sub New(chapter As Func(Of Form), tiles As Func(Of Form), ParamArray sheets As Func(Of Form)())
+        Me.chapter = chapter
+        Me.tiles = tiles
+        Me.sheets = sheets
+    End Sub
+
+    ''' <summary>The chapter form's default instance, shown (handlers run only on shown controls).</summary>
+    Protected Function Shown() As Object
+        Dim f = chapter()
+        f.Show()
+        Return f
+    End Function
+
+    Protected Shared Function Ctl(f As Form, name As String) As Control
+        Return f.Controls.Find(name, True)(0)
+    End Function
+
+    Protected Shared Sub Click(f As Form, button As String)
+        CType(Ctl(f, button), Button).PerformClick()
+    End Sub
+
+    Shared Sub Check(f As Form, button As String)
+        CType(Ctl(f, button), RadioButton).Checked = True
+    End Sub
+
+    ''' <summary>Dark pixels in a part of a bitmap (transparent and white ones are not ink).</summary>
+    Protected Shared Function Ink(img As Image, r As Rectangle) As Integer
+        Dim bmp = CType(img, Bitmap)
+        r.Intersect(New Rectangle(0, 0, bmp.Width, bmp.Height))
+        Dim data = bmp.LockBits(r, Imaging.ImageLockMode.ReadOnly, Imaging.PixelFormat.Format32bppArgb)
+        Dim px(r.Width * r.Height - 1) As Integer
+        For y = 0 To r.Height - 1
+            Runtime.InteropServices.Marshal.Copy(data.Scan0 + y * data.Stride, px, y * r.Width, r.Width)
+        Next
+        bmp.UnlockBits(data)
+        Return px.Count(Function(p) (p >> 24 And 255) > 128 AndAlso (p >> 16 And 255) + (p >> 8 And 255) + (p And 255) < 600)
+    End Function
+
+    Protected Shared Function Picture(f As Form) As Image
+        Return CType(Ctl(f, "PictureBox1"), PictureBox).Image
+    End Function
+
+    ''' <summary>Empties the problems, answers, working and picture, so a click must make them anew.</summary>
+    Shared Sub Clear(f As Object)
+        Array.Clear(f.monst, 0, 11)
+        Array.Clear(f.mkota, 0, 11)
+        Array.Clear(f.stkota, 0, 101)
+        CType(Ctl(f, "PictureBox1"), PictureBox).Image = Nothing
+    End Sub
+
+    ''' <summary>Ten problems with answers, some working, and a picture with ink.</summary>
+    Shared Sub AssertMade(f As Object, what As String)
+        For i = 1 To 10
+            Assert.False(String.IsNullOrEmpty(f.monst(i)), what & ": problem " & i)
+            Assert.False(String.IsNullOrEmpty(f.mkota(i)), what & ": answer " & i & " of " & f.monst(i))
+        Next
+        If f.miti(1) <> 4 Then ' column sums (筆算) are their own working
+            Assert.True(CType(f.stkota, String()).Any(Function(s) Not String.IsNullOrEmpty(s)), what & ": working")
+        End If
+        Assert.True(Ink(Picture(f), New Rectangle(0, 0, 600, 610)) > 0, what & ": picture")
+    End Sub
+
+    <Fact>
+    Public Sub ProblemButtonsMakeTenProblemsWithAnswersAndDrawThem()
+        Dim f = Shown()
+        For Each b In ProblemButtons
+            Clear(f)
+            Click(f, b)
+            AssertMade(f, b)
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub AnswerButtonRedrawsWithAnswers()
+        Dim f = Shown()
+        For Each b In ProblemButtons
+            Check(f, "RadioButton6")
+            Click(f, b)
+            Dim bare = Ink(Picture(f), New Rectangle(0, 0, 600, 610))
+            Click(f, "Button12")
+            Assert.True(Ink(Picture(f), New Rectangle(0, 0, 600, 610)) > bare, b)
+            Assert.True(CType(Ctl(f, "RadioButton5"), RadioButton).Checked)
+            Assert.Equal(CType(f.stkota, String()), CType(f.monstkota, String()))
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' Each print form lays its sheet out from the chapter form's problems, with the title (変更:
+    ''' TextBox2 at x 100; 通常: "小テスト"+TextBox1 at x 190), the name box (740,30)-(1290,90) and
+    ''' bold or regular letters as the chapter form says.
+    ''' </summary>
+    <Fact>
+    Public Sub PrintFormsBuildTheirSheetsFromTheProblemsAndSettings()
+        Dim f = Shown()
+        Click(f, "Button1")
+        Dim title As New Rectangle(100, 10, 80, 50), nameBox As New Rectangle(735, 35, 10, 50), body As New Rectangle(0, 95, 1310, 935)
+        For k = 0 To 4
+            Check(f, "RadioButton39") : Ctl(f, "TextBox2").Text = "授業前小テスト"
+            Check(f, "RadioButton3") : Check(f, "RadioButton1")
+            Click(f, PrintButtons(k))
+            Dim s As Object = sheets(k)()
+            Dim name = s.Name
+            For i = 0 To 10
+                Assert.Equal(f.monst(i), s.mondai(i))
+            Next
+            Dim changedNamedBold = CType(Picture(s).Clone(), Image)
+            Check(f, "RadioButton40") : Check(f, "RadioButton4") : Check(f, "RadioButton2")
+            Click(f, PrintButtons(k))
+            Dim usualRegular = Picture(sheets(k)())
+            Assert.True(Ink(changedNamedBold, title) > 0 AndAlso Ink(usualRegular, title) = 0, name & ": title")
+            Assert.True(Ink(changedNamedBold, nameBox) > 0 AndAlso Ink(usualRegular, nameBox) = 0, name & ": name box")
+            Assert.True(Ink(changedNamedBold, body) > Ink(usualRegular, body) AndAlso Ink(usualRegular, body) > 0, name & ": bold")
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub TilesMakeProblemsOfTheirType()
+        Dim t = tiles()
+        t.Show()
+        For k = 1 To 12
+            Dim tile = Ctl(t, "PictureBox" & k)
+            GetType(Control).GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(tile, {EventArgs.Empty})
+            Dim f As Object = chapter()
+            AssertMade(f, "tile " & k)
+            If k = ShapeType Then
+                For i = 1 To 10
+                    Assert.Matches(Shape, f.monst(i))
+                Next
+            End If
+        Next
+    End Sub
+
+    ''' <summary>One problem type of the chapter (1–12) and the pattern its problems have.</summary>
+    Protected MustOverride ReadOnly Property ShapeType As Integer
+    Protected MustOverride ReadOnly Property Shape As Text.RegularExpressions.Regex
+
+    ''' <summary>Makes problems of ShapeType by its button and returns the matches of each problem.</summary>
+    Protected Function MakeShapeProblems() As (Problem As Text.RegularExpressions.Match, Answer As String)()
+        Dim f = Shown()
+        Click(f, ProblemButtons(ShapeType - 1))
+        Return Enumerable.Range(1, 10).Select(Function(i) (Shape.Match(f.monst(i)), CStr(f.mkota(i)))).ToArray()
+    End Function
+
+    ''' <summary>A written coefficient: "" or "+" is 1, "-" is -1.</summary>
+    Protected Shared Function Coef(s As String) As Integer
+        If s = "" Or s = "+" Or s = "-" Then Return CInt(s & "1")
+        Return CInt(s)
+    End Function
+
+    ''' <summary>Terms written as the program writes them: 1 and -1 before a letter left out, zero terms dropped, "0" if none.</summary>
+    Protected Shared Function Poly(ParamArray terms As (C As Long, V As String)()) As String
+        Dim s = ""
+        For Each t In terms.Where(Function(x) x.C <> 0)
+            Dim c = If(t.V = "" Or Math.Abs(t.C) <> 1, Math.Abs(t.C).ToString, "")
+            s &= If(t.C < 0, "-", If(s = "", "", "+")) & c & t.V
+        Next
+        Return If(s = "", "0", s)
+    End Function
+
+    ''' <summary>n/d as the program writes it: "3", "-#11/3#".</summary>
+    Protected Shared Function Frac(n As Long, d As Long) As String
+        Dim k = CLng(Numerics.BigInteger.GreatestCommonDivisor(n, d)) * Math.Sign(d)
+        n \= k : d \= k
+        Return If(d = 1, n.ToString, If(n < 0, "-", "") & "#" & Math.Abs(n) & "/" & d & "#")
+    End Function
+
+    ''' <summary>One equation "ax+by=c" of a pair "ax+by=c\dx+ey=f".</summary>
+    Protected Const Equation As String = "(?<a>-?\d*)x(?<b>[+-]\d*)y=(?<c>-?\d+)"
+
+    ''' <summary>The answer "x=…\y=…" of a pair matched by Equation\Equation, by Cramer's rule.</summary>
+    Protected Shared Function SolvePair(m As Text.RegularExpressions.Match) As String
+        Dim v = Function(g As String, i As Integer) CLng(Coef(m.Groups(g).Captures(i).Value))
+        Dim det = v("a", 0) * v("b", 1) - v("b", 0) * v("a", 1)
+        Return "x=" & Frac(v("c", 0) * v("b", 1) - v("b", 0) * v("c", 1), det) & "\y=" & Frac(v("a", 0) * v("c", 1) - v("c", 0) * v("a", 1), det)
+    End Function
+End Class
