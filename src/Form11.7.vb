@@ -409,8 +409,19 @@ Partial Public Class Form11
         Gyou2(0, 0, monst(0), 15)
         '問題
         For t = 1 To 10
-
-            Gyou2(0, 55 * (t - 1) + 55, "(" & t.ToString & ") " & monst(t) & "=" & mkota(t), 15)
+            If miti(1) = 4 Then
+                ' Column sums (Mon5, Mon8) are redrawn in their own two-column layout.
+                Dim a As Integer = 300 * ((t - 1) \ 5), y As Integer = 55 + 110 * ((t - 1) Mod 5)
+                Dim p() As String = monst(t).Split("\"c)
+                Gyou2(a, y, "(" & t.ToString & ") ", 15)
+                Gyou2(50 + a, y + 30, p(1), 15)
+                Gyou2(50 + a + 40, y, p(0), 15)
+                Gyou2(50 + a + 40, y + 30, p(2), 15)
+                g.DrawLine(pen1b, 50 + a, y + 72, 50 + a + 180 + If(miti(10) = 3, 30, 0), y + 72)
+                Gyou2(50 + a + 40, y + 60, mkota(t), 15)
+            Else
+                Gyou2(0, 55 * (t - 1) + 55, "(" & t.ToString & ") " & monst(t) & "=" & mkota(t), 15)
+            End If
         Next
         PictureBox1.Image = img
         Button12.Hide()

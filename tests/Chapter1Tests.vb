@@ -20,4 +20,15 @@ Public Class Chapter1Tests
             Assert.Equal(Poly((Coef(c(0).Value) + Coef(c(2).Value), v(0).Value), (Coef(c(1).Value) + Coef(c(3).Value), v(1).Value)), p.Answer)
         Next
     End Sub
+
+    ''' <summary>答表示 redraws column sums (同類項筆算1) in columns, each with its rule under the second row.</summary>
+    <Fact>
+    Public Sub AnswerButtonRedrawsColumnSumsInColumns()
+        Dim f = _2年小テスト.My.MyProject.Forms.Form11
+        f.Show()
+        f.RadioButton6.Checked = True
+        f.Button5.PerformClick()
+        f.Button12.PerformClick()
+        Assert.True(Enumerable.Range(55, 170).All(Function(x) Ink(f.PictureBox1.Image, New Rectangle(x, 126, 1, 3)) > 0))
+    End Sub
 End Class
