@@ -13,7 +13,7 @@ Public Class Chapter4Tests
 
     ''' <summary>複数乗法1: three monomials multiply coefficients, letters in alphabetical order.</summary>
     <Fact>
-    public Sub ThreeMonomialsMultiply()
+    Public Sub ThreeMonomialsMultiply()
         For Each p In MakeShapeProblems()
             Dim g = p.Problem.Groups
             Dim c = g("c").Captures.Cast(Of Text.RegularExpressions.Capture).Aggregate(1, Function(n, x) n * Coef(x.Value))
