@@ -23,23 +23,23 @@ Partial Public Class Form131
         ' each handler that swallows a delimited run pads st with spaces to keep Remove from
         ' running out of characters.
         For i = 1 To st.Length
-            If Left(st, 1) = "Þ" Then
+            If Strings.Left(st, 1) = "Þ" Then
                 bl = True
-            ElseIf Left(st, 1) = "Ý" Then
+            ElseIf Strings.Left(st, 1) = "Ý" Then
                 bl = False
-            ElseIf Left(st, 1) >= "a" And Left(st, i) < "{" Then
-                g3.DrawString(Left(st, 1), fntcc, Brushes.Black, xx + ss, yy - 6 + 2)
-                If Left(st, 1) = "m" Or Left(st, 1) = "w" Then
+            ElseIf Strings.Left(st, 1) >= "a" And Strings.Left(st, i) < "{" Then
+                g3.DrawString(Strings.Left(st, 1), fntcc, Brushes.Black, xx + ss, yy - 6 + 2)
+                If Strings.Left(st, 1) = "m" Or Strings.Left(st, 1) = "w" Then
                     ss = ss + 22
                 Else
                     ss = ss + 15
                 End If
                 bb = bb + 1
-            ElseIf Left(st, 1) = "$" Then
+            ElseIf Strings.Left(st, 1) = "$" Then
                 st = st.Remove(0, 1) + "   "
                 ' The closing "$" is required; without it IndexOf returns -1 and Left throws.
                 ee = st.IndexOf("$")
-                mozi = Left(st, ee)
+                mozi = Strings.Left(st, ee)
                 stt = ""
                 For j = 1 To mozi.Length + 2
                     stt = stt & " "
@@ -49,23 +49,23 @@ Partial Public Class Form131
                 ' Text in fnti advances 32 pixels per character.
                 ss = ss + mozi.Length * 32
                 bb = bb + mozi.Length
-            ElseIf Left(st, 1) = "Ò" Then
+            ElseIf Strings.Left(st, 1) = "Ò" Then
                 g.DrawString("2", fntt, Brushes.Black, xx + ss + 3, yy - 12)
                 ss = ss + 12
                 bb = bb + 1
-            ElseIf Left(st, 1) = "Ó" Then
+            ElseIf Strings.Left(st, 1) = "Ó" Then
                 g.DrawString("3", fntt, Brushes.Black, xx + ss + 3, yy - 12)
                 ss = ss + 12
                 bb = bb + 1
-            ElseIf Left(st, 1) = "~" Then
+            ElseIf Strings.Left(st, 1) = "~" Then
                 g3.DrawString("3", fntt, Brushes.Black, xx + ss + 3, yy)
                 ss = ss + 12
                 bb = bb + 1
-            ElseIf Left(st, 1) = "¡" Then
+            ElseIf Strings.Left(st, 1) = "¡" Then
                 g3.DrawString("4", fntt, Brushes.Black, xx + ss + 3, yy)
                 ss = ss + 12
                 bb = bb + 1
-            ElseIf Left(st, 1) = "Í" Then
+            ElseIf Strings.Left(st, 1) = "Í" Then
                 ' The stretched image is opaque and 50 pixels wide while the pen moves only about
                 ' 11 pixels, so glyphs after it must be drawn afterwards to stay visible.
                 graphic.FillRectangle(Brushes.White, 0, 0, 50, 100)
@@ -75,29 +75,29 @@ Partial Public Class Form131
                 g3.DrawImage(bitmap, xx + ss + 5, yy - 12, 50, 200)
                 ss = ss + 11
                 bb = bb + 1
-            ElseIf Left(st, 1) = "Ì" Then
+            ElseIf Strings.Left(st, 1) = "Ì" Then
                 graphic.FillRectangle(Brushes.White, 0, 0, 50, 100)
                 graphic.DrawString(")", fnt, Brushes.Black, -4, 0)
                 g3.DrawImage(bitmap, xx + ss + 3, yy - 12, 50, 200)
                 ss = ss + 14 - 5 + 3
                 bb = bb + 1
-            ElseIf Left(st, 1) = "Ú" Then
+            ElseIf Strings.Left(st, 1) = "Ú" Then
                 graphic.FillRectangle(Brushes.White, 0, 0, 50, 100)
                 graphic.DrawString("{", fnt, Brushes.Black, -7, 0)
                 g3.DrawImage(bitmap, xx + ss + 5, yy - 12, 50, 200)
                 ss = ss + 11
                 bb = bb + 1
-            ElseIf Left(st, 1) = "Ù" Then
+            ElseIf Strings.Left(st, 1) = "Ù" Then
                 graphic.FillRectangle(Brushes.White, 0, 0, 50, 100)
                 graphic.DrawString("}", fnt, Brushes.Black, -4, 0)
                 g3.DrawImage(bitmap, xx + ss + 3, yy - 12, 50, 200)
                 ss = ss + 14 - 5 + 3
                 bb = bb + 1
-            ElseIf Left(st, 1) = "&" Then
+            ElseIf Strings.Left(st, 1) = "&" Then
                 st = st.Remove(0, 1) + "   "
                 ' The closing "&" is required in the same way as for "$".
                 ee = st.IndexOf("&")
-                mozi = Left(st, ee)
+                mozi = Strings.Left(st, ee)
                 stt = ""
                 For j = 1 To mozi.Length + 2
                     stt = stt & " "
@@ -109,21 +109,21 @@ Partial Public Class Form131
                 For j = 1 To mozi.Length
                     ' Inside the root, characters from "(" to "9" (brackets, operators and digits)
                     ' take half width, 14 pixels, and anything else takes 28.
-                    If Left(mozi, 1) >= "a" And Left(mozi, i) < "{" Then
-                        g3.DrawString(Left(mozi, 1), fntcc, Brushes.Black, xx + ss, yy - 6 + 2)
-                        If Left(mozi, 1) = "m" Or Left(mozi, 1) = "w" Then
+                    If Strings.Left(mozi, 1) >= "a" And Strings.Left(mozi, i) < "{" Then
+                        g3.DrawString(Strings.Left(mozi, 1), fntcc, Brushes.Black, xx + ss, yy - 6 + 2)
+                        If Strings.Left(mozi, 1) = "m" Or Strings.Left(mozi, 1) = "w" Then
                             ss = ss + 22
                         Else
                             ss = ss + 15
                         End If
                         bb = bb + 1
-                    ElseIf Left(mozi, 1) = "^" Then
+                    ElseIf Strings.Left(mozi, 1) = "^" Then
                         g3.DrawString("2", fntt, Brushes.Black, xx + ss + 3, yy)
                         ss = ss + 12
                         bb = bb + 1
                     Else
-                        g3.DrawString(Left(mozi, 1), fnt, Brushes.Black, xx + ss, yy)
-                        If Left(mozi, 1) >= "(" And Left(mozi, i) < ":" Then
+                        g3.DrawString(Strings.Left(mozi, 1), fnt, Brushes.Black, xx + ss, yy)
+                        If Strings.Left(mozi, 1) >= "(" And Strings.Left(mozi, i) < ":" Then
                             ss = ss + 28 \ 2
                             bb = bb + 1
                         Else
@@ -136,10 +136,10 @@ Partial Public Class Form131
                 ' The overbar runs from just after the radical sign to wherever the root's
                 ' contents ended.
                 g3.DrawLine(pen1b, xx + sheft4, yy + 1, xx + ss, yy + 1)
-            ElseIf Left(st, 1) = "@" Then
+            ElseIf Strings.Left(st, 1) = "@" Then
                 st = st.Remove(0, 1) + "   "
                 ee = st.IndexOf("@")
-                mozi = Left(st, ee)
+                mozi = Strings.Left(st, ee)
                 stt = ""
                 For j = 1 To mozi.Length + 2
                     stt = stt & " "
@@ -149,10 +149,10 @@ Partial Public Class Form131
                 ' Text drawn with fnt advances 16 pixels per character.
                 ss = ss + mozi.Length * 16
                 bb = bb + mozi.Length
-            ElseIf Left(st, 1) = "¢" Then
+            ElseIf Strings.Left(st, 1) = "¢" Then
                 st = st.Remove(0, 1) + "   "
                 ee = st.IndexOf("¢")
-                mozi = Left(st, ee)
+                mozi = Strings.Left(st, ee)
                 stt = ""
                 For j = 1 To mozi.Length + 2
                     stt = stt & " "
@@ -168,33 +168,33 @@ Partial Public Class Form131
                 End If
                 ss = ss + mozi.Length * 16
                 bb = bb + mozi.Length
-            ElseIf Left(st, 1) = "Æ" Then
+            ElseIf Strings.Left(st, 1) = "Æ" Then
                 ' A "+" placed 10 pixels above a "-" forms a plus-minus sign.
                 g3.DrawString("+", fnt, Brushes.Black, xx + ss + 3, yy - 2)
                 g3.DrawString("-", fnt, Brushes.Black, xx + ss + 3, yy + 8)
                 ss = ss + 17
                 bb = bb + 1
-            ElseIf Left(st, 1) = "^" Then
+            ElseIf Strings.Left(st, 1) = "^" Then
                 g3.DrawString("2", fntt, Brushes.Black, xx + ss + 3, yy)
                 ss = ss + 12
                 bb = bb + 1
-            ElseIf Left(st, 1) = "Ò" Then
+            ElseIf Strings.Left(st, 1) = "Ò" Then
                 g3.DrawString("2", fntt, Brushes.Black, xx + ss + 3, yy - 12)
                 ss = ss + 12
                 bb = bb + 1
-            ElseIf Left(st, 1) = "Ó" Then
+            ElseIf Strings.Left(st, 1) = "Ó" Then
                 g3.DrawString("3", fntt, Brushes.Black, xx + ss + 3, yy - 12)
                 ss = ss + 12
                 bb = bb + 1
-            ElseIf Left(st, 1) = "#" Then
+            ElseIf Strings.Left(st, 1) = "#" Then
                 ' Fraction syntax is "#numerator/denominator#", and both "/" and the closing "#"
                 ' are required.
                 st = st.Remove(0, 1) + "  "
                 ee = st.IndexOf("/")
-                stt = Left(st, ee)
+                stt = Strings.Left(st, ee)
                 st = st.Remove(0, ee + 1) + "                                       　  "
                 ee = st.IndexOf("#")
-                ssss = Left(st, ee)
+                ssss = Strings.Left(st, ee)
                 st = st.Remove(0, ee) + "                                    　 "
                 ss = ss + 2
                 ' A numerator of "0" draws only 0, and a denominator of "1" draws only the
@@ -352,14 +352,14 @@ Partial Public Class Form131
                     bb = stt.ToString().Length + bb + 1
                 End If
             Else
-                g3.DrawString(Left(st, 1), fnt, Brushes.Black, xx + ss, yy)
+                g3.DrawString(Strings.Left(st, 1), fnt, Brushes.Black, xx + ss, yy)
                 ' When LenB differs from the character count, the character counts as double
                 ' width: 28 pixels and two units. "°" is the exception at 12 pixels.
-                If Left(st, 1).Length = LenB(Left(st, 1)) Then
+                If Strings.Left(st, 1).Length = LenB(Strings.Left(st, 1)) Then
                     ss = ss + 14
                     bb = bb + 1
                 Else
-                    If Left(st, 1) = "°" Then
+                    If Strings.Left(st, 1) = "°" Then
                         ss = ss + 12
                     Else
                         ss = ss + 14 * 2

@@ -1,0 +1,3 @@
+Public Class Form139
+
+End Class
