@@ -364,7 +364,8 @@ Partial Public Class Form131
         g.FillRectangle(Brushes.White, 0, 0, 600, 610)
         ' moniti(1), set by the last generator, decides how many answer strings of question 1 go
         ' on the right: one for case 1, five for case 2, two for case 3. Question 2 is drawn in
-        ' the lower half from img2 and pic.
+        ' the lower half from img2 and pic. Case 4 has one question: the two lines and their
+        ' crossing go under it, over the graph.
         Select Case moniti(1)
             Case 1
                 g.DrawImage(img4, 0, 10, 280, 280)
@@ -399,6 +400,10 @@ Partial Public Class Form131
                 g.DrawImage(pic, 300, 325, 280, 280)
                 Gyou2(0, 290, "２．", 5)
                 Gyou2(20, 290, mondai(2), 20)
+            Case 4
+                g.DrawImage(img4, -20, 60, 550, 550)
+                Gyou2(0, 0, mondai(1), 20)
+                Gyou2(30, 40, "式 " + monkotas(1) + "と" + monkotas(2) + " " + monkotas(5), 20)
         End Select
 
         PictureBox1.Image = img
