@@ -147,6 +147,8 @@ Partial Public Class Form131
         Dim pen4b As New Pen(Color.Black, 1)
         pen4b.DashStyle = Drawing2D.DashStyle.Dot
         moniti(1) = 1
+        ' Form132 prints a non-empty monkotas(3) under question 2's answer, and only Mon2 fills it.
+        monkotas(3) = ""
         g3.FillRectangle(Brushes.White, 0, 0, 600, 600)
         g.FillRectangle(Brushes.White, 0, 0, 600, 600)
         g2.FillRectangle(Brushes.White, 0, 0, 600, 600)

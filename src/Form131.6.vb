@@ -386,6 +386,7 @@ Partial Public Class Form131
         penb.DashStyle = Drawing.Drawing2D.DashStyle.Dot
 
         moniti(1) = 1
+        monkotas(3) = ""
 
         g3.FillRectangle(Brushes.White, 0, 0, 600, 600)
         g.FillRectangle(Brushes.White, 0, 0, 600, 600)

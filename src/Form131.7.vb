@@ -297,6 +297,7 @@ Partial Public Class Form131
         Dim y(6) As Integer
 
         moniti(1) = 1
+        monkotas(3) = ""
 
 
         Dim offsetx As Integer

@@ -386,6 +386,7 @@ Partial Public Class Form131
         Dim gyc As String
 
         moniti(1) = 1
+        monkotas(3) = ""
 
         xa = 25 : ya = 28
         Dim pen As Pen = New Pen(Color.Black, 1)

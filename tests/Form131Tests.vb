@@ -97,6 +97,22 @@ Public Class Form131Tests
     End Sub
 
     <Fact>
+    Public Sub PrintSheetShowsTheLineHintOnlyForItsOwnProblem()
+        Dim f = Shown()
+        ' The line under question 2's answer graph: 1次関数グラフ2's two points; none for the other layout-1 types.
+        Dim hint As Func(Of String, Integer) =
+            Function(name)
+                Click(f, name)
+                f.Button10.PerformClick()
+                Return Dark(CType(_2年小テスト.My.MyProject.Forms.Form132.PictureBox1.Image, Bitmap), 650, 1792, 1250, 1860)
+            End Function
+        For Each name In {"Button1", "Button3", "Button5", "Button7"}
+            Assert.True(hint("Button2") > 100)
+            Assert.True(hint(name) = 0, name)
+        Next
+    End Sub
+
+    <Fact>
     Public Sub IntersectionMonsFinishAndCloseForm139()
         Dim f = Shown()
         For Each name In {"Button8", "Button9"}
