@@ -526,7 +526,7 @@ Partial Public Class Form104
             End If
         End If
 
-        mkota0 = me1 & mb1 & ma1 & "^" & ma2 & "^"
+        mkota0 = me1 & mb1 & ma1 & "^" & ma2 & "~"
 
 
         '~~~~(a/b)の場合の答え文字列
@@ -621,9 +621,9 @@ Partial Public Class Form104
             If ee = 1 Then rb1 = "1"
         End If
 
-        stkota0 = "#" & ra1 & ra2 & ra3 & "/" & rb1 & rb11 & rb2 & "#×" & mb1 & ma1 & "^" & ma2 & "^"
+        stkota0 = "#" & ra1 & ra2 & ra3 & "/" & rb1 & rb11 & rb2 & "#×" & mb1 & ma1 & "^" & ma2 & "~"
         If ee = 1 And ff = 1 And hh = 1 Then
-            stkota0 = ra1 & ra2 & ra3 & "×" & mb1 & ma1 & "^" & ma2 & "^"
+            stkota0 = ra1 & ra2 & ra3 & "×" & mb1 & ma1 & "^" & ma2 & "~"
         End If
 
         '~~~~~~~~~~解答一行目~~~~~~~~~~

@@ -6,12 +6,12 @@ Partial Public Class Form104
     '-------------------------------------------------------
     'Form104・共通変数の宣言
     '-------------------------------------------------------
-    Public moniti() As Integer      '−−問題配点
-    Public monkotas() As String     '−−問題と式
-    Public mondai() As String       '−−問題
-    Public monstkota0() As String   '−−計算の過程・全て
-    Public monstkota1() As String   '−−計算の過程・答以外
-    Public monstkota2() As String   '−−計算の過程・答の式のみ
+    Public moniti(120) As Integer      '−−問題配点
+    Public monkotas(120) As String     '−−問題と式
+    Public mondai(120) As String       '−−問題
+    Public monstkota0(120) As String   '−−計算の過程・全て
+    Public monstkota1(120) As String   '−−計算の過程・答以外
+    Public monstkota2(120) As String   '−−計算の過程・答の式のみ
 
 
     ''' <summary>

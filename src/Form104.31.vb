@@ -277,9 +277,10 @@ Partial Public Class Form104
             End If
         Loop While (kanma > 0)
 
-        ' An empty box leaves hen1 at 0. Random.Next(1, 1) returns 1, so num1(1) is drawn, and it
+        ' A box holds hen1 + 1 numbers, so the upper bound hen1 + 2 lets its last one be drawn. An
+        ' empty box leaves hen1 at 0; Random.Next(1, 2) returns 1, so num1(1) is drawn, and it
         ' holds 0 at that point.
-        rnum = rnd.Next(1, hen1 + 1)
+        rnum = rnd.Next(1, hen1 + 2)
         st(1) = num1(rnum)
         han = ""
         ' Slots 0 to 100 are cleared before the next box, so a shorter list there doesn't pick up
@@ -343,7 +344,7 @@ Partial Public Class Form104
             End If
         Loop While (kanma > 0)
 
-        rnum = rnd.Next(1, hen1 + 1)
+        rnum = rnd.Next(1, hen1 + 2)
         st(2) = num1(rnum)
         han = ""
         For val = 0 To 100
@@ -406,7 +407,7 @@ Partial Public Class Form104
             End If
         Loop While (kanma > 0)
 
-        rnum = rnd.Next(1, hen1 + 1)
+        rnum = rnd.Next(1, hen1 + 2)
         st(3) = num1(rnum)
         han = ""
         For val = 0 To 100
@@ -469,7 +470,7 @@ Partial Public Class Form104
             End If
         Loop While (kanma > 0)
 
-        rnum = rnd.Next(1, hen1 + 1)
+        rnum = rnd.Next(1, hen1 + 2)
         st(4) = num1(rnum)
         han = ""
         For val = 0 To 100
@@ -531,7 +532,7 @@ Partial Public Class Form104
             End If
         Loop While (kanma > 0)
 
-        rnum = rnd.Next(1, hen1 + 1)
+        rnum = rnd.Next(1, hen1 + 2)
         st(5) = num1(rnum)
         han = ""
         For val = 0 To 100
@@ -594,7 +595,7 @@ Partial Public Class Form104
             End If
         Loop While (kanma > 0)
 
-        rnum = rnd.Next(1, hen1 + 1)
+        rnum = rnd.Next(1, hen1 + 2)
         st(6) = num1(rnum)
         ' Showing the drawn numbers lets the teacher see which problem each list produced. Any
         ' keypress in a list box clears them again.

@@ -13,7 +13,7 @@ Partial Public Class Form104
     Friend WithEvents RadioButton4 As System.Windows.Forms.RadioButton
     Friend WithEvents RadioButton3 As System.Windows.Forms.RadioButton
 
-    Dim g As Graphics
+    Dim g As Graphics = Graphics.FromImage(New Bitmap(600, 610))
     Dim g3 As Graphics
     Dim fntc As Font
 

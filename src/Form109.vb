@@ -177,27 +177,27 @@ Public Class Form109
         ' it never runs short before the last pass. The padding is then laid out as blank
         ' half-width cells, which can add to the line width.
         For n = 1 To st.Length
-            If Left(st, 1) = "Þ" Then
+            If Strings.Left(st, 1) = "Þ" Then
                 hanbetu = True
             Else
-                If Left(st, 1) = "Ý" Then
+                If Strings.Left(st, 1) = "Ý" Then
                     hanbetu = False
                 Else
-                    If Left(st, 1) >= "a" And Left(st, n) < "{" Then
-                        g.DrawString(Left(st, 1), fonttype3, Brushes.Black, xx + k, yy - 6 + 2)
-                        If Left(st, 1) = "m" Or Left(st, 1) = "w" Then
+                    If Strings.Left(st, 1) >= "a" And Strings.Left(st, n) < "{" Then
+                        g.DrawString(Strings.Left(st, 1), fonttype3, Brushes.Black, xx + k, yy - 6 + 2)
+                        If Strings.Left(st, 1) = "m" Or Strings.Left(st, 1) = "w" Then
                             k = k + 22
                         Else
                             k = k + 15
                         End If
                         m = m + 1
-                    ElseIf Left(st, 1) = "$" Then
+                    ElseIf Strings.Left(st, 1) = "$" Then
                         ' Text between a pair of $ is drawn in one piece at 32 px per character. A
                         ' missing closing $ makes IndexOf return -1, and Left then throws an
                         ' ArgumentException.
                         st = st.Remove(0, 1) & "   "
                         b = st.IndexOf("$")
-                        memory1 = Left(st, b)
+                        memory1 = Strings.Left(st, b)
                         su1 = ""
                         For iti = 1 To memory1.Length + 2
                             su1 = su1 & " "
@@ -209,25 +209,25 @@ Public Class Form109
                         g.DrawString(memory1, fnti, Brushes.Black, xx + k + 3, yy)
                         k = k + memory1.Length * 32
                         m = m + memory1.Length
-                    ElseIf Left(st, 1) = "Ò" Then
+                    ElseIf Strings.Left(st, 1) = "Ò" Then
                         ' Ò and Ó draw a raised 2 or 3 in the small font. ~ and ¡ draw a 3 or 4 at
                         ' the normal height.
                         g.DrawString("2", fonttype2, Brushes.Black, xx + k + 3, yy - 12)
                         k = k + 12
                         m = m + 1
-                    ElseIf Left(st, 1) = "Ó" Then
+                    ElseIf Strings.Left(st, 1) = "Ó" Then
                         g.DrawString("3", fonttype2, Brushes.Black, xx + k + 3, yy - 12)
                         k = k + 12
                         m = m + 1
-                    ElseIf Left(st, 1) = "~" Then
+                    ElseIf Strings.Left(st, 1) = "~" Then
                         g.DrawString("3", fonttype2, Brushes.Black, xx + k + 3, yy)
                         k = k + 12
                         m = m + 1
-                    ElseIf Left(st, 1) = "¡" Then
+                    ElseIf Strings.Left(st, 1) = "¡" Then
                         g.DrawString("4", fonttype2, Brushes.Black, xx + k + 3, yy)
                         k = k + 12
                         m = m + 1
-                    ElseIf Left(st, 1) = "Í" Then
+                    ElseIf Strings.Left(st, 1) = "Í" Then
                         ' Í and Ì draw ( and ). Ú and Ù draw { and }.
                         g2.FillRectangle(Brushes.White, 0, 0, 50, 100)
                         g2.DrawString("(", fonttype1, Brushes.Black, -7, 0)
@@ -238,28 +238,28 @@ Public Class Form109
                         g.DrawImage(img, xx + k + 5, yy - 12, 50, 200)
                         k = k + 11
                         m = m + 1
-                    ElseIf Left(st, 1) = "Ì" Then
+                    ElseIf Strings.Left(st, 1) = "Ì" Then
                         g2.FillRectangle(Brushes.White, 0, 0, 50, 100)
                         g2.DrawString(")", fonttype1, Brushes.Black, -4, 0)
                         g.DrawImage(img, xx + k + 3, yy - 12, 50, 200)
                         k = k + 14 - 5 + 3
                         m = m + 1
-                    ElseIf Left(st, 1) = "Ú" Then
+                    ElseIf Strings.Left(st, 1) = "Ú" Then
                         g2.FillRectangle(Brushes.White, 0, 0, 50, 100)
                         g2.DrawString("{", fonttype1, Brushes.Black, -7, 0)
                         g.DrawImage(img, xx + k + 5, yy - 12, 50, 200)
                         k = k + 11
                         m = m + 1
-                    ElseIf Left(st, 1) = "Ù" Then
+                    ElseIf Strings.Left(st, 1) = "Ù" Then
                         g2.FillRectangle(Brushes.White, 0, 0, 50, 100)
                         g2.DrawString("}", fonttype1, Brushes.Black, -4, 0)
                         g.DrawImage(img, xx + k + 3, yy - 12, 50, 200)
                         k = k + 14 - 5 + 3
                         m = m + 1
-                    ElseIf Left(st, 1) = "&" Then
+                    ElseIf Strings.Left(st, 1) = "&" Then
                         st = st.Remove(0, 1) & "   "
                         b = st.IndexOf("&")
-                        memory1 = Left(st, b)
+                        memory1 = Strings.Left(st, b)
                         su1 = ""
                         For iti = 1 To memory1.Length + 2
                             su1 = su1 & " "
@@ -273,34 +273,34 @@ Public Class Form109
                         m = m + 1
                         memory3 = memory1
                         For warimod = 1 To memory1.Length
-                            If Left(memory3, 1) >= "a" And Left(memory3, n) < "{" Then
-                                g.DrawString(Left(memory3, 1), fonttype3, Brushes.Black, xx + k, yy - 6 + 3)
-                                If Left(memory3, 1) = "m" Or Left(st, 1) = "w" Then
+                            If Strings.Left(memory3, 1) >= "a" And Strings.Left(memory3, n) < "{" Then
+                                g.DrawString(Strings.Left(memory3, 1), fonttype3, Brushes.Black, xx + k, yy - 6 + 3)
+                                If Strings.Left(memory3, 1) = "m" Or Strings.Left(st, 1) = "w" Then
                                     k = k + 18
                                 Else
                                     k = k + 18
                                 End If
                                 m = m + 1
-                            ElseIf Left(memory3, 1) = "^" Then
+                            ElseIf Strings.Left(memory3, 1) = "^" Then
                                 g.DrawString("2", fntt, Brushes.Black, xx + k, yy)
                                 k = k + 10
                                 m = m + 1
-                            ElseIf Left(memory3, 1) >= "'" And Left(memory3, 1) < ":" Then
-                                g.DrawString(Left(memory3, 1), fonttype1, Brushes.Black, xx + k, yy - 6 + 7)
+                            ElseIf Strings.Left(memory3, 1) >= "'" And Strings.Left(memory3, 1) < ":" Then
+                                g.DrawString(Strings.Left(memory3, 1), fonttype1, Brushes.Black, xx + k, yy - 6 + 7)
                                 k = k + 15
                                 m = m + 1
                             Else
-                                g.DrawString(Left(memory3, 1), fonttype1, Brushes.Black, xx + k, yy - 6 + 7)
+                                g.DrawString(Strings.Left(memory3, 1), fonttype1, Brushes.Black, xx + k, yy - 6 + 7)
                                 k = k + 23
                                 m = m + 1
                             End If
                             memory3 = memory3.Remove(0, 1)
                         Next warimod
                         g.DrawLine(pen1b, xx + k - memory1.Length * 16 + 10, yy + 1, xx + k + 5, yy + 1)
-                    ElseIf Left(st, 1) = "@" Then
+                    ElseIf Strings.Left(st, 1) = "@" Then
                         st = st.Remove(0, 1) & "   "
                         b = st.IndexOf("@")
-                        memory1 = Left(st, b)
+                        memory1 = Strings.Left(st, b)
                         su1 = ""
                         For iti = 1 To memory1.Length + 2
                             su1 = su1 & " "
@@ -309,10 +309,10 @@ Public Class Form109
                         g.DrawString(memory1, fonttype1, Brushes.Black, xx + k + 3, yy)
                         k = k + memory1.Length * 16
                         m = m + memory1.Length
-                    ElseIf Left(st, 1) = "¢" Then
+                    ElseIf Strings.Left(st, 1) = "¢" Then
                         st = st.Remove(0, 1) & "   "
                         b = st.IndexOf("¢")
-                        memory1 = Left(st, b)
+                        memory1 = Strings.Left(st, b)
                         su1 = ""
                         For iti = 1 To memory1.Length + 2
                             su1 = su1 & " "
@@ -330,34 +330,34 @@ Public Class Form109
                         End If
                         k = k + memory1.Length * 16
                         m = m + memory1.Length
-                    ElseIf Left(st, 1) = "Æ" Then
+                    ElseIf Strings.Left(st, 1) = "Æ" Then
                         ' Plus-minus: a + with a - drawn 10 px lower.
                         g.DrawString("+", fonttype1, Brushes.Black, xx + k + 3, yy - 2)
                         g.DrawString("-", fonttype1, Brushes.Black, xx + k + 3, yy + 8)
                         k = k + 17
                         m = m + 1
-                    ElseIf Left(st, 1) = "^" Then
+                    ElseIf Strings.Left(st, 1) = "^" Then
                         g.DrawString("2", fonttype2, Brushes.Black, xx + k + 3, yy)
                         k = k + 12
                         m = m + 1
-                    ElseIf Left(st, 1) = "Ò" Then
+                    ElseIf Strings.Left(st, 1) = "Ò" Then
                         g.DrawString("2", fonttype2, Brushes.Black, xx + k + 3, yy - 12)
                         k = k + 12
                         m = m + 1
-                    ElseIf Left(st, 1) = "Ó" Then
+                    ElseIf Strings.Left(st, 1) = "Ó" Then
                         g.DrawString("3", fonttype2, Brushes.Black, xx + k + 3, yy - 12)
                         k = k + 12
                         m = m + 1
-                    ElseIf Left(st, 1) = "#" Then
+                    ElseIf Strings.Left(st, 1) = "#" Then
                         ' Fraction token #a/b#: memory1 is the numerator up to "/", and memory2 is
                         ' the denominator up to the closing "#". The "#" is left at the front for
                         ' the end-of-pass Remove. A missing "/" or "#" makes Left throw.
                         st = st.Remove(0, 1) & "  "
                         b = st.IndexOf("/")
-                        memory1 = Left(st, b)
+                        memory1 = Strings.Left(st, b)
                         st = st.Remove(0, b + 1) & "                   　  "
                         b = st.IndexOf("#")
-                        memory2 = Left(st, b)
+                        memory2 = Strings.Left(st, b)
                         st = st.Remove(0, b) & "                    　 "
                         k = k + 2
                         ' A numerator of "0" is drawn as a plain 0, and a denominator of "1" as
@@ -541,12 +541,12 @@ Public Class Form109
                         ' whose Shift_JIS byte count equals its length, takes 14 px and one cell.
                         ' A double-byte character takes 28 px and two cells, except ° which takes
                         ' only 12 px.
-                        g.DrawString(Left(st, 1), fonttype1, Brushes.Black, xx + k, yy)
-                        If Left(st, 1).Length = LenB(Left(st, 1)) Then
+                        g.DrawString(Strings.Left(st, 1), fonttype1, Brushes.Black, xx + k, yy)
+                        If Strings.Left(st, 1).Length = LenB(Strings.Left(st, 1)) Then
                             k = k + 14
                             m = m + 1
                         Else
-                            If Left(st, 1) = "°" Then
+                            If Strings.Left(st, 1) = "°" Then
                                 k = k + 12
                             Else
                                 k = k + 28
@@ -595,18 +595,18 @@ Public Class Form109
         k = 0
         m = 0
         For n = 1 To st.Length
-            If Left(st, 1) >= "a" And Left(st, n) <= "z" Then
-                g3.DrawString(Left(st, 1), fonttype3, Brushes.Black, xx + k, yy - 6 + 2)
-                If Left(st, 1) = "m" Or Left(st, 1) = "w" Then
+            If Strings.Left(st, 1) >= "a" And Strings.Left(st, n) <= "z" Then
+                g3.DrawString(Strings.Left(st, 1), fonttype3, Brushes.Black, xx + k, yy - 6 + 2)
+                If Strings.Left(st, 1) = "m" Or Strings.Left(st, 1) = "w" Then
                     k = k + 22
                 Else
                     k = k + 15
                 End If
                 m = m + 1
-            ElseIf Left(st, 1) = "$" Then
+            ElseIf Strings.Left(st, 1) = "$" Then
                 st = st.Remove(0, 1) & "   "
                 b = st.IndexOf("$")
-                memory1 = Left(st, b)
+                memory1 = Strings.Left(st, b)
                 su1 = ""
                 For iti = 1 To memory1.Length + 2
                     su1 = su1 & " "
@@ -615,50 +615,50 @@ Public Class Form109
                 g.DrawString(memory1, fnti, Brushes.Black, xx + k + 3, yy)
                 k = k + memory1.Length * 32
                 m = m + memory1.Length
-            ElseIf Left(st, 1) = "Ò" Then
+            ElseIf Strings.Left(st, 1) = "Ò" Then
                 g.DrawString("2", fonttype2, Brushes.Black, xx + k + 3, yy - 12)
                 k = k + 12
                 m = m + 1
-            ElseIf Left(st, 1) = "Ó" Then
+            ElseIf Strings.Left(st, 1) = "Ó" Then
                 g.DrawString("3", fonttype2, Brushes.Black, xx + k + 3, yy - 12)
                 k = k + 12
                 m = m + 1
-            ElseIf Left(st, 1) = "~" Then
+            ElseIf Strings.Left(st, 1) = "~" Then
                 g3.DrawString("3", fonttype2, Brushes.Black, xx + k + 3, yy)
                 k = k + 12
                 m = m + 1
-            ElseIf Left(st, 1) = "¡" Then
+            ElseIf Strings.Left(st, 1) = "¡" Then
                 g3.DrawString("4", fonttype2, Brushes.Black, xx + k + 3, yy)
                 k = k + 12
                 m = m + 1
-            ElseIf Left(st, 1) = "Í" Then
+            ElseIf Strings.Left(st, 1) = "Í" Then
                 g2.FillRectangle(Brushes.White, 0, 0, 50, 100)
                 g2.DrawString("(", fonttype1, Brushes.Black, -7, 0)
                 g3.DrawImage(img, xx + k + 5, yy - 12, 50, 200)
                 k = k + 11
                 m = m + 1
-            ElseIf Left(st, 1) = "Ì" Then
+            ElseIf Strings.Left(st, 1) = "Ì" Then
                 g2.FillRectangle(Brushes.White, 0, 0, 50, 100)
                 g2.DrawString(")", fonttype1, Brushes.Black, -4, 0)
                 g3.DrawImage(img, xx + k + 3, yy - 12, 50, 200)
                 k = k + 14 - 5 + 3
                 m = m + 1
-            ElseIf Left(st, 1) = "Ú" Then
+            ElseIf Strings.Left(st, 1) = "Ú" Then
                 g2.FillRectangle(Brushes.White, 0, 0, 50, 100)
                 g2.DrawString("{", fonttype1, Brushes.Black, -7, 0)
                 g3.DrawImage(img, xx + k + 5, yy - 12, 50, 200)
                 k = k + 11
                 m = m + 1
-            ElseIf Left(st, 1) = "Ù" Then
+            ElseIf Strings.Left(st, 1) = "Ù" Then
                 g2.FillRectangle(Brushes.White, 0, 0, 50, 100)
                 g2.DrawString("}", fonttype1, Brushes.Black, -4, 0)
                 g3.DrawImage(img, xx + k + 3, yy - 12, 50, 200)
                 k = k + 14 - 5 + 3
                 m = m + 1
-            ElseIf Left(st, 1) = "&" Then
+            ElseIf Strings.Left(st, 1) = "&" Then
                 st = st.Remove(0, 1) & "   "
                 b = st.IndexOf("&")
-                memory1 = Left(st, b)
+                memory1 = Strings.Left(st, b)
                 su1 = ""
                 For iti = 1 To memory1.Length + 2
                     su1 = su1 & " "
@@ -669,34 +669,34 @@ Public Class Form109
                 m = m + 1
                 memory3 = memory1
                 For warimod = 1 To memory1.Length
-                    If Left(memory3, 1) >= "a" And Left(memory3, n) < "{" Then
-                        g3.DrawString(Left(memory3, 1), fntcc, Brushes.Black, xx + k, yy - 6 + 3)
-                        If Left(memory3, 1) = "m" Or Left(st, 1) = "w" Then
+                    If Strings.Left(memory3, 1) >= "a" And Strings.Left(memory3, n) < "{" Then
+                        g3.DrawString(Strings.Left(memory3, 1), fntcc, Brushes.Black, xx + k, yy - 6 + 3)
+                        If Strings.Left(memory3, 1) = "m" Or Strings.Left(st, 1) = "w" Then
                             k = k + 18
                         Else
                             k = k + 18
                         End If
                         m = m + 1
-                    ElseIf Left(memory3, 1) = "^" Then
+                    ElseIf Strings.Left(memory3, 1) = "^" Then
                         g3.DrawString("2", fntt, Brushes.Black, xx + k, yy)
                         k = k + 10
                         m = m + 1
-                    ElseIf Left(memory3, 1) >= "'" And Left(memory3, 1) < ":" Then
-                        g3.DrawString(Left(memory3, 1), fnt, Brushes.Black, xx + k, yy - 6 + 7)
+                    ElseIf Strings.Left(memory3, 1) >= "'" And Strings.Left(memory3, 1) < ":" Then
+                        g3.DrawString(Strings.Left(memory3, 1), fnt, Brushes.Black, xx + k, yy - 6 + 7)
                         k = k + 15
                         m = m + 1
                     Else
-                        g3.DrawString(Left(memory3, 1), fnt, Brushes.Black, xx + k, yy - 6 + 7)
+                        g3.DrawString(Strings.Left(memory3, 1), fnt, Brushes.Black, xx + k, yy - 6 + 7)
                         k = k + 23
                         m = m + 1
                     End If
                     memory3 = memory3.Remove(0, 1)
                 Next warimod
                 g3.DrawLine(pen1b, xx + k - memory1.Length * 16 + 10, yy + 1, xx + k + 5, yy + 1)
-            ElseIf Left(st, 1) = "@" Then
+            ElseIf Strings.Left(st, 1) = "@" Then
                 st = st.Remove(0, 1) & "   "
                 b = st.IndexOf("@")
-                memory1 = Left(st, b)
+                memory1 = Strings.Left(st, b)
                 su1 = ""
                 For iti = 1 To memory1.Length + 2
                     su1 = su1 & " "
@@ -705,10 +705,10 @@ Public Class Form109
                 g3.DrawString(memory1, fonttype1, Brushes.Black, xx + k + 3, yy)
                 k = k + memory1.Length * 16
                 m = m + memory1.Length
-            ElseIf Left(st, 1) = "¢" Then
+            ElseIf Strings.Left(st, 1) = "¢" Then
                 st = st.Remove(0, 1) & "   "
                 b = st.IndexOf("¢")
-                memory1 = Left(st, b)
+                memory1 = Strings.Left(st, b)
                 su1 = ""
                 For iti = 1 To memory1.Length + 2
                     su1 = su1 & " "
@@ -722,30 +722,30 @@ Public Class Form109
                 End If
                 k = k + memory1.Length * 16
                 m = m + memory1.Length
-            ElseIf Left(st, 1) = "Æ" Then
+            ElseIf Strings.Left(st, 1) = "Æ" Then
                 g3.DrawString("+", fonttype1, Brushes.Black, xx + k + 3, yy - 2)
                 g3.DrawString("-", fonttype1, Brushes.Black, xx + k + 3, yy + 8)
                 k = k + 17
                 m = m + 1
-            ElseIf Left(st, 1) = "^" Then
+            ElseIf Strings.Left(st, 1) = "^" Then
                 g3.DrawString("2", fonttype2, Brushes.Black, xx + k + 3, yy)
                 k = k + 12
                 m = m + 1
-            ElseIf Left(st, 1) = "Ò" Then
+            ElseIf Strings.Left(st, 1) = "Ò" Then
                 g3.DrawString("2", fonttype2, Brushes.Black, xx + k + 3, yy - 12)
                 k = k + 12
                 m = m + 1
-            ElseIf Left(st, 1) = "Ó" Then
+            ElseIf Strings.Left(st, 1) = "Ó" Then
                 g3.DrawString("3", fonttype2, Brushes.Black, xx + k + 3, yy - 12)
                 k = k + 12
                 m = m + 1
-            ElseIf Left(st, 1) = "#" Then
+            ElseIf Strings.Left(st, 1) = "#" Then
                 st = st.Remove(0, 1) & "  "
                 b = st.IndexOf("/")
-                memory1 = Left(st, b)
+                memory1 = Strings.Left(st, b)
                 st = st.Remove(0, b + 1) & "                   　  "
                 b = st.IndexOf("#")
-                memory2 = Left(st, b)
+                memory2 = Strings.Left(st, b)
                 st = st.Remove(0, b) & "                    　 "
                 k = k + 2
                 If memory1 = "0" Then
@@ -861,12 +861,12 @@ Public Class Form109
                 End If
 
             Else
-                g3.DrawString(Left(st, 1), fonttype1, Brushes.Black, xx + k, yy)
-                If Left(st, 1).Length = LenB(Left(st, 1)) Then
+                g3.DrawString(Strings.Left(st, 1), fonttype1, Brushes.Black, xx + k, yy)
+                If Strings.Left(st, 1).Length = LenB(Strings.Left(st, 1)) Then
                     k = k + 14
                     m = m + 1
                 Else
-                    If Left(st, 1) = "°" Then
+                    If Strings.Left(st, 1) = "°" Then
                         k = k + 12
                     Else
                         k = k + 28
@@ -911,29 +911,29 @@ Public Class Form109
         m = 0
 
         For n = 1 To st.Length
-            If Left(st, 1) = "Þ" Then
+            If Strings.Left(st, 1) = "Þ" Then
                 hanbetu = True
             Else
-                If Left(st, 1) = "Ý" Then
+                If Strings.Left(st, 1) = "Ý" Then
                     hanbetu = False
                 Else
-                    If Left(st, 1) >= "a" And Left(st, n) < "{" Then
-                        If Left(st, 1) = "m" Or Left(st, 1) = "w" Then
+                    If Strings.Left(st, 1) >= "a" And Strings.Left(st, n) < "{" Then
+                        If Strings.Left(st, 1) = "m" Or Strings.Left(st, 1) = "w" Then
                             k = k + 22
                         Else
                             k = k + 15
                         End If
                         m = m + 1
                     Else
-                        If Left(st, 1) = "=" Then
+                        If Strings.Left(st, 1) = "=" Then
                             ' Records the offset just before the "=". No width is added for the
                             ' "=" itself, while gyou2 advances 14 for it. Later positions on the
                             ' same line therefore come out 14 px short of where gyou2 draws them.
                             kai = k
-                        ElseIf Left(st, 1) = "$" Then
+                        ElseIf Strings.Left(st, 1) = "$" Then
                             st = st.Remove(0, 1) & "   "
                             b = st.IndexOf("$")
-                            memory1 = Left(st, b)
+                            memory1 = Strings.Left(st, b)
                             su1 = ""
                             For iti = 1 To memory1.Length + 2
                                 su1 = su1 & " "
@@ -941,42 +941,42 @@ Public Class Form109
                             st = st.Remove(0, b) & su1
                             k = k + memory1.Length * 32
                             m = m + memory1.Length
-                        ElseIf Left(st, 1) = "Ò" Then
+                        ElseIf Strings.Left(st, 1) = "Ò" Then
                             k = k + 12
                             m = m + 1
-                        ElseIf Left(st, 1) = "Ó" Then
+                        ElseIf Strings.Left(st, 1) = "Ó" Then
                             k = k + 12
                             m = m + 1
-                        ElseIf Left(st, 1) = "~" Then
+                        ElseIf Strings.Left(st, 1) = "~" Then
                             k = k + 12
                             m = m + 1
-                        ElseIf Left(st, 1) = "¡" Then
+                        ElseIf Strings.Left(st, 1) = "¡" Then
                             k = k + 12
                             m = m + 1
-                        ElseIf Left(st, 1) = "Í" Then
+                        ElseIf Strings.Left(st, 1) = "Í" Then
                             g2.FillRectangle(Brushes.White, 0, 0, 50, 100)
                             g2.DrawString("(", fonttype1, Brushes.Black, -7, 0)
                             k = k + 11
                             m = m + 1
-                        ElseIf Left(st, 1) = "Ì" Then
+                        ElseIf Strings.Left(st, 1) = "Ì" Then
                             g2.FillRectangle(Brushes.White, 0, 0, 50, 100)
                             g2.DrawString(")", fonttype1, Brushes.Black, -4, 0)
                             k = k + 14 - 5 + 3
                             m = m + 1
-                        ElseIf Left(st, 1) = "Ú" Then
+                        ElseIf Strings.Left(st, 1) = "Ú" Then
                             g2.FillRectangle(Brushes.White, 0, 0, 50, 100)
                             g2.DrawString("{", fonttype1, Brushes.Black, -7, 0)
                             k = k + 11
                             m = m + 1
-                        ElseIf Left(st, 1) = "Ù" Then
+                        ElseIf Strings.Left(st, 1) = "Ù" Then
                             g2.FillRectangle(Brushes.White, 0, 0, 50, 100)
                             g2.DrawString("}", fonttype1, Brushes.Black, -4, 0)
                             k = k + 14 - 5 + 3
                             m = m + 1
-                        ElseIf Left(st, 1) = "&" Then
+                        ElseIf Strings.Left(st, 1) = "&" Then
                             st = st.Remove(0, 1) & "   "
                             b = st.IndexOf("&")
-                            memory1 = Left(st, b)
+                            memory1 = Strings.Left(st, b)
                             su1 = ""
                             For iti = 1 To memory1.Length + 2
                                 su1 = su1 & " "
@@ -986,17 +986,17 @@ Public Class Form109
                             m = m + 1
                             memory3 = memory1
                             For warimod = 1 To memory1.Length
-                                If Left(memory3, 1) >= "a" And Left(memory3, n) < "{" Then
-                                    If Left(memory3, 1) = "m" Or Left(st, 1) = "w" Then
+                                If Strings.Left(memory3, 1) >= "a" And Strings.Left(memory3, n) < "{" Then
+                                    If Strings.Left(memory3, 1) = "m" Or Strings.Left(st, 1) = "w" Then
                                         k = k + 18
                                     Else
                                         k = k + 18
                                     End If
                                     m = m + 1
-                                ElseIf Left(memory3, 1) = "^" Then
+                                ElseIf Strings.Left(memory3, 1) = "^" Then
                                     k = k + 10
                                     m = m + 1
-                                ElseIf Left(memory3, 1) >= "'" And Left(memory3, 1) < ":" Then
+                                ElseIf Strings.Left(memory3, 1) >= "'" And Strings.Left(memory3, 1) < ":" Then
                                     k = k + 15
                                     m = m + 1
                                 Else
@@ -1005,10 +1005,10 @@ Public Class Form109
                                 End If
                                 memory3 = memory3.Remove(0, 1)
                             Next warimod
-                        ElseIf Left(st, 1) = "@" Then
+                        ElseIf Strings.Left(st, 1) = "@" Then
                             st = st.Remove(0, 1) & "   "
                             b = st.IndexOf("@")
-                            memory1 = Left(st, b)
+                            memory1 = Strings.Left(st, b)
                             su1 = ""
                             For iti = 1 To memory1.Length + 2
                                 su1 = su1 & " "
@@ -1016,10 +1016,10 @@ Public Class Form109
                             st = st.Remove(0, b) & su1
                             k = k + memory1.Length * 16
                             m = m + memory1.Length
-                        ElseIf Left(st, 1) = "¢" Then
+                        ElseIf Strings.Left(st, 1) = "¢" Then
                             st = st.Remove(0, 1) & "   "
                             b = st.IndexOf("¢")
-                            memory1 = Left(st, b)
+                            memory1 = Strings.Left(st, b)
                             su1 = ""
                             For iti = 1 To memory1.Length + 2
                                 su1 = su1 & " "
@@ -1033,25 +1033,25 @@ Public Class Form109
                             End If
                             k = k + memory1.Length * 16
                             m = m + memory1.Length
-                        ElseIf Left(st, 1) = "Æ" Then
+                        ElseIf Strings.Left(st, 1) = "Æ" Then
                             k = k + 17
                             m = m + 1
-                        ElseIf Left(st, 1) = "^" Then
+                        ElseIf Strings.Left(st, 1) = "^" Then
                             k = k + 12
                             m = m + 1
-                        ElseIf Left(st, 1) = "Ò" Then
+                        ElseIf Strings.Left(st, 1) = "Ò" Then
                             k = k + 12
                             m = m + 1
-                        ElseIf Left(st, 1) = "Ó" Then
+                        ElseIf Strings.Left(st, 1) = "Ó" Then
                             k = k + 12
                             m = m + 1
-                        ElseIf Left(st, 1) = "#" Then
+                        ElseIf Strings.Left(st, 1) = "#" Then
                             st = st.Remove(0, 1) & "  "
                             b = st.IndexOf("/")
-                            memory1 = Left(st, b)
+                            memory1 = Strings.Left(st, b)
                             st = st.Remove(0, b + 1) & "                   　  "
                             b = st.IndexOf("#")
-                            memory2 = Left(st, b)
+                            memory2 = Strings.Left(st, b)
                             st = st.Remove(0, b) & "                    　 "
                             k = k + 2
                             If memory1 = "0" Then
@@ -1192,11 +1192,11 @@ Public Class Form109
 
                         Else
                             ' Mirrors the default advance in gyou2.
-                            If Left(st, 1).Length = LenB(Left(st, 1)) Then
+                            If Strings.Left(st, 1).Length = LenB(Strings.Left(st, 1)) Then
                                 k = k + 14
                                 m = m + 1
                             Else
-                                If Left(st, 1) = "°" Then
+                                If Strings.Left(st, 1) = "°" Then
                                     k = k + 12
                                 Else
                                     k = k + 28
@@ -1271,9 +1271,9 @@ Public Class Form109
         If Form104.RadioButton40.Checked = True Then
             g.DrawString("小テスト" & Form104.TextBox8.Text, fonttype4, Brushes.Black, 190, 10)
         Else
-            g.DrawString(Form101.TextBox7.Text, fonttype4, Brushes.Black, 100, 10)
+            g.DrawString(Form104.TextBox7.Text, fonttype4, Brushes.Black, 100, 10)
         End If
-        If Form101.RadioButton3.Checked = True Then
+        If Form104.RadioButton3.Checked = True Then
             g.DrawString("年 　組   番　氏名", fonttype1, Brushes.Black, 800, 50)
             g.DrawRectangle(pen1b, 740, 30, 550, 60)
         End If
@@ -1305,9 +1305,9 @@ Public Class Form109
         If Form104.RadioButton40.Checked = True Then
             g.DrawString("小テスト" & Form104.TextBox8.Text & "解答", fonttype4, Brushes.Black, 190, 10 + nn)
         Else
-            g.DrawString(Form101.TextBox7.Text & "解答", fonttype4, Brushes.Black, 100, 10 + nn)
+            g.DrawString(Form104.TextBox7.Text & "解答", fonttype4, Brushes.Black, 100, 10 + nn)
         End If
-        If Form101.RadioButton3.Checked = True Then
+        If Form104.RadioButton3.Checked = True Then
             g.DrawString("年 　組   番　氏名", fonttype1, Brushes.Black, 800, 50 + nn)
             g.DrawRectangle(pen1b, 740, 30 + nn, 550, 60)
         End If
