@@ -122,6 +122,7 @@ Partial Class Form104
         Me.Label1.Font = New System.Drawing.Font("MS UI Gothic", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
         Me.Label1.Location = New System.Drawing.Point(170, 27)
         Me.Label1.Name = "Label1"
+        Me.Label1.Size = New System.Drawing.Size(159, 11)
         Me.Label1.TabIndex = 2
         Me.Label1.Text = "問題番号 201～208：等式の変形"
         '
@@ -159,6 +160,7 @@ Partial Class Form104
         Me.Label2.Font = New System.Drawing.Font("MS UI Gothic", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
         Me.Label2.Location = New System.Drawing.Point(10, 18)
         Me.Label2.Name = "Label2"
+        Me.Label2.Size = New System.Drawing.Size(16, 11)
         Me.Label2.TabIndex = 4
         Me.Label2.Text = "(1)"
         '
@@ -168,6 +170,7 @@ Partial Class Form104
         Me.Label3.Font = New System.Drawing.Font("MS UI Gothic", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
         Me.Label3.Location = New System.Drawing.Point(65, 18)
         Me.Label3.Name = "Label3"
+        Me.Label3.Size = New System.Drawing.Size(16, 11)
         Me.Label3.TabIndex = 5
         Me.Label3.Text = "(2)"
         '
@@ -177,6 +180,7 @@ Partial Class Form104
         Me.Label4.Font = New System.Drawing.Font("MS UI Gothic", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
         Me.Label4.Location = New System.Drawing.Point(120, 18)
         Me.Label4.Name = "Label4"
+        Me.Label4.Size = New System.Drawing.Size(16, 11)
         Me.Label4.TabIndex = 6
         Me.Label4.Text = "(3)"
         '
@@ -186,6 +190,7 @@ Partial Class Form104
         Me.Label5.Font = New System.Drawing.Font("MS UI Gothic", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
         Me.Label5.Location = New System.Drawing.Point(175, 18)
         Me.Label5.Name = "Label5"
+        Me.Label5.Size = New System.Drawing.Size(16, 11)
         Me.Label5.TabIndex = 7
         Me.Label5.Text = "(4)"
         '
@@ -195,6 +200,7 @@ Partial Class Form104
         Me.Label6.Font = New System.Drawing.Font("MS UI Gothic", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
         Me.Label6.Location = New System.Drawing.Point(230, 18)
         Me.Label6.Name = "Label6"
+        Me.Label6.Size = New System.Drawing.Size(16, 11)
         Me.Label6.TabIndex = 8
         Me.Label6.Text = "(5)"
         '
@@ -204,6 +210,7 @@ Partial Class Form104
         Me.Label7.Font = New System.Drawing.Font("MS UI Gothic", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
         Me.Label7.Location = New System.Drawing.Point(285, 18)
         Me.Label7.Name = "Label7"
+        Me.Label7.Size = New System.Drawing.Size(16, 11)
         Me.Label7.TabIndex = 9
         Me.Label7.Text = "(6)"
         '
@@ -307,6 +314,7 @@ Partial Class Form104
         Me.Label23.Font = New System.Drawing.Font("MS UI Gothic", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
         Me.Label23.Location = New System.Drawing.Point(250, 115)
         Me.Label23.Name = "Label23"
+        Me.Label23.Size = New System.Drawing.Size(55, 11)
         Me.Label23.TabIndex = 22
         Me.Label23.Text = "data\2Hmon"
         '
@@ -352,6 +360,7 @@ Partial Class Form104
         Me.Label15.Font = New System.Drawing.Font("MS UI Gothic", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
         Me.Label15.Location = New System.Drawing.Point(198, 16)
         Me.Label15.Name = "Label15"
+        Me.Label15.Size = New System.Drawing.Size(22, 11)
         Me.Label15.TabIndex = 24
         Me.Label15.Text = "抽出"
         '
@@ -361,6 +370,7 @@ Partial Class Form104
         Me.Label9.Font = New System.Drawing.Font("MS UI Gothic", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
         Me.Label9.Location = New System.Drawing.Point(10, 35)
         Me.Label9.Name = "Label9"
+        Me.Label9.Size = New System.Drawing.Size(16, 11)
         Me.Label9.TabIndex = 25
         Me.Label9.Text = "(1)"
         '
@@ -370,6 +380,7 @@ Partial Class Form104
         Me.Label10.Font = New System.Drawing.Font("MS UI Gothic", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
         Me.Label10.Location = New System.Drawing.Point(10, 59)
         Me.Label10.Name = "Label10"
+        Me.Label10.Size = New System.Drawing.Size(16, 11)
         Me.Label10.TabIndex = 26
         Me.Label10.Text = "(2)"
         '
@@ -379,6 +390,7 @@ Partial Class Form104
         Me.Label11.Font = New System.Drawing.Font("MS UI Gothic", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
         Me.Label11.Location = New System.Drawing.Point(10, 83)
         Me.Label11.Name = "Label11"
+        Me.Label11.Size = New System.Drawing.Size(16, 11)
         Me.Label11.TabIndex = 27
         Me.Label11.Text = "(3)"
         '
@@ -388,6 +400,7 @@ Partial Class Form104
         Me.Label12.Font = New System.Drawing.Font("MS UI Gothic", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
         Me.Label12.Location = New System.Drawing.Point(10, 107)
         Me.Label12.Name = "Label12"
+        Me.Label12.Size = New System.Drawing.Size(16, 11)
         Me.Label12.TabIndex = 28
         Me.Label12.Text = "(4)"
         '
@@ -397,6 +410,7 @@ Partial Class Form104
         Me.Label13.Font = New System.Drawing.Font("MS UI Gothic", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
         Me.Label13.Location = New System.Drawing.Point(10, 131)
         Me.Label13.Name = "Label13"
+        Me.Label13.Size = New System.Drawing.Size(16, 11)
         Me.Label13.TabIndex = 29
         Me.Label13.Text = "(5)"
         '
@@ -406,6 +420,7 @@ Partial Class Form104
         Me.Label14.Font = New System.Drawing.Font("MS UI Gothic", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
         Me.Label14.Location = New System.Drawing.Point(10, 155)
         Me.Label14.Name = "Label14"
+        Me.Label14.Size = New System.Drawing.Size(16, 11)
         Me.Label14.TabIndex = 30
         Me.Label14.Text = "(6)"
         '
@@ -456,6 +471,7 @@ Partial Class Form104
         Me.Label16.AutoSize = True
         Me.Label16.Location = New System.Drawing.Point(198, 35)
         Me.Label16.Name = "Label16"
+        Me.Label16.Size = New System.Drawing.Size(0, 11)
         Me.Label16.TabIndex = 37
         '
         'Label17
@@ -463,6 +479,7 @@ Partial Class Form104
         Me.Label17.AutoSize = True
         Me.Label17.Location = New System.Drawing.Point(198, 59)
         Me.Label17.Name = "Label17"
+        Me.Label17.Size = New System.Drawing.Size(0, 11)
         Me.Label17.TabIndex = 38
         '
         'Label18
@@ -470,6 +487,7 @@ Partial Class Form104
         Me.Label18.AutoSize = True
         Me.Label18.Location = New System.Drawing.Point(198, 83)
         Me.Label18.Name = "Label18"
+        Me.Label18.Size = New System.Drawing.Size(0, 11)
         Me.Label18.TabIndex = 39
         '
         'Label19
@@ -477,6 +495,7 @@ Partial Class Form104
         Me.Label19.AutoSize = True
         Me.Label19.Location = New System.Drawing.Point(198, 107)
         Me.Label19.Name = "Label19"
+        Me.Label19.Size = New System.Drawing.Size(0, 11)
         Me.Label19.TabIndex = 40
         '
         'Label20
@@ -484,6 +503,7 @@ Partial Class Form104
         Me.Label20.AutoSize = True
         Me.Label20.Location = New System.Drawing.Point(198, 131)
         Me.Label20.Name = "Label20"
+        Me.Label20.Size = New System.Drawing.Size(0, 11)
         Me.Label20.TabIndex = 41
         '
         'Label21
@@ -491,6 +511,7 @@ Partial Class Form104
         Me.Label21.AutoSize = True
         Me.Label21.Location = New System.Drawing.Point(198, 155)
         Me.Label21.Name = "Label21"
+        Me.Label21.Size = New System.Drawing.Size(0, 11)
         Me.Label21.TabIndex = 42
         '
         'Button7
@@ -517,6 +538,7 @@ Partial Class Form104
         Me.Label22.Font = New System.Drawing.Font("MS UI Gothic", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
         Me.Label22.Location = New System.Drawing.Point(10, 178)
         Me.Label22.Name = "Label22"
+        Me.Label22.Size = New System.Drawing.Size(214, 11)
         Me.Label22.TabIndex = 45
         Me.Label22.Text = "例：201^204,207　（,で区切る　^で範囲）"
         '
@@ -560,6 +582,7 @@ Partial Class Form104
         Me.Label24.Font = New System.Drawing.Font("MS UI Gothic", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
         Me.Label24.Location = New System.Drawing.Point(250, 215)
         Me.Label24.Name = "Label24"
+        Me.Label24.Size = New System.Drawing.Size(60, 11)
         Me.Label24.TabIndex = 50
         Me.Label24.Text = "data\2HRmon"
         '
@@ -580,6 +603,7 @@ Partial Class Form104
         Me.RadioButton1.Checked = True
         Me.RadioButton1.Location = New System.Drawing.Point(10, 18)
         Me.RadioButton1.Name = "RadioButton1"
+        Me.RadioButton1.Size = New System.Drawing.Size(41, 16)
         Me.RadioButton1.TabIndex = 52
         Me.RadioButton1.TabStop = True
         Me.RadioButton1.Text = "太字"
@@ -590,6 +614,7 @@ Partial Class Form104
         Me.RadioButton2.AutoSize = True
         Me.RadioButton2.Location = New System.Drawing.Point(100, 18)
         Me.RadioButton2.Name = "RadioButton2"
+        Me.RadioButton2.Size = New System.Drawing.Size(41, 16)
         Me.RadioButton2.TabIndex = 53
         Me.RadioButton2.Text = "細字"
         Me.RadioButton2.UseVisualStyleBackColor = True
@@ -611,6 +636,7 @@ Partial Class Form104
         Me.RadioButton3.Checked = True
         Me.RadioButton3.Location = New System.Drawing.Point(10, 18)
         Me.RadioButton3.Name = "RadioButton3"
+        Me.RadioButton3.Size = New System.Drawing.Size(65, 16)
         Me.RadioButton3.TabIndex = 55
         Me.RadioButton3.TabStop = True
         Me.RadioButton3.Text = "氏名欄有"
@@ -621,6 +647,7 @@ Partial Class Form104
         Me.RadioButton4.AutoSize = True
         Me.RadioButton4.Location = New System.Drawing.Point(100, 18)
         Me.RadioButton4.Name = "RadioButton4"
+        Me.RadioButton4.Size = New System.Drawing.Size(29, 16)
         Me.RadioButton4.TabIndex = 56
         Me.RadioButton4.Text = "無"
         Me.RadioButton4.UseVisualStyleBackColor = True
@@ -643,6 +670,7 @@ Partial Class Form104
         Me.RadioButton5.Checked = True
         Me.RadioButton5.Location = New System.Drawing.Point(10, 18)
         Me.RadioButton5.Name = "RadioButton5"
+        Me.RadioButton5.Size = New System.Drawing.Size(35, 16)
         Me.RadioButton5.TabIndex = 58
         Me.RadioButton5.TabStop = True
         Me.RadioButton5.Text = "6問"
@@ -653,6 +681,7 @@ Partial Class Form104
         Me.RadioButton7.AutoSize = True
         Me.RadioButton7.Location = New System.Drawing.Point(70, 18)
         Me.RadioButton7.Name = "RadioButton7"
+        Me.RadioButton7.Size = New System.Drawing.Size(35, 16)
         Me.RadioButton7.TabIndex = 59
         Me.RadioButton7.Text = "4問"
         Me.RadioButton7.UseVisualStyleBackColor = True
@@ -662,6 +691,7 @@ Partial Class Form104
         Me.RadioButton6.AutoSize = True
         Me.RadioButton6.Location = New System.Drawing.Point(130, 18)
         Me.RadioButton6.Name = "RadioButton6"
+        Me.RadioButton6.Size = New System.Drawing.Size(35, 16)
         Me.RadioButton6.TabIndex = 60
         Me.RadioButton6.Text = "2問"
         Me.RadioButton6.UseVisualStyleBackColor = True
@@ -686,6 +716,7 @@ Partial Class Form104
         Me.RadioButton40.Checked = True
         Me.RadioButton40.Location = New System.Drawing.Point(10, 20)
         Me.RadioButton40.Name = "RadioButton40"
+        Me.RadioButton40.Size = New System.Drawing.Size(41, 16)
         Me.RadioButton40.TabIndex = 62
         Me.RadioButton40.TabStop = True
         Me.RadioButton40.Text = "通常"
@@ -697,6 +728,7 @@ Partial Class Form104
         Me.Label8.Font = New System.Drawing.Font("MS UI Gothic", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
         Me.Label8.Location = New System.Drawing.Point(68, 24)
         Me.Label8.Name = "Label8"
+        Me.Label8.Size = New System.Drawing.Size(44, 11)
         Me.Label8.TabIndex = 63
         Me.Label8.Text = "小テスト"
         '
@@ -713,6 +745,7 @@ Partial Class Form104
         Me.RadioButton39.AutoSize = True
         Me.RadioButton39.Location = New System.Drawing.Point(10, 46)
         Me.RadioButton39.Name = "RadioButton39"
+        Me.RadioButton39.Size = New System.Drawing.Size(41, 16)
         Me.RadioButton39.TabIndex = 65
         Me.RadioButton39.Text = "変更"
         Me.RadioButton39.UseVisualStyleBackColor = True
