@@ -28,9 +28,11 @@ Partial Class Form1
         Me.Button8 = New System.Windows.Forms.Button()
         Me.Button9 = New System.Windows.Forms.Button()
         Me.Button10 = New System.Windows.Forms.Button()
+        Me.Button11 = New System.Windows.Forms.Button()
         Me.Button12 = New System.Windows.Forms.Button()
         Me.Button13 = New System.Windows.Forms.Button()
         Me.Button14 = New System.Windows.Forms.Button()
+        Me.Button15 = New System.Windows.Forms.Button()
         Me.SuspendLayout()
         '
         'Button1
@@ -105,38 +107,56 @@ Partial Class Form1
         Me.Button10.Text = "全種類の計算"
         Me.Button10.UseVisualStyleBackColor = True
         '
+        'Button11
+        '
+        Me.Button11.Location = New System.Drawing.Point(12, 300)
+        Me.Button11.Name = "Button11"
+        Me.Button11.Size = New System.Drawing.Size(220, 30)
+        Me.Button11.TabIndex = 8
+        Me.Button11.Text = "等式の変形"
+        Me.Button11.UseVisualStyleBackColor = True
+        '
         'Button12
         '
-        Me.Button12.Location = New System.Drawing.Point(12, 300)
+        Me.Button12.Location = New System.Drawing.Point(12, 336)
         Me.Button12.Name = "Button12"
         Me.Button12.Size = New System.Drawing.Size(220, 30)
-        Me.Button12.TabIndex = 8
+        Me.Button12.TabIndex = 9
         Me.Button12.Text = "連立方程式（全種類）"
         Me.Button12.UseVisualStyleBackColor = True
         '
         'Button13
         '
-        Me.Button13.Location = New System.Drawing.Point(12, 336)
+        Me.Button13.Location = New System.Drawing.Point(12, 372)
         Me.Button13.Name = "Button13"
         Me.Button13.Size = New System.Drawing.Size(220, 30)
-        Me.Button13.TabIndex = 9
+        Me.Button13.TabIndex = 10
         Me.Button13.Text = "総合問題（計算・連立方程式）"
         Me.Button13.UseVisualStyleBackColor = True
         '
         'Button14
         '
-        Me.Button14.Location = New System.Drawing.Point(12, 372)
+        Me.Button14.Location = New System.Drawing.Point(12, 408)
         Me.Button14.Name = "Button14"
         Me.Button14.Size = New System.Drawing.Size(220, 30)
-        Me.Button14.TabIndex = 10
+        Me.Button14.TabIndex = 11
         Me.Button14.Text = "総合問題（Form121）"
         Me.Button14.UseVisualStyleBackColor = True
+        '
+        'Button15
+        '
+        Me.Button15.Location = New System.Drawing.Point(12, 444)
+        Me.Button15.Name = "Button15"
+        Me.Button15.Size = New System.Drawing.Size(220, 30)
+        Me.Button15.TabIndex = 12
+        Me.Button15.Text = "一次関数"
+        Me.Button15.UseVisualStyleBackColor = True
         '
         'Form1
         '
         Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 12.0!)
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
-        Me.ClientSize = New System.Drawing.Size(244, 414)
+        Me.ClientSize = New System.Drawing.Size(244, 486)
         Me.Controls.Add(Me.Button1)
         Me.Controls.Add(Me.Button2)
         Me.Controls.Add(Me.Button3)
@@ -145,9 +165,11 @@ Partial Class Form1
         Me.Controls.Add(Me.Button8)
         Me.Controls.Add(Me.Button9)
         Me.Controls.Add(Me.Button10)
+        Me.Controls.Add(Me.Button11)
         Me.Controls.Add(Me.Button12)
         Me.Controls.Add(Me.Button13)
         Me.Controls.Add(Me.Button14)
+        Me.Controls.Add(Me.Button15)
         Me.Name = "Form1"
         Me.Text = "2年小テスト"
         Me.ResumeLayout(False)
@@ -162,7 +184,9 @@ Partial Class Form1
     Friend WithEvents Button8 As Button
     Friend WithEvents Button9 As Button
     Friend WithEvents Button10 As Button
+    Friend WithEvents Button11 As Button
     Friend WithEvents Button12 As Button
     Friend WithEvents Button13 As Button
     Friend WithEvents Button14 As Button
+    Friend WithEvents Button15 As Button
 End Class

@@ -32,6 +32,10 @@ Public Class Form1
         Form101.Show()
     End Sub
 
+    Private Sub Button11_Click(sender As Object, e As EventArgs) Handles Button11.Click
+        Form104.Show()
+    End Sub
+
     Private Sub Button12_Click(sender As Object, e As EventArgs) Handles Button12.Click
         Form105.Show()
     End Sub
@@ -42,6 +46,10 @@ Public Class Form1
 
     Private Sub Button14_Click(sender As Object, e As EventArgs) Handles Button14.Click
         Form121.Show()
+    End Sub
+
+    Private Sub Button15_Click(sender As Object, e As EventArgs) Handles Button15.Click
+        Form131.Show()
     End Sub
 
 End Class

@@ -4,7 +4,7 @@ Public Class StartTests
         Dim menu As New Form1()
         menu.Show()
         Dim opens = {"Form11", "Form21", "Form31", "Form41", "Form71", "Form81", "Form91",
-                     "Form101", "Form105", "Form111", "Form121"}
+                     "Form101", "Form104", "Form105", "Form111", "Form121", "Form131"}
         Dim buttons = menu.Controls.OfType(Of Button)().OrderBy(Function(b) b.TabIndex).ToList()
         Assert.Equal(opens.Length, buttons.Count)
         For i = 0 To opens.Length - 1
