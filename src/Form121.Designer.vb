@@ -64,6 +64,7 @@ Partial Class Form121
         Me.TextBox1.Name = "TextBox1"
         Me.TextBox1.Size = New System.Drawing.Size(44, 19)
         Me.TextBox1.TabIndex = 3
+        Me.TextBox1.Text = "1"
         '
         'Label2
         '
@@ -80,6 +81,7 @@ Partial Class Form121
         Me.TextBox2.Name = "TextBox2"
         Me.TextBox2.Size = New System.Drawing.Size(44, 19)
         Me.TextBox2.TabIndex = 5
+        Me.TextBox2.Text = "21"
         '
         'Label3
         '
@@ -96,6 +98,7 @@ Partial Class Form121
         Me.TextBox3.Name = "TextBox3"
         Me.TextBox3.Size = New System.Drawing.Size(44, 19)
         Me.TextBox3.TabIndex = 7
+        Me.TextBox3.Text = "41"
         '
         'Label4
         '
@@ -112,6 +115,7 @@ Partial Class Form121
         Me.TextBox4.Name = "TextBox4"
         Me.TextBox4.Size = New System.Drawing.Size(44, 19)
         Me.TextBox4.TabIndex = 9
+        Me.TextBox4.Text = "61"
         '
         'Label5
         '
@@ -128,6 +132,7 @@ Partial Class Form121
         Me.TextBox5.Name = "TextBox5"
         Me.TextBox5.Size = New System.Drawing.Size(44, 19)
         Me.TextBox5.TabIndex = 11
+        Me.TextBox5.Text = "301"
         '
         'Label6
         '
@@ -144,6 +149,7 @@ Partial Class Form121
         Me.TextBox6.Name = "TextBox6"
         Me.TextBox6.Size = New System.Drawing.Size(44, 19)
         Me.TextBox6.TabIndex = 13
+        Me.TextBox6.Text = "311"
         '
         'Button2
         '
