@@ -4,6 +4,15 @@ Imports System.Drawing.Imaging
 Partial Public Class Form51
     Inherits Form
 
+    ''' <summary>
+    ''' Counts bytes under Shift_JIS, not characters: "aあ" gives 3, because a single-byte letter
+    ''' counts 1 and a kana counts 2. Passing Nothing makes GetByteCount throw.
+    ''' </summary>
+    Public Shared Function LenB(ByVal stTarget As String) As Integer
+        Return System.Text.Encoding.GetEncoding("Shift_JIS").
+                                           GetByteCount(stTarget)
+
+    End Function
     Sub Gyou2(ByVal xx As Integer, ByVal yy As Integer, ByVal st As String, ByVal su As Integer)
         Dim i, j, k, r, s, t, u, v, w, x, y, kk, ss, juu, dom As Integer
         Dim cnt, sp As Integer

@@ -32,7 +32,7 @@ Public Class Form53
     Private fnti As Font = New Font("ＭＳ 明朝", 20, FontStyle.Italic)
     Private fntc As Font = New Font("Times New Roman", 26)
     Private fntcc As Font = New Font("Times New Roman", 22, FontStyle.Italic)
-    Private fntccb As Font = New Font("Times New Roman", 22, FontStyle.BoldItalic)
+    Private fntccb As Font = New Font("Times New Roman", 22, FontStyle.Bold Or FontStyle.Italic)
     Private fntg As Font = New Font("ＭＳ 明朝", 16)
     Private fntgi As Font = New Font("ＭＳ 明朝", 16, FontStyle.Italic)
     Private fntge As Font = New Font("Times New Roman", 16, FontStyle.Italic)

@@ -38,30 +38,30 @@ Partial Public Class Form61
         For jjj = 1 To st.Length
             ' Þ and Ý only switch sinnyou. In this method the flag changes only where fraction
             ' denominators are placed.
-            If Left(st, 1) = "Þ" Then
+            If Strings.Left(st, 1) = "Þ" Then
                 sinnyou = True
 
-            ElseIf Left(st, 1) = "Ý" Then
+            ElseIf Strings.Left(st, 1) = "Ý" Then
                 sinnyou = False
 
-            ElseIf Left(st, 1) >= "a" And Left(st, jjj) < "{" Then
+            ElseIf Strings.Left(st, 1) >= "a" And Strings.Left(st, jjj) < "{" Then
                 ' Lowercase letters use fntcc, drawn 4 px higher. m and w advance 22 px, other
                 ' letters 15 px.
-                g.DrawString(Left(st, 1), fntcc, Brushes.Black, xx + a, yy - 6 + 2)
-                If Left(st, 1) = "m" Or Left(st, 1) = "w" Then
+                g.DrawString(Strings.Left(st, 1), fntcc, Brushes.Black, xx + a, yy - 6 + 2)
+                If Strings.Left(st, 1) = "m" Or Strings.Left(st, 1) = "w" Then
                     a = a + 22
                 Else
                     a = a + 15
                 End If
                 b = b + 1
 
-            ElseIf Left(st, 1) = "$" Then 'uekiji
+            ElseIf Strings.Left(st, 1) = "$" Then 'uekiji
                 ' "$text$" is drawn as one run in fnti. The closing "$" is left at the front for
                 ' the Remove at the end of the loop. With no closing "$", IndexOf gives -1 and
                 ' Left throws.
                 st = st.Remove(0, 1) + "   "
                 j = st.IndexOf("$")
-                temp = Left(st, j)
+                temp = Strings.Left(st, j)
                 temps = ""
                 For i = 1 To temp.Length + 2
                     temps = temps + " "
@@ -73,27 +73,27 @@ Partial Public Class Form61
                 a = a + temp.Length * 32
                 b = b + temp.Length
 
-            ElseIf Left(st, 1) = "Ò" Then 'ue2
+            ElseIf Strings.Left(st, 1) = "Ò" Then 'ue2
                 g.DrawString("2", fntt, Brushes.Black, xx + a + 3, yy - 12)
                 a = a + 12
                 b = b + 1
 
-            ElseIf Left(st, 1) = "Ó" Then 'ue3
+            ElseIf Strings.Left(st, 1) = "Ó" Then 'ue3
                 g.DrawString("3", fntt, Brushes.Black, xx + a + 3, yy - 12)
                 a = a + 12
                 b = b + 1
 
-            ElseIf Left(st, 1) = "~" Then 'sita３
+            ElseIf Strings.Left(st, 1) = "~" Then 'sita３
                 g.DrawString("3", fntt, Brushes.Black, xx + a + 3, yy)
                 a = a + 12
                 b = b + 1
 
-            ElseIf Left(st, 1) = "¡" Then 'sita4
+            ElseIf Strings.Left(st, 1) = "¡" Then 'sita4
                 g.DrawString("4", fntt, Brushes.Black, xx + a + 3, yy)
                 a = a + 12
                 b = b + 1
 
-            ElseIf Left(st, 1) = "Í" Then '(
+            ElseIf Strings.Left(st, 1) = "Í" Then '(
                 ' The bitmap is cleared to white every time, because the same bitmap is reused for
                 ' every bracket.
                 g1.FillRectangle(Brushes.White, 0, 0, 50, 100)
@@ -104,33 +104,33 @@ Partial Public Class Form61
                 a = a + 11
                 b = b + 1
 
-            ElseIf Left(st, 1) = "Ì" Then ')
+            ElseIf Strings.Left(st, 1) = "Ì" Then ')
                 g1.FillRectangle(Brushes.White, 0, 0, 50, 100)
                 g1.DrawString(")", fnt, Brushes.Black, -4, 0)
                 g.DrawImage(bit, xx + a + 3, yy - 12, 50, 200)
                 a = a + 14 - 5 + 3
                 b = b + 1
 
-            ElseIf Left(st, 1) = "Ú" Then '{
+            ElseIf Strings.Left(st, 1) = "Ú" Then '{
                 g1.FillRectangle(Brushes.White, 0, 0, 50, 100)
                 g1.DrawString("{", fnt, Brushes.Black, -7, 0)
                 g.DrawImage(bit, xx + a + 5, yy - 12, 50, 200)
                 a = a + 11
                 b = b + 1
 
-            ElseIf Left(st, 1) = "Ù" Then '}
+            ElseIf Strings.Left(st, 1) = "Ù" Then '}
                 g1.FillRectangle(Brushes.White, 0, 0, 50, 100)
                 g1.DrawString("}", fnt, Brushes.Black, -4, 0)
                 g.DrawImage(bit, xx + a + 3, yy - 12, 50, 200)
                 a = a + 14 - 5 + 3
                 b = b + 1
 
-            ElseIf Left(st, 1) = "&" Then 'ルート
+            ElseIf Strings.Left(st, 1) = "&" Then 'ルート
                 ' "&text&" draws √ and then the text, with a rule along the top that runs from
                 ' just after √ to the end of the text.
                 st = st.Remove(0, 1) + "   "
                 j = st.IndexOf("&")
-                temp = Left(st, j)
+                temp = Strings.Left(st, j)
                 temps = ""
                 For i = 1 To temp.Length + 2
                     temps = temps + " "
@@ -141,21 +141,21 @@ Partial Public Class Form61
                 ' xos marks where the root's top rule begins.
                 xos = a
                 For i = 1 To temp.Length
-                    If Left(temp, 1) >= "a" And Left(temp, jjj) < "{" Then
-                        g.DrawString(Left(temp, 1), fntcc, Brushes.Black, xx + a, yy - 6 + 2)
-                        If Left(temp, 1) = "m" Or Left(temp, 1) = "w" Then
+                    If Strings.Left(temp, 1) >= "a" And Strings.Left(temp, jjj) < "{" Then
+                        g.DrawString(Strings.Left(temp, 1), fntcc, Brushes.Black, xx + a, yy - 6 + 2)
+                        If Strings.Left(temp, 1) = "m" Or Strings.Left(temp, 1) = "w" Then
                             a = a + 22
                         Else
                             a = a + 15
                         End If
                         b = b + 1
-                    ElseIf Left(temp, 1) = "^" Then
+                    ElseIf Strings.Left(temp, 1) = "^" Then
                         g.DrawString("2", fntt, Brushes.Black, xx + a + 3, yy)
                         a = a + 12
                         b = b + 1
                     Else
-                        g.DrawString(Left(temp, 1), fnt, Brushes.Black, xx + a, yy)
-                        If Left(temp, 1) >= "(" And Left(temp, jjj) < ":" Then
+                        g.DrawString(Strings.Left(temp, 1), fnt, Brushes.Black, xx + a, yy)
+                        If Strings.Left(temp, 1) >= "(" And Strings.Left(temp, jjj) < ":" Then
                             a = a + 14
                             b = b + 1
                         Else
@@ -167,11 +167,11 @@ Partial Public Class Form61
                 Next
                 g.DrawLine(pen1b, xx + xos, yy + 1, xx + a, yy + 1)
 
-            ElseIf Left(st, 1) = "@" Then 'えんぴつ（　　）文字
+            ElseIf Strings.Left(st, 1) = "@" Then 'えんぴつ（　　）文字
                 ' "@text@" is plain text in fnt at 16 px per character.
                 st = st.Remove(0, 1) + "   "
                 j = st.IndexOf("@")
-                temp = Left(st, j)
+                temp = Strings.Left(st, j)
                 temps = ""
                 For i = 1 To temp.Length + 2
                     temps = temps + " "
@@ -181,12 +181,12 @@ Partial Public Class Form61
                 a = a + temp.Length * 16
                 b = b + temp.Length
 
-            ElseIf Left(st, 1) = "¢" Then 'kakko
+            ElseIf Strings.Left(st, 1) = "¢" Then 'kakko
                 ' "¢text¢" draws the text with an arc over it. The arc is 24 px wide for two
                 ' characters and 36 px otherwise. In GDI+, angles 185 to 355 give the upper half.
                 st = st.Remove(0, 1) + "   "
                 j = st.IndexOf("¢")
-                temp = Left(st, j)
+                temp = Strings.Left(st, j)
                 temps = ""
                 For i = 1 To temp.Length + 2
                     temps = temps + " "
@@ -201,7 +201,7 @@ Partial Public Class Form61
                 a = a + temp.Length * 16
                 b = b + temp.Length
 
-            ElseIf Left(st, 1) = "Æ" Then '±
+            ElseIf Strings.Left(st, 1) = "Æ" Then '±
                 ' ± is built from a "+" and a "-" drawn 10 px lower.
                 g.DrawString("+", fnt, Brushes.Black, xx + a + 3, yy - 2)
                 g.DrawString("-", fnt, Brushes.Black, xx + a + 3, yy + 8)
@@ -209,30 +209,30 @@ Partial Public Class Form61
                 b = b + 1
 
 
-            ElseIf Left(st, 1) = "^" Then 'ue2
+            ElseIf Strings.Left(st, 1) = "^" Then 'ue2
                 g.DrawString("2", fntt, Brushes.Black, xx + a + 3, yy)
                 a = a + 12
                 b = b + 1
-            ElseIf Left(st, 1) = "Ò" Then 'ue2
+            ElseIf Strings.Left(st, 1) = "Ò" Then 'ue2
                 g.DrawString("2", fntt, Brushes.Black, xx + a + 3, yy - 12)
                 a = a + 12
                 b = b + 1
 
-            ElseIf Left(st, 1) = "Ó" Then
+            ElseIf Strings.Left(st, 1) = "Ó" Then
                 g.DrawString("3", fntt, Brushes.Black, xx + a + 3, yy - 12)
                 a = a + 12
                 b = b + 1
 
-            ElseIf Left(st, 1) = "#" Then '計算式
+            ElseIf Strings.Left(st, 1) = "#" Then '計算式
                 ' "#top/bottom#" is a fraction: 計算式 is drawn above the bar, 計算結果 below it. A
                 ' missing "/" or closing "#" makes Left throw. The padding includes a full-width
                 ' space.
                 st = st.Remove(0, 1) + "  "
                 i = st.IndexOf("/")
-                計算式 = Left(st, i)
+                計算式 = Strings.Left(st, i)
                 st = st.Remove(0, i + 1) + "                   　  "
                 j = st.IndexOf("#")
-                計算結果 = Left(st, j)
+                計算結果 = Strings.Left(st, j)
                 st = st.Remove(0, j) + "                    　 "
                 a = a + 2
                 ' A numerator of "0" is drawn as a plain 0, and a denominator of "1" as the
@@ -418,14 +418,14 @@ Partial Public Class Form61
 
             Else
 
-                g.DrawString(Left(st, 1), fnt, Brushes.Black, xx + a, yy)
+                g.DrawString(Strings.Left(st, 1), fnt, Brushes.Black, xx + a, yy)
                 ' A character whose LenB equals its length counts one unit and advances 14 px. °
                 ' counts two units and advances 12 px. Any other character counts two units and
                 ' advances 28 px.
-                If Left(st, 1).Length = LenB(Left(st, 1)) Then
+                If Strings.Left(st, 1).Length = LenB(Strings.Left(st, 1)) Then
                     a = a + 14
                     b = b + 1
-                ElseIf Left(st, 1) = "°" Then
+                ElseIf Strings.Left(st, 1) = "°" Then
                     a = a + 12
                     b = b + 2
                 Else

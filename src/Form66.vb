@@ -163,14 +163,14 @@ Public Class Form66
         ' of st at the foot. Token branches take their body off st themselves and pad the end, so
         ' any passes left over draw pad spaces, which leave no ink.
         For i As Integer = 1 To madd  '文字数分繰り返し
-            If Left(st, 1) = "Þ" Then
+            If Strings.Left(st, 1) = "Þ" Then
                 fus = True
-            ElseIf Left(st, 1) = "Ý" Then
+            ElseIf Strings.Left(st, 1) = "Ý" Then
                 fus = False
 
-            ElseIf Left(st, 1) >= "a" And Left(st, i) < "{" Then  '印刷文字
-                g.DrawString(Left(st, 1), fonttype3, Brushes.Black, xx + xxxx, yy - 6 + 2)
-                If Left(st, 1) = "m" Or Left(st, 1) = "w" Then
+            ElseIf Strings.Left(st, 1) >= "a" And Strings.Left(st, i) < "{" Then  '印刷文字
+                g.DrawString(Strings.Left(st, 1), fonttype3, Brushes.Black, xx + xxxx, yy - 6 + 2)
+                If Strings.Left(st, 1) = "m" Or Strings.Left(st, 1) = "w" Then
                     ' Letters use fonttype3 with a 15 px advance, or 22 px for the wide m and w.
                     xxxx = xxxx + 22
                 Else
@@ -178,7 +178,7 @@ Public Class Form66
                 End If
                 Line = Line + 1
 
-            ElseIf Left(st, 1) = "$" Then  'ipの出力
+            ElseIf Strings.Left(st, 1) = "$" Then  'ipの出力
                 ' Drops the opening "$", then pads three spaces so later Remove calls cannot run
                 ' past the end while the loop still counts down the original length. Example:
                 ' "$ab$x" becomes "ab$x   "; after "ab" is taken and four more spaces are added,
@@ -188,7 +188,7 @@ Public Class Form66
                 ' The closing "$" must be present. Without it IndexOf gives -1 and Left throws on
                 ' the negative length.
                 iyy = st.IndexOf("$")
-                fus1 = Left(st, iyy)
+                fus1 = Strings.Left(st, iyy)
 
                 s2 = ""
                 For a As Integer = 1 To fus1.Length + 2
@@ -200,27 +200,27 @@ Public Class Form66
                 xxxx = xxxx + (fus1.Length * 32)
                 Line = Line + (fus1.Length * 1)
 
-            ElseIf Left(st, 1) = "Ò" Then  '２乗
+            ElseIf Strings.Left(st, 1) = "Ò" Then  '２乗
                 ' Ò and Ó set the exponent 12 px above the line, while the ^, ~ and ¡ branches
                 ' draw at the line in the smaller fonttype2. The first matching branch wins.
                 g.DrawString("2", fonttype2, Brushes.Black, xx + xxxx + 3, yy - 12)
                 xxxx = xxxx + 12
                 Line = Line + 1
-            ElseIf Left(st, 1) = "Ó" Then  '3乗
+            ElseIf Strings.Left(st, 1) = "Ó" Then  '3乗
                 g.DrawString("3", fonttype2, Brushes.Black, xx + xxxx + 3, yy - 12)
                 xxxx = xxxx + 12
                 Line = Line + 1
 
-            ElseIf Left(st, 1) = "~" Then  '3乗
+            ElseIf Strings.Left(st, 1) = "~" Then  '3乗
                 g.DrawString("3", fonttype2, Brushes.Black, xx + xxxx + 3, yy)
                 xxxx = xxxx + 12
                 Line = Line + 1
-            ElseIf Left(st, 1) = "¡" Then  '4乗
+            ElseIf Strings.Left(st, 1) = "¡" Then  '4乗
                 g.DrawString("4", fonttype2, Brushes.Black, xx + xxxx + 3, yy)
                 xxxx = xxxx + 12
                 Line = Line + 1
 
-            ElseIf Left(st, 1) = "Í" Then  '（
+            ElseIf Strings.Left(st, 1) = "Í" Then  '（
                 ' The scratch image is reused, so it is wiped white before each bracket. It is
                 ' drawn stretched from 50x100 to 50x200, doubling the bracket height so it spans a
                 ' stacked fraction. Being opaque, it covers any ink already in that 50x200 area,
@@ -231,31 +231,31 @@ Public Class Form66
                 xxxx = xxxx + 11
                 Line = Line + 1
 
-            ElseIf Left(st, 1) = "Ì" Then  '）
+            ElseIf Strings.Left(st, 1) = "Ì" Then  '）
                 kg.FillRectangle(Brushes.White, 0, 0, 50, 100)
                 kg.DrawString(")", fonttype1, Brushes.Black, 0 - 4, 0 + 0)
                 g.DrawImage(kimg, xx + xxxx + 3, yy - 12, 50, 200)
                 xxxx = xxxx + 14 - 5 + 3
                 Line = Line + 1
 
-            ElseIf Left(st, 1) = "Ú" Then  '｛
+            ElseIf Strings.Left(st, 1) = "Ú" Then  '｛
                 kg.FillRectangle(Brushes.White, 0, 0, 50, 100)
                 kg.DrawString("{", fonttype1, Brushes.Black, 0 - 7, 0 + 0)
                 g.DrawImage(kimg, xx + xxxx + 5, yy - 12, 50, 200)
                 xxxx = xxxx + 11
                 Line = Line + 1
 
-            ElseIf Left(st, 1) = "Ù" Then  '｝
+            ElseIf Strings.Left(st, 1) = "Ù" Then  '｝
                 kg.FillRectangle(Brushes.White, 0, 0, 50, 100)
                 kg.DrawString("}", fonttype1, Brushes.Black, 0 - 4, 0 + 0)
                 g.DrawImage(kimg, xx + xxxx + 3, yy - 12, 50, 200)
                 xxxx = xxxx + 14 - 5 + 3
                 Line = Line + 1
 
-            ElseIf Left(st, 1) = "&" Then  '&
+            ElseIf Strings.Left(st, 1) = "&" Then  '&
                 st = st.Remove(0, 1) + "   "
                 iyy = st.IndexOf("&")
-                fus1 = Left(st, iyy)
+                fus1 = Strings.Left(st, iyy)
 
                 s2 = ""
                 For a As Integer = 1 To fus1.Length + 2
@@ -270,26 +270,26 @@ Public Class Form66
                 Line = Line + 1
                 Dim str1 As String = fus1
                 For a As Integer = 1 To fus1.Length
-                    If Left(str1, 1) >= "a" And Left(str1, i) < "{" Then  '印刷文字
-                        g.DrawString(Left(str1, 1), fonttype3, Brushes.Black, xx + xxxx, yy - 6 + 3)
-                        If Left(str1, 1) = "m" Or Left(st, 1) = "w" Then
+                    If Strings.Left(str1, 1) >= "a" And Strings.Left(str1, i) < "{" Then  '印刷文字
+                        g.DrawString(Strings.Left(str1, 1), fonttype3, Brushes.Black, xx + xxxx, yy - 6 + 3)
+                        If Strings.Left(str1, 1) = "m" Or Strings.Left(st, 1) = "w" Then
                             xxxx = xxxx + 18
                         Else
                             xxxx = xxxx + 18
                         End If
                         Line = Line + 1
 
-                    ElseIf Left(str1, 1) = "^" Then  '２乗
+                    ElseIf Strings.Left(str1, 1) = "^" Then  '２乗
                         g.DrawString("2", fntt, Brushes.Black, xx + xxxx, yy)
                         xxxx = xxxx + 10
                         Line = Line + 1
 
-                    ElseIf Left(str1, 1) >= "'" And Left(str1, 1) < ":" Then  '印刷文字英数
-                        g.DrawString(Left(str1, 1), fonttype1, Brushes.Black, xx + xxxx, yy - 6 + 7)
+                    ElseIf Strings.Left(str1, 1) >= "'" And Strings.Left(str1, 1) < ":" Then  '印刷文字英数
+                        g.DrawString(Strings.Left(str1, 1), fonttype1, Brushes.Black, xx + xxxx, yy - 6 + 7)
                         xxxx = xxxx + 15
                         Line = Line + 1
                     Else
-                        g.DrawString(Left(str1, 1), fonttype1, Brushes.Black, xx + xxxx, yy - 6 + 7)
+                        g.DrawString(Strings.Left(str1, 1), fonttype1, Brushes.Black, xx + xxxx, yy - 6 + 7)
                         xxxx = xxxx + 23
                         Line = Line + 1
                     End If
@@ -298,10 +298,10 @@ Public Class Form66
 
                 g.DrawLine(pen1b, xx + xxxx - (fus1.Length * 16) + 10, yy + 1, xx + xxxx + 5, yy + 1)
 
-            ElseIf Left(st, 1) = "@" Then  '表示文字（・割り付け） ***未定（／置き換え） ****2桁（アンダーライン（　アンダーラインの上　）（　アンダーライン　）
+            ElseIf Strings.Left(st, 1) = "@" Then  '表示文字（・割り付け） ***未定（／置き換え） ****2桁（アンダーライン（　アンダーラインの上　）（　アンダーライン　）
                 st = st.Remove(0, 1) + "   "
                 iyy = st.IndexOf("@")
-                fus1 = Left(st, iyy)
+                fus1 = Strings.Left(st, iyy)
 
                 s2 = ""
                 For a As Integer = 1 To fus1.Length + 2
@@ -313,10 +313,10 @@ Public Class Form66
                 ' character.
                 xxxx = xxxx + (fus1.Length * 16)
                 Line = Line + (fus1.Length * 1)
-            ElseIf Left(st, 1) = "¢" Then  '©アンダーライン
+            ElseIf Strings.Left(st, 1) = "¢" Then  '©アンダーライン
                 st = st.Remove(0, 1) + "   "
                 iyy = st.IndexOf("¢")
-                fus1 = Left(st, iyy)
+                fus1 = Strings.Left(st, iyy)
 
                 s2 = ""
                 For a As Integer = 1 To fus1.Length + 2
@@ -334,37 +334,37 @@ Public Class Form66
                 xxxx = xxxx + (fus1.Length * 16)
                 Line = Line + (fus1.Length * 1)
 
-            ElseIf Left(st, 1) = "Æ" Then  '±
+            ElseIf Strings.Left(st, 1) = "Æ" Then  '±
                 ' ± is built from a "+" and a "-" drawn 10 px lower in the same cell.
                 g.DrawString("+", fonttype1, Brushes.Black, xx + xxxx + 3, yy - 2)
                 g.DrawString("-", fonttype1, Brushes.Black, xx + xxxx + 3, yy + 8)
                 xxxx = xxxx + 17
                 Line = Line + 1
 
-            ElseIf Left(st, 1) = "^" Then  '２乗 注
+            ElseIf Strings.Left(st, 1) = "^" Then  '２乗 注
                 g.DrawString("2", fonttype2, Brushes.Black, xx + xxxx + 3, yy)
                 xxxx = xxxx + 12
                 Line = Line + 1
-            ElseIf Left(st, 1) = "Ò" Then  '２乗
+            ElseIf Strings.Left(st, 1) = "Ò" Then  '２乗
                 g.DrawString("2", fonttype2, Brushes.Black, xx + xxxx + 3, yy - 12)
                 xxxx = xxxx + 12
                 Line = Line + 1
-            ElseIf Left(st, 1) = "Ó" Then  '3乗
+            ElseIf Strings.Left(st, 1) = "Ó" Then  '3乗
                 g.DrawString("3", fonttype2, Brushes.Black, xx + xxxx + 3, yy - 12)
                 xxxx = xxxx + 12
                 Line = Line + 1
 
-            ElseIf Left(st, 1) = "#" Then  '分数
+            ElseIf Strings.Left(st, 1) = "#" Then  '分数
                 ' The token form is "#numerator/denominator#". The numerator ends at the first "/"
                 ' and the denominator at the next "#", and both must be present or Left throws.
                 ' The padding, which includes a full-width space, keeps st long enough. The
                 ' closing "#" is left in place for the Remove at the loop foot.
                 st = st.Remove(0, 1) + "  "
                 iyy = st.IndexOf("/")
-                fus1 = Left(st, iyy)
+                fus1 = Strings.Left(st, iyy)
                 st = st.Remove(0, iyy + 1) + "                   　  "
                 iyy = st.IndexOf("#")
-                fus2 = Left(st, iyy)
+                fus2 = Strings.Left(st, iyy)
                 st = st.Remove(0, iyy) + "                    　 "
 
                 xxxx = xxxx + 2
@@ -553,14 +553,14 @@ Public Class Form66
                     Line = Line + fus1.ToString.Length + 1
                 End If
             Else
-                g.DrawString(Left(st, 1), fonttype1, Brushes.Black, xx + xxxx, yy)
+                g.DrawString(Strings.Left(st, 1), fonttype1, Brushes.Black, xx + xxxx, yy)
                 ' The Shift_JIS byte count tells half-width (1 byte) from full-width (2 bytes).
                 ' "°" takes two bytes in Shift_JIS, but it is given a narrow 12 px advance.
-                If Len(Left(st, 1)) = LenB(Left(st, 1)) Then
+                If Len(Strings.Left(st, 1)) = LenB(Strings.Left(st, 1)) Then
                     xxxx = xxxx + 14  '半角
                     Line = Line + 1
                 Else
-                    If Left(st, 1) = "°" Then
+                    If Strings.Left(st, 1) = "°" Then
                         xxxx = xxxx + 12  '半角
                     Else
                         xxxx = xxxx + 28  '全角
@@ -613,19 +613,19 @@ Public Class Form66
 
         For i As Integer = 1 To madd  '文字数分繰り返し
 
-            If Left(st, 1) >= "a" And Left(st, i) <= "z" Then  '印刷文字
-                g3.DrawString(Left(st, 1), fonttype3, Brushes.Black, xx + xxxx, yy - 6 + 2)
-                If Left(st, 1) = "m" Or Left(st, 1) = "w" Then
+            If Strings.Left(st, 1) >= "a" And Strings.Left(st, i) <= "z" Then  '印刷文字
+                g3.DrawString(Strings.Left(st, 1), fonttype3, Brushes.Black, xx + xxxx, yy - 6 + 2)
+                If Strings.Left(st, 1) = "m" Or Strings.Left(st, 1) = "w" Then
                     xxxx = xxxx + 22
                 Else
                     xxxx = xxxx + 15
                 End If
                 Line = Line + 1
 
-            ElseIf Left(st, 1) = "$" Then  'ipの出力
+            ElseIf Strings.Left(st, 1) = "$" Then  'ipの出力
                 st = st.Remove(0, 1) + "   "
                 iyy = st.IndexOf("$")
-                fus1 = Left(st, iyy)
+                fus1 = Strings.Left(st, iyy)
 
                 s2 = ""
                 For a As Integer = 1 To fus1.Length + 2
@@ -636,56 +636,56 @@ Public Class Form66
                 xxxx = xxxx + (fus1.Length * 32)
                 Line = Line + (fus1.Length * 1)
 
-            ElseIf Left(st, 1) = "Ò" Then  '２乗
+            ElseIf Strings.Left(st, 1) = "Ò" Then  '２乗
                 g.DrawString("2", fonttype2, Brushes.Black, xx + xxxx + 3, yy - 12)
                 xxxx = xxxx + 12
                 Line = Line + 1
-            ElseIf Left(st, 1) = "Ó" Then  '3乗
+            ElseIf Strings.Left(st, 1) = "Ó" Then  '3乗
                 g.DrawString("3", fonttype2, Brushes.Black, xx + xxxx + 3, yy - 12)
                 xxxx = xxxx + 12
                 Line = Line + 1
 
-            ElseIf Left(st, 1) = "~" Then  '3乗
+            ElseIf Strings.Left(st, 1) = "~" Then  '3乗
                 g3.DrawString("3", fonttype2, Brushes.Black, xx + xxxx + 3, yy)
                 xxxx = xxxx + 12
                 Line = Line + 1
-            ElseIf Left(st, 1) = "¡" Then  '4乗
+            ElseIf Strings.Left(st, 1) = "¡" Then  '4乗
                 g3.DrawString("4", fonttype2, Brushes.Black, xx + xxxx + 3, yy)
                 xxxx = xxxx + 12
                 Line = Line + 1
 
-            ElseIf Left(st, 1) = "Í" Then  '（
+            ElseIf Strings.Left(st, 1) = "Í" Then  '（
                 kg.FillRectangle(Brushes.White, 0, 0, 50, 100)
                 kg.DrawString("(", fonttype1, Brushes.Black, 0 - 7, 0 + 0)
                 g3.DrawImage(kimg, xx + xxxx + 5, yy - 12, 50, 200)
                 xxxx = xxxx + 11
                 Line = Line + 1
 
-            ElseIf Left(st, 1) = "Ì" Then  '）
+            ElseIf Strings.Left(st, 1) = "Ì" Then  '）
                 kg.FillRectangle(Brushes.White, 0, 0, 50, 100)
                 kg.DrawString(")", fonttype1, Brushes.Black, 0 - 4, 0 + 0)
                 g3.DrawImage(kimg, xx + xxxx + 3, yy - 12, 50, 200)
                 xxxx = xxxx + 14 - 5 + 3
                 Line = Line + 1
 
-            ElseIf Left(st, 1) = "Ú" Then  '｛
+            ElseIf Strings.Left(st, 1) = "Ú" Then  '｛
                 kg.FillRectangle(Brushes.White, 0, 0, 50, 100)
                 kg.DrawString("{", fonttype1, Brushes.Black, 0 - 7, 0 + 0)
                 g3.DrawImage(kimg, xx + xxxx + 5, yy - 12, 50, 200)
                 xxxx = xxxx + 11
                 Line = Line + 1
 
-            ElseIf Left(st, 1) = "Ù" Then  '｝
+            ElseIf Strings.Left(st, 1) = "Ù" Then  '｝
                 kg.FillRectangle(Brushes.White, 0, 0, 50, 100)
                 kg.DrawString("}", fonttype1, Brushes.Black, 0 - 4, 0 + 0)
                 g3.DrawImage(kimg, xx + xxxx + 3, yy - 12, 50, 200)
                 xxxx = xxxx + 14 - 5 + 3
                 Line = Line + 1
 
-            ElseIf Left(st, 1) = "&" Then  '&
+            ElseIf Strings.Left(st, 1) = "&" Then  '&
                 st = st.Remove(0, 1) + "   "
                 iyy = st.IndexOf("&")
-                fus1 = Left(st, iyy)
+                fus1 = Strings.Left(st, iyy)
 
                 s2 = ""
                 For a As Integer = 1 To fus1.Length + 2
@@ -697,26 +697,26 @@ Public Class Form66
                 Line = Line + 1
                 Dim str1 As String = fus1
                 For a As Integer = 1 To fus1.Length
-                    If Left(str1, 1) >= "a" And Left(str1, i) < "{" Then  '印刷文字
-                        g3.DrawString(Left(str1, 1), fntcc, Brushes.Black, xx + xxxx, yy - 6 + 3)
-                        If Left(str1, 1) = "m" Or Left(st, 1) = "w" Then
+                    If Strings.Left(str1, 1) >= "a" And Strings.Left(str1, i) < "{" Then  '印刷文字
+                        g3.DrawString(Strings.Left(str1, 1), fntcc, Brushes.Black, xx + xxxx, yy - 6 + 3)
+                        If Strings.Left(str1, 1) = "m" Or Strings.Left(st, 1) = "w" Then
                             xxxx = xxxx + 18
                         Else
                             xxxx = xxxx + 18
                         End If
                         Line = Line + 1
 
-                    ElseIf Left(str1, 1) = "^" Then  '２乗
+                    ElseIf Strings.Left(str1, 1) = "^" Then  '２乗
                         g3.DrawString("2", fntt, Brushes.Black, xx + xxxx, yy)
                         xxxx = xxxx + 10
                         Line = Line + 1
 
-                    ElseIf Left(str1, 1) >= "'" And Left(str1, 1) < ":" Then  '印刷文字英数
-                        g3.DrawString(Left(str1, 1), fnt, Brushes.Black, xx + xxxx, yy - 6 + 7)
+                    ElseIf Strings.Left(str1, 1) >= "'" And Strings.Left(str1, 1) < ":" Then  '印刷文字英数
+                        g3.DrawString(Strings.Left(str1, 1), fnt, Brushes.Black, xx + xxxx, yy - 6 + 7)
                         xxxx = xxxx + 15
                         Line = Line + 1
                     Else
-                        g3.DrawString(Left(str1, 1), fnt, Brushes.Black, xx + xxxx, yy - 6 + 7)
+                        g3.DrawString(Strings.Left(str1, 1), fnt, Brushes.Black, xx + xxxx, yy - 6 + 7)
                         xxxx = xxxx + 23
                         Line = Line + 1
                     End If
@@ -725,10 +725,10 @@ Public Class Form66
 
                 g3.DrawLine(pen1b, xx + xxxx - (fus1.Length * 16) + 10, yy + 1, xx + xxxx + 5, yy + 1)
 
-            ElseIf Left(st, 1) = "@" Then  '表示文字（・割り付け） ***未定（／置き換え） ****2桁（アンダーライン（　アンダーラインの上　）（　アンダーライン　）
+            ElseIf Strings.Left(st, 1) = "@" Then  '表示文字（・割り付け） ***未定（／置き換え） ****2桁（アンダーライン（　アンダーラインの上　）（　アンダーライン　）
                 st = st.Remove(0, 1) + "   "
                 iyy = st.IndexOf("@")
-                fus1 = Left(st, iyy)
+                fus1 = Strings.Left(st, iyy)
 
                 s2 = ""
                 For a As Integer = 1 To fus1.Length + 2
@@ -738,10 +738,10 @@ Public Class Form66
                 g3.DrawString(fus1, fonttype1, Brushes.Black, xx + xxxx + 3, yy)
                 xxxx = xxxx + (fus1.Length * 16)
                 Line = Line + (fus1.Length * 1)
-            ElseIf Left(st, 1) = "¢" Then  '©アンダーライン
+            ElseIf Strings.Left(st, 1) = "¢" Then  '©アンダーライン
                 st = st.Remove(0, 1) + "   "
                 iyy = st.IndexOf("¢")
-                fus1 = Left(st, iyy)
+                fus1 = Strings.Left(st, iyy)
 
                 s2 = ""
                 For a As Integer = 1 To fus1.Length + 2
@@ -757,31 +757,31 @@ Public Class Form66
                 xxxx = xxxx + (fus1.Length * 16)
                 Line = Line + (fus1.Length * 1)
 
-            ElseIf Left(st, 1) = "Æ" Then  '±
+            ElseIf Strings.Left(st, 1) = "Æ" Then  '±
                 g3.DrawString("+", fonttype1, Brushes.Black, xx + xxxx + 3, yy - 2)
                 g3.DrawString("-", fonttype1, Brushes.Black, xx + xxxx + 3, yy + 8)
                 xxxx = xxxx + 17
                 Line = Line + 1
 
-            ElseIf Left(st, 1) = "^" Then  '２乗 注
+            ElseIf Strings.Left(st, 1) = "^" Then  '２乗 注
                 g3.DrawString("2", fonttype2, Brushes.Black, xx + xxxx + 3, yy)
                 xxxx = xxxx + 12
                 Line = Line + 1
-            ElseIf Left(st, 1) = "Ò" Then  '２乗 注
+            ElseIf Strings.Left(st, 1) = "Ò" Then  '２乗 注
                 g3.DrawString("2", fonttype2, Brushes.Black, xx + xxxx + 3, yy - 12)
                 xxxx = xxxx + 12
                 Line = Line + 1
-            ElseIf Left(st, 1) = "Ó" Then  '3乗
+            ElseIf Strings.Left(st, 1) = "Ó" Then  '3乗
                 g3.DrawString("3", fonttype2, Brushes.Black, xx + xxxx + 3, yy - 12)
                 xxxx = xxxx + 12
                 Line = Line + 1
-            ElseIf Left(st, 1) = "#" Then  '分数
+            ElseIf Strings.Left(st, 1) = "#" Then  '分数
                 st = st.Remove(0, 1) + "  "
                 iyy = st.IndexOf("/")
-                fus1 = Left(st, iyy)
+                fus1 = Strings.Left(st, iyy)
                 st = st.Remove(0, iyy + 1) + "                   　  "
                 iyy = st.IndexOf("#")
-                fus2 = Left(st, iyy)
+                fus2 = Strings.Left(st, iyy)
                 st = st.Remove(0, iyy) + "                    　 "
 
                 xxxx = xxxx + 2
@@ -910,12 +910,12 @@ Public Class Form66
                     Line = Line + fus1.ToString.Length + 1
                 End If
             Else
-                g3.DrawString(Left(st, 1), fonttype1, Brushes.Black, xx + xxxx, yy)
-                If Len(Left(st, 1)) = LenB(Left(st, 1)) Then
+                g3.DrawString(Strings.Left(st, 1), fonttype1, Brushes.Black, xx + xxxx, yy)
+                If Len(Strings.Left(st, 1)) = LenB(Strings.Left(st, 1)) Then
                     xxxx = xxxx + 14  '半角
                     Line = Line + 1
                 Else
-                    If Left(st, 1) = "°" Then
+                    If Strings.Left(st, 1) = "°" Then
                         xxxx = xxxx + 12  '半角
                     Else
                         xxxx = xxxx + 28  '全角
