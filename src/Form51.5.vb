@@ -219,9 +219,9 @@ Partial Public Class Form51
                     r = "#" & Math.Abs(d).ToString & "/" & i.ToString & "#"
                 End If
             End If
-            ' The answer is stored here because r is reused below for the step text. ^ follows
-            ' each squared variable, from x·(yz)²·z = x y² z².
-            mkota(num) = r & A1 & A2 & "^" & A3 & "^"
+            ' The answer is stored here because r is reused below for the step text. ^ marks the
+            ' square and ~ the cube, from x·(yz)²·z = x y² z³.
+            mkota(num) = r & A1 & A2 & "^" & A3 & "~"
             If e = 1 Then
                 Select Case a
                     Case Is < -1
@@ -318,11 +318,11 @@ Partial Public Class Form51
                 End If
             End If
             ' The step is a single fraction over e·f²·k. Example: a=2, e=3, b=-1, f=2, c=3, k=1
-            ' gives #2× (-1)^× 3/3× 2^#×xy^z^.
-            stkota(num) = "#" & r4 & r6 & r1 & "/" & r5 & r & r2 & "#×" & A1 & A2 & "^" & A3 & "^"
+            ' gives #2× (-1)^× 3/3× 2^#×xy^z~.
+            stkota(num) = "#" & r4 & r6 & r1 & "/" & r5 & r & r2 & "#×" & A1 & A2 & "^" & A3 & "~"
             ' When every denominator is 1, the fraction form is replaced by a plain product.
             If e = 1 And f = 1 And k = 1 Then
-                stkota(num) = r4 & r6 & r1 & "×" & A1 & A2 & "^" & A3 & "^"
+                stkota(num) = r4 & r6 & r1 & "×" & A1 & A2 & "^" & A3 & "~"
             End If
             ' Slots 11 to 20 repeat the answer and slots 21 to 30 are cleared, so stkota needs
             ' indexes up to 30. monst and mkota use 0 to 10, with 0 for the heading.
