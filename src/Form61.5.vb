@@ -2,6 +2,758 @@ Partial Public Class Form61
     Inherits System.Windows.Forms.Form
 
     ''' <summary>
+    ''' Button12 is visible only while RadioButton6 is checked; every Mon sub calls this first.
+    ''' </summary>
+    Public Sub syoki()
+        Button12.Hide()
+        If RadioButton6.Checked = True Then Button12.Show()
+
+        ' Clears indexes 1 to 100 of the working lines.
+        For I = 1 To 100
+            stkota(I) = ""
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' Integer-coefficient variant: a·x²y × b·y ÷ c·xy, whose answer is (ab/c)xy.
+    ''' </summary>
+    Sub Mon1()
+
+        Dim a As Integer, b As Integer, c As Integer, d As Integer
+        Dim moji As String
+        Dim moa As String, mob As String, moc As String, mod1 As String
+        Dim sob As String, soc As String
+
+        Dim nn As Integer, i1 As Integer
+
+        syoki()
+
+        miti(1) = 22
+        g.FillRectangle(Brushes.White, 0, 0, 600, 610)
+
+        monst(0) = "次の計算をしなさい。"
+
+        For nn = 1 To 10
+            moa = "" : mob = "" : moji = "" : sob = "" : moc = "" : mod1 = "" : soc = ""
+
+            ' x and y are used for half of the problems, a and b for the other half.
+            i1 = rnd.Next(0, 10)
+            If (i1 < 5 And i1 >= 0) Then
+                moji = "x" : sob = "y"
+            ElseIf (i1 <= 9 And i1 >= 5) Then
+                moji = "a" : sob = "b"
+            End If
+
+            ' Redraws until c divides a·b, so the answer is always an integer.
+            Do
+                a = rnd.Next(1, 10) : If rnd.Next(0, 2) < 1 Then a = -1 * a
+                b = rnd.Next(1, 10) : If rnd.Next(0, 2) < 1 Then b = -1 * b
+                c = rnd.Next(1, 10) : If rnd.Next(0, 2) < 1 Then c = -1 * c
+            Loop Until a * b Mod c = 0 And Math.Abs(a * b / c) < 100
+
+            Select Case a
+                Case Is < -1
+                    moa = "(" & a.ToString & moji & "^" & sob & ")"
+                Case -1
+                    moa = "(" & "-" & moji & "^" & sob & ")"
+                Case 1
+                    moa = moji & "^" & sob
+                Case Is > 1
+                    moa = a.ToString & moji & "^" & sob
+            End Select
+
+            Select Case b
+                Case Is < -1
+                    mob = "(" & b.ToString & sob & ")"
+                Case -1
+                    mob = "(" & "-" & sob & ")"
+                Case 1
+                    mob = sob
+                Case Is > 1
+                    mob = b.ToString & sob
+            End Select
+
+            Select Case c
+                Case Is < -1
+                    moc = "(" & c.ToString & moji & sob & ")"
+                Case -1
+                    moc = "(" & "-" & moji & sob & ")"
+                Case 1
+                    moc = moji & sob
+                Case Is > 1
+                    moc = c.ToString & moji & sob
+            End Select
+            ' soc is the reciprocal 1/(c xy) used in the working line, with the sign in front.
+            Select Case c
+                Case Is < -1
+                    soc = "Í" & "-#" & "1/" & (-1 * c).ToString & moji & sob & "#Ì"
+                Case -1
+                    soc = "Í" & "-#" & "1/" & moji & sob & "#Ì"
+                Case 1
+                    soc = "#" & "1/" & moji & sob & "#"
+                Case Is > 1
+                    soc = "#" & "1/" & c.ToString & moji & sob & "#"
+            End Select
+
+            ' The divisor moc never comes first; the working line follows the same order.
+            Select Case rnd.Next(0, 4)
+                Case 0
+                    monst(nn) = moa & "÷" & moc & "×" & mob
+                    stkota(nn) = moa & "×" & soc & "×" & mob
+                Case 1
+                    monst(nn) = moa & "×" & mob & "÷" & moc
+                    stkota(nn) = moa & "×" & mob & "×" & soc
+                Case 2
+                    monst(nn) = mob & "÷" & moc & "×" & moa
+                    stkota(nn) = mob & "×" & soc & "×" & moa
+                Case 3
+                    monst(nn) = mob & "×" & moa & "÷" & moc
+                    stkota(nn) = mob & "×" & moa & "×" & soc
+            End Select
+
+            ' Exact, because the loop above makes c divide a·b.
+            d = a * b / c
+            Select Case d
+                Case Is < -1
+                    mod1 = d.ToString
+                Case -1
+                    mod1 = "-"
+                Case 1
+                    mod1 = ""
+                Case Is > 1
+                    mod1 = d.ToString
+            End Select
+
+            ' x²y·y ÷ xy leaves xy.
+            mkota(nn) = mod1 & moji & sob
+            stkota(nn + 10) = mkota(nn)
+            stkota(nn + 20) = ""
+
+        Next
+
+        Gyou2(0, 0, monst(0), 15)
+        For i1 = 1 To 10
+
+            If RadioButton5.Checked Then
+                Gyou2(0, 55 * (i1 - 1) + 55, "(" & i1.ToString & ") " & monst(i1) & "=" & mkota(i1), 25)
+            Else
+                Gyou2(0, 55 * (i1 - 1) + 55, "(" & i1.ToString & ") " & monst(i1), 25)
+            End If
+        Next
+
+        PictureBox1.Image = img
+    End Sub
+
+    ''' <summary>
+    ''' Integer-coefficient variant: a·xy ÷ b·x × c·y, whose answer is (ac/b)y².
+    ''' </summary>
+    Sub Mon2()
+
+        Dim a As Integer, b As Integer, c As Integer, d As Integer
+        Dim moji As String
+        Dim moa As String, mob As String, moc As String, mod1 As String
+        Dim soa As String, sob As String
+
+        Dim nn As Integer, i1 As Integer
+
+        syoki()
+
+        miti(1) = 22
+        g.FillRectangle(Brushes.White, 0, 0, 600, 610)
+
+        monst(0) = "次の計算をしなさい。"
+
+        For nn = 1 To 10
+            moa = "" : mob = "" : moji = "" : sob = "" : moc = "" : mod1 = "" : soa = ""
+
+            i1 = rnd.Next(0, 10)
+            If (i1 < 5 And i1 >= 0) Then
+                moji = "x" : sob = "y"
+            ElseIf (i1 <= 9 And i1 >= 5) Then
+                moji = "a" : sob = "b"
+            End If
+
+            ' Redraws until b divides a·c, so the answer is always an integer.
+            Do
+                a = rnd.Next(1, 10) : If rnd.Next(0, 2) < 1 Then a = -1 * a
+                b = rnd.Next(1, 10) : If rnd.Next(0, 2) < 1 Then b = -1 * b
+                c = rnd.Next(1, 10) : If rnd.Next(0, 2) < 1 Then c = -1 * c
+            Loop Until a * c Mod b = 0 And Math.Abs(a * c / b) < 100
+
+            Select Case a
+                Case Is < -1
+                    moa = "(" & a.ToString & moji & sob & ")"
+                Case -1
+                    moa = "(" & "-" & moji & sob & ")"
+                Case 1
+                    moa = moji & sob
+                Case Is > 1
+                    moa = a.ToString & moji & sob
+            End Select
+
+            Select Case b
+                Case Is < -1
+                    mob = "(" & b.ToString & moji & ")"
+                Case -1
+                    mob = "(" & "-" & moji & ")"
+                Case 1
+                    mob = moji
+                Case Is > 1
+                    mob = b.ToString & moji
+            End Select
+            ' soa is the reciprocal 1/(b x) used in the working line.
+            Select Case b
+                Case Is < -1
+                    soa = "Í" & "-#" & "1/" & (-1 * b).ToString & moji & "#Ì"
+                Case -1
+                    soa = "Í" & "-#" & "1/" & moji & "#Ì"
+                Case 1
+                    soa = "#" & "1/" & moji & "#"
+                Case Is > 1
+                    soa = "#" & "1/" & b.ToString & moji & "#"
+            End Select
+
+            Select Case c
+                Case Is < -1
+                    moc = "(" & c.ToString & sob & ")"
+                Case -1
+                    moc = "(" & "-" & sob & ")"
+                Case 1
+                    moc = sob
+                Case Is > 1
+                    moc = c.ToString & sob
+            End Select
+
+            Select Case rnd.Next(0, 4)
+                Case 0
+                    monst(nn) = moa & "÷" & mob & "×" & moc
+                    stkota(nn) = moa & "×" & soa & "×" & moc
+                Case 1
+                    monst(nn) = moa & "×" & moc & "÷" & mob
+                    stkota(nn) = moa & "×" & moc & "×" & soa
+                Case 2
+                    monst(nn) = moc & "÷" & mob & "×" & moa
+                    stkota(nn) = moc & "×" & soa & "×" & moa
+                Case 3
+                    monst(nn) = moc & "×" & moa & "÷" & mob
+                    stkota(nn) = moc & "×" & moa & "×" & soa
+            End Select
+
+            d = a * c / b
+            Select Case d
+                Case Is < -1
+                    mod1 = d.ToString
+                Case -1
+                    mod1 = "-"
+                Case 1
+                    mod1 = ""
+                Case Is > 1
+                    mod1 = d.ToString
+            End Select
+
+            ' xy ÷ x · y leaves y².
+            mkota(nn) = mod1 & sob & "^"
+            stkota(nn + 10) = mkota(nn)
+            stkota(nn + 20) = ""
+
+        Next
+
+        Gyou2(0, 0, monst(0), 15)
+        For i1 = 1 To 10
+
+            If RadioButton5.Checked Then
+                Gyou2(0, 55 * (i1 - 1) + 55, "(" & i1.ToString & ") " & monst(i1) & "=" & mkota(i1), 25)
+            Else
+                Gyou2(0, 55 * (i1 - 1) + 55, "(" & i1.ToString & ") " & monst(i1), 25)
+            End If
+        Next
+
+        PictureBox1.Image = img
+    End Sub
+
+    ''' <summary>
+    ''' Integer-coefficient variant: a·x²y ÷ (b·x)² × c·y, whose answer is (ac/b²)y².
+    ''' </summary>
+    Sub Mon3()
+
+        Dim a As Integer, b As Integer, c As Integer, d As Integer
+        Dim moji As String
+        Dim moa As String, mob As String, moc As String, mod1 As String
+        Dim soa As String, sob As String
+
+        Dim nn As Integer, i1 As Integer
+
+        syoki()
+
+        miti(1) = 22
+        g.FillRectangle(Brushes.White, 0, 0, 600, 610)
+
+        monst(0) = "次の計算をしなさい。"
+
+        For nn = 1 To 10
+            moa = "" : mob = "" : moji = "" : sob = "" : moc = "" : mod1 = "" : soa = ""
+
+            i1 = rnd.Next(0, 10)
+            If (i1 < 5 And i1 >= 0) Then
+                moji = "x" : sob = "y"
+            ElseIf (i1 <= 9 And i1 >= 5) Then
+                moji = "a" : sob = "b"
+            End If
+
+            ' The divisor is squared, so b² must divide a·c.
+            Do
+                a = rnd.Next(1, 10) : If rnd.Next(0, 2) < 1 Then a = -1 * a
+                b = rnd.Next(1, 10) : If rnd.Next(0, 2) < 1 Then b = -1 * b
+                c = rnd.Next(1, 10) : If rnd.Next(0, 2) < 1 Then c = -1 * c
+            Loop Until a * c Mod (b * b) = 0 And Math.Abs(a * c / b / b) < 100
+
+            Select Case a
+                Case Is < -1
+                    moa = "(" & a.ToString & moji & "^" & sob & ")"
+                Case -1
+                    moa = "(" & "-" & moji & "^" & sob & ")"
+                Case 1
+                    moa = moji & "^" & sob
+                Case Is > 1
+                    moa = a.ToString & moji & "^" & sob
+            End Select
+
+            Select Case b
+                Case Is < -1
+                    mob = "(" & b.ToString & moji & ")^"
+                Case -1
+                    mob = "(" & "-" & moji & ")^"
+                Case 1
+                    mob = moji & "^"
+                Case Is > 1
+                    mob = "(" & b.ToString & moji & ")^"
+            End Select
+            ' The square drops the sign, so the reciprocal 1/(b² x²) is always positive.
+            If Math.Abs(b) = 1 Then
+                soa = "#" & "1/" & moji & "^#"
+            Else
+                soa = "#" & "1/" & (b * b).ToString & moji & "^#"
+            End If
+
+            Select Case c
+                Case Is < -1
+                    moc = "(" & c.ToString & sob & ")"
+                Case -1
+                    moc = "(" & "-" & sob & ")"
+                Case 1
+                    moc = sob
+                Case Is > 1
+                    moc = c.ToString & sob
+            End Select
+
+            Select Case rnd.Next(0, 4)
+                Case 0
+                    monst(nn) = moa & "÷" & mob & "×" & moc
+                    stkota(nn) = moa & "×" & soa & "×" & moc
+                Case 1
+                    monst(nn) = moa & "×" & moc & "÷" & mob
+                    stkota(nn) = moa & "×" & moc & "×" & soa
+                Case 2
+                    monst(nn) = moc & "÷" & mob & "×" & moa
+                    stkota(nn) = moc & "×" & soa & "×" & moa
+                Case 3
+                    monst(nn) = moc & "×" & moa & "÷" & mob
+                    stkota(nn) = moc & "×" & moa & "×" & soa
+            End Select
+
+            d = a * c / b / b
+            Select Case d
+                Case Is < -1
+                    mod1 = d.ToString
+                Case -1
+                    mod1 = "-"
+                Case 1
+                    mod1 = ""
+                Case Is > 1
+                    mod1 = d.ToString
+            End Select
+
+            ' x²y ÷ x² · y leaves y².
+            mkota(nn) = mod1 & sob & "^"
+            stkota(nn + 10) = mkota(nn)
+            stkota(nn + 20) = ""
+
+        Next
+
+        Gyou2(0, 0, monst(0), 15)
+        For i1 = 1 To 10
+
+            If RadioButton5.Checked Then
+                Gyou2(0, 55 * (i1 - 1) + 55, "(" & i1.ToString & ") " & monst(i1) & "=" & mkota(i1), 25)
+            Else
+                Gyou2(0, 55 * (i1 - 1) + 55, "(" & i1.ToString & ") " & monst(i1), 25)
+            End If
+        Next
+
+        PictureBox1.Image = img
+    End Sub
+
+    ''' <summary>
+    ''' Integer-coefficient variant: a·x²y ÷ (b·xy)² × c·y. Both letters cancel, so the answer is
+    ''' the number ac/b².
+    ''' </summary>
+    Sub mon4()
+
+        Dim a As Integer, b As Integer, c As Integer, d As Integer
+        Dim moji As String
+        Dim moa As String, mob As String, moc As String
+        Dim soa As String, sob As String, sod As String
+
+        Dim nn As Integer, i1 As Integer
+
+        syoki()
+
+        miti(1) = 22
+        g.FillRectangle(Brushes.White, 0, 0, 600, 610)
+
+        monst(0) = "次の計算をしなさい。"
+
+        For nn = 1 To 10
+            moa = "" : mob = "" : moji = "" : sob = "" : moc = "" : sod = "" : soa = ""
+
+            i1 = rnd.Next(0, 10)
+            If (i1 < 5 And i1 >= 0) Then
+                moji = "x" : sob = "y"
+            ElseIf (i1 <= 9 And i1 >= 5) Then
+                moji = "a" : sob = "b"
+            End If
+
+            Do
+                a = rnd.Next(1, 10) : If rnd.Next(0, 2) < 1 Then a = -1 * a
+                b = rnd.Next(1, 10) : If rnd.Next(0, 2) < 1 Then b = -1 * b
+                c = rnd.Next(1, 10) : If rnd.Next(0, 2) < 1 Then c = -1 * c
+            Loop Until a * c Mod (b * b) = 0 And Math.Abs(a * c / b / b) < 100
+
+            Select Case a
+                Case Is < -1
+                    moa = "(" & a.ToString & moji & "^" & sob & ")"
+                Case -1
+                    moa = "(" & "-" & moji & "^" & sob & ")"
+                Case 1
+                    moa = moji & "^" & sob
+                Case Is > 1
+                    moa = a.ToString & moji & "^" & sob
+            End Select
+
+            ' With two letters, even b = 1 needs parentheses around xy.
+            Select Case b
+                Case Is < -1
+                    mob = "(" & b.ToString & moji & sob & ")^"
+                Case -1
+                    mob = "(" & "-" & moji & sob & ")^"
+                Case 1
+                    mob = "(" & moji & sob & ")^"
+                Case Is > 1
+                    mob = "(" & b.ToString & moji & sob & ")^"
+            End Select
+            If Math.Abs(b) = 1 Then
+                soa = "#" & "1/" & moji & "^" & sob & "^#"
+            Else
+                soa = "#" & "1/" & (b * b).ToString & moji & "^" & sob & "^#"
+            End If
+
+            Select Case c
+                Case Is < -1
+                    moc = "(" & c.ToString & sob & ")"
+                Case -1
+                    moc = "(" & "-" & sob & ")"
+                Case 1
+                    moc = sob
+                Case Is > 1
+                    moc = c.ToString & sob
+            End Select
+
+            Select Case rnd.Next(0, 4)
+                Case 0
+                    monst(nn) = moa & "÷" & mob & "×" & moc
+                    stkota(nn) = moa & "×" & soa & "×" & moc
+                Case 1
+                    monst(nn) = moa & "×" & moc & "÷" & mob
+                    stkota(nn) = moa & "×" & moc & "×" & soa
+                Case 2
+                    monst(nn) = moc & "÷" & mob & "×" & moa
+                    stkota(nn) = moc & "×" & soa & "×" & moa
+                Case 3
+                    monst(nn) = moc & "×" & moa & "÷" & mob
+                    stkota(nn) = moc & "×" & moa & "×" & soa
+            End Select
+
+            d = a * c / b / b
+            ' No letter follows, so ±1 keeps its digit.
+            Select Case d
+                Case Is < -1
+                    sod = d.ToString
+                Case -1
+                    sod = "-1"
+                Case 1
+                    sod = "1"
+                Case Is > 1
+                    sod = d.ToString
+            End Select
+
+            mkota(nn) = sod
+            stkota(nn + 10) = mkota(nn)
+            stkota(nn + 20) = ""
+
+        Next
+
+        Gyou2(0, 0, monst(0), 15)
+        For i1 = 1 To 10
+
+            If RadioButton5.Checked Then
+                Gyou2(0, 55 * (i1 - 1) + 55, "(" & i1.ToString & ") " & monst(i1) & "=" & mkota(i1), 25)
+            Else
+                Gyou2(0, 55 * (i1 - 1) + 55, "(" & i1.ToString & ") " & monst(i1), 25)
+            End If
+        Next
+
+        PictureBox1.Image = img
+    End Sub
+
+    ''' <summary>
+    ''' Builds ten problems of the form (a/e)xy × (b/f)y ÷ (c/h)y²: problem text in monst, working
+    ''' lines in stkota, answers in mkota. The answer is (abh/efc)x.
+    ''' </summary>
+    Sub Mon5()
+        Dim moji As String, ii As Integer
+        Dim a As Integer, b As Integer, c As Integer, d As Integer, e As Integer, f As Integer, h As Integer, i As Integer, j As Integer, k As Integer, l As Integer
+        Dim moa As String, mob As String, moc As String, mod1 As String
+        Dim sob As String, soc As String
+
+        Dim nn As Integer, i1 As Integer
+
+        syoki()
+
+        miti(1) = 22
+        g.FillRectangle(Brushes.White, 0, 0, 600, 610)
+
+        monst(0) = "次の計算をしなさい。"
+
+        nn = 1
+        Do
+            moa = "" : mob = "" : moji = "" : mod1 = "" : sob = "" : soc = "" : moc = ""
+
+            i1 = rnd.Next(0, 10)
+            If (i1 < 5 And i1 >= 0) Then
+                moji = "x" : sob = "y"
+            ElseIf (i1 <= 9 And i1 >= 5) Then
+                moji = "a" : sob = "b"
+            End If
+
+            Do
+                a = rnd.Next(1, 10) : If rnd.Next(0, 2) < 1 Then a = -1 * a
+                e = rnd.Next(1, 10)
+                b = rnd.Next(1, 10) : If rnd.Next(0, 2) < 1 Then b = -1 * b
+                f = rnd.Next(1, 10)
+                c = rnd.Next(1, 10) : If rnd.Next(0, 2) < 1 Then c = -1 * c
+                h = rnd.Next(1, 10)
+
+                ' Final coefficient before reduction: (a/e) × (b/f) ÷ (c/h) = a·b·h / (e·f·c).
+                j = a * b * h : k = e * f * c
+
+                l = 1
+                For i = 1 To 1000
+                    If j Mod i = 0 And k Mod i = 0 Then
+                        l = i
+                    End If
+                Next
+
+                j = j / l
+                k = k / l
+            Loop Until Math.Abs(j) < 100 And Math.Abs(k) < 100
+
+            j = a : k = e
+
+            l = 1
+            For ii = 1 To 10
+                If j Mod ii = 0 And k Mod ii = 0 Then
+                    l = ii
+                End If
+            Next
+
+            a = j / l
+            e = k / l
+
+            ' moa always opens the expression, so a negative whole coefficient needs no
+            ' parentheses.
+            If e = 1 Then
+                Select Case a
+                    Case Is < -1
+                        moa = a.ToString & moji & sob
+                    Case -1
+                        moa = "-" & moji & sob
+                    Case 1
+                        moa = moji & sob
+                    Case Is > 1
+                        moa = a.ToString & moji & sob
+                End Select
+            Else
+                If a < 0 Then
+                    moa = "Í" & "-#" & Math.Abs(a).ToString & "/" & e.ToString & "#" & moji & sob & "Ì"
+                Else
+                    moa = "#" & Math.Abs(a).ToString & "/" & e.ToString & "#" & moji & sob
+                End If
+            End If
+
+            j = b : k = f
+
+            l = 1
+            For ii = 1 To 10
+                If j Mod ii = 0 And k Mod ii = 0 Then
+                    l = ii
+                End If
+            Next
+
+            b = j / l
+            f = k / l
+
+            If f = 1 Then
+                Select Case b
+                    Case Is < -1
+                        mob = "(" & b.ToString & sob & ")"
+                    Case -1
+                        mob = "(" & "-" & sob & ")"
+                    Case 1
+                        mob = sob
+                    Case Is > 1
+                        mob = b.ToString & sob
+                End Select
+            Else
+                If b < 0 Then
+                    mob = "Í" & "-#" & Math.Abs(b).ToString & "/" & f.ToString & "#" & sob & "Ì"
+                Else
+                    mob = "#" & Math.Abs(b).ToString & "/" & f.ToString & "#" & sob
+                End If
+            End If
+
+            j = c : k = h
+
+            l = 1
+            For ii = 1 To 10
+                If j Mod ii = 0 And k Mod ii = 0 Then
+                    l = ii
+                End If
+            Next
+
+            c = j / l
+            h = k / l
+
+            If h = 1 Then
+                Select Case c
+                    Case Is < -1
+                        moc = "(" & c.ToString & sob & "^)"
+                    Case -1
+                        moc = "(" & "-" & sob & "^)"
+                    Case 1
+                        moc = sob & "^"
+                    Case Is > 1
+                        moc = c.ToString & sob & "^"
+                End Select
+            Else
+                If c < 0 Then
+                    moc = "Í-#" & Math.Abs(c).ToString & "/" & h.ToString & "#" & sob & "^Ì"
+                Else
+                    moc = "#" & Math.Abs(c).ToString & "/" & h.ToString & "#" & sob & "^"
+                End If
+            End If
+
+            ' soc is the reciprocal of the divisor moc: (c/h)y² becomes h/(c y²). The sign stays in
+            ' front, and a coefficient of 1 is left out of the denominator.
+            If h = 1 Then
+                Select Case c
+                    Case Is < -1
+                        soc = "Í-#" & "1/" & (-1 * c).ToString & sob & "^#Ì"
+                    Case -1
+                        soc = "Í-#" & "1/" & sob & "^#Ì"
+                    Case 1
+                        soc = "#" & "1/" & sob & "^#"
+                    Case Is > 1
+                        soc = "#" & "1/" & c.ToString & sob & "^#"
+                End Select
+            Else
+                If c < 0 Then
+                    soc = "Í-#" & h.ToString & "/" & Math.Abs(c).ToString & sob & "^#Ì"
+                    If Math.Abs(c) = 1 Then
+                        soc = "Í-#" & h.ToString & "/" & sob & "^#Ì"
+                    End If
+                Else
+                    soc = "#" & h.ToString & "/" & Math.Abs(c).ToString & sob & "^#"
+                    If Math.Abs(c) = 1 Then
+                        soc = "#" & h.ToString & "/" & sob & "^#"
+                    End If
+                End If
+            End If
+
+            ' Both orders start with moa; the working line puts soc where the division was.
+            Select Case rnd.Next(0, 2)
+                Case 0
+                    monst(nn) = moa & "×" & mob & "÷" & moc
+                    stkota(nn) = moa & "×" & mob & "×" & soc
+                Case 1
+                    monst(nn) = moa & "÷" & moc & "×" & mob
+                    stkota(nn) = moa & "×" & soc & "×" & mob
+            End Select
+
+            j = a * b * h : k = e * f * c
+            ' Only c can make k negative; the sign moves into j so the minus is written in front.
+            If k < 0 Then
+                j = -1 * j : k = -1 * k
+            End If
+
+            l = 1
+            For i = 1 To 1000
+                If j Mod i = 0 And k Mod i = 0 Then
+                    l = i
+                End If
+            Next
+
+            d = j / l : i = k / l
+
+            If i = 1 Then
+                Select Case d
+                    Case Is < -1
+                        mod1 = d.ToString
+                    Case -1
+                        mod1 = "-"
+                    Case 1
+                        mod1 = ""
+                    Case Is > 1
+                        mod1 = d.ToString
+                End Select
+            Else
+                If d < 0 Then
+                    mod1 = "-#" & Math.Abs(d).ToString & "/" & i.ToString & "#"
+                Else
+                    mod1 = "#" & Math.Abs(d).ToString & "/" & i.ToString & "#"
+                End If
+            End If
+
+            ' xy·y ÷ y² leaves x.
+            mkota(nn) = mod1 & moji
+            stkota(nn + 10) = mkota(nn)
+            stkota(nn + 20) = ""
+
+            nn = nn + 1
+        Loop Until nn > 10
+
+        Gyou2(0, 0, monst(0), 15)
+        For i1 = 1 To 10
+            If RadioButton5.Checked Then
+                Gyou2(0, 55 * (i1 - 1) + 55, "(" & i1.ToString & ") " & monst(i1) & "=" & mkota(i1), 25)
+            Else
+                Gyou2(0, 55 * (i1 - 1) + 55, "(" & i1.ToString & ") " & monst(i1), 25)
+            End If
+        Next
+
+        PictureBox1.Image = img
+    End Sub
+
+    ''' <summary>
     ''' Fills monst, stkota and mkota for problems 1 to 10 and draws them onto img. The terms are a
     ''' coefficient with xy^, a coefficient with x that is always the divisor, and a coefficient
     ''' with y.
