@@ -805,7 +805,7 @@ Partial Public Class Form51
                     End If
 
                 End If
-                stkota(I) = str5 & str8 & str10 & "×" & set1 & "^" & set2 & set3 & "^"
+                stkota(I) = str5 & str8 & str10 & "×" & set1 & set2 & set3
             End If
 
             stkota(I + 10) = mkota(I)
@@ -1223,7 +1223,7 @@ Partial Public Class Form51
                 n = e * e * f * k
                 'm/nを約分
                 h = 1
-                For i = 1 To 1000
+                For i = 1 To 10000
                     If (m Mod i = 0) And (n Mod i = 0) Then
                         h = i
                     End If
@@ -1340,7 +1340,7 @@ Partial Public Class Form51
             n = e * e * f * k
             'm/nを約分
             h = 1
-            For i = 1 To 1000
+            For i = 1 To 10000
                 If (m Mod i = 0) And (n Mod i = 0) Then
                     h = i
                 End If
@@ -1554,7 +1554,7 @@ Partial Public Class Form51
                 n = e * e * f * k
                 'm/nを約分
                 h = 1
-                For i = 1 To 1000
+                For i = 1 To 10000
                     If (m Mod i = 0) And (n Mod i = 0) Then
                         h = i
                     End If
@@ -1671,7 +1671,7 @@ Partial Public Class Form51
             n = e * e * f * k
             'm/nを約分
             h = 1
-            For i = 1 To 1000
+            For i = 1 To 10000
                 If (m Mod i = 0) And (n Mod i = 0) Then
                     h = i
                 End If

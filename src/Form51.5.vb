@@ -66,10 +66,11 @@ Partial Public Class Form51
                 n = e * f * f * k
                 'm/nを約分
                 h = 1
-                ' This is a brute-force gcd: h ends as the largest i up to 1000 that divides both.
+                ' This is a brute-force gcd: h ends as the largest i up to 10000 that divides both,
+                ' since n = e·f²·k reaches 9^4 = 6561.
                 ' VB Mod keeps the dividend's sign, so a negative m still gives 0 when divisible.
                 ' h stays positive, so the sign stays on m.
-                For i = 1 To 1000
+                For i = 1 To 10000
                     If (m Mod i = 0) And (n Mod i = 0) Then
                         h = i
                     End If
@@ -193,7 +194,7 @@ Partial Public Class Form51
             n = e * f * f * k
             'm/nを約分
             h = 1
-            For i = 1 To 1000
+            For i = 1 To 10000
                 If (m Mod i = 0) And (n Mod i = 0) Then
                     h = i
                 End If
@@ -377,7 +378,7 @@ Partial Public Class Form51
                     A3 = "c"
             End Select
 
-            ' Same retry as Mon8, but with b cubed: a·b³·c / (e·f³·k).
+            ' Same retry as Mon8, but with b cubed: a·b³·c / (e·f³·k), which reaches 9^5 = 59049.
             Do
                 'a、eを作る
                 a = rnd.Next(1, 10)
@@ -403,7 +404,7 @@ Partial Public Class Form51
                 n = e * f * f * f * k
                 'm/nを約分
                 h = 1
-                For i = 1 To 1000
+                For i = 1 To 100000
                     If (m Mod i = 0) And (n Mod i = 0) Then
                         h = i
                     End If
@@ -520,7 +521,7 @@ Partial Public Class Form51
             n = e * f * f * f * k
             'm/nを約分
             h = 1
-            For i = 1 To 1000
+            For i = 1 To 100000
                 If (m Mod i = 0) And (n Mod i = 0) Then
                     h = i
                 End If

@@ -321,11 +321,11 @@ Partial Public Class Form61
                 h = rnd.Next(1, 10)
 
                 ' The divisor is squared, so f and b enter twice: (a/e) ÷ (b/f)² × (c/h) = a·c·f²
-                ' / (e·h·b²).
+                ' / (e·h·b²). Both reach 9^4 = 6561, so the divisor search runs to 10000.
                 j = a * c * f * f : k = e * h * b * b
 
                 l = 1
-                For i = 1 To 1000
+                For i = 1 To 10000
                     If j Mod i = 0 And k Mod i = 0 Then
                         l = i
                     End If
@@ -480,7 +480,7 @@ Partial Public Class Form61
 
 
             l = 1
-            For i = 1 To 1000
+            For i = 1 To 10000
                 If j Mod i = 0 And k Mod i = 0 Then
                     l = i
                 End If
@@ -571,7 +571,7 @@ Partial Public Class Form61
                 j = a * c * f * f : k = e * h * b * b
 
                 l = 1
-                For i = 1 To 1000
+                For i = 1 To 10000
                     If j Mod i = 0 And k Mod i = 0 Then
                         l = i
                     End If
@@ -722,7 +722,7 @@ Partial Public Class Form61
             End If
 
             l = 1
-            For i = 1 To 1000
+            For i = 1 To 10000
                 If j Mod i = 0 And k Mod i = 0 Then
                     l = i
                 End If
