@@ -24,6 +24,8 @@ Partial Class Form1
         Me.Button2 = New System.Windows.Forms.Button()
         Me.Button3 = New System.Windows.Forms.Button()
         Me.Button4 = New System.Windows.Forms.Button()
+        Me.Button5 = New System.Windows.Forms.Button()
+        Me.Button6 = New System.Windows.Forms.Button()
         Me.Button7 = New System.Windows.Forms.Button()
         Me.Button8 = New System.Windows.Forms.Button()
         Me.Button9 = New System.Windows.Forms.Button()
@@ -71,84 +73,102 @@ Partial Class Form1
         Me.Button4.Text = "4 除法分数・複数乗法"
         Me.Button4.UseVisualStyleBackColor = True
         '
+        'Button5
+        '
+        Me.Button5.Location = New System.Drawing.Point(12, 156)
+        Me.Button5.Name = "Button5"
+        Me.Button5.Size = New System.Drawing.Size(220, 30)
+        Me.Button5.TabIndex = 4
+        Me.Button5.Text = "5 複数乗法・乗除"
+        Me.Button5.UseVisualStyleBackColor = True
+        '
+        'Button6
+        '
+        Me.Button6.Location = New System.Drawing.Point(12, 192)
+        Me.Button6.Name = "Button6"
+        Me.Button6.Size = New System.Drawing.Size(220, 30)
+        Me.Button6.TabIndex = 5
+        Me.Button6.Text = "6 混合乗法除法"
+        Me.Button6.UseVisualStyleBackColor = True
+        '
         'Button7
         '
-        Me.Button7.Location = New System.Drawing.Point(12, 156)
+        Me.Button7.Location = New System.Drawing.Point(12, 228)
         Me.Button7.Name = "Button7"
         Me.Button7.Size = New System.Drawing.Size(220, 30)
-        Me.Button7.TabIndex = 4
+        Me.Button7.TabIndex = 6
         Me.Button7.Text = "7 複数除法・式変形"
         Me.Button7.UseVisualStyleBackColor = True
         '
         'Button8
         '
-        Me.Button8.Location = New System.Drawing.Point(12, 192)
+        Me.Button8.Location = New System.Drawing.Point(12, 264)
         Me.Button8.Name = "Button8"
         Me.Button8.Size = New System.Drawing.Size(220, 30)
-        Me.Button8.TabIndex = 5
+        Me.Button8.TabIndex = 7
         Me.Button8.Text = "8 式変形・連立方程式"
         Me.Button8.UseVisualStyleBackColor = True
         '
         'Button9
         '
-        Me.Button9.Location = New System.Drawing.Point(12, 228)
+        Me.Button9.Location = New System.Drawing.Point(12, 300)
         Me.Button9.Name = "Button9"
         Me.Button9.Size = New System.Drawing.Size(220, 30)
-        Me.Button9.TabIndex = 6
+        Me.Button9.TabIndex = 8
         Me.Button9.Text = "9 連立方程式"
         Me.Button9.UseVisualStyleBackColor = True
         '
         'Button10
         '
-        Me.Button10.Location = New System.Drawing.Point(12, 264)
+        Me.Button10.Location = New System.Drawing.Point(12, 336)
         Me.Button10.Name = "Button10"
         Me.Button10.Size = New System.Drawing.Size(220, 30)
-        Me.Button10.TabIndex = 7
+        Me.Button10.TabIndex = 9
         Me.Button10.Text = "全種類の計算"
         Me.Button10.UseVisualStyleBackColor = True
         '
         'Button11
         '
-        Me.Button11.Location = New System.Drawing.Point(12, 300)
+        Me.Button11.Location = New System.Drawing.Point(12, 372)
         Me.Button11.Name = "Button11"
         Me.Button11.Size = New System.Drawing.Size(220, 30)
-        Me.Button11.TabIndex = 8
+        Me.Button11.TabIndex = 10
         Me.Button11.Text = "等式の変形"
         Me.Button11.UseVisualStyleBackColor = True
         '
         'Button12
         '
-        Me.Button12.Location = New System.Drawing.Point(12, 336)
+        Me.Button12.Location = New System.Drawing.Point(12, 408)
         Me.Button12.Name = "Button12"
         Me.Button12.Size = New System.Drawing.Size(220, 30)
-        Me.Button12.TabIndex = 9
+        Me.Button12.TabIndex = 11
         Me.Button12.Text = "連立方程式（全種類）"
         Me.Button12.UseVisualStyleBackColor = True
         '
         'Button13
         '
-        Me.Button13.Location = New System.Drawing.Point(12, 372)
+        Me.Button13.Location = New System.Drawing.Point(12, 444)
         Me.Button13.Name = "Button13"
         Me.Button13.Size = New System.Drawing.Size(220, 30)
-        Me.Button13.TabIndex = 10
+        Me.Button13.TabIndex = 12
         Me.Button13.Text = "総合問題（計算・連立方程式）"
         Me.Button13.UseVisualStyleBackColor = True
         '
         'Button14
         '
-        Me.Button14.Location = New System.Drawing.Point(12, 408)
+        Me.Button14.Location = New System.Drawing.Point(12, 480)
         Me.Button14.Name = "Button14"
         Me.Button14.Size = New System.Drawing.Size(220, 30)
-        Me.Button14.TabIndex = 11
+        Me.Button14.TabIndex = 13
         Me.Button14.Text = "総合問題（Form121）"
         Me.Button14.UseVisualStyleBackColor = True
         '
         'Button15
         '
-        Me.Button15.Location = New System.Drawing.Point(12, 444)
+        Me.Button15.Location = New System.Drawing.Point(12, 516)
         Me.Button15.Name = "Button15"
         Me.Button15.Size = New System.Drawing.Size(220, 30)
-        Me.Button15.TabIndex = 12
+        Me.Button15.TabIndex = 14
         Me.Button15.Text = "一次関数"
         Me.Button15.UseVisualStyleBackColor = True
         '
@@ -156,11 +176,13 @@ Partial Class Form1
         '
         Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 12.0!)
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
-        Me.ClientSize = New System.Drawing.Size(244, 486)
+        Me.ClientSize = New System.Drawing.Size(244, 558)
         Me.Controls.Add(Me.Button1)
         Me.Controls.Add(Me.Button2)
         Me.Controls.Add(Me.Button3)
         Me.Controls.Add(Me.Button4)
+        Me.Controls.Add(Me.Button5)
+        Me.Controls.Add(Me.Button6)
         Me.Controls.Add(Me.Button7)
         Me.Controls.Add(Me.Button8)
         Me.Controls.Add(Me.Button9)
@@ -180,6 +202,8 @@ Partial Class Form1
     Friend WithEvents Button2 As Button
     Friend WithEvents Button3 As Button
     Friend WithEvents Button4 As Button
+    Friend WithEvents Button5 As Button
+    Friend WithEvents Button6 As Button
     Friend WithEvents Button7 As Button
     Friend WithEvents Button8 As Button
     Friend WithEvents Button9 As Button

@@ -66,10 +66,11 @@ Partial Public Class Form51
                 n = e * f * f * k
                 'm/nを約分
                 h = 1
-                ' This is a brute-force gcd: h ends as the largest i up to 1000 that divides both.
+                ' This is a brute-force gcd: h ends as the largest i up to 10000 that divides both,
+                ' since n = e·f²·k reaches 9^4 = 6561.
                 ' VB Mod keeps the dividend's sign, so a negative m still gives 0 when divisible.
                 ' h stays positive, so the sign stays on m.
-                For i = 1 To 1000
+                For i = 1 To 10000
                     If (m Mod i = 0) And (n Mod i = 0) Then
                         h = i
                     End If
@@ -193,7 +194,7 @@ Partial Public Class Form51
             n = e * f * f * k
             'm/nを約分
             h = 1
-            For i = 1 To 1000
+            For i = 1 To 10000
                 If (m Mod i = 0) And (n Mod i = 0) Then
                     h = i
                 End If
@@ -219,9 +220,9 @@ Partial Public Class Form51
                     r = "#" & Math.Abs(d).ToString & "/" & i.ToString & "#"
                 End If
             End If
-            ' The answer is stored here because r is reused below for the step text. ^ follows
-            ' each squared variable, from x·(yz)²·z = x y² z².
-            mkota(num) = r & A1 & A2 & "^" & A3 & "^"
+            ' The answer is stored here because r is reused below for the step text. ^ marks the
+            ' square and ~ the cube, from x·(yz)²·z = x y² z³.
+            mkota(num) = r & A1 & A2 & "^" & A3 & "~"
             If e = 1 Then
                 Select Case a
                     Case Is < -1
@@ -318,11 +319,11 @@ Partial Public Class Form51
                 End If
             End If
             ' The step is a single fraction over e·f²·k. Example: a=2, e=3, b=-1, f=2, c=3, k=1
-            ' gives #2× (-1)^× 3/3× 2^#×xy^z^.
-            stkota(num) = "#" & r4 & r6 & r1 & "/" & r5 & r & r2 & "#×" & A1 & A2 & "^" & A3 & "^"
+            ' gives #2× (-1)^× 3/3× 2^#×xy^z~.
+            stkota(num) = "#" & r4 & r6 & r1 & "/" & r5 & r & r2 & "#×" & A1 & A2 & "^" & A3 & "~"
             ' When every denominator is 1, the fraction form is replaced by a plain product.
             If e = 1 And f = 1 And k = 1 Then
-                stkota(num) = r4 & r6 & r1 & "×" & A1 & A2 & "^" & A3 & "^"
+                stkota(num) = r4 & r6 & r1 & "×" & A1 & A2 & "^" & A3 & "~"
             End If
             ' Slots 11 to 20 repeat the answer and slots 21 to 30 are cleared, so stkota needs
             ' indexes up to 30. monst and mkota use 0 to 10, with 0 for the heading.
@@ -377,7 +378,7 @@ Partial Public Class Form51
                     A3 = "c"
             End Select
 
-            ' Same retry as Mon8, but with b cubed: a·b³·c / (e·f³·k).
+            ' Same retry as Mon8, but with b cubed: a·b³·c / (e·f³·k), which reaches 9^5 = 59049.
             Do
                 'a、eを作る
                 a = rnd.Next(1, 10)
@@ -403,7 +404,7 @@ Partial Public Class Form51
                 n = e * f * f * f * k
                 'm/nを約分
                 h = 1
-                For i = 1 To 1000
+                For i = 1 To 100000
                     If (m Mod i = 0) And (n Mod i = 0) Then
                         h = i
                     End If
@@ -520,7 +521,7 @@ Partial Public Class Form51
             n = e * f * f * f * k
             'm/nを約分
             h = 1
-            For i = 1 To 1000
+            For i = 1 To 100000
                 If (m Mod i = 0) And (n Mod i = 0) Then
                     h = i
                 End If

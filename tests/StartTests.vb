@@ -3,7 +3,7 @@ Public Class StartTests
     Public Sub MenuOpensEachChapterForm()
         Dim menu As New Form1()
         menu.Show()
-        Dim opens = {"Form11", "Form21", "Form31", "Form41", "Form71", "Form81", "Form91",
+        Dim opens = {"Form11", "Form21", "Form31", "Form41", "Form51", "Form61", "Form71", "Form81", "Form91",
                      "Form101", "Form104", "Form105", "Form111", "Form121", "Form131"}
         Dim buttons = menu.Controls.OfType(Of Button)().OrderBy(Function(b) b.TabIndex).ToList()
         Assert.Equal(opens.Length, buttons.Count)
