@@ -1,6 +1,22 @@
 Imports System.Reflection
 
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+<Assembly: DataFolders>
+
+''' <summary>
+''' The save and load forms tell of a missing data folder in a modal box as soon as the pointer
+''' rests on one of their lists, which a form opening under the pointer does. The folders are
+''' made before each test so that no such box waits for a click.
+''' </summary>
+Public Class DataFolders
+    Inherits Xunit.Sdk.BeforeAfterTestAttribute
+
+    Public Overrides Sub Before(methodUnderTest As MethodInfo)
+        For Each d In {"2Kmon", "2KRmon", "2Hmon", "2HRmon", "2RRmon", "A21mon", "A22mon"}
+            Directory.CreateDirectory(Path.Combine("data", d))
+        Next
+    End Sub
+End Class
 
 ''' <summary>
 ''' Runs code that shows a modal MessageBox, reads the message and closes the box, so that the
