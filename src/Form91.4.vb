@@ -110,11 +110,11 @@ Partial Public Class Form91
                     xDen = xDen * -1
                     xNum = xNum * -1
                 End If
-                ' Keeps the largest common factor up to 20. A second pass follows because one pass
-                ' can leave a factor: for 24/48 the first pass divides by 12, leaving 2/4, and the
-                ' second pass gives 1/2.
+                ' Divides by the largest common factor, up to the denominator itself, so the fraction
+                ' is in lowest terms (572/286 gives 2, where factors only up to 20 left 4/2). The
+                ' second pass then finds nothing more to take out.
                 m = 1
-                For i = 1 To 20
+                For i = 1 To xDen
                     If xNum Mod i = 0 And xDen Mod i = 0 Then
                         m = i
                     End If
@@ -155,7 +155,7 @@ Partial Public Class Form91
                 End If
 
                 m = 1
-                For i = 1 To 20
+                For i = 1 To yDen
                     If yNum Mod i = 0 And yDen Mod i = 0 Then
                         m = i
                     End If
