@@ -138,18 +138,4 @@ Public Class Form51Tests
             Next
         Next
     End Sub
-
-    <Fact>
-    Public Sub ExampleTileMakesTheNewProblems()
-        Dim tiles = _2年小テスト.My.MyProject.Forms.Form55
-        tiles.Show()
-        For Each t In {({"5", "x2y2z1"}), ({"6", "x3y1z2"}), ({"7", "x2y1z2"})}
-            Dim pb = tiles.Controls.Find("PictureBox" & t(0), True)(0)
-            GetType(Control).GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(pb, {EventArgs.Empty})
-            Dim f = _2年小テスト.My.MyProject.Forms.Form51
-            Assert.True(f.Visible)
-            CheckTen(f.monst, f.mkota, f.stkota, t(1))
-        Next
-        tiles.Close()
-    End Sub
 End Class

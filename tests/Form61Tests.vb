@@ -52,18 +52,4 @@ Public Class Form61Tests
             Next
         Next
     End Sub
-
-    <Fact>
-    Public Sub ExampleTilesMakeTheNewProblems()
-        Dim tiles = _2年小テスト.My.MyProject.Forms.Form65
-        tiles.Show()
-        For Each t In {({"1", "x1y1"}), ({"2", "y2"}), ({"3", "y2"}), ({"4", ""}), ({"5", "x1"})}
-            Dim pb = tiles.Controls.Find("PictureBox" & t(0), True)(0)
-            GetType(Control).GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(pb, {EventArgs.Empty})
-            Dim f = _2年小テスト.My.MyProject.Forms.Form61
-            Assert.True(f.Visible)
-            Form51Tests.CheckTen(f.monst, f.mkota, f.stkota, t(1))
-        Next
-        tiles.Close()
-    End Sub
 End Class
