@@ -101,12 +101,12 @@ Partial Public Class Form101
                 xnum = -1 * xnum
                 ynum = -1 * ynum
             End If
-            ' Each pass divides by the largest common divisor up to 20, which need not be the full
-            ' one, so a second pass follows. Example: 24/48 becomes 2/4 after the first pass
-            ' (divisor 12) and 1/2 after the second. When the denominator is 0 the passes still
-            ' run, and the loop test then discards the draw.
+            ' The first pass divides by the largest common divisor, up to the denominator itself,
+            ' so the fraction is in lowest terms (60/15 gives 4, where divisors only up to 20 left
+            ' 12/3); the second pass finds nothing more. When the denominator is 0 the passes
+            ' still run, and the loop test then discards the draw.
             seisyo = 1
-            For k = 1 To 20
+            For k = 1 To xnum
                 If ynum Mod k = 0 And xnum Mod k = 0 Then
                     seisyo = k
                 End If
@@ -144,7 +144,7 @@ Partial Public Class Form101
                 y = -1 * y
             End If
             seisyo = 1
-            For k = 1 To 20
+            For k = 1 To x
                 If y Mod k = 0 And x Mod k = 0 Then
                     seisyo = k
                 End If
@@ -516,7 +516,7 @@ Partial Public Class Form101
                 ynum = -1 * ynum
             End If
             seisyo = 1
-            For k = 1 To 20
+            For k = 1 To xnum
                 If ynum Mod k = 0 And xnum Mod k = 0 Then
                     seisyo = k
                 End If
@@ -552,7 +552,7 @@ Partial Public Class Form101
                 y = -1 * y
             End If
             seisyo = 1
-            For k = 1 To 20
+            For k = 1 To x
                 If y Mod k = 0 And x Mod k = 0 Then
                     seisyo = k
                 End If

@@ -75,10 +75,10 @@ Partial Public Class Form101
             ' The denominator is kept positive so any minus sign sits on the numerator alone.
             If j2 < 0 Then j2 = -1 * j2 : i = -1 * i
 
-            ' p ends as the largest x up to 2000 that divides both values. When i is 0 every x
-            ' divides it, so a j2 up to 2000 reduces to 1 and the answer prints as "x=0".
+            ' p ends as the largest x up to j2 that divides both values. When i is 0 every x
+            ' divides it, so j2 reduces to 1 and the answer prints as "x=0".
             p = 1
-            For x = 1 To 2000
+            For x = 1 To j2
                 If i Mod x = 0 And j2 Mod x = 0 Then p = x
             Next
             ' The division is exact because p divides both, so storing into an Integer loses
@@ -107,7 +107,7 @@ Partial Public Class Form101
             If g < 0 Then g = -1 * g : k2 = -1 * k2
 
             p = 1
-            For x = 1 To 2000
+            For x = 1 To g
                 If k2 Mod x = 0 And g Mod x = 0 Then p = x
             Next
             k2 = k2 / p

@@ -114,16 +114,15 @@ Label1:
             o = -1 * o
         End If
         m = 1
-        For i = 1 To 20
+        For i = 1 To n
             If (o Mod i = 0) And (n Mod i = 0) Then
                 m = i
             End If
         Next i
         o = o / m
         n = n / m
-        ' The second pass removes a factor left over when the common divisor exceeds 20. For
-        ' example, with a common divisor of 24 the first pass divides by 12 and this pass by
-        ' 2.
+        ' The first pass already takes the whole common divisor, up to the denominator itself
+        ' (divisors only up to 20 left 12/3 for x=4), so this pass finds nothing more.
         m = 1
         For i = 1 To 20
             If (o Mod i = 0) And (n Mod i = 0) Then
@@ -153,7 +152,7 @@ Label1:
             q = -1 * q
         End If
         m = 1
-        For i = 1 To 20
+        For i = 1 To p
             If (q Mod i = 0) And (p Mod i = 0) Then
                 m = i
             End If
@@ -187,8 +186,7 @@ Label1:
             GoTo Label1
         End If
         ' Only answers with a denominator of at most 20 and a numerator of magnitude at most
-        ' 19 pass. Anything that passes is in lowest terms, because any common factor left
-        ' would be at most 20 and the second pass would have removed it.
+        ' 19 pass.
         If (n >= 21) Or (p >= 21) Or (Math.Abs(o) >= 20) Or (Math.Abs(q) >= 20) Then
             GoTo Label1
         End If
@@ -532,7 +530,7 @@ Label1:
         End If
 
         m = 1
-        For i = 1 To 20
+        For i = 1 To n
             If (o Mod i = 0) And (n Mod i = 0) Then
                 m = i
             End If
@@ -571,7 +569,7 @@ Label1:
         End If
 
         m = 1
-        For i = 1 To 20
+        For i = 1 To p
             If (q Mod i = 0) And (p Mod i = 0) Then
                 m = i
             End If

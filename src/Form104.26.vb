@@ -78,7 +78,7 @@ Partial Public Class Form104
             End If
             m = 1
             'ここから約数処理
-            For hh As Integer = 1 To 2000
+            For hh As Integer = 1 To n
                 If o Mod hh = 0 And n Mod hh = 0 Then
                     m = hh
                 End If
@@ -104,7 +104,7 @@ Partial Public Class Form104
             End If
             m = 1
             'ここから約数処理
-            For hh As Integer = 1 To 2000
+            For hh As Integer = 1 To p
                 If q Mod hh = 0 And p Mod hh = 0 Then
                     m = hh
                 End If

@@ -105,9 +105,9 @@ Partial Public Class Form104
                 n = -1 * n
                 o = -1 * o
             End If
-            ' m ends as the largest common divisor of o and n that does not exceed 2000.
+            ' m ends as the largest common divisor of o and n, trying divisors up to n itself.
             m = 1
-            For ii As Integer = 1 To 2000
+            For ii As Integer = 1 To n
                 If o Mod ii = 0 And n Mod ii = 0 Then m = ii
             Next
             ' m divides both exactly, so the floating "/" converts back to Integer without
@@ -132,7 +132,7 @@ Partial Public Class Form104
                 q = -1 * q
             End If
             m = 1
-            For ii As Integer = 1 To 2000
+            For ii As Integer = 1 To p
                 If q Mod ii = 0 And p Mod ii = 0 Then m = ii
             Next
             q = q / m

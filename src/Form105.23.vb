@@ -92,10 +92,10 @@ Partial Public Class Form105
                 n = -1 * n
                 o = -1 * o
             End If
-            ' Two passes, each dividing by the largest common divisor not above 20. For o=84, n=42
-            ' the first pass takes m=14 and leaves 6/3; the second takes m=3 and leaves 2/1.
+            ' The first pass divides by the largest common divisor, up to the denominator itself,
+            ' so o/n is in lowest terms (34/34 gives 1, where divisors only up to 20 left 2/2).
             m = 1
-            For i = 1 To 20
+            For i = 1 To n
                 If o Mod i = 0 And n Mod i = 0 Then m = i
             Next i
             o = o / m
@@ -127,7 +127,7 @@ Partial Public Class Form105
                 q = -1 * q
             End If
             m = 1
-            For i = 1 To 20
+            For i = 1 To p
                 If q Mod i = 0 And p Mod i = 0 Then m = i
             Next i
             q = q / m
@@ -448,7 +448,7 @@ Partial Public Class Form105
                 o = -1 * o
             End If
             m = 1
-            For i = 1 To 20
+            For i = 1 To n
                 If o Mod i = 0 And n Mod i = 0 Then m = i
             Next i
             o = o / m
@@ -477,7 +477,7 @@ Partial Public Class Form105
                 q = -1 * q
             End If
             m = 1
-            For i = 1 To 20
+            For i = 1 To p
                 If q Mod i = 0 And p Mod i = 0 Then m = i
             Next i
             q = q / m

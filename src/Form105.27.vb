@@ -98,9 +98,9 @@ Partial Public Class Form105
                 o = -1 * o
             End If
             m = 1
-            ' m ends as the largest common divisor up to 2000. When o is 0 and n is at most 2000,
-            ' m equals n, so the answer prints as x=0.
-            For p1 = 1 To 2000
+            ' m ends as the largest common divisor, trying divisors up to n. When o is 0, m
+            ' equals n, so the answer prints as x=0.
+            For p1 = 1 To n
                 If o Mod p1 = 0 And n Mod p1 = 0 Then m = p1
             Next
             o = o / m
@@ -122,7 +122,7 @@ Partial Public Class Form105
                 q = -1 * q
             End If
             m = 1
-            For p1 = 1 To 2000
+            For p1 = 1 To p
                 If q Mod p1 = 0 And p Mod p1 = 0 Then m = p1
             Next
             q = q / m

@@ -139,10 +139,9 @@ Partial Public Class Form105
                 x1 = -1 * x1
             End If
             bun = 1
-            ' This keeps the largest n up to 2000 that divides both. A zero numerator is divisible
-            ' by every n, so the denominator drops to 1 (when it is at most 2000) and the answer
-            ' prints as a whole number.
-            For n1 As Integer = 1 To 2000
+            ' This keeps the largest n up to y1 that divides both. A zero numerator is divisible
+            ' by every n, so the denominator drops to 1 and the answer prints as a whole number.
+            For n1 As Integer = 1 To y1
                 If x1 Mod n1 = 0 And y1 Mod n1 = 0 Then
                     bun = n1
                 End If
@@ -170,7 +169,7 @@ Partial Public Class Form105
                 x2 = -1 * x2
             End If
             bun = 1
-            For n2 As Integer = 1 To 2000
+            For n2 As Integer = 1 To y2
                 If x2 Mod n2 = 0 And y2 Mod n2 = 0 Then
                     bun = n2
                 End If

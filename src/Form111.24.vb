@@ -106,10 +106,11 @@ Partial Public Class Form111
                 o = -1 * o
             End If
 
-            ' The largest common divisor up to 20 is not always the gcd. A common factor of 40
-            ' comes out as 20 here and 2 on the second pass.
+            ' The first pass divides by the largest common divisor, up to the denominator itself,
+            ' so the fraction is in lowest terms (154/77 gives 2, where divisors only up to 20
+            ' left 6/3).
             m = 1
-            For i = 1 To 20
+            For i = 1 To n
                 If o Mod i = 0 And n Mod i = 0 Then m = i
             Next i
             o = o / m
@@ -147,7 +148,7 @@ Partial Public Class Form111
             End If
 
             m = 1
-            For i = 1 To 20
+            For i = 1 To p
                 If q Mod i = 0 And p Mod i = 0 Then m = i
             Next i
             q = q / m
@@ -502,7 +503,7 @@ Partial Public Class Form111
             End If
 
             m = 1
-            For i = 1 To 20
+            For i = 1 To n
                 If o Mod i = 0 And n Mod i = 0 Then m = i
             Next i
             o = o / m
@@ -537,7 +538,7 @@ Partial Public Class Form111
             End If
 
             m = 1
-            For i = 1 To 20
+            For i = 1 To p
                 If q Mod i = 0 And p Mod i = 0 Then m = i
             Next i
             q = q / m

@@ -78,10 +78,10 @@ Partial Public Class Form111
             ' can be written outside the fraction.
             If b39 < 0 Then b39 = -1 * b39 : b38 = -1 * b38
             sou1 = 1
-            ' Keeps the largest common divisor up to 2000. VB Mod is 0 for negative multiples
-            ' too. A zero numerator divides by the largest divisor of the denominator, so x=0
-            ' comes out as a whole number whenever that denominator is at most 2000.
-            For bb32 = 1 To 1 * 2000
+            ' Keeps the largest common divisor, trying divisors up to the denominator. VB Mod is 0
+            ' for negative multiples too. A zero numerator divides by the whole denominator, so
+            ' x=0 comes out as a whole number.
+            For bb32 = 1 To b39
                 If b38 Mod bb32 = 0 And b39 Mod bb32 = 0 Then sou1 = bb32
             Next
             b38 = b38 / sou1
@@ -101,7 +101,7 @@ Partial Public Class Form111
             b41 = b * d - a * c
             If b41 < 0 Then b41 = -1 * b41 : b40 = -1 * b40
             sou1 = 1
-            For bb33 = 1 To 1 * 2000
+            For bb33 = 1 To b41
                 If b40 Mod bb33 = 0 And b41 Mod bb33 = 0 Then sou1 = bb33
             Next
             b40 = b40 / sou1

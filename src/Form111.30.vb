@@ -102,11 +102,11 @@ Partial Public Class Form111
                 xbunbo = -1 * xbunbo
                 xbunsi = -1 * xbunsi
             End If
-            ' kk ends as the largest common divisor not above 2000. A zero numerator is divisible
-            ' by every cnt, so with a denominator up to 2000 the answer reduces to 0/1 and prints
-            ' as a plain 0.
+            ' kk ends as the largest common divisor, trying divisors up to the denominator. A zero
+            ' numerator is divisible by every cnt, so the answer reduces to 0/1 and prints as a
+            ' plain 0.
             kk = 1
-            For cnt As Integer = 1 To 2000
+            For cnt As Integer = 1 To xbunbo
                 If xbunsi Mod cnt = 0 And xbunbo Mod cnt = 0 Then kk = cnt
             Next
             xbunsi = xbunsi / kk
@@ -127,7 +127,7 @@ Partial Public Class Form111
                 ybunsi = -1 * ybunsi
             End If
             kk = 1
-            For cnt As Integer = 1 To 2000
+            For cnt As Integer = 1 To ybunbo
                 If ybunsi Mod cnt = 0 And ybunbo Mod cnt = 0 Then kk = cnt
             Next
             ybunsi = ybunsi / kk

@@ -168,11 +168,11 @@ Partial Public Class Form91
                     xn = -1 * xn
                 End If
 
-                ' Only divisors up to 2000 are tried. A pair whose common factor is larger stays
-                ' unreduced and fails the size test, which forces a retry. When xn is 0 and xd is
-                ' at most 2000, gcd becomes xd, giving x=0.
+                ' Divisors up to xd are tried, so the fraction is in lowest terms (0/3 with a
+                ' denominator over 2000 was left by divisors only up to 2000). When xn is 0, gcd
+                ' becomes xd, giving x=0.
                 gcd = 1
-                For i = 1 To 2000
+                For i = 1 To xd
                     If xn Mod i = 0 And xd Mod i = 0 Then gcd = i
                 Next
                 xn = xn / gcd
@@ -197,7 +197,7 @@ Partial Public Class Form91
                 End If
 
                 gcd = 1
-                For i = 1 To 2000
+                For i = 1 To yd
                     If yn Mod i = 0 And yd Mod i = 0 Then gcd = i
                 Next
                 yn = yn / gcd

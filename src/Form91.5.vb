@@ -132,10 +132,11 @@ Partial Public Class Form91
                     bunsi = -1 * bunsi
                 End If
 
-                ' Takes the largest common divisor up to 20. A zero numerator is divisible by
-                ' every kari, so only the denominator limits it.
+                ' Takes the largest common divisor, trying divisors up to the denominator, so the
+                ' fraction is in lowest terms (220/44 gives 5, where divisors only up to 20 left
+                ' 10/2).
                 syouhitu = 1
-                For kari As Integer = 1 To 20
+                For kari As Integer = 1 To bunsi2
                     If bunsi Mod kari = 0 And bunsi2 Mod kari = 0 Then
                         syouhitu = kari
                     End If
@@ -144,8 +145,7 @@ Partial Public Class Form91
                 bunsi = bunsi / syouhitu
                 bunsi2 = bunsi2 / syouhitu
 
-                ' A second pass catches a common factor above 20. For example, 800/400 becomes
-                ' 40/20 and then 2/1.
+                ' The second pass then finds nothing more to take out.
                 syouhitu = 1
                 For kari As Integer = 1 To 20
                     If bunsi Mod kari = 0 And bunsi2 Mod kari = 0 Then
@@ -181,7 +181,7 @@ Partial Public Class Form91
                 End If
 
                 syouhitu = 1
-                For kari As Integer = 1 To 20
+                For kari As Integer = 1 To bunsi4
                     If bunsi3 Mod kari = 0 And bunsi4 Mod kari = 0 Then
                         syouhitu = kari
                     End If

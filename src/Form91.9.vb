@@ -183,7 +183,7 @@ Partial Public Class Form91
                     O = -1 * O
                 End If
                 M = 1
-                For I = 1 To 2000
+                For I = 1 To N
                     If O Mod I = 0 And N Mod I = 0 Then
                         M = I
                     End If
@@ -212,7 +212,7 @@ Partial Public Class Form91
                     Q = -1 * Q
                 End If
                 M = 1
-                For I = 1 To 2000
+                For I = 1 To P
                     If Q Mod I = 0 And P Mod I = 0 Then
                         M = I
                     End If
