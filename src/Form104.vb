@@ -13,7 +13,8 @@ Partial Public Class Form104
     Friend WithEvents RadioButton4 As System.Windows.Forms.RadioButton
     Friend WithEvents RadioButton3 As System.Windows.Forms.RadioButton
 
-    Dim g As Graphics = Graphics.FromImage(New Bitmap(600, 610))
+    Dim img As New Bitmap(600, 610)
+    Dim g As Graphics = Graphics.FromImage(img)
     Dim g3 As Graphics
     Dim fntc As Font
 
