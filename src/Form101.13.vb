@@ -852,7 +852,7 @@ Partial Public Class Form101
         k = a * a * b * c
         l = d * d * e * f
         m = 1
-        For p = 1 To 1000
+        For p = 1 To l
             If k Mod p = 0 And l Mod p = 0 Then
                 m = p
             End If

@@ -163,7 +163,7 @@ Partial Public Class Form101
         ' accepted, so |g| < 100 and m < 100 still hold. Example: x = -2, y = 3, a = 4 → 2, b = 6
         ' → 3, c = -3, d = 1 gives -24/27, reduced by 3 to g = -8, m = 9.
         s = x * x * a * c : t = y * y * b * d : u = 1
-        For i = 1 To 1000
+        For i = 1 To t
             If s Mod i = 0 And t Mod i = 0 Then u = i
         Next
         g = s / u : m = t / u
@@ -718,7 +718,7 @@ Partial Public Class Form101
                 monst0 = mz0 & "×" & mx0 & "×" & my0
         End Select
         s = x * a * a * a * c : t = y * b * b * b * d : u = 1
-        For i = 1 To 1000
+        For i = 1 To t
             If s Mod i = 0 And t Mod i = 0 Then u = i
         Next
         g = s / u : m = t / u

@@ -986,7 +986,7 @@ Partial Public Class Form101
             k = -1 * k
         End If
         l = 1
-        For i = 1 To 100
+        For i = 1 To k
             If j Mod i = 0 And k Mod i = 0 Then
                 l = i
             End If

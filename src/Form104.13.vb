@@ -861,7 +861,7 @@ Partial Public Class Form104
         j = a * a * b * c
         k = e * e * f * h
         l = 1
-        For i = 1 To 1000 Step 1
+        For i = 1 To k Step 1
             If (j Mod i = 0) And (k Mod i = 0) Then
                 l = i
             End If

@@ -929,8 +929,8 @@ Partial Public Class Form104
 
 
         ' This is the same product the working shows: a·h·f² over e·c·b², from a/e × (f/b)² ×
-        ' (h/c). With the example above it is 1440/720. The two passes below bring that to 2/1,
-        ' first by 90 and then by 8.
+        ' (h/c). With the example above it is 1440/720. The first pass, trying divisors up to the
+        ' denominator, brings that to 2/1 (by 720); the second finds nothing more.
         abc = a * h * f * f
         abcg = e * c * b * b
         If abcg < 0 Then
@@ -938,7 +938,7 @@ Partial Public Class Form104
             abcg = -1 * abcg
         End If
         w = 1
-        For aa = 1 To 100
+        For aa = 1 To abcg
             If abc Mod aa = 0 And abcg Mod aa = 0 Then
                 w = aa
             End If

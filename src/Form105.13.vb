@@ -904,7 +904,7 @@ Partial Public Class Form105
         j = a * a * b * c
         k = e * e * f * h
         l = 1
-        For m = 1 To 1000
+        For m = 1 To k
             If j Mod m = 0 And k Mod m = 0 Then
                 l = m
             End If

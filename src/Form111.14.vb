@@ -944,7 +944,7 @@ Partial Public Class Form111
         kyuu = mona * mona * monb * monc
         kyuu1 = sina * sina * sinb * sinc
         kyuu2 = 1
-        For yousuu = 1 To CInt(1000)
+        For yousuu = 1 To kyuu1
             If kyuu Mod yousuu = 0 And kyuu1 Mod yousuu = 0 Then
                 kyuu2 = yousuu
             End If

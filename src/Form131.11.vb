@@ -43,7 +43,7 @@ Partial Public Class Form131
                     e = -1 * e : f = -1 * f
                 End If
                 ibunbo = 1
-                For i1 = 1 To 10
+                For i1 = 1 To f
                     If e Mod i1 = 0 And f Mod i1 = 0 Then ibunbo = i1
                 Next
                 e = e \ ibunbo
@@ -125,7 +125,7 @@ Partial Public Class Form131
                     e = -1 * e : f = -1 * f
                 End If
                 ibunbo = 1
-                For i1 = 1 To 10
+                For i1 = 1 To f
                     If e Mod i1 = 0 And f Mod i1 = 0 Then ibunbo = i1
                 Next
                 e = e \ ibunbo : f = f \ ibunbo

@@ -599,7 +599,7 @@ Partial Public Class Form71
             End If
             '$$$$$$$$$$$$
             i2 = 1
-            For i3 = 1 To 100
+            For i3 = 1 To k
                 If j Mod i3 = 0 And k Mod i3 = 0 Then
                     i2 = i3
                 End If
