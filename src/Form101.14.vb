@@ -447,7 +447,7 @@ Partial Public Class Form101
                 monst0 = mz0 & "×" & mx0 & "×" & my0
         End Select
         s = x * a * a * c : t = y * b * b * d : u = 1
-        For i = 1 To 1000
+        For i = 1 To t
             If s Mod i = 0 And t Mod i = 0 Then u = i
         Next
         g = s / u : m = t / u

@@ -499,7 +499,7 @@ Partial Public Class Form104
 
         ' Uses the reduced per-factor values, giving the same fraction the loop accepted.
         jj = aa * bb * bb * cc : kk = ee * ff * ff * hh : ll = 1
-        For i = 1 To 1000
+        For i = 1 To kk
             If jj Mod i = 0 And kk Mod i = 0 Then
                 ll = i
             End If

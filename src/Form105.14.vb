@@ -511,7 +511,7 @@ Partial Public Class Form105
         k = e * f * f * h
 
         l = 1
-        For i = 1 To 1000
+        For i = 1 To k
             If j Mod i = 0 And k Mod i = 0 Then
                 l = i
             End If

@@ -606,7 +606,7 @@ Partial Public Class Form111
         ldspow2 = spow2 * spow4 * spow4 * spow6
         Dim iHCF4 As Integer
         iHCF4 = 1
-        For i = 1 To 1000
+        For i = 1 To ldspow2
             If (ldspow1 Mod i = 0 And ldspow2 Mod i = 0) Then
                 iHCF4 = i
             End If
