@@ -10,6 +10,7 @@ Partial Public Class Form81
         For i1 = 1 To 100
             stkota(i1) = ""
         Next
+        miti(2) = 0
     End Sub
 
     Sub Mon1() '等式変形① H 2  APよべだ、

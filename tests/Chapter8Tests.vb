@@ -18,4 +18,27 @@ Public Class Chapter8Tests
             Assert.Equal(SolvePair(p.Problem), p.Answer)
         Next
     End Sub
+
+    ''' <summary>
+    ''' A 式変形 set (which sets miti(2) = 3) made before a 連立 set must not move the 連立 sheets'
+    ''' working: each sheet draws as it does with the miti(2) of a fresh form.
+    ''' </summary>
+    <Fact>
+    Public Sub SimultaneousSheetsAfterARearrangingSetDrawAsOnAFreshForm()
+        Dim f = Shown()
+        Click(f, "Button1")
+        Click(f, "Button9")
+        Dim sheets As New Dictionary(Of String, Func(Of Form)) From {
+            {"Button10", Function() _2年小テスト.My.MyProject.Forms.Form82}, {"Button20", Function() _2年小テスト.My.MyProject.Forms.Form83},
+            {"Button21", Function() _2年小テスト.My.MyProject.Forms.Form84}, {"Button13", Function() _2年小テスト.My.MyProject.Forms.Form86},
+            {"Button14", Function() _2年小テスト.My.MyProject.Forms.Form87}}
+        Dim strips = Function(img As Image) Enumerable.Range(0, (img.Width + 99) \ 100).Select(Function(k) Ink(img, New Rectangle(100 * k, 0, 100, img.Height))).ToArray()
+        For Each p In sheets
+            Click(f, p.Key)
+            Dim afterRearranging = strips(Picture(p.Value.Invoke()))
+            f.miti(2) = 0
+            Click(f, p.Key)
+            Assert.Equal(strips(Picture(p.Value.Invoke())), afterRearranging)
+        Next
+    End Sub
 End Class
