@@ -1565,9 +1565,9 @@ Public Class Form74
             gyou2(0, 90, mondai(0), 20)
             For i As Integer = 1 To 4
                 If i Mod 2 = 0 Then
-                    gyou2(650, 190 * i + kaso - 200, "(" + StrConv(i.ToString(), VbStrConv.Wide, 0) + ")  " + mondai(i), 30)
+                    gyou2(650, 190 * i + kaso - 200, "(" + StrConv(i.ToString(), VbStrConv.Wide, 0) + ")  " + mondai(i + 6), 30)
                 Else
-                    gyou2(0, 190 * i + 190 + kaso - 200, "(" + StrConv(i.ToString(), VbStrConv.Wide, 0) + ")  " + mondai(i), 30)
+                    gyou2(0, 190 * i + 190 + kaso - 200, "(" + StrConv(i.ToString(), VbStrConv.Wide, 0) + ")  " + mondai(i + 6), 30)
 
                 End If
             Next
@@ -1589,36 +1589,36 @@ Public Class Form74
 
                 If i Mod 2 = 0 Then
 
-                    gyou2(650, 190 * i + kaso - 200, "(" + StrConv(i.ToString(), VbStrConv.Wide, 0) + ")  " + mondai(i), 35)
+                    gyou2(650, 190 * i + kaso - 200, "(" + StrConv(i.ToString(), VbStrConv.Wide, 0) + ")  " + mondai(i + 6), 35)
 
-                    If monstkota(i) <> "" Then
+                    If monstkota(i + 6) <> "" Then
                         ' The first working line is drawn beside the question at its own height,
                         ' and yyi records where its = falls.
-                        gyou2(kasa + 650, 190 * i + kaso - 200, monstkota(i), 35)
-                        yyi = GyouIti(kasa + 650, 190 * i + kaso - 200, monstkota(i), 35)
+                        gyou2(kasa + 650, 190 * i + kaso - 200, monstkota(i + 6), 35)
+                        yyi = GyouIti(kasa + 650, 190 * i + kaso - 200, monstkota(i + 6), 35)
                     End If
-                    If monstkota(i + 10) <> "" Then
-                        k = GyouIti(kasa + 650, 190 * i + kaso - 200, monstkota(i + 10), 35)
-                        gyou2(kasa + 650 + yyi - k, 190 * i + kaso - 200 + 50, monstkota(i + 10).ToString, 35)
+                    If monstkota(i + 10 + 6) <> "" Then
+                        k = GyouIti(kasa + 650, 190 * i + kaso - 200, monstkota(i + 10 + 6), 35)
+                        gyou2(kasa + 650 + yyi - k, 190 * i + kaso - 200 + 50, monstkota(i + 10 + 6).ToString, 35)
                     End If
-                    If monstkota(i + 20) <> "" Then
-                        k = GyouIti(kasa + 650, 190 * i + kaso - 200, monstkota(i + 20), 35)
-                        gyou2(kasa + 650 + yyi - k, 190 * i + kaso - 200 + 100, monstkota(i + 20), 35)
+                    If monstkota(i + 20 + 6) <> "" Then
+                        k = GyouIti(kasa + 650, 190 * i + kaso - 200, monstkota(i + 20 + 6), 35)
+                        gyou2(kasa + 650 + yyi - k, 190 * i + kaso - 200 + 100, monstkota(i + 20 + 6), 35)
                     End If
                 Else
-                    gyou2(0, 190 * i + 190 + kaso - 200, "(" + StrConv(i.ToString(), VbStrConv.Wide, 0) + ")  " + mondai(i), 35)
+                    gyou2(0, 190 * i + 190 + kaso - 200, "(" + StrConv(i.ToString(), VbStrConv.Wide, 0) + ")  " + mondai(i + 6), 35)
 
-                    If monstkota(i) <> "" Then
-                        gyou2(kasa, 190 * i + 190 + kaso - 200, monstkota(i), 35)
-                        yyi = GyouIti(kasa, 190 * i + 190 + kaso - 200, monstkota(i), 35)
+                    If monstkota(i + 6) <> "" Then
+                        gyou2(kasa, 190 * i + 190 + kaso - 200, monstkota(i + 6), 35)
+                        yyi = GyouIti(kasa, 190 * i + 190 + kaso - 200, monstkota(i + 6), 35)
                     End If
-                    If monstkota(i + 10) <> "" Then
-                        k = GyouIti(kasa, 190 * i + 190 + kaso - 200, monstkota(i + 10), 35)
-                        gyou2(kasa + yyi - k, 190 * i + 190 + kaso - 200 + 50, monstkota(i + 10), 35)
+                    If monstkota(i + 10 + 6) <> "" Then
+                        k = GyouIti(kasa, 190 * i + 190 + kaso - 200, monstkota(i + 10 + 6), 35)
+                        gyou2(kasa + yyi - k, 190 * i + 190 + kaso - 200 + 50, monstkota(i + 10 + 6), 35)
                     End If
-                    If monstkota(i + 20) <> "" Then
-                        k = GyouIti(kasa, 190 * i + 190 + kaso - 200, monstkota(i + 20), 35)
-                        gyou2(kasa + yyi - k, 190 * i + 190 + kaso - 200 + 100, monstkota(i + 20), 35)
+                    If monstkota(i + 20 + 6) <> "" Then
+                        k = GyouIti(kasa, 190 * i + 190 + kaso - 200, monstkota(i + 20 + 6), 35)
+                        gyou2(kasa + yyi - k, 190 * i + 190 + kaso - 200 + 100, monstkota(i + 20 + 6), 35)
                     End If
 
                 End If
