@@ -59,7 +59,7 @@ Public Class Form84
     ''' <summary>
     ''' Filled from Form81 in Form84_Load for indexes 0 to 100. moniti(1) picks the sheet layout (1,
     ''' 3, 4, 5, 6 or 7), and moniti(2) and moniti(10) adjust offsets. mondai(0) is the unit
-    ''' heading; which further entries hold questions depends on the layout.
+    ''' heading; mondai(7) to mondai(10) hold the four questions of every layout.
     ''' </summary>
     Public moniti(100) As Integer '問題パターン
     Public monkotas(100) As String
@@ -1530,9 +1530,9 @@ Public Class Form84
 
             For ss = 1 To 4
                 If ss Mod 2 = 0 Then
-                    gyou2(650, 190 * ss + ya - 200, "(" + StrConv(ss.ToString, vbWide) + ")" + "  " + mondai(ss), 30)
+                    gyou2(650, 190 * ss + ya - 200, "(" + StrConv(ss.ToString, vbWide) + ")" + "  " + mondai(ss + 6), 30)
                 Else
-                    gyou2(0, 190 * ss + 190 + ya - 200, "(" + StrConv(ss.ToString, vbWide) + ")" + "  " + mondai(ss), 30)
+                    gyou2(0, 190 * ss + 190 + ya - 200, "(" + StrConv(ss.ToString, vbWide) + ")" + "  " + mondai(ss + 6), 30)
                 End If
             Next
         End If
@@ -1554,41 +1554,41 @@ Public Class Form84
 
             For ss = 1 To 4
                 If ss Mod 2 = 0 Then
-                    gyou2(650, 190 * ss + ya - 200, "(" + StrConv(ss.ToString, vbWide) + ")" + "  " + mondai(ss), 35)
+                    gyou2(650, 190 * ss + ya - 200, "(" + StrConv(ss.ToString, vbWide) + ")" + "  " + mondai(ss + 6), 35)
 
-                    If monstkota(ss) <> "" Then
+                    If monstkota(ss + 6) <> "" Then
                         ' The first answer line sits on the question's own row, gaa px to the
-                        ' right. Lines from monstkota(ss + 10) and (ss + 20) follow 50 and 100 px
+                        ' right. Lines from monstkota(ss + 10 + 6) and (ss + 20 + 6) follow 50 and 100 px
                         ' lower.
-                        gyou2(gaa + 650, 190 * ss + ya - 200, monstkota(ss), 35) 'ア
-                        ggaa = GyouIti(gaa + 650, 190 * ss + ya - 200, monstkota(ss), 35)
+                        gyou2(gaa + 650, 190 * ss + ya - 200, monstkota(ss + 6), 35) 'ア
+                        ggaa = GyouIti(gaa + 650, 190 * ss + ya - 200, monstkota(ss + 6), 35)
                     End If
-                    If monstkota(ss + 10) <> "" Then
-                        ggaa2 = GyouIti(gaa + 650, 190 * ss + ya - 200, monstkota(ss + 10), 35)
+                    If monstkota(ss + 10 + 6) <> "" Then
+                        ggaa2 = GyouIti(gaa + 650, 190 * ss + ya - 200, monstkota(ss + 10 + 6), 35)
 
-                        gyou2(gaa + 650 + ggaa - ggaa2, 190 * ss + ya - 200 + 50, monstkota(ss + 10), 35)
+                        gyou2(gaa + 650 + ggaa - ggaa2, 190 * ss + ya - 200 + 50, monstkota(ss + 10 + 6), 35)
                     End If
-                    If monstkota(ss + 20) <> "" Then
-                        ggaa2 = GyouIti(gaa + 650, 190 * ss + ya - 200, monstkota(ss + 20), 35)
+                    If monstkota(ss + 20 + 6) <> "" Then
+                        ggaa2 = GyouIti(gaa + 650, 190 * ss + ya - 200, monstkota(ss + 20 + 6), 35)
 
-                        gyou2(gaa + 650 + ggaa - ggaa2, 190 * ss + ya - 200 + 100, monstkota(ss + 20), 35)
+                        gyou2(gaa + 650 + ggaa - ggaa2, 190 * ss + ya - 200 + 100, monstkota(ss + 20 + 6), 35)
                     End If
                 Else
-                    gyou2(0, 190 * ss + 190 + ya - 200, "(" + StrConv(ss.ToString, vbWide) + ")" + "  " + mondai(ss), 35)
+                    gyou2(0, 190 * ss + 190 + ya - 200, "(" + StrConv(ss.ToString, vbWide) + ")" + "  " + mondai(ss + 6), 35)
 
-                    ' When monstkota(ss) is empty, ggaa keeps the value from the previous
+                    ' When monstkota(ss + 6) is empty, ggaa keeps the value from the previous
                     ' question, or 0 before the first.
-                    If monstkota(ss) <> "" Then
-                        gyou2(gaa, 190 * ss + 190 + ya - 200, monstkota(ss), 35)
-                        ggaa = GyouIti(gaa, 190 * ss + 190 + ya - 200, monstkota(ss), 35)
+                    If monstkota(ss + 6) <> "" Then
+                        gyou2(gaa, 190 * ss + 190 + ya - 200, monstkota(ss + 6), 35)
+                        ggaa = GyouIti(gaa, 190 * ss + 190 + ya - 200, monstkota(ss + 6), 35)
                     End If
-                    If monstkota(ss + 10) <> "" Then
-                        ggaa2 = GyouIti(gaa, 190 * ss + 190 + ya - 200, monstkota(ss + 10), 35)
-                        gyou2(gaa + ggaa - ggaa2, 190 * ss + 190 + ya - 200 + 50, monstkota(ss + 10), 35)
+                    If monstkota(ss + 10 + 6) <> "" Then
+                        ggaa2 = GyouIti(gaa, 190 * ss + 190 + ya - 200, monstkota(ss + 10 + 6), 35)
+                        gyou2(gaa + ggaa - ggaa2, 190 * ss + 190 + ya - 200 + 50, monstkota(ss + 10 + 6), 35)
                     End If
-                    If monstkota(ss + 20) <> "" Then
-                        ggaa2 = GyouIti(gaa, 190 * ss + 190 + ya - 200, monstkota(ss + 20), 35)
-                        gyou2(gaa + ggaa - ggaa2, 190 * ss + 190 + ya - 200 + 100, monstkota(ss + 20), 35)
+                    If monstkota(ss + 20 + 6) <> "" Then
+                        ggaa2 = GyouIti(gaa, 190 * ss + 190 + ya - 200, monstkota(ss + 20 + 6), 35)
+                        gyou2(gaa + ggaa - ggaa2, 190 * ss + 190 + ya - 200 + 100, monstkota(ss + 20 + 6), 35)
                     End If
                 End If
             Next
@@ -1602,7 +1602,7 @@ Public Class Form84
             For ss = 1 To 4
                 ' Each layout 5 question entry is two lines split at \, drawn 55 px apart to the
                 ' right of a brace.
-                seisuuK1 = mondai(ss)
+                seisuuK1 = mondai(ss + 6)
                 sz = seisuuK1.IndexOf("\")
                 seisuuK2 = seisuuK1.Substring(0, sz)
                 seisuuK3 = seisuuK1.Substring(sz + 1)
@@ -1630,21 +1630,21 @@ Public Class Form84
             ya = 1040
 
             For ss = 1 To 4
-                seisuuK1 = mondai(ss)
+                seisuuK1 = mondai(ss + 6)
                 sz = seisuuK1.IndexOf("\")
                 seisuuK2 = seisuuK1.Substring(0, sz)
                 seisuuK3 = seisuuK1.Substring(sz + 1)
 
-                ' monkotas(ss) holds two parts split at \, printed as "first,second" 210 px down.
-                seisuuK1 = monkotas(ss)
+                ' monkotas(ss + 6) holds two parts split at \, printed as "first,second" 210 px down.
+                seisuuK1 = monkotas(ss + 6)
                 sz = seisuuK1.IndexOf("\")
                 seisuuK4 = seisuuK1.Substring(0, sz)
                 seisuuK5 = seisuuK1.Substring(sz + 1)
 
-                ' monstkota(ss) needs at least four \ separators. The first four fields are placed
+                ' monstkota(ss + 6) needs at least four \ separators. The first four fields are placed
                 ' around the rule at +70. The rest is drawn at +90 only when it differs from the
                 ' fourth field with its spaces trimmed.
-                seisuuK1 = monstkota(ss)
+                seisuuK1 = monstkota(ss + 6)
                 sz = seisuuK1.IndexOf("\")
                 seiss = seisuuK1.Substring(0, sz)
                 seisuuK1 = seisuuK1.Substring(sz + 1)
@@ -1679,9 +1679,9 @@ Public Class Form84
                     If seiskota1.Trim <> seisuuK1 Then
                         gyou2(86 + gaa + 650 + 250 + 70, 190 * ss + ya - 200 + 90, seisuuK1, 20)
                     End If
-                    ' monstkota(ss + 10) and (ss + 20) add two more answer rows, at +120 and +150.
-                    gyou2(86 + gaa + 650 + 250, 190 * ss + ya - 200 + 120, monstkota(ss + 10), 20)
-                    gyou2(86 + gaa + 650 + 250 + 70, 190 * ss + ya - 200 + 150, monstkota(ss + 20), 20)
+                    ' monstkota(ss + 10 + 6) and (ss + 20 + 6) add two more answer rows, at +120 and +150.
+                    gyou2(86 + gaa + 650 + 250, 190 * ss + ya - 200 + 120, monstkota(ss + 10 + 6), 20)
+                    gyou2(86 + gaa + 650 + 250 + 70, 190 * ss + ya - 200 + 150, monstkota(ss + 20 + 6), 20)
 
                     g.DrawLine(pen1b, 86 + gaa + 650 + 200, 190 * ss + ya - 200 + 70, 86 + gaa + 650 + 400, 190 * ss + ya - 200 + 70)
 
@@ -1702,8 +1702,8 @@ Public Class Form84
                     If seiskota1.Trim <> seisuuK1 Then
                         gyou2(86 + gaa + 250 + 70, 190 * ss + 190 + ya - 200 + 90, seisuuK1, 20)
                     End If
-                    gyou2(86 + gaa + 250, 190 * ss + 190 + ya - 200 + 120, monstkota(ss + 10), 20)
-                    gyou2(86 + gaa + 250 + 70, 190 * ss + 190 + ya - 200 + 150, monstkota(ss + 20), 20)
+                    gyou2(86 + gaa + 250, 190 * ss + 190 + ya - 200 + 120, monstkota(ss + 10 + 6), 20)
+                    gyou2(86 + gaa + 250 + 70, 190 * ss + 190 + ya - 200 + 150, monstkota(ss + 20 + 6), 20)
                     g.DrawLine(pen1b, 86 + gaa + 200, 190 * ss + 190 + ya - 200 + 70, 86 + gaa + 400, 190 * ss + 190 + ya - 200 + 70)
 
                 End If
@@ -1715,7 +1715,7 @@ Public Class Form84
             gyou2(0, 90 + ya, mondai(0), 25) '単元名1
 
             For ss = 1 To 4
-                seisuuK1 = mondai(ss)
+                seisuuK1 = mondai(ss + 6)
                 sz = seisuuK1.IndexOf("\")
                 seisuuK2 = seisuuK1.Substring(0, sz)
                 seisuuK3 = seisuuK1.Substring(sz + 1)
@@ -1743,19 +1743,19 @@ Public Class Form84
             ya = 1040
 
             For ss = 1 To 4
-                seisuuK1 = mondai(ss)
+                seisuuK1 = mondai(ss + 6)
                 sz = seisuuK1.IndexOf("\")
                 seisuuK2 = seisuuK1.Substring(0, sz)
                 seisuuK3 = seisuuK1.Substring(sz + 1)
 
-                seisuuK1 = monkotas(ss)
+                seisuuK1 = monkotas(ss + 6)
                 sz = seisuuK1.IndexOf("\")
                 seisuuK4 = seisuuK1.Substring(0, sz)
                 seisuuK5 = seisuuK1.Substring(sz + 1)
 
-                ' In layout 6, monstkota(ss) has three fields split by two \, and the second and
+                ' In layout 6, monstkota(ss + 6) has three fields split by two \, and the second and
                 ' third rows are aligned on the = of the first.
-                seisuuK1 = monstkota(ss)
+                seisuuK1 = monstkota(ss + 6)
                 sz = seisuuK1.IndexOf("\")
                 seiss = seisuuK1.Substring(0, sz)
                 seisuuK1 = seisuuK1.Substring(sz + 1)
@@ -1783,7 +1783,7 @@ Public Class Form84
                     ggaa2 = GyouIti(86 + gaa + 650 + 220, 190 * ss + ya - 200 + 60, seisuuno23, 35)
 
                     gyou2(86 + gaa + 650 + 220 + ggaa - ggaa2, 190 * ss + ya - 200 + 60, seisuuno23, 20)
-                    gyou2(86 + gaa + 650 + 220, 190 * ss + ya - 200 + 90, monstkota(ss + 10), 20)
+                    gyou2(86 + gaa + 650 + 220, 190 * ss + ya - 200 + 90, monstkota(ss + 10 + 6), 20)
 
                 Else
                     gyou2(0, 190 * ss + 190 + ya - 200, "(" + StrConv(ss.ToString, vbWide) + ")", 35)
@@ -1803,7 +1803,7 @@ Public Class Form84
                     ggaa2 = GyouIti(86 + gaa + 220, 190 * ss + ya - 200 + 190 + 60, seisuuno23, 35)
 
                     gyou2(86 + gaa + 220 + ggaa - ggaa2, 190 * ss + 190 + ya - 200 + 60, seisuuno23, 20)
-                    gyou2(86 + gaa + 220, 190 * ss + 190 + ya - 200 + 90, monstkota(ss + 10), 20)
+                    gyou2(86 + gaa + 220, 190 * ss + 190 + ya - 200 + 90, monstkota(ss + 10 + 6), 20)
 
                 End If
             Next
@@ -1813,7 +1813,7 @@ Public Class Form84
             gyou2(0, 90 + ya, mondai(0), 25) '単元名1
 
             For ss = 1 To 4
-                seisuuK1 = mondai(ss)
+                seisuuK1 = mondai(ss + 6)
                 sz = seisuuK1.IndexOf("\")
                 seisuuK2 = seisuuK1.Substring(0, sz)
                 seisuuK3 = seisuuK1.Substring(sz + 1)
@@ -1842,21 +1842,21 @@ Public Class Form84
             gyou2(0, 90 + ya, mondai(0), 25) '単元名1
 
             For ss = 1 To 4
-                seisuuK1 = mondai(ss)
+                seisuuK1 = mondai(ss + 6)
                 sz = seisuuK1.IndexOf("\")
                 seisuuK2 = seisuuK1.Substring(0, sz)
                 seisuuK3 = seisuuK1.Substring(sz + 1)
 
-                seisuuK1 = monkotas(ss)
+                seisuuK1 = monkotas(ss + 6)
                 sz = seisuuK1.IndexOf("\")
                 seisuuK4 = seisuuK1.Substring(0, sz)
                 seisuuK5 = seisuuK1.Substring(sz + 1)
 
-                ' Layout 7 needs four \ (five fields) in monstkota(ss) and three \ (four fields)
-                ' in monstkota(ss + 10). Each set forms a block with a 250 px rule, the first at
+                ' Layout 7 needs four \ (five fields) in monstkota(ss + 6) and three \ (four fields)
+                ' in monstkota(ss + 10 + 6). Each set forms a block with a 250 px rule, the first at
                 ' +70 and the second at +170. The last field of each block sits 250 px to the
                 ' right and 20 px above its lower row.
-                seisuuK1 = monstkota(ss)
+                seisuuK1 = monstkota(ss + 6)
                 sz = seisuuK1.IndexOf("\")
                 seiss = seisuuK1.Substring(0, sz)
                 seisuuK1 = seisuuK1.Substring(sz + 1)
@@ -1873,7 +1873,7 @@ Public Class Form84
                 seiskota1 = seisuuK1.Substring(0, sz)
                 seisuuK6 = seisuuK1.Substring(sz + 1)
 
-                seisuuK1 = monstkota(ss + 10)
+                seisuuK1 = monstkota(ss + 10 + 6)
                 sz = seisuuK1.IndexOf("\")
                 seiss2 = seisuuK1.Substring(0, sz)
                 seisuuK1 = seisuuK1.Substring(sz + 1)
