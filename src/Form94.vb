@@ -1417,14 +1417,14 @@ Public Class Form94
         sI = 0
         shk = 20
         ShiosuuL = 0
-        ' Layout 3 reads mondai(1) to mondai(4) directly.
+        ' Layout 3 reads mondai(7) to mondai(10) (I + 6).
         If moniti(1) = 3 Then '式5-3の種類
             gyou2(0, 90, mondai(0), 20)
             For I = 1 To 4
                 If I Mod 2 = 0 Then
-                    gyou2(650, 190 * I + ShiosuuL - 200, "(" + StrConv(I.ToString, 8) + ")  " + mondai(I), 30)
+                    gyou2(650, 190 * I + ShiosuuL - 200, "(" + StrConv(I.ToString, 8) + ")  " + mondai(I + 6), 30)
                 Else
-                    gyou2(0, 190 * I + 190 + ShiosuuL - 200, "(" + StrConv(I.ToString, 8) + ")  " + mondai(I), 30)
+                    gyou2(0, 190 * I + 190 + ShiosuuL - 200, "(" + StrConv(I.ToString, 8) + ")  " + mondai(I + 6), 30)
                 End If
             Next
         End If
@@ -1439,43 +1439,43 @@ Public Class Form94
             gyou2(0, 90 + ShiosuuL, mondai(0), 20)
             For I = 1 To 4
                 If I Mod 2 = 0 Then
-                    gyou2(650, 190 * I + ShiosuuL - 200, "(" + StrConv(I.ToString, 8) + ")  " + mondai(I), 35)
-                    If monstkota(I) <> "" Then
-                        gyou2(EHioso + 650, 190 * I + ShiosuuL - 200, monstkota(I), 35)
-                        sI = GyouIti(EHioso + 650, 190 * I + ShiosuuL - 200, monstkota(I), 35)
+                    gyou2(650, 190 * I + ShiosuuL - 200, "(" + StrConv(I.ToString, 8) + ")  " + mondai(I + 6), 35)
+                    If monstkota(I + 6) <> "" Then
+                        gyou2(EHioso + 650, 190 * I + ShiosuuL - 200, monstkota(I + 6), 35)
+                        sI = GyouIti(EHioso + 650, 190 * I + ShiosuuL - 200, monstkota(I + 6), 35)
                     End If
-                    If monstkota(I + 10) <> "" Then
-                        shk = GyouIti(EHioso + 650, 190 * I + ShiosuuL - 200, monstkota(I + 10), 35)
-                        gyou2(EHioso + 650 + sI - shk, 190 * I + ShiosuuL + 50 - 200, monstkota(I + 10).ToString, 35)
+                    If monstkota(I + 10 + 6) <> "" Then
+                        shk = GyouIti(EHioso + 650, 190 * I + ShiosuuL - 200, monstkota(I + 10 + 6), 35)
+                        gyou2(EHioso + 650 + sI - shk, 190 * I + ShiosuuL + 50 - 200, monstkota(I + 10 + 6).ToString, 35)
                     End If
-                    If monstkota(I + 20) <> "" Then
-                        shk = GyouIti(EHioso + 650, 190 * I + ShiosuuL - 200, monstkota(I + 20), 35)
-                        gyou2(EHioso + 650 + sI - shk, 190 * I + ShiosuuL + 100 - 200, monstkota(I + 20), 35)
+                    If monstkota(I + 20 + 6) <> "" Then
+                        shk = GyouIti(EHioso + 650, 190 * I + ShiosuuL - 200, monstkota(I + 20 + 6), 35)
+                        gyou2(EHioso + 650 + sI - shk, 190 * I + ShiosuuL + 100 - 200, monstkota(I + 20 + 6), 35)
                     End If
                 Else
-                    gyou2(0, 190 * I + 190 + ShiosuuL - 200, "(" + StrConv(I.ToString, 8) + ")  " + mondai(I), 35)
-                    If monstkota(I) <> "" Then
-                        gyou2(EHioso, 190 * I + 190 + ShiosuuL - 200, monstkota(I), 35)
-                        sI = GyouIti(EHioso, 190 * I + 190 + ShiosuuL - 200, monstkota(I), 35)
+                    gyou2(0, 190 * I + 190 + ShiosuuL - 200, "(" + StrConv(I.ToString, 8) + ")  " + mondai(I + 6), 35)
+                    If monstkota(I + 6) <> "" Then
+                        gyou2(EHioso, 190 * I + 190 + ShiosuuL - 200, monstkota(I + 6), 35)
+                        sI = GyouIti(EHioso, 190 * I + 190 + ShiosuuL - 200, monstkota(I + 6), 35)
                     End If
-                    If monstkota(I + 10) <> "" Then
-                        shk = GyouIti(EHioso, 190 * I + 190 + ShiosuuL - 200, monstkota(I + 10), 35)
-                        gyou2(EHioso + sI - shk, 190 * I + 190 + ShiosuuL - 200 + 50, monstkota(I + 10), 35)
+                    If monstkota(I + 10 + 6) <> "" Then
+                        shk = GyouIti(EHioso, 190 * I + 190 + ShiosuuL - 200, monstkota(I + 10 + 6), 35)
+                        gyou2(EHioso + sI - shk, 190 * I + 190 + ShiosuuL - 200 + 50, monstkota(I + 10 + 6), 35)
                     End If
-                    If monstkota(I + 20) <> "" Then
-                        shk = GyouIti(EHioso, 190 * I + 190 + ShiosuuL - 200, monstkota(I + 20), 35)
-                        gyou2(EHioso + sI - shk, 190 * I + 190 + ShiosuuL - 200 + 100, monstkota(I + 20), 35)
+                    If monstkota(I + 20 + 6) <> "" Then
+                        shk = GyouIti(EHioso, 190 * I + 190 + ShiosuuL - 200, monstkota(I + 20 + 6), 35)
+                        gyou2(EHioso + sI - shk, 190 * I + 190 + ShiosuuL - 200 + 100, monstkota(I + 20 + 6), 35)
                     End If
                 End If
             Next
         End If
         ShiosuuL = 0
-        ' Layouts 5 to 9 split mondai(I) at its single \ into two lines drawn 55 px apart, with a
+        ' Layouts 5 to 9 split mondai(I + 6) at its single \ into two lines drawn 55 px apart, with a
         ' { stretched to 150 px on their left.
         If moniti(1) = 5 Then '5-2の四角
             gyou2(0, 90 + ShiosuuL, mondai(0), 25)
             For I = 1 To 4
-                stmonji = mondai(I) : sKazu = stmonji.IndexOf("\") : somon1 = stmonji.Substring(0, sKazu) : somon2 = stmonji.Substring(sKazu + 1)
+                stmonji = mondai(I + 6) : sKazu = stmonji.IndexOf("\") : somon1 = stmonji.Substring(0, sKazu) : somon2 = stmonji.Substring(sKazu + 1)
                 If I Mod 2 = 0 Then
                     If I = 10 Then
                         gyou2(650, 190 * I + ShiosuuL - 200, "(10)", 35)
@@ -1495,12 +1495,12 @@ Public Class Form94
             ShiosuuL = 1040
 
             For I = 1 To 4
-                stmonji = mondai(I) : sKazu = stmonji.IndexOf("\") : somon1 = stmonji.Substring(0, sKazu) : somon2 = stmonji.Substring(sKazu + 1)
-                ' monkotas(I) needs one \, and its two parts are shown as "a,b". monstkota(I)
+                stmonji = mondai(I + 6) : sKazu = stmonji.IndexOf("\") : somon1 = stmonji.Substring(0, sKazu) : somon2 = stmonji.Substring(sKazu + 1)
+                ' monkotas(I + 6) needs one \, and its two parts are shown as "a,b". monstkota(I + 6)
                 ' needs four, giving five fields. The second field goes to somon7 and the third to
                 ' somon6, and somon7 is drawn 20 px left of somon6 on the same row.
-                stmonji = monkotas(I) : sKazu = stmonji.IndexOf("\") : somon3 = stmonji.Substring(0, sKazu) : somon4 = stmonji.Substring(sKazu + 1)
-                stmonji = monstkota(I) : sKazu = stmonji.IndexOf("\") : somon5 = stmonji.Substring(0, sKazu) : stmonji = stmonji.Substring(sKazu + 1)
+                stmonji = monkotas(I + 6) : sKazu = stmonji.IndexOf("\") : somon3 = stmonji.Substring(0, sKazu) : somon4 = stmonji.Substring(sKazu + 1)
+                stmonji = monstkota(I + 6) : sKazu = stmonji.IndexOf("\") : somon5 = stmonji.Substring(0, sKazu) : stmonji = stmonji.Substring(sKazu + 1)
                 sKazu = stmonji.IndexOf("\") : somon7 = stmonji.Substring(0, sKazu) : stmonji = stmonji.Substring(sKazu + 1)
                 sKazu = stmonji.IndexOf("\") : somon6 = stmonji.Substring(0, sKazu) : stmonji = stmonji.Substring(sKazu + 1)
                 sKazu = stmonji.IndexOf("\") : somon8 = stmonji.Substring(0, sKazu) : somon9 = stmonji.Substring(sKazu + 1)
@@ -1523,8 +1523,8 @@ Public Class Form94
                     If somon8.Trim <> somon9 Then
                         gyou2(86 + EHioso + 650 + 250 + 70, 190 * I + ShiosuuL - 200 + 90, somon9, 20)
                     End If
-                    gyou2(86 + EHioso + 650 + 250, 190 * I + ShiosuuL - 200 + 120, monstkota(I + 10), 20)
-                    gyou2(86 + EHioso + 650 + 250 + 70, 190 * I + ShiosuuL - 200 + 150, monstkota(I + 20), 20)
+                    gyou2(86 + EHioso + 650 + 250, 190 * I + ShiosuuL - 200 + 120, monstkota(I + 10 + 6), 20)
+                    gyou2(86 + EHioso + 650 + 250 + 70, 190 * I + ShiosuuL - 200 + 150, monstkota(I + 20 + 6), 20)
                     ' This bar lies at y + 70, under the three rows at 0, 30 and 60.
                     g.DrawLine(pen1b, 86 + EHioso + 650 + 200, 190 * I + ShiosuuL - 200 + 70, 86 + EHioso + 650 + 400, 190 * I + ShiosuuL - 200 + 70)
                 Else
@@ -1540,8 +1540,8 @@ Public Class Form94
                     If somon8.Trim <> somon9 Then
                         gyou2(86 + EHioso + 250 + 70, 190 * I + 190 + ShiosuuL - 200 + 90, somon9, 20)
                     End If
-                    gyou2(86 + EHioso + 250, 190 * I + 190 + ShiosuuL - 200 + 120, monstkota(I + 10), 20)
-                    gyou2(86 + EHioso + 250 + 70, 190 * I + 190 + ShiosuuL - 200 + 150, monstkota(I + 20), 20)
+                    gyou2(86 + EHioso + 250, 190 * I + 190 + ShiosuuL - 200 + 120, monstkota(I + 10 + 6), 20)
+                    gyou2(86 + EHioso + 250 + 70, 190 * I + 190 + ShiosuuL - 200 + 150, monstkota(I + 20 + 6), 20)
                     g.DrawLine(pen1b, 86 + EHioso + 200, 190 * I + 190 + ShiosuuL - 200 + 70, 86 + EHioso + 400, 190 * I + 190 + ShiosuuL - 200 + 70)
                 End If
             Next
@@ -1549,7 +1549,7 @@ Public Class Form94
         If moniti(1) = 6 Then '5-2の四角
             gyou2(0, 90 + ShiosuuL, mondai(0), 25)
             For I = 1 To 4
-                stmonji = mondai(I) : sKazu = stmonji.IndexOf("\") : somon1 = stmonji.Substring(0, sKazu) : somon2 = stmonji.Substring(sKazu + 1)
+                stmonji = mondai(I + 6) : sKazu = stmonji.IndexOf("\") : somon1 = stmonji.Substring(0, sKazu) : somon2 = stmonji.Substring(sKazu + 1)
                 If I Mod 2 = 0 Then
                     If I = 10 Then
                         gyou2(650, 190 * I + ShiosuuL - 200, "(10)", 35)
@@ -1568,11 +1568,11 @@ Public Class Form94
             Next
             ShiosuuL = 1040
             For I = 1 To 4
-                stmonji = mondai(I) : sKazu = stmonji.IndexOf("\") : somon1 = stmonji.Substring(0, sKazu) : somon2 = stmonji.Substring(sKazu + 1)
-                stmonji = monkotas(I) : sKazu = stmonji.IndexOf("\") : somon3 = stmonji.Substring(0, sKazu) : somon4 = stmonji.Substring(sKazu + 1)
-                ' Here monstkota(I) needs two \. The first field sets the = column, and the next
+                stmonji = mondai(I + 6) : sKazu = stmonji.IndexOf("\") : somon1 = stmonji.Substring(0, sKazu) : somon2 = stmonji.Substring(sKazu + 1)
+                stmonji = monkotas(I + 6) : sKazu = stmonji.IndexOf("\") : somon3 = stmonji.Substring(0, sKazu) : somon4 = stmonji.Substring(sKazu + 1)
+                ' Here monstkota(I + 6) needs two \. The first field sets the = column, and the next
                 ' two are shifted with GyouIti to line up with it.
-                stmonji = monstkota(I) : sKazu = stmonji.IndexOf("\") : somon5 = stmonji.Substring(0, sKazu) : stmonji = stmonji.Substring(sKazu + 1)
+                stmonji = monstkota(I + 6) : sKazu = stmonji.IndexOf("\") : somon5 = stmonji.Substring(0, sKazu) : stmonji = stmonji.Substring(sKazu + 1)
                 sKazu = stmonji.IndexOf("\") : somon6 = stmonji.Substring(0, sKazu) : somon8 = stmonji.Substring(sKazu + 1)
                 If I Mod 2 = 0 Then
                     If I = 10 Then
@@ -1590,7 +1590,7 @@ Public Class Form94
                     gyou2(86 + EHioso + 650 + 220 + sI - shk, 190 * I + ShiosuuL - 200 + 30, somon6, 20)
                     shk = GyouIti(86 + EHioso + 650 + 220, 190 * I + ShiosuuL - 200 + 60, somon8, 35)
                     gyou2(86 + EHioso + 650 + 220 + sI - shk, 190 * I + ShiosuuL - 200 + 60, somon8, 20)
-                    gyou2(86 + EHioso + 650 + 220, 190 * I + ShiosuuL - 200 + 90, monstkota(I + 10), 20)
+                    gyou2(86 + EHioso + 650 + 220, 190 * I + ShiosuuL - 200 + 90, monstkota(I + 10 + 6), 20)
                 Else
                     gyou2(0, 190 * I + 190 + ShiosuuL - 200, "(" + StrConv(I.ToString, 8) + ")", 35)
                     gkakko(70, 190 * I + 190 + ShiosuuL - 200 + 10, 150)
@@ -1605,7 +1605,7 @@ Public Class Form94
                     gyou2(86 + EHioso + 220 + sI - shk, 190 * I + 190 + ShiosuuL - 200 + 30, somon6, 20)
                     shk = GyouIti(86 + EHioso + 220, 190 * I + ShiosuuL - 200 + 190 + 60, somon8, 35)
                     gyou2(86 + EHioso + 220 + sI - shk, 190 * I + 190 + ShiosuuL - 200 + 60, somon8, 20)
-                    gyou2(86 + EHioso + 220, 190 * I + 190 + ShiosuuL - 200 + 90, monstkota(I + 10), 20)
+                    gyou2(86 + EHioso + 220, 190 * I + 190 + ShiosuuL - 200 + 90, monstkota(I + 10 + 6), 20)
                 End If
             Next
         End If
@@ -1613,7 +1613,7 @@ Public Class Form94
         If moniti(1) = 7 Then '5-2の四角
             gyou2(0, 90 + ShiosuuL, mondai(0), 25)
             For I = 1 To 4
-                stmonji = mondai(I) : sKazu = stmonji.IndexOf("\") : somon1 = stmonji.Substring(0, sKazu) : somon2 = stmonji.Substring(sKazu + 1)
+                stmonji = mondai(I + 6) : sKazu = stmonji.IndexOf("\") : somon1 = stmonji.Substring(0, sKazu) : somon2 = stmonji.Substring(sKazu + 1)
                 If I Mod 2 = 0 Then
                     If I = 10 Then
                         gyou2(650, 190 * I + ShiosuuL - 200, "(10)", 35)
@@ -1632,23 +1632,23 @@ Public Class Form94
             Next
             ShiosuuL = 1040
             For I = 1 To 4
-                stmonji = mondai(I) : sKazu = stmonji.IndexOf("\") : somon1 = stmonji.Substring(0, sKazu) : somon2 = stmonji.Substring(sKazu + 1)
-                stmonji = monkotas(I) : sKazu = stmonji.IndexOf("\") : somon3 = stmonji.Substring(0, sKazu) : somon4 = stmonji.Substring(sKazu + 1)
-                ' monstkota(I) and monstkota(I + 10) each need four \. Their fields are read in
+                stmonji = mondai(I + 6) : sKazu = stmonji.IndexOf("\") : somon1 = stmonji.Substring(0, sKazu) : somon2 = stmonji.Substring(sKazu + 1)
+                stmonji = monkotas(I + 6) : sKazu = stmonji.IndexOf("\") : somon3 = stmonji.Substring(0, sKazu) : somon4 = stmonji.Substring(sKazu + 1)
+                ' monstkota(I + 6) and monstkota(I + 10 + 6) each need four \. Their fields are read in
                 ' the order A, C, B, D, E and F, G, H, I, J, and B and H are drawn 20 px left of C
-                ' and G on the same rows. monstkota(I + 20) is optional; when present it needs one
+                ' and G on the same rows. monstkota(I + 20 + 6) is optional; when present it needs one
                 ' \.
-                stmonji = monstkota(I) : sKazu = stmonji.IndexOf("\") : somonA = stmonji.Substring(0, sKazu)
+                stmonji = monstkota(I + 6) : sKazu = stmonji.IndexOf("\") : somonA = stmonji.Substring(0, sKazu)
                 stmonji = stmonji.Substring(sKazu + 1) : sKazu = stmonji.IndexOf("\") : somonC = stmonji.Substring(0, sKazu)
                 stmonji = stmonji.Substring(sKazu + 1) : sKazu = stmonji.IndexOf("\") : somonB = stmonji.Substring(0, sKazu)
                 stmonji = stmonji.Substring(sKazu + 1) : sKazu = stmonji.IndexOf("\") : somonD = stmonji.Substring(0, sKazu)
-                somonE = stmonji.Substring(sKazu + 1) : stmonji = monstkota(I + 10) : sKazu = stmonji.IndexOf("\")
+                somonE = stmonji.Substring(sKazu + 1) : stmonji = monstkota(I + 10 + 6) : sKazu = stmonji.IndexOf("\")
                 somonF = stmonji.Substring(0, sKazu) : stmonji = stmonji.Substring(sKazu + 1)
                 sKazu = stmonji.IndexOf("\") : somonG = stmonji.Substring(0, sKazu) : stmonji = stmonji.Substring(sKazu + 1)
                 sKazu = stmonji.IndexOf("\") : somonH = stmonji.Substring(0, sKazu) : stmonji = stmonji.Substring(sKazu + 1)
                 sKazu = stmonji.IndexOf("\") : somonI = stmonji.Substring(0, sKazu) : somonJ = stmonji.Substring(sKazu + 1)
-                If monstkota(I + 20) <> "" Then
-                    stmonji = monstkota(I + 20)
+                If monstkota(I + 20 + 6) <> "" Then
+                    stmonji = monstkota(I + 20 + 6)
                     sKazu = stmonji.IndexOf("\")
                     somon7 = stmonji.Substring(0, sKazu)
                     somon6 = stmonji.Substring(sKazu + 1)
@@ -1704,7 +1704,7 @@ Public Class Form94
         If moniti(1) = 8 Then '5-2の四角
             gyou2(0, 90 + ShiosuuL, mondai(0), 25)
             For I = 1 To 4
-                stmonji = mondai(I) : sKazu = stmonji.IndexOf("\") : somon1 = stmonji.Substring(0, sKazu) : somon2 = stmonji.Substring(sKazu + 1)
+                stmonji = mondai(I + 6) : sKazu = stmonji.IndexOf("\") : somon1 = stmonji.Substring(0, sKazu) : somon2 = stmonji.Substring(sKazu + 1)
                 If I Mod 2 = 0 Then
                     If I = 10 Then
                         gyou2(650, 190 * I + ShiosuuL - 200, "(10)", 35)
@@ -1723,21 +1723,21 @@ Public Class Form94
             Next
             ShiosuuL = 1040
             For I = 1 To 4
-                stmonji = mondai(I) : sKazu = stmonji.IndexOf("\") : somon1 = stmonji.Substring(0, sKazu) : somon2 = stmonji.Substring(sKazu + 1)
-                stmonji = monkotas(I) : sKazu = stmonji.IndexOf("\") : somon3 = stmonji.Substring(0, sKazu) : somon4 = stmonji.Substring(sKazu + 1)
+                stmonji = mondai(I + 6) : sKazu = stmonji.IndexOf("\") : somon1 = stmonji.Substring(0, sKazu) : somon2 = stmonji.Substring(sKazu + 1)
+                stmonji = monkotas(I + 6) : sKazu = stmonji.IndexOf("\") : somon3 = stmonji.Substring(0, sKazu) : somon4 = stmonji.Substring(sKazu + 1)
                 ' This is parsed like layout 7. The fields are drawn 100 px further right, and E
                 ' and J are not drawn.
-                stmonji = monstkota(I) : sKazu = stmonji.IndexOf("\") : somonA = stmonji.Substring(0, sKazu)
+                stmonji = monstkota(I + 6) : sKazu = stmonji.IndexOf("\") : somonA = stmonji.Substring(0, sKazu)
                 stmonji = stmonji.Substring(sKazu + 1) : sKazu = stmonji.IndexOf("\") : somonC = stmonji.Substring(0, sKazu)
                 stmonji = stmonji.Substring(sKazu + 1) : sKazu = stmonji.IndexOf("\") : somonB = stmonji.Substring(0, sKazu)
                 stmonji = stmonji.Substring(sKazu + 1) : sKazu = stmonji.IndexOf("\") : somonD = stmonji.Substring(0, sKazu)
-                somonE = stmonji.Substring(sKazu + 1) : stmonji = monstkota(I + 10) : sKazu = stmonji.IndexOf("\")
+                somonE = stmonji.Substring(sKazu + 1) : stmonji = monstkota(I + 10 + 6) : sKazu = stmonji.IndexOf("\")
                 somonF = stmonji.Substring(0, sKazu) : stmonji = stmonji.Substring(sKazu + 1)
                 sKazu = stmonji.IndexOf("\") : somonG = stmonji.Substring(0, sKazu) : stmonji = stmonji.Substring(sKazu + 1)
                 sKazu = stmonji.IndexOf("\") : somonH = stmonji.Substring(0, sKazu) : stmonji = stmonji.Substring(sKazu + 1)
                 sKazu = stmonji.IndexOf("\") : somonI = stmonji.Substring(0, sKazu) : somonJ = stmonji.Substring(sKazu + 1)
-                If monstkota(I + 20) <> "" Then
-                    stmonji = monstkota(I + 20)
+                If monstkota(I + 20 + 6) <> "" Then
+                    stmonji = monstkota(I + 20 + 6)
                     sKazu = stmonji.IndexOf("\")
                     somon7 = stmonji.Substring(0, sKazu)
                     somon6 = stmonji.Substring(sKazu + 1)
@@ -1789,7 +1789,7 @@ Public Class Form94
             ShiosuuL = 0
             gyou2(0, 90 + ShiosuuL, mondai(0), 25)
             For I = 1 To 4
-                stmonji = mondai(I) : sKazu = stmonji.IndexOf("\") : somon1 = stmonji.Substring(0, sKazu) : somon2 = stmonji.Substring(sKazu + 1)
+                stmonji = mondai(I + 6) : sKazu = stmonji.IndexOf("\") : somon1 = stmonji.Substring(0, sKazu) : somon2 = stmonji.Substring(sKazu + 1)
                 If I Mod 2 = 0 Then
                     If I = 10 Then
                         gyou2(650, 190 * I + ShiosuuL - 200, "(10)", 35)
@@ -1809,11 +1809,11 @@ Public Class Form94
             ShiosuuL = 1040
             gyou2(0, 90 + ShiosuuL, mondai(0), 20)
             For I = 1 To 4
-                stmonji = mondai(I) : sKazu = stmonji.IndexOf("\") : somon1 = stmonji.Substring(0, sKazu) : somon2 = stmonji.Substring(sKazu + 1)
-                stmonji = monkotas(I) : sKazu = stmonji.IndexOf("\") : somon3 = stmonji.Substring(0, sKazu) : somon4 = stmonji.Substring(sKazu + 1)
-                stmonji = monstkota(I) : sKazu = stmonji.IndexOf("\") : somonA = stmonji.Substring(0, sKazu)
+                stmonji = mondai(I + 6) : sKazu = stmonji.IndexOf("\") : somon1 = stmonji.Substring(0, sKazu) : somon2 = stmonji.Substring(sKazu + 1)
+                stmonji = monkotas(I + 6) : sKazu = stmonji.IndexOf("\") : somon3 = stmonji.Substring(0, sKazu) : somon4 = stmonji.Substring(sKazu + 1)
+                stmonji = monstkota(I + 6) : sKazu = stmonji.IndexOf("\") : somonA = stmonji.Substring(0, sKazu)
                 stmonji = stmonji.Substring(sKazu + 1) : sKazu = stmonji.IndexOf("\") : somonB = stmonji.Substring(0, sKazu)
-                somonE = stmonji.Substring(sKazu + 1) : somonD = monstkota(I + 10) : somonG = monstkota(I + 20)
+                somonE = stmonji.Substring(sKazu + 1) : somonD = monstkota(I + 10 + 6) : somonG = monstkota(I + 20 + 6)
                 If I Mod 2 = 0 Then
                     If I = 10 Then
                         gyou2(650, 190 * I + ShiosuuL - 200, "(10)", 35)
