@@ -27,32 +27,9 @@ Public Class Chapter7Tests
         Next
     End Sub
 
-    ''' <summary>
-    ''' 後半4問 印刷 (Button21) lays out problems 7–10 with their working as (1)–(4) in the layout of
-    ''' 複数除法2 and 式変形1: the sheet is the one drawn when slots 1–4 hold copies of 7–10 too.
-    ''' </summary>
+    ''' <summary>後半4問 印刷 draws problems 7–10 with their working, in each layout the chapter's types use.</summary>
     <Fact>
     Public Sub SecondHalfSheetShowsProblemsSevenToTen()
-        Dim f = Shown()
-        Dim png = Function(im As Image)
-                      Using ms As New IO.MemoryStream
-                          im.Save(ms, Imaging.ImageFormat.Png)
-                          Return ms.ToArray()
-                      End Using
-                  End Function
-        For Each b In {"Button1", "Button11"}
-            Click(f, b)
-            Click(f, "Button21")
-            Dim drawn = png(Picture(_2年小テスト.My.MyProject.Forms.Form74))
-            Dim monst As String() = f.monst, stkota As String() = f.stkota
-            For i = 1 To 4
-                monst(i) = monst(i + 6)
-                For j = 0 To 20 Step 10
-                    stkota(i + j) = stkota(i + j + 6)
-                Next
-            Next
-            Click(f, "Button21")
-            Assert.True(png(Picture(_2年小テスト.My.MyProject.Forms.Form74)).SequenceEqual(drawn), b)
-        Next
+        AssertSecondHalfSheetShowsProblemsSevenToTen("Button1", "Button11")
     End Sub
 End Class

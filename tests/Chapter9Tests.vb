@@ -19,33 +19,9 @@ Public Class Chapter9Tests
         Next
     End Sub
 
-    ''' <summary>
-    ''' 後半4問 印刷 (Button21, Form94) draws problems 7–10 with their working as (1)–(4): the sheet is
-    ''' the one drawn after problems 1–4 (with their answers and working) are overwritten by 7–10.
-    ''' </summary>
+    ''' <summary>後半4問 印刷 draws problems 7–10 with their working, in each layout the chapter's types use.</summary>
     <Fact>
-    Public Sub LatterFourSheetDrawsProblemsSevenToTen()
-        Dim f = Shown()
-        Dim png = Function() As Byte()
-                      Using m As New IO.MemoryStream
-                          Picture(_2年小テスト.My.MyProject.Forms.Form94).Save(m, Imaging.ImageFormat.Png)
-                          Return m.ToArray()
-                      End Using
-                  End Function
-        For Each b In {"Button1", "Button15"}
-            Click(f, b)
-            Click(f, "Button21")
-            Dim drawn = png()
-            Dim monst = CType(f.monst, String()), mkota = CType(f.mkota, String()), stkota = CType(f.stkota, String())
-            For k = 1 To 4
-                Assert.NotEqual(monst(k + 6), monst(k))
-                monst(k) = monst(k + 6) : mkota(k) = mkota(k + 6)
-                For o = 0 To 20 Step 10
-                    stkota(k + o) = stkota(k + 6 + o)
-                Next
-            Next
-            Click(f, "Button21")
-            Assert.True(drawn.SequenceEqual(png()), b)
-        Next
+    Public Sub SecondHalfSheetShowsProblemsSevenToTen()
+        AssertSecondHalfSheetShowsProblemsSevenToTen("Button1", "Button15")
     End Sub
 End Class

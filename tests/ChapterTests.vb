@@ -146,6 +146,34 @@ Public MustInherit Class ChapterTests
         Next
     End Sub
 
+    ''' <summary>
+    ''' 後半4問 印刷 (Button21) lays out problems 7–10 with their answers and working as (1)–(4): for
+    ''' each type button, FormN4's sheet is the one it draws after problems 1–4 are overwritten by 7–10.
+    ''' </summary>
+    Protected Sub AssertSecondHalfSheetShowsProblemsSevenToTen(ParamArray types As String())
+        Dim f = Shown()
+        For Each b In types
+            Click(f, b)
+            Click(f, PrintButtons(2))
+            Dim drawn = Pixels(Picture(sheets(2)()))
+            For i = 1 To 4
+                f.monst(i) = f.monst(i + 6) : f.mkota(i) = f.mkota(i + 6)
+                For k = 0 To 20 Step 10
+                    f.stkota(i + k) = f.stkota(i + k + 6)
+                Next
+            Next
+            Click(f, PrintButtons(2))
+            Assert.True(drawn.SequenceEqual(Pixels(Picture(sheets(2)()))), b)
+        Next
+    End Sub
+
+    Protected Shared Function Pixels(img As Image) As Byte()
+        Using ms As New IO.MemoryStream()
+            img.Save(ms, Imaging.ImageFormat.Bmp)
+            Return ms.ToArray()
+        End Using
+    End Function
+
     ''' <summary>One problem type of the chapter (1–12) and the pattern its problems have.</summary>
     Protected MustOverride ReadOnly Property ShapeType As Integer
     Protected MustOverride ReadOnly Property Shape As Text.RegularExpressions.Regex
