@@ -420,7 +420,7 @@ Partial Public Class Form11
                 g.DrawLine(pen1b, 50 + a, y + 72, 50 + a + 180 + If(miti(10) = 3, 30, 0), y + 72)
                 Gyou2(50 + a + 40, y + 60, mkota(t), 15)
             Else
-                Gyou2(0, 55 * (t - 1) + 55, "(" & t.ToString & ") " & monst(t) & "=" & mkota(t), 15)
+                Gyou2(0, 55 * (t - 1) + 55, "(" & t.ToString & ") " & monst(t) & "=" & mkota(t), 25)
             End If
         Next
         PictureBox1.Image = img

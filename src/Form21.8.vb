@@ -595,7 +595,7 @@ MessageBoxIcon.Information)
         g.FillRectangle(Brushes.White, 0, 0, 600, 610)
         Gyou2(0, 0, monst(0), 15)
         For i = 1 To 10
-            Gyou2(0, 55 * (i - 1) + 55, "(" & i.ToString & ") " & monst(i) & "=" & mkota(i), 15)
+            Gyou2(0, 55 * (i - 1) + 55, "(" & i.ToString & ") " & monst(i) & "=" & mkota(i), 25)
         Next
         PictureBox1.Image = img
         ' The radio buttons are set to "answers shown" so that the next generated sheet also

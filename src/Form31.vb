@@ -3037,8 +3037,8 @@ Public Class Form31
 
     ''' <summary>
     ''' Redraws the current set with answers without drawing new numbers, so the answers belong to
-    ''' the questions already on screen. Every row uses a width of 15 here, whatever width the
-    ''' generator used.
+    ''' the questions already on screen. Every row uses the width 25 most generators draw with, so
+    ''' a long row stays on its line.
     ''' </summary>
     Private Sub Button12_Click(sender As Object, e As EventArgs) Handles Button12.Click  '答表示
         For x = 0 To 100
@@ -3048,7 +3048,7 @@ Public Class Form31
         g.FillRectangle(Brushes.White, 0, 0, 600, 610)
         Gyou2(0, 0, monst(0), 15)
         For x = 1 To 10
-            Gyou2(0, 55 * (x - 1) + 55, "(" & x.ToString & ") " & monst(x) & "=" & mkota(x), 15)
+            Gyou2(0, 55 * (x - 1) + 55, "(" & x.ToString & ") " & monst(x) & "=" & mkota(x), 25)
         Next
 
         PictureBox1.Image = img

@@ -102,7 +102,7 @@ Partial Public Class Form41
         For i = 1 To 10
             ' Each row reads "(n) question=answer", so monst and mkota must hold matching entries
             ' at indexes 1 to 10.
-            Gyou2(0, (55 * (i - 1)) + 55, "(" + i.ToString + ") " + monst(i) + "=" + mkota(i), 15)
+            Gyou2(0, (55 * (i - 1)) + 55, "(" + i.ToString + ") " + monst(i) + "=" + mkota(i), 25)
         Next
         PictureBox1.Image = img
         Button12.Hide()

@@ -320,7 +320,7 @@ Partial Public Class Form51
         Dim i As Integer
         For i = 1 To 10
 
-            Gyou2(0, 55 * (i - 1) + 55, "(" & i.ToString & ") " & monst(i) & "=" & mkota(i), 15)
+            Gyou2(0, 55 * (i - 1) + 55, "(" & i.ToString & ") " & monst(i) & "=" & mkota(i), 30)
 
         Next
 

@@ -48,7 +48,7 @@ Partial Public Class Form61
         For r As Integer = 1 To 10
             ' Line r sits at y = 55 * r, so question 1 is drawn at 55 and question 10 at 550,
             ' inside the 610-pixel-high cleared area. monst and mkota need indexes 0 to 10.
-            Gyou2(0, 55 * (r - 1) + 55, "(" & r.ToString & ") " & monst(r) & "=" & mkota(r), 15)
+            Gyou2(0, 55 * (r - 1) + 55, "(" & r.ToString & ") " & monst(r) & "=" & mkota(r), 25)
 
         Next
         PictureBox1.Image = img

@@ -1027,9 +1027,9 @@ Partial Public Class Form71
             monstkota(n) = stkota(n)
         Next
         g.FillRectangle(Brushes.White, 0, 0, 600, 610)
-        Gyou2(0, 0, monst(0), 15)
+        Gyou2(0, 0, monst(0), 25)
         For n = 1 To 10
-            Gyou2(0, 55 * (n - 1) + 55, "(" & n.ToString & ") " & monst(n) & "=" & mkota(n), 15)
+            Gyou2(0, 55 * (n - 1) + 55, "(" & n.ToString & ") " & monst(n) & "=" & mkota(n), 25)
         Next n
 
         PictureBox1.Image = img
