@@ -741,7 +741,7 @@ Partial Public Class Form11
         Call Gyou2(0, 0, monst(0), 15)
         For s = 1 To 10
             If RadioButton5.Checked = True Then
-                Call Gyou2(0, 55 * (s - 1) + 55, "(" & s.ToString & ")" & " " & monst(s) & "=" & mkota(s), 15)
+                Call Gyou2(0, 55 * (s - 1) + 55, "(" & s.ToString & ")" & " " & monst(s) & "=" & mkota(s), 25)
             Else
                 Call Gyou2(0, 55 * (s - 1) + 55, "(" & s.ToString & ")" & " " & monst(s), 15)
             End If

@@ -1417,7 +1417,7 @@ Public Class Form31
             ' With question and answer selected (RadioButton5), each row is "(n) question=answer";
             ' otherwise the row shows the question alone.
             If RadioButton5.Checked = True Then
-                Gyou2(0, 55 * (x - 1) + 55, "(" & x.ToString & ") " & monst(x) & "=" & mkota(x), 15)
+                Gyou2(0, 55 * (x - 1) + 55, "(" & x.ToString & ") " & monst(x) & "=" & mkota(x), 25)
             Else
                 Gyou2(0, 55 * (x - 1) + 55, "(" & x.ToString & ") " & monst(x), 15)
             End If

@@ -101,7 +101,7 @@ Public MustInherit Class ChapterTests
     End Sub
 
     ''' <summary>
-    ''' 答表示 keeps the title and each row "(n) problem=answer" on its line. The title is drawn at
+    ''' 問題+答え and 答表示 keep the title and each row "(n) problem=answer" on its line. The title is drawn at
     ''' y = 0 and row n at y = 55n, its label at the left from y 55n+14; a line that wraps goes on
     ''' 40 px lower from x = 0, into the top left of the next row, which stays white otherwise.
     ''' Problems with "\" (column sums, systems) have their own layouts.
@@ -110,12 +110,14 @@ Public MustInherit Class ChapterTests
     Public Sub AnswerButtonKeepsEachRowOnItsLine()
         Dim f = Shown()
         For Each b In ProblemButtons
-            Check(f, "RadioButton6")
-            Click(f, b)
-            If CType(f.monst, String()).Any(Function(s) s IsNot Nothing AndAlso s.Contains("\")) Then Continue For
-            Click(f, "Button12")
-            For n = 1 To 10
-                Assert.True(Ink(Picture(f), New Rectangle(0, 55 * n, 40, 14)) = 0, b & ": line " & (n - 1) & " runs into row " & n & ": " & f.monst(n - 1))
+            For Each display In {"RadioButton5", "RadioButton6"}
+                Check(f, display)
+                Click(f, b)
+                If CType(f.monst, String()).Any(Function(s) s IsNot Nothing AndAlso s.Contains("\")) Then Continue For
+                If display = "RadioButton6" Then Click(f, "Button12")
+                For n = 1 To 10
+                    Assert.True(Ink(Picture(f), New Rectangle(0, 55 * n, 40, 14)) = 0, b & " " & display & ": line " & (n - 1) & " runs into row " & n & ": " & f.monst(n - 1))
+                Next
             Next
         Next
     End Sub
