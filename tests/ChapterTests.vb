@@ -101,9 +101,10 @@ Public MustInherit Class ChapterTests
     End Sub
 
     ''' <summary>
-    ''' 問題+答え and 答表示 keep the title and each row "(n) problem=answer" on its line. The title is drawn at
-    ''' y = 0 and row n at y = 55n, its label at the left from y 55n+14; a line that wraps goes on
-    ''' 40 px lower from x = 0, into the top left of the next row, which stays white otherwise.
+    ''' 問題+答え and 答表示 keep the title and each row "(n) problem=answer" on its line. The title
+    ''' is drawn at y = 0 and row n at y = 55n, its label at the left from y 55n+14; a line that
+    ''' wraps goes on 40 px lower from x = 0, into the top left of the next row, which stays white
+    ''' otherwise.
     ''' Problems with "\" (column sums, systems) have their own layouts.
     ''' </summary>
     <Fact>
