@@ -875,7 +875,7 @@ Partial Public Class Form101
         End If
 
 
-        If stkota1 = mkota0 Then
+        If stkota1 = mkota0 Or c = 1 Then
             stkota2 = ""
         Else
             stkota2 = mkota0
