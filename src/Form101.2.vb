@@ -27,7 +27,7 @@ Partial Public Class Form101
         Dim flg As Boolean
         Dim xx2, xxx1, xsai As Integer
         ' Comparing Nothing with "" is True in VB, so a Nothing st also returns without drawing.
-        If st = "" Then Exit Sub
+        If st = "" Then gPen.Dispose() : bitPen.Dispose() : Exit Sub
 
         flg = False
 
@@ -328,10 +328,9 @@ Partial Public Class Form101
                                                                                                                 End If
                                                                                                             End If
                                                                                                         Next
-                                                                                                        ' The overline is drawn only when √ appears after
-                                                                                                        ' the first numerator character, since IndexOf must
-                                                                                                        ' be greater than 0.
-                                                                                                        If s1.IndexOf("√") > 0 Then
+                                                                                                        ' The overline is drawn only when √ appears anywhere
+                                                                                                        ' in the numerator, including the first character.
+                                                                                                        If s1.IndexOf("√") >= 0 Then
                                                                                                             g.DrawLine(pen1b, xxx1 + n1, yy - 11, xxx1 + n1 + (15 * cnt3) - 7, yy - 11)
 
                                                                                                         End If
@@ -556,6 +555,8 @@ Partial Public Class Form101
             ' at the front of st so that this line removes it.
             st = st.Remove(0, 1)
         Next
+        gPen.Dispose()
+        bitPen.Dispose()
 
     End Sub
 
