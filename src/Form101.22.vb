@@ -216,7 +216,7 @@ Partial Public Class Form101
         ' Puts y back into the first equation. eq9 wraps a negative tx in brackets, for example
         ' x=-3×(-1)-1.
         stkota1 = exstr + "=" + (-1 * bx).ToString + "×" + eq9 + eqstr
-        stkota2 = axstr1
+        stkota2 = axstr0
 
     End Sub
     ''' <summary>
