@@ -218,8 +218,8 @@ Partial Public Class Form101
                     bai = 0
                     For bb = 0 To c.Length - 1
                         If c.Substring(bb, 1) = "√" Then  'ルート
-                            g3.DrawString("√", fnt, Brushes.Black, sxx, yy - 12)
-                            s3 = sxx + 15 + 5
+                            g3.DrawString("√", fnt, Brushes.Black, sxx + n, yy - 12)
+                            s3 = sxx + n + 15 + 5
                             sxx = sxx + 15 + 2
                             kk = 6
                             n2 = 2
@@ -238,9 +238,17 @@ Partial Public Class Form101
                             sxx = sxx + 14
                         End If
                         If kk = 6 Then '正負号補正
-                            If c.Substring(bb, 1) = "+" Or c.Substring(bb, 1) = "-" Then bai = sxx + 5 - 14
+                            If c.Substring(bb, 1) = "+" Or c.Substring(bb, 1) = "-" Then bai = sxx + n + 5 - 14
                         End If
                     Next
+                    If kk = 6 Then
+                        s4 = sxx + n + 5
+                        If s4 > bai And bai > 0 Then
+                            g3.DrawLine(pen1b, s3, yy - 11, bai, yy - 11)  '上部に線
+                        Else
+                            g3.DrawLine(pen1b, s3, yy - 11, s4, yy - 11)  '上部に線
+                        End If
+                    End If
                     For bb = 0 To dd.Length - 1  '分母
                         If dd.Substring(bb, 1) >= "a" And dd.Substring(bb, 1) <= "z" Then '通常
                             g3.DrawString(dd.Substring(bb, 1), fntcc, Brushes.Black, xx + sx + 5 + 15 * bb, yy + 23 - 12 - 5 + 2)
@@ -395,6 +403,8 @@ Partial Public Class Form101
             ' for the remaining passes. Those passes then only draw spaces.
             st = st.Remove(0, 1)
         Next
+        g2.Dispose()
+        bbb.Dispose()
     End Sub
     '+++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++
     Function Smallbai(ByVal aa As Integer, ByVal bb As Integer) As Integer
@@ -403,7 +413,7 @@ Partial Public Class Form101
         Dim i As Integer
         ' A zero input is divisible by every i, so Syou becomes the other value (or 200 if both
         ' are zero), and the result is 0.
-        For i = 1 To 200
+        For i = 1 To Math.Max(200, Math.Max(Math.Abs(aa), Math.Abs(bb)))
             If aa Mod i = 0 And bb Mod i = 0 Then Syou = i
         Next
         aa = aa / Syou
