@@ -547,7 +547,7 @@ Partial Public Class Form101
             '分母が1の時
             If e > 0 Then
                 ky2 = "+" + e.ToString
-            Else
+            ElseIf e < 0 Then
                 ky2 = (e).ToString
             End If
         Else
