@@ -750,7 +750,7 @@ Partial Public Class Form101
                         mkota0 = y0
                     End If
                 Case Is > 0
-                    mkota0 = y0 & "+#" & Math.Abs(suuchi2).ToString & "/" & bunbo3.ToString & "#" & y4
+                    mkota0 = y0 & If(y0 = "", "#", "+#") & Math.Abs(suuchi2).ToString & "/" & bunbo3.ToString & "#" & y4
             End Select
         End If
 
@@ -828,8 +828,6 @@ Partial Public Class Form101
             suuchi1 = bunbo2
             bunbo3 = Math.Abs(suuchi6)
         End If
-        xbunsi2 = suuchi1
-        xbunbo2 = bunbo3
         yaku = 1
         For i = 1 To 20
             If suuchi1 Mod i = 0 And bunbo3 Mod i = 0 Then
@@ -839,6 +837,8 @@ Partial Public Class Form101
 
         suuchi1 = suuchi1 / yaku
         bunbo3 = bunbo3 / yaku
+        xbunsi2 = suuchi1
+        xbunbo2 = bunbo3
 
         If bunbo3 = 1 Then
             Select Case suuchi1
