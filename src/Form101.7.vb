@@ -175,7 +175,7 @@ Partial Public Class Form101
         If hum < 0 Then
             nbn2 = "Í" & bunboa & "Ì"
         Else
-            nbn2 = bunboa
+            nbn2 = bunboa.Replace("+", "")
         End If
 
         ' With kot = 12, 3/4 and -1/6 this gives "12Í#3/4#x-#y/6#Ì". The first term carries no
