@@ -58,6 +58,8 @@ Partial Public Class Form101
         g1.FillRectangle(Brushes.White, 0, 0, 30, 60)
         g1.DrawString("{", fntc, Brushes.Black, 0, 0)
         g3.DrawImage(bmp1, xx - 10, yy - 13, 30, bai)
+        g1.Dispose()
+        bmp1.Dispose()
     End Sub
     ''' <summary>
     ''' Same as Kakko, but draws onto g.
@@ -68,5 +70,7 @@ Partial Public Class Form101
         g1.FillRectangle(Brushes.White, 0, 0, 30, 60)
         g1.DrawString("{", fntc, Brushes.Black, 0, 0)
         g.DrawImage(bmp1, xx - 10, yy - 13, 30, bai)
+        g1.Dispose()
+        bmp1.Dispose()
     End Sub
 End Class
