@@ -446,7 +446,7 @@ Public Class Form102
                                 End If
                             End If
                         Next
-                        If sd.IndexOf("√") > 0 Then
+                        If sd.IndexOf("√") >= 0 Then
                             g.DrawLine(pen1b, ib + iki, yy - 11, ib + iki + 15 * va1 - 7, yy - 11)
                         End If
 
@@ -625,7 +625,7 @@ Public Class Form102
         Dim nasu As Boolean = False
         va2 = st.Length
         For ii = 1 To va2
-            If Strings.Left(st, 1) >= "a" And Strings.Left(st, ii) <= "z" Then
+            If Strings.Left(st, 1) >= "a" And Strings.Left(st, 1) <= "z" Then
                 g3.DrawString(Strings.Left(st, 1), fonttype3, Brushes.Black, xx + x, yy - 6 + 2)
                 If Strings.Left(st, 1) = "m" Or Strings.Left(st, 1) = "w" Then
                     x = x + 22
@@ -644,15 +644,15 @@ Public Class Form102
                         se = se + " "
                     Next
                     st = st.Remove(0, ieq) + se
-                    g.DrawString(sd, fnti, Brushes.Black, xx + x + 3, yy)
+                    g3.DrawString(sd, fnti, Brushes.Black, xx + x + 3, yy)
                     x = x + sd.Length * 32
                     y = y + sd.Length
                 ElseIf Strings.Left(st, 1) = "Ò" Then     ' 平方記号
-                    g.DrawString("2", fonttype2, Brushes.Black, xx + x + 3, yy - 12)
+                    g3.DrawString("2", fonttype2, Brushes.Black, xx + x + 3, yy - 12)
                     x = x + 12
                     y = y + 1
                 ElseIf Strings.Left(st, 1) = "Ó" Then     ' 立方記号
-                    g.DrawString("3", fonttype2, Brushes.Black, xx + x + 3, yy - 12)
+                    g3.DrawString("3", fonttype2, Brushes.Black, xx + x + 3, yy - 12)
                     x = x + 12
                     y = y + 1
                 ElseIf Strings.Left(st, 1) = "~" Then
@@ -798,11 +798,13 @@ Public Class Form102
                         iwa2 = 0
                         For ip = 0 To sd.Length - 1
                             If sd.Substring(ip, 1) = "√" Then
-                                g3.DrawString("√", fonttype1, Brushes.Black, iwa, yy - 12)
+                                g3.DrawString("√", fonttype1, Brushes.Black, iwa + iki, yy - 12)
                                 vaw = iwa + 15 + 5
                                 iwa = iwa + 15 + 2
                                 va2 = 6
                                 kh = 2
+                                ib = iwa
+                                va1 = sd.Length - sd.IndexOf("√")
                             ElseIf sd.Substring(ip, 1) = "Æ" Then        ' 積分記号、たすまいなす
                                 g3.DrawString("+", fonttype1, Brushes.Black, iwa + iki, yy - 14)
                                 g3.DrawString("-", fonttype1, Brushes.Black, iwa + iki, yy - 4)
@@ -824,6 +826,9 @@ Public Class Form102
                                 End If
                             End If
                         Next
+                        If sd.IndexOf("√") >= 0 Then
+                            g3.DrawLine(pen1b, ib + iki, yy - 11, ib + iki + 15 * va1 - 7, yy - 11)
+                        End If
 
                         For ip = 0 To se.Length - 1
                             If se.Substring(ip, 1) >= "a" And se.Substring(ip, 1) <= "z" Then
@@ -925,7 +930,7 @@ Public Class Form102
     End Sub
     ''' <summary>
     ''' This is the measuring twin of gyou2. It walks the same markup with the same advances and
-    ''' wrapping but never draws on the sheet. It returns x as it stood at the last "," met, or 0 if
+    ''' wrapping but never draws on the sheet. It returns the width up to the last "," met, wrapped lines included, or 0 if
     ''' there was none. Its advances must stay in step with gyou2, or the one-row or two-row
     ''' decision in Form102_Load goes wrong.
     ''' </summary>
@@ -942,6 +947,7 @@ Public Class Form102
         Dim x As Integer = 0
         Dim y As Integer = 0
         Dim y2 As Integer
+        Dim xw As Integer = 0
         Dim st2 As String, st3 As String
         Dim va1 As Integer, va2 As Integer, vax As Integer, ieq As Integer
         Dim ii As Integer, ik As Integer, iw As Integer, iki As Integer
@@ -967,7 +973,7 @@ Public Class Form102
                 ' before it. Callers append "," for exactly this purpose.
                 If Strings.Left(st, 1) = "," Then
                     ' ,で終わったのを返す
-                    y2 = x
+                    y2 = xw + x
                 ElseIf Strings.Left(st, 1) = "$" Then
                     st = st.Remove(0, 1) + "   "
                     ieq = st.IndexOf("$")
@@ -1230,13 +1236,14 @@ Public Class Form102
                     End If
                 End If
             End If
-            ' Wrapping resets x to 0, so for long text the value returned is the width on the last
-            ' line only.
+            ' Wrapping resets x to 0; xw keeps the widths of the finished lines so the value
+            ' returned covers them too.
             If y >= su * 2 Or x > 27 * su Then
                 If Mid(st, 2, 1) = "。" Or Mid(st, 2, 1) = "，" Or Mid(st, 2, 1) = "," Or Mid(st, 2, 1) = "｡" Then
                     st = st + " "
                     st = st.Remove(0, 1)
                 End If
+                xw = xw + x
                 kh = x
                 y = 0
                 yy = yy + lineY
