@@ -165,6 +165,8 @@ Public Class Form103
         g4.DrawString("{", fntc, Brushes.Black, 0, 0)
         'サイズの変更
         g3.DrawImage(img4, xx - 10, yy - 13, 30, bai)
+        g4.Dispose()
+        img4.Dispose()
 
     End Sub
 
@@ -183,6 +185,8 @@ Public Class Form103
         g3.DrawString("{", fntc, Brushes.Black, 0, 0)
         'サイズの変更
         g.DrawImage(img3, xx - 10, yy - 13, 30, bai)
+        g3.Dispose()
+        img3.Dispose()
 
     End Sub
 
@@ -547,9 +551,9 @@ lab3:
                         End If
 
                     Next
-                    ' The overbar is drawn only when √ is not the first numerator character.
-                    ' IndexOf returns 0 for a leading root and -1 when there is none.
-                    If moji1.IndexOf("√") > 0 Then g.DrawLine(pen1b, mi + sx, yy - 11, mi + sx + 15 * mn - 7, yy - 11)
+                    ' The overbar is drawn whenever the numerator has a √; IndexOf returns -1 when
+                    ' there is none. It stops at a sign that followed the root, if any.
+                    If moji1.IndexOf("√") >= 0 Then g.DrawLine(pen1b, mi + sx, yy - 11, If(mx > 0, mx + sx, mi + sx + 15 * mn - 7), yy - 11)
 
                     For i As Integer = 0 To moji2.Length - 1
 
@@ -741,13 +745,14 @@ lab:
 
         Next
 
+        g3.Dispose()
+        img3.Dispose()
     End Sub
 
 
     ''' <summary>
-    ''' Uses the same markup as gyou2 but draws mostly onto g3, the 300×600 image. The "$" text and
-    ''' the first "Ò"/"Ó" branches draw on g, the sheet. Denominators here have no "ß"/"á" handling,
-    ''' and there are no "Þ"/"Ý" markers.
+    ''' Uses the same markup as gyou2 but draws onto g3, the 300×600 image. Denominators here have
+    ''' no "ß"/"á" handling, and there are no "Þ"/"Ý" markers.
     ''' </summary>
     Sub gyou23(ByVal xx As Integer, ByVal yy As Integer, ByVal st As String, ByVal su As Integer)
 
@@ -761,7 +766,7 @@ lab:
         x = 0 : y = 0
         For z As Integer = 1 To st.Length
 
-            If Strings.Left(st, 1) >= "a" And Strings.Left(st, z) <= "z" Then
+            If Strings.Left(st, 1) >= "a" And Strings.Left(st, 1) <= "z" Then
                 g3.DrawString(Strings.Left(st, 1), fonttype3, Brushes.Black, xx + x, yy - 6 + 2)
                 If Strings.Left(st, 1) = "m" Or Strings.Left(st, 1) = "w" Then
                     x = x + 22
@@ -781,20 +786,20 @@ lab:
                 Next
 
                 st = st.Remove(0, ych) & stspace
-                g.DrawString(moji, fnti, Brushes.Black, xx + x + 3, yy)
+                g3.DrawString(moji, fnti, Brushes.Black, xx + x + 3, yy)
                 x = x + CInt(moji.Length * 32)
                 y = y + CInt(moji.Length)
                 GoTo lab
             End If
 
             If Strings.Left(st, 1) = "Ò" Then
-                g.DrawString("2", fonttype2, Brushes.Black, xx + x + 3, yy - 12)
+                g3.DrawString("2", fonttype2, Brushes.Black, xx + x + 3, yy - 12)
                 x = x + 12
                 y = y + 1
                 GoTo lab
             End If
             If Strings.Left(st, 1) = "Ó" Then
-                g.DrawString("3", fonttype2, Brushes.Black, xx + x + 3, yy - 12)
+                g3.DrawString("3", fonttype2, Brushes.Black, xx + x + 3, yy - 12)
                 x = x + 12
                 y = y + 1
                 GoTo lab
@@ -1016,7 +1021,7 @@ lab2:
                     For i As Integer = 0 To moji1.Length - 1
 
                         If moji1.Substring(i, 1) = "√" Then
-                            g3.DrawString("√", fonttype1, Brushes.Black, sy, yy - 12)
+                            g3.DrawString("√", fonttype1, Brushes.Black, sy + sx, yy - 12)
                             tigi1 = sy + 15 + 5
                             sy = sy + 15 + 2
                             tigi = 6
