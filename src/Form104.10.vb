@@ -157,10 +157,10 @@ Partial Public Class Form104
                 monst2 = Math.Abs(a).ToString & "× " & xy & "× " & xy2
             Case -1
                 monst1 = "-" & xy & xy2
-                monst2 = xy & "× " & xy & "× " & xy2
+                monst2 = xy & "× " & xy2
             Case 1
                 monst1 = xy & xy2
-                monst2 = xy & "× " & xy & "× " & xy2
+                monst2 = xy & "× " & xy2
             Case Is > 1
                 monst1 = a.ToString & xy & xy2
                 monst2 = Math.Abs(a).ToString & "× " & xy & "× " & xy2
@@ -242,10 +242,10 @@ Partial Public Class Form104
                 monst2 = Math.Abs(a).ToString & "× " & xy & "× " & xy & "× " & xy2
             Case -1
                 monst1 = "-" & xy & "^" & xy2
-                monst2 = xy & "× " & xy & "× " & xy & "× " & xy2
+                monst2 = xy & "× " & xy & "× " & xy2
             Case 1
                 monst1 = xy & "^" & xy2
-                monst2 = xy & "× " & xy & "× " & xy & "× " & xy2
+                monst2 = xy & "× " & xy & "× " & xy2
             Case Is > 1
                 monst1 = a.ToString & xy & "^" & xy2
                 monst2 = Math.Abs(a).ToString & "× " & xy & "× " & xy & "× " & xy2
@@ -335,10 +335,10 @@ Partial Public Class Form104
                 monst2 = Math.Abs(a).ToString & "× " & xy & "× " & xy2 & "× " & xy2
             Case -1
                 monst1 = "-" & xy & xy2 & "^"
-                monst2 = xy & "× " & xy & "× " & xy2 & "× " & xy2
+                monst2 = xy & "× " & xy2 & "× " & xy2
             Case 1
                 monst1 = xy & xy2 & "^"
-                monst2 = xy & "× " & xy & "× " & xy2 & "× " & xy2
+                monst2 = xy & "× " & xy2 & "× " & xy2
             Case Is > 1
                 monst1 = a.ToString & xy & xy2 & "^"
                 monst2 = Math.Abs(a).ToString & "× " & xy & "× " & xy2 & "× " & xy2
