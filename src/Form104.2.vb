@@ -14,12 +14,11 @@ Partial Public Class Form104
         ' This is a 50x100 scratch bitmap drawn into a 50x200 area, so brackets come out twice as
         ' tall to span stacked fractions. The negative x offsets pull the glyph to the left edge
         ' of the bitmap.
+        ' An empty string, or Nothing, which VB compares as equal to "", draws nothing.
+        If st = "" Then Exit Sub
         Dim barrayA As New System.Drawing.Bitmap(50, 100)
         Dim g_barrayA As System.Drawing.Graphics
         g_barrayA = Graphics.FromImage(barrayA)
-
-        ' An empty string, or Nothing, which VB compares as equal to "", draws nothing.
-        If st = "" Then Exit Sub
         ' This is the line height in pixels added on each wrap.
         Dim ichigyou As Integer = 40
         ' Drawing starts 12 px below yy, leaving room for the raised numerators and superscripts
@@ -276,7 +275,7 @@ Partial Public Class Form104
                                         End If
                                     End If
                                 Next a
-                                If sta1.IndexOf("√") > 0 Then
+                                If sta1.IndexOf("√") >= 0 Then
                                     g.DrawLine(pen1b, getsu + m, yy - 11, getsu + m + 15 * jushi - 7, yy - 11)
                                 End If
                                 For b As Integer = 0 To sta2.Length - 1
@@ -429,6 +428,8 @@ Partial Public Class Form104
             ' passes find padding instead of calling Remove on an empty string, which would throw.
             st = st.Remove(0, 1)
         Next
+        g_barrayA.Dispose()
+        barrayA.Dispose()
 
     End Sub
 
