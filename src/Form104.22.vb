@@ -199,7 +199,7 @@ Partial Public Class Form104
         ' This is the back-substitution row x = -b×y + e, with y replaced by its value. A negative
         ' y is wrapped in brackets by m1.
         stkota1 = d1 & "=" & (-1 * b).ToString & "×" & m1 & p1
-        stkota2 = u1
+        stkota2 = t1
     End Sub
 
     Sub HoSiki7()
