@@ -237,39 +237,47 @@ Partial Public Class Form104
                             End If
                         End If
                     Next
+                    If p = 6 Then
+                        n2 = i + aa + 5
+                        If n2 > n3 + aa And n3 > 0 Then
+                            g3.DrawLine(pen1b, j, yy - 11, n3 + aa, yy - 11)
+                        Else
+                            g3.DrawLine(pen1b, j, yy - 11, n2, yy - 11)
+                        End If
+                    End If
 
                     For n1 = 0 To rr.Length - 1 'n2文字目
                         If rr.Substring(n1, 1) >= "a" And rr.Substring(n1, 1) <= "z" Then       '１文字
-                            g3.DrawString(rr.Substring(n1, 1), fntcc, Brushes.Black, xx + cr + 5 + 15 * n1, yy - 12 + 23 - 5 + 2)
+                            g3.DrawString(rr.Substring(n1, 1), fntcc, Brushes.Black, xx + cr + 5 + n4 + 15 * n1, yy - 12 + 23 - 5 + 2)
                         ElseIf rr.Substring(n1, 1) = "^" Then
-                            g3.DrawString("2", fntt, Brushes.Black, xx + cr + 5 + 15 * n1, yy - 12 + 23 + 2)
+                            g3.DrawString("2", fntt, Brushes.Black, xx + cr + 5 + n4 + 15 * n1, yy - 12 + 23 + 2)
                         ElseIf rr.Substring(n1, 1) = "ß" Then '√
-                            g3.DrawString("√", fnt, Brushes.Black, xx + cr + 5 + 15 * n1, yy - 12 + 23 + 4)
+                            g3.DrawString("√", fnt, Brushes.Black, xx + cr + 5 + n4 + 15 * n1, yy - 12 + 23 + 4)
                             ' kk stays True for the rest of the line, so later plain denominator
                             ' characters are drawn 4 px lower to sit under the root.
                             kk = True
                             ' Denominator roots: ß draws a 10 px overline and á draws a 25 px
                             ' overline.
-                            g3.DrawLine(pen1b, xx + cr + 15 + 15 * (n1 + 1), 25 + yy - 12 + 3, xx + cr + 15 + 15 * (n1 + 1) + 10, 25 + yy - 12 + 3)
+                            g3.DrawLine(pen1b, xx + cr + 15 + n4 + 15 * (n1 + 1), 25 + yy - 12 + 3, xx + cr + 15 + n4 + 15 * (n1 + 1) + 10, 25 + yy - 12 + 3)
                         ElseIf rr.Substring(n1, 1) = "á" Then '√
-                            g3.DrawString("√", fnt, Brushes.Black, xx + cr + 5 + 15 * n1, yy - 12 + 23 + 4)
+                            g3.DrawString("√", fnt, Brushes.Black, xx + cr + 5 + n4 + 15 * n1, yy - 12 + 23 + 4)
                             kk = True
-                            g3.DrawLine(pen1b, xx + cr + 15 + 15 * (n1 + 1), 25 + yy - 12 + 3, xx + cr + 15 + 15 * (n1 + 1) + 25, 25 + yy - 12 + 3)
+                            g3.DrawLine(pen1b, xx + cr + 15 + n4 + 15 * (n1 + 1), 25 + yy - 12 + 3, xx + cr + 15 + n4 + 15 * (n1 + 1) + 25, 25 + yy - 12 + 3)
                         Else
                             If kk = False Then
-                                g3.DrawString(rr.Substring(n1, 1), fnt, Brushes.Black, xx + cr + 5 + 15 * n1, yy - 12 + 23)
-                                g3.DrawString(rr.Substring(n1, 1), fnt, Brushes.Black, xx + cr + 5 + 15 * n1, yy - 12 + 23)
+                                g3.DrawString(rr.Substring(n1, 1), fnt, Brushes.Black, xx + cr + 5 + n4 + 15 * n1, yy - 12 + 23)
+                                g3.DrawString(rr.Substring(n1, 1), fnt, Brushes.Black, xx + cr + 5 + n4 + 15 * n1, yy - 12 + 23)
                             Else
-                                g3.DrawString(rr.Substring(n1, 1), fnt, Brushes.Black, xx + cr + 5 + 15 * n1, yy - 12 + 23 + 4)
+                                g3.DrawString(rr.Substring(n1, 1), fnt, Brushes.Black, xx + cr + 5 + n4 + 15 * n1, yy - 12 + 23 + 4)
                             End If
                         End If
 
                     Next
                     n2 = rr.ToString.Length * 13 + 5
 
-                    g3.DrawLine(pen1b, xx + cr + 5, 25 + yy - 12, xx + cr + n2 + 13, 25 + yy - 12)
+                    g3.DrawLine(pen1b, xx + cr + 5, 25 + yy - 12, xx + cr + n2 + 13 + p, 25 + yy - 12)
 
-                    cr = cr + n2 + 7 + 5
+                    cr = cr + n2 + 7 + 5 + p
                     ccr = ccr + rr.ToString.Length + 1
                 Else
 
@@ -381,6 +389,8 @@ Partial Public Class Form104
             st = st.Remove(0, 1) '処理した文字の除去
 
         Next
+        g2.Dispose()
+        bmp.Dispose()
     End Sub
     ''' <summary>
     ''' Returns aa * bb divided by the largest common divisor found up to 200. For example, 12 and
