@@ -522,7 +522,7 @@ Partial Public Class Form104
         If f = 1 Then
             If e > 0 Then
                 atbi3 = "+" + e.ToString
-            Else
+            ElseIf e < 0 Then
                 atbi3 = e.ToString
             End If
         Else
