@@ -661,7 +661,7 @@ Partial Public Class Form104
                         mkota0 = bunsi2
                     End If
                 Case Is > 0
-                    mkota0 = bunsi2 & "+" & "#" & Math.Abs(g1).ToString & "/" & i.ToString & "#" & kyou
+                    mkota0 = bunsi2 & If(bunsi2 = "", "", "+") & "#" & Math.Abs(g1).ToString & "/" & i.ToString & "#" & kyou
             End Select
         End If
         ' stkota0 lists the four terms, each reduced on its own. For (x+2y)/3 with d=1, e=-1, f=-2
