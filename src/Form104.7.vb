@@ -157,7 +157,7 @@ Partial Public Class Form104
         If c < 0 Then
             iti = "Í" & sn6 & "Ì"
         Else
-            iti = sn6
+            iti = sn6.Replace("+", "")
         End If
         monst0 = hennsu & "Í" & hennsu2 & sn6 & "Ì"
 
