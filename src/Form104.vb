@@ -56,6 +56,8 @@ Partial Public Class Form104
         ' surface.
         g2.DrawString("{", fntc, Brushes.Black, 0, 0)
         g3.DrawImage(bmp, xx - 10, yy - 13, 30, bai)
+        g2.Dispose()
+        bmp.Dispose()
 
     End Sub
     ''' <summary>
@@ -69,6 +71,8 @@ Partial Public Class Form104
 
         g2.DrawString("{", fntc, Brushes.Black, 0, 0)
         g.DrawImage(bmp, xx - 10, yy - 13, 30, bai)
+        g2.Dispose()
+        bmp.Dispose()
 
     End Sub
 
