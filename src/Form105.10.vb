@@ -155,10 +155,10 @@ Partial Public Class Form105
                 aruhunsi = Math.Abs(a).ToString & "× " & henA & "× " & henB
             Case -1
                 bunsi = "-" & henA & henB
-                aruhunsi = henA & "× " & henA & "× " & henB
+                aruhunsi = henA & "× " & henB
             Case 1
                 bunsi = henA & henB
-                aruhunsi = henA & "× " & henA & "× " & henB
+                aruhunsi = henA & "× " & henB
             Case Is > 1
                 bunsi = a.ToString & henA & henB
                 aruhunsi = Math.Abs(a).ToString & "× " & henA & "× " & henB
@@ -245,10 +245,10 @@ Partial Public Class Form105
                 aruhunsi = Math.Abs(a).ToString & "× " & henA & "× " & henA & "× " & henB
             Case -1
                 bunsi = "-" & henA & "^" & henB
-                aruhunsi = henA & "× " & henA & "× " & henA & "× " & henB
+                aruhunsi = henA & "× " & henA & "× " & henB
             Case 1
                 bunsi = henA & "^" & henB
-                aruhunsi = henA & "× " & henA & "× " & henA & "× " & henB
+                aruhunsi = henA & "× " & henA & "× " & henB
             Case Is > 1
                 bunsi = a.ToString & henA & "^" & henB
                 aruhunsi = Math.Abs(a).ToString & "× " & henA & "× " & henA & "× " & henB
@@ -343,10 +343,10 @@ Partial Public Class Form105
                 aruhunsi = Math.Abs(a).ToString & "× " & henA & "× " & henB & "× " & henB
             Case -1
                 bunsi = "-" & henA & henB & "^"
-                aruhunsi = henA & "× " & henA & "× " & henB & "× " & henB
+                aruhunsi = henA & "× " & henB & "× " & henB
             Case 1
                 bunsi = henA & henB & "^"
-                aruhunsi = henA & "× " & henA & "× " & henB & "× " & henB
+                aruhunsi = henA & "× " & henB & "× " & henB
             Case Is > 1
                 bunsi = a.ToString & henA & henB & "^"
                 aruhunsi = Math.Abs(a).ToString & "× " & henA & "× " & henB & "× " & henB
