@@ -770,8 +770,8 @@ Partial Public Class Form105
                 qy$ = "Í-#" & b.ToString & "/" & Math.Abs(y).ToString & ku$ & "#Ì"
                 If Math.Abs(y) = 1 Then qy$ = "Í-#" & b.ToString & "/" & ku$ & "#Ì"
             Else
-                qy$ = "Í#" & b.ToString & "/" & Math.Abs(y).ToString & ku$ & "#Ì"
-                If Math.Abs(y) = 1 Then qy$ = "Í#" & b.ToString & "/" & ku$ & "#Ì"
+                qy$ = "#" & b.ToString & "/" & Math.Abs(y).ToString & ku$ & "#"
+                If Math.Abs(y) = 1 Then qy$ = "#" & b.ToString & "/" & ku$ & "#"
             End If
         End If
         p = z
