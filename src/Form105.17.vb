@@ -215,7 +215,7 @@ Partial Public Class Form105
             k = -1 * k
         End If
         l = 1
-        For i = 1 To 1000
+        For i = 1 To k
             If j Mod i = 0 And k Mod i = 0 Then
                 l = i
             End If
@@ -436,7 +436,7 @@ Partial Public Class Form105
             k = -1 * k
         End If
         l = 1
-        For i = 1 To 1000
+        For i = 1 To k
             If j Mod i = 0 And k Mod i = 0 Then
                 l = i
             End If
