@@ -801,8 +801,8 @@ Partial Public Class Form105
             stkota1 = t1 + "=#-" + t2 + s5 + "/" + i4.ToString + "#"
         End If
 
-        ' stkota2 repeats the answer only when it differs from stkota1.
-        If (stkota1 = mkota0) Then
+        ' stkota2 repeats the answer only when stkota1 is not empty and differs from it.
+        If (stkota1 = mkota0) Or (stkota1 = "") Then
             stkota2 = ""
         Else
             stkota2 = mkota0
