@@ -313,6 +313,14 @@ Partial Public Class Form105
                             End If
                         End If
                     Next
+                    If v = 6 Then
+                        ll = txt2 + 5
+                        If ll > k And k > 0 Then
+                            g3.DrawLine(pen1b, kk, yy - 11, k + vv, yy - 11)
+                        Else
+                            g3.DrawLine(pen1b, kk, yy - 11, ll + vv, yy - 11)
+                        End If
+                    End If
                     For j = 0 To st3.Length - 1
                         If st3.Substring(j, 1) >= "a" And st3.Substring(j, 1) <= "z" Then
                             g3.DrawString(st3.Substring(j, 1), fntcc, Brushes.Black, xx + m + 5 + 15 * j, 23 + yy - 12 - 5 + 2)
@@ -472,6 +480,8 @@ jump:
             End If
             st = st.Remove(0, 1)
         Next
+        g4.Dispose()
+        bmp.Dispose()
     End Sub
     ''' <summary>
     ''' Returns the least common multiple, using the largest common divisor no greater than 200.
