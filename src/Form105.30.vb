@@ -203,7 +203,7 @@ Partial Public Class Form105
         m = 1
 
         For n = 1 To 10
-            If r Mod n = 0 And s Mod n = 0 And t Mod n = 0 Then
+            If r Mod n = 0 And s Mod n = 0 And t Mod n = 0 And Math.Abs(s) <> n Then
                 m = n
             End If
         Next
