@@ -833,7 +833,11 @@ Partial Public Class Form105
                     End If
 
                 Case Is > 0
-                    mkota0 = mkota00 + "+" + "#" + Math.Abs(h).ToString + "/" + j.ToString + "#" + sum1
+                    If mkota00 = "" Then
+                        mkota0 = "#" + Math.Abs(h).ToString + "/" + j.ToString + "#" + sum1
+                    Else
+                        mkota0 = mkota00 + "+" + "#" + Math.Abs(h).ToString + "/" + j.ToString + "#" + sum1
+                    End If
 
             End Select
         End If
@@ -967,7 +971,7 @@ Partial Public Class Form105
             If h < 0 Then
                 memo21 = "-" + "#" + Math.Abs(h).ToString + "/" + j.ToString + "#" + s1
             Else
-                memo21 = "#" + Math.Abs(h).ToString + "/" + j.ToString + "#" + s1
+                memo21 = "+" + "#" + Math.Abs(h).ToString + "/" + j.ToString + "#" + s1
             End If
         End If
 
