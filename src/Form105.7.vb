@@ -157,7 +157,7 @@ Partial Public Class Form105
         If c < 0 Then
             str3 = "Í" & ky & "Ì"
         Else
-            str3 = ky
+            str3 = ky.Replace("+", "")
         End If
 
         ' The question text is the multiplier followed by the two fractions inside the Í…Ì pair,
