@@ -57,6 +57,8 @@ Partial Public Class Form105
         g2.FillRectangle(Brushes.White, 0, 0, 30, 60)
         g2.DrawString("{", fntc, Brushes.Black, 0, 0)
         g3.DrawImage(b, xx - 10, yy - 13, 30, bai)
+        g2.Dispose()
+        b.Dispose()
     End Sub
 
     ''' <summary>
@@ -68,6 +70,8 @@ Partial Public Class Form105
         g2.FillRectangle(Brushes.White, 0, 0, 30, 60)
         g2.DrawString("{", fntc, Brushes.Black, 0, 0)
         g.DrawImage(b, xx - 10, yy - 13, 30, bai)
+        g2.Dispose()
+        b.Dispose()
     End Sub
 
 End Class
