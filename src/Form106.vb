@@ -61,6 +61,9 @@ Public Class Form106
             End If
         Else
         End If
+        psdlg.Dispose()
+        pdlg.Dispose()
+        pd.Dispose()
 
     End Sub
     Public moniti(120) As Integer
@@ -123,6 +126,8 @@ Public Class Form106
         g.FillRectangle(Brushes.White, 0, 0, 30, 60)
         g.DrawString("{", fntc, Brushes.Black, 0, 0)
         Me.g.DrawImage(img, xx - 10, yy - 13, 30, bai)
+        g.Dispose()
+        img.Dispose()
 
 
     End Sub
@@ -464,7 +469,7 @@ Public Class Form106
                         If spp2 = 6 Then If bp.Substring(n2, 1) = "+" Or bp.Substring(n2, 1) = "-" Then kp = spp + 5 - 14
 
                     Next
-                    If bp.IndexOf("√") > 0 Then
+                    If bp.IndexOf("√") >= 0 Then
                         g.DrawLine(pen1b, sqp + spw, yy - 11, sqp + spw + 15 * nb3 - 7, yy - 11)
                     End If
                     ' Denominator glyphs sit at yy + 11 and the bar at yy + 13, 15 pixels apart
@@ -616,6 +621,8 @@ tugi:
             End If
             st = st.Remove(0, 1)
         Next
+        gT.Dispose()
+        imgT.Dispose()
 
     End Sub
     ''' <summary>
@@ -872,7 +879,7 @@ tugi:
                     kp = 0
                     For n2 = 0 To bp.Length - 1
                         If bp.Substring(n2, 1) = "√" Then
-                            g3.DrawString("√", fonttype1, Brushes.Black, spp, yy - 12)
+                            g3.DrawString("√", fonttype1, Brushes.Black, spp + spw, yy - 12)
                             kakkop = spp + 15 + 5
                             spp = spp + 15 + 2
                             spp2 = 6
@@ -996,6 +1003,8 @@ tugi:
             End If
             st = st.Remove(0, 1)
         Next
+        gT.Dispose()
+        imgT.Dispose()
 
     End Sub
     ''' <summary>
@@ -1358,6 +1367,8 @@ tugi:
             End If
             st = st.Remove(0, 1)
         Next
+        gT.Dispose()
+        imgT.Dispose()
         Return nb2
 
     End Function
