@@ -141,6 +141,8 @@ Public Class Form107
         gsita.FillRectangle(Brushes.White, 0, 0, 30, 60)
         gsita.DrawString("{", fntc, Brushes.Black, 0, 0)
         g.DrawImage(imgsita, xx - 10, yy - 13, 30, bai)
+        gsita.Dispose()
+        imgsita.Dispose()
     End Sub
 
     ''' <summary>
@@ -407,7 +409,7 @@ Public Class Form107
                         End If
                     Next
 
-                    If ss1.IndexOf("√") > 0 Then
+                    If ss1.IndexOf("√") >= 0 Then
                         ' The overline runs from just after the radical over kk characters at 15
                         ' px each. kk counts the numerator characters from the "√" to the end.
                         g.DrawLine(pen1b, sqrtX + kaikomi, yy - 11, sqrtX + kaikomi + 15 * kk - 7, yy - 11)
@@ -579,6 +581,8 @@ Public Class Form107
             End If
             st = st.Remove(0, 1)
         Next
+        gsita2.Dispose()
+        imgsita2.Dispose()
 
     End Sub
 
@@ -615,16 +619,16 @@ Public Class Form107
                     s2 = s2 & " "
                 Next
                 st = st.Remove(0, ii) & s2
-                g.DrawString(s1, fnti, Brushes.Black, xx + i + 3, yy)
+                g3.DrawString(s1, fnti, Brushes.Black, xx + i + 3, yy)
                 i = i + s1.Length * 32
                 j = j + s1.Length
 
             ElseIf Strings.Left(st, 1) = "Ò" Then
-                g.DrawString("2", fonttype2, Brushes.Black, xx + i + 3, yy - 12)
+                g3.DrawString("2", fonttype2, Brushes.Black, xx + i + 3, yy - 12)
                 i = i + 12
                 j = j + 1
             ElseIf Strings.Left(st, 1) = "Ó" Then
-                g.DrawString("3", fonttype2, Brushes.Black, xx + i + 3, yy - 12)
+                g3.DrawString("3", fonttype2, Brushes.Black, xx + i + 3, yy - 12)
                 i = i + 12
                 j = j + 1
             ElseIf Strings.Left(st, 1) = "~" Then
@@ -941,10 +945,12 @@ Public Class Form107
                 End If
                 j = j + 1
             ElseIf Strings.Left(st, 1) = "=" Then
-                ' The "=" adds no width here, because only the offset to its left edge is
-                ' returned. A wrap resets i, so an "=" on a wrapped line is measured from that
+                ' The offset to the "=" left edge is kept, and the "=" then advances 14 px as in
+                ' gyou2. A wrap resets i, so an "=" on a wrapped line is measured from that
                 ' line's start.
                 ww = i
+                i = i + 14
+                j = j + 1
             ElseIf Strings.Left(st, 1) = "$" Then
                 st = st.Remove(0, 1) & "   "
                 ii = st.IndexOf("$")
@@ -1215,6 +1221,8 @@ Public Class Form107
             End If
             st = st.Remove(0, 1)
         Next
+        gsita2.Dispose()
+        imgsita2.Dispose()
         Return ww
     End Function
 
@@ -1462,10 +1470,10 @@ Public Class Form107
                         ' These calls line up each step's "=" under name1's by shifting the step
                         ' by x1 - x2. If name1's "=" is at 90 px and name2's at 60 px, name2 is
                         ' drawn 30 px further right.
-                        x1 = GyouIti(86 + yy + 650 + 220, ys * ii + x - offset, name1, 35)
-                        x2 = GyouIti(86 + yy + 650 + 220, ys * ii + x - offset, name2, 35)
+                        x1 = GyouIti(86 + yy + 650 + 220, ys * ii + x - offset, name1, 20)
+                        x2 = GyouIti(86 + yy + 650 + 220, ys * ii + x - offset, name2, 20)
                         gyou2(86 + yy + 650 + 220 + x1 - x2, ys * ii + x - offset + 30, name2, 20)
-                        x2 = GyouIti(86 + yy + 650 + 220, ys * ii + x - offset + 60, name3, 35)
+                        x2 = GyouIti(86 + yy + 650 + 220, ys * ii + x - offset + 60, name3, 20)
                         gyou2(86 + yy + 650 + 220 + x1 - x2, ys * ii + x - offset + 60, name3, 20)
                         gyou2(86 + yy + 650 + 220, ys * ii + x - offset + 60 + 30, monstkota1(ii), 20)
                     Else
@@ -1476,10 +1484,10 @@ Public Class Form107
                         gyou2(86 + yy, ys * ii + ys + x - offset + 20 + 35, n2, 20)
                         gyou2(86 + yy + 200 + 200, ys * ii + ys + x - offset + 130, moniti1 & "," & moniti2, 20)
                         gyou2(86 + yy + 200 + 20, ys * ii + ys + x - offset, name1, 20)
-                        x1 = GyouIti(86 + yy + 200 + 20, ys * ii + x - offset, name1, 35)
-                        x2 = GyouIti(86 + yy + 200 + 20, ys * ii + ys + x - offset + 30, name2, 35)
+                        x1 = GyouIti(86 + yy + 200 + 20, ys * ii + x - offset, name1, 20)
+                        x2 = GyouIti(86 + yy + 200 + 20, ys * ii + ys + x - offset + 30, name2, 20)
                         gyou2(86 + yy + 200 + 20 + x1 - x2, ys * ii + ys + x - offset + 30, name2, 20)
-                        x2 = GyouIti(86 + yy + 200 + 20, ys * ii + ys + x - offset + 60, name3, 35)
+                        x2 = GyouIti(86 + yy + 200 + 20, ys * ii + ys + x - offset + 60, name3, 20)
 
                         gyou2(86 + yy + 200 + 20 + x1 - x2, ys * ii + ys + x - offset + 60, name3, 20)
                         gyou2(86 + yy + 200 + 20, ys * ii + ys + x - offset + 60 + 30, monstkota1(ii), 20)
