@@ -452,7 +452,7 @@ Public Class Form108
                                             End If
                                         End If
                                     Next
-                                    If s1.IndexOf("√") > 0 Then
+                                    If s1.IndexOf("√") >= 0 Then
                                         g.DrawLine(pen1b, ii1 + hh, yy - 11, ii1 + hh + 15 * jj - 7, yy - 11)
                                     End If
                                     For ik = 0 To s2.Length - 1
@@ -635,7 +635,7 @@ Public Class Form108
         ct = 0
         iimax = st.Length
         For ii = 1 To iimax
-            If (Strings.Left(st, 1) >= "a" And Strings.Left(st, ii) <= "z") Then
+            If (Strings.Left(st, 1) >= "a" And Strings.Left(st, 1) <= "z") Then
                 g3.DrawString(Strings.Left(st, 1), fonttype3, Brushes.Black, xx + at, yy - 6 + 2)
                 If Strings.Left(st, 1) = "m" Or Strings.Left(st, 1) = "w" Then
                     at = at + 22
@@ -653,18 +653,18 @@ Public Class Form108
                         s2 = s2 & " "
                     Next
                     st = st.Remove(0, i) & s2
-                    g.DrawString(s1, fnti, Brushes.Black, xx + at + 3, yy)
+                    g3.DrawString(s1, fnti, Brushes.Black, xx + at + 3, yy)
                     at = at + s1.Length * 32
                     ct = ct + s1.Length
 
                 ElseIf Strings.Left(st, 1) = "Ò" Then
-                    g.DrawString("2", fonttype2, Brushes.Black, xx + at + 3, yy - 12)
+                    g3.DrawString("2", fonttype2, Brushes.Black, xx + at + 3, yy - 12)
                     at = at + 12
                     ct = ct + 1
 
 
                 ElseIf Strings.Left(st, 1) = "Ó" Then
-                    g.DrawString("3", fonttype2, Brushes.Black, xx + at + 3, yy - 12)
+                    g3.DrawString("3", fonttype2, Brushes.Black, xx + at + 3, yy - 12)
                     at = at + 12
                     ct = ct + 1
 
@@ -828,7 +828,7 @@ Public Class Form108
                                 mm = 0
                                 For ik = 0 To s1.Length - 1
                                     If s1.Substring(ik, 1) = "√" Then
-                                        g3.DrawString("√", fonttype1, Brushes.Black, ixx, yy - 12)
+                                        g3.DrawString("√", fonttype1, Brushes.Black, ixx + hh, yy - 12)
                                         lu = ixx + 15 + 5
                                         ixx = ixx + 15 + 2
                                         l = 6
@@ -993,9 +993,12 @@ Public Class Form108
                     End If
                     ct = ct + 1
                 Else
-                    ' A comma records the current offset and adds no width or count.
+                    ' A comma records the current offset, then adds width and count like any
+                    ' half-width character.
                     If Strings.Left(st, 1) = "," Then
                         kugiten = at
+                        at = at + 14
+                        ct = ct + 1
                     ElseIf Strings.Left(st, 1) = "$" Then
                         st = st.Remove(0, 1) & "   "
                         i = st.IndexOf("$")
