@@ -21,10 +21,10 @@ Partial Public Class Form11
         Dim xx1 As String
         Dim zk11 As Integer, ww3 As Integer
         Dim hh12 As Integer, bb11 As Integer
+        If st = "" Then Exit Sub
         Dim img1 As New Bitmap(50, 100)
         Dim g1 As Graphics = Graphics.FromImage(img1)
         '1行目
-        If st = "" Then Exit Sub
         sep = False
         kankaku = 40   '行間隔
         ' All glyph offsets below are relative to this shifted yy.
@@ -288,7 +288,7 @@ Partial Public Class Form11
                                 End If
                             End If
                         Next
-                        If yp.IndexOf("√") > 0 Then
+                        If yp.IndexOf("√") >= 0 Then
                             g.DrawLine(pen1b, ww3 + ww2, yy - 11, ww3 + ww2 + 15 * zk11 - 7, yy - 11)
                         End If
                         Dim sabun4 As Integer
@@ -314,7 +314,6 @@ Partial Public Class Form11
                                 g.DrawLine(pen1b, xx + WW + 15 + 15 * (k + 1), 25 + yy - 9, xx + WW + 15 + 15 * (k + 1) + 25, 25 + yy - 9)
                             Else
                                 If sep = False Then
-                                    g.DrawString(xp.Substring(k, 1), fnt, Brushes.Black, xx + WW + 5 + 15 * k, 23 + yy - 12)
                                     g.DrawString(xp.Substring(k, 1), fnt, Brushes.Black, xx + WW + 5 + 15 * k, 23 + yy - 12)
                                 Else
                                     g.DrawString(xp.Substring(k, 1), fnt, Brushes.Black, xx + WW + 5 + 15 * k, 23 + yy - 8)
@@ -451,6 +450,8 @@ Partial Public Class Form11
             End If
             st = st.Remove(0, 1)
         Next
+        g1.Dispose()
+        img1.Dispose()
     End Sub
 
 End Class
