@@ -392,6 +392,8 @@ Partial Public Class Form11
             End If
             st = st.Remove(0, 1)
         Next
+        gr.Dispose()
+        ans.Dispose()
     End Sub
 
 #End Region
