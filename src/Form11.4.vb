@@ -680,7 +680,7 @@ Partial Public Class Form11
                     kobobq = "+" & kou10
                 Case 1
                     kou4 = "+" & kou10
-                    kobobq = "-" & Math.Abs(tk).ToString & kou10
+                    kobobq = "-" & kou10
                 Case Is > 1
                     kou4 = "+" & tk.ToString & kou10
                     kobobq = "-" & Math.Abs(tk).ToString & kou10
