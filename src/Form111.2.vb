@@ -22,7 +22,7 @@ Partial Public Class Form111
         Dim japanf As Boolean
         Dim xx2 As Integer
 
-        If st = "" Then Exit Sub
+        If st = "" Then g1.Dispose() : bm.Dispose() : Exit Sub
 
         japanf = False
         c = 40
@@ -294,7 +294,7 @@ Partial Public Class Form111
                             End If
                         End If
                     Next ip
-                    If p.IndexOf("√") > 0 Then
+                    If p.IndexOf("√") >= 0 Then
                         g.DrawLine(pen1b, xx2 + f, yy - 11, xx2 + f + 15 * e - 7, yy - 11)
                     End If
 
@@ -313,7 +313,6 @@ Partial Public Class Form111
                             g.DrawLine(pen1b, xx + a + 15 + 15 * (i + 1), 25 + yy - 9, xx + a + 15 + 15 * (i + 1) + 25, 25 + yy - 9)
                         Else
                             If japanf = False Then
-                                g.DrawString(q.Substring(i, 1), fnt, Brushes.Black, xx + a + 5 + 15 * i, 23 + yy - 12)
                                 g.DrawString(q.Substring(i, 1), fnt, Brushes.Black, xx + a + 5 + 15 * i, 23 + yy - 12)
                             Else
                                 g.DrawString(q.Substring(i, 1), fnt, Brushes.Black, xx + a + 5 + 15 * i, 23 + yy - 8)
@@ -437,6 +436,8 @@ Partial Public Class Form111
             st = st.Remove(0, 1)
 
         Next
+        g1.Dispose()
+        bm.Dispose()
 
     End Sub
 End Class
