@@ -306,7 +306,7 @@ Partial Public Class Form111
 
                         If bun1.Substring(a, 1) = "√" Then
 
-                            g3.DrawString("√", fnt, Brushes.Black, simax, yy - 12)
+                            g3.DrawString("√", fnt, Brushes.Black, simax + ans, yy - 12)
                             so = simax + 15 + 5
                             simax = simax + 15 + 2
                             yy2 = 6
@@ -341,6 +341,20 @@ Partial Public Class Form111
                         End If
 
                     Next
+
+                    If yy2 = 6 Then
+
+                        an = simax + 5
+
+                        If an > s2max And s2max > 0 Then
+                            g3.DrawLine(pen1b, so + ans, yy - 11, s2max + ans, yy - 11)
+
+                        Else
+                            g3.DrawLine(pen1b, so + ans, yy - 11, an + ans, yy - 11)
+
+                        End If
+
+                    End If
                     ' 子
 
 
@@ -535,6 +549,9 @@ Partial Public Class Form111
             st = st.Remove(0, 1)
 
         Next i
+
+        g1.Dispose()
+        bmp1.Dispose()
 
     End Sub
 
