@@ -529,7 +529,7 @@ Partial Public Class Form111
         If bunbo = 1 Then
             If bunsi > 0 Then
                 kaz8 = "+" & bunsi.ToString
-            Else
+            ElseIf bunsi < 0 Then
                 kaz8 = bunsi.ToString
             End If
         Else
