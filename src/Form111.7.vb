@@ -752,7 +752,7 @@ Partial Public Class Form111
                         mkota0 = d1
                     End If
                 Case Is > 0
-                    mkota0 = d1 + "+#" + Math.Abs(h).ToString + "/" + j.ToString + "#" + z
+                    mkota0 = d1 + If(d1 = "", "#", "+#") + Math.Abs(h).ToString + "/" + j.ToString + "#" + z
             End Select
         End If
 
@@ -864,7 +864,7 @@ Partial Public Class Form111
             If h < 0 Then
                 a1 = "-#" + Math.Abs(h).ToString + "/" + j.ToString + "#" + x
             Else
-                a1 = "#" + Math.Abs(h).ToString + "/" + j.ToString + "#" + x
+                a1 = "+#" + Math.Abs(h).ToString + "/" + j.ToString + "#" + x
             End If
         End If
 
