@@ -145,7 +145,7 @@ Partial Public Class Form111
         If kp14 < 0 Then
             kp11 = "Í" + kp4 + "Ì"
         Else
-            kp11 = kp4
+            kp11 = kp4.Replace("+", "")
         End If
         ' Example: kp16 = 12 with -3/4 and 5/6 gives the question "12Í-#3/4#x+#5/6#yÌ" and the
         ' answer "-9x+10y".
