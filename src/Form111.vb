@@ -54,6 +54,8 @@ Partial Public Class Form111
         g_1.FillRectangle(Brushes.White, 0, 0, 30, 60)
         g_1.DrawString("{", fntc, Brushes.Black, 0, 0)
         g3.DrawImage(bmp, xx - 10, yy - 13, 30, bai)
+        g_1.Dispose()
+        bmp.Dispose()
     End Sub
     ''' <summary>
     ''' Gkakko draws the same brace as Kakko, but onto g.
@@ -64,6 +66,8 @@ Partial Public Class Form111
         g_1.FillRectangle(Brushes.White, 0, 0, 30, 60)
         g_1.DrawString("{", fntc, Brushes.Black, 0, 0)
         g.DrawImage(bmp, xx - 10, yy - 13, 30, bai)
+        g_1.Dispose()
+        bmp.Dispose()
     End Sub
 
 End Class
