@@ -155,6 +155,8 @@ Public Class Form112
         g6.FillRectangle(Brushes.White, 0, 0, 30, 60)
         g6.DrawString("{", fntc, Brushes.Black, 0, 0)
         g3.DrawImage(img6, xx - 10, yy - 13, 30, bai)
+        g6.Dispose()
+        img6.Dispose()
     End Sub
     ''' <summary>
     ''' Same as kakko, but draws onto g, the answer-sheet image.
@@ -438,7 +440,7 @@ Public Class Form112
                             End If
                         Next
 
-                        If st1.IndexOf("√") > 0 Then
+                        If st1.IndexOf("√") >= 0 Then
                             g.DrawLine(pen1b, x1 + p, yy - 11, x1 + p + 15 * y1 - 7, yy - 11)
                         End If
                         For c = 0 To st2.Length - 1
@@ -587,6 +589,8 @@ Public Class Form112
             ' ArgumentOutOfRangeException.
             st = st.Remove(0, 1)
         Next y
+        g4.Dispose()
+        img4.Dispose()
 
     End Sub
     ''' <summary>
@@ -625,15 +629,15 @@ Public Class Form112
                     str = str & " "
                 Next
                 st = st.Remove(0, f) + str
-                g.DrawString(st1, fnti, Brushes.Black, xx + a + 3, yy)
+                g3.DrawString(st1, fnti, Brushes.Black, xx + a + 3, yy)
                 a = a + st1.Length * 32
                 b = b + st1.Length
             ElseIf Strings.Left(st, 1) = "Ò" Then
-                g.DrawString("2", fonttype2, Brushes.Black, xx + a + 3, yy - 12)
+                g3.DrawString("2", fonttype2, Brushes.Black, xx + a + 3, yy - 12)
                 a = a + 12
                 b = b + 1
             ElseIf Strings.Left(st, 1) = "Ó" Then
-                g.DrawString("3", fonttype2, Brushes.Black, xx + a + 3, yy - 12)
+                g3.DrawString("3", fonttype2, Brushes.Black, xx + a + 3, yy - 12)
                 a = a + 12
                 b = b + 1
             ElseIf Strings.Left(st, 1) = "~" Then
@@ -937,10 +941,12 @@ Public Class Form112
                 End If
                 b = b + 1
             ElseIf Strings.Left(st, 1) = "," Then
-                ' A comma records the position and adds no width here, unlike in gyou2 where it
-                ' takes 14 px. Later commas overwrite q, so the one Form112_Load appends at the
+                ' A comma records the position, then takes 14 px and one unit as in gyou2. Later
+                ' commas overwrite q, so the one Form112_Load appends at the
                 ' end wins.
                 q = a
+                a = a + 14
+                b = b + 1
             ElseIf Strings.Left(st, 1) = "$" Then
                 st = st.Remove(0, 1) + "   "
                 f = st.IndexOf("$")
