@@ -169,6 +169,8 @@ Public Class Form113
         Gr.FillRectangle(System.Drawing.Brushes.White, 0, 0, 30, 60)
         Gr.DrawString("{", fntc, Brushes.Black, 0, 0)
         g.DrawImage(Img, xx - 10, yy - 13, 30, bai)
+        Gr.Dispose()
+        Img.Dispose()
     End Sub
 
     ''' <summary>
@@ -532,7 +534,6 @@ Public Class Form113
 
                                                         If kabusetu = False Then
                                                             g.DrawString(a2.Substring(idx, 1), fonttype1, Brushes.Black, xx + a + 5 + 15 * idx, 23 + yy - 12)
-                                                            g.DrawString(a2.Substring(idx, 1), fonttype1, Brushes.Black, xx + a + 5 + 15 * idx, 23 + yy - 12)
 
 
                                                         Else
@@ -716,10 +717,12 @@ Public Class Form113
             ' removed the rest and padded st to match.
             st = st.Remove(0, 1)
         Next
+        Gr.Dispose()
+        Img.Dispose()
     End Sub
 
     ''' <summary>
-    ''' Same markup, widths and wrap rule as gyou2, drawing mostly through g3. There is no Þ/Ý
+    ''' Same markup, widths and wrap rule as gyou2, drawing through g3. There is no Þ/Ý
     ''' handling, and denominators treat ß and á as plain characters.
     ''' </summary>
     Public Sub gyou23(xx%, yy%, st$, su%)
@@ -736,7 +739,7 @@ Public Class Form113
 
 
         For i = 1 To st.Length
-            If Strings.Left(st, 1) >= "a" And Strings.Left(st, i) <= "z" Then
+            If Strings.Left(st, 1) >= "a" And Strings.Left(st, 1) <= "z" Then
                 g3.DrawString(Strings.Left(st, 1), fonttype3, Brushes.Black, xx + a, yy - 6 + 2)
                 If Strings.Left(st, 1) = "m" Or Strings.Left(st, 1) = "w" Then
                     a = a + 22
@@ -757,17 +760,17 @@ Public Class Form113
                     Next
                     st = st.Remove(0, pos) & tmp1
                     'タンジェント$tan30°･････
-                    g.DrawString(a2, fnti, Brushes.Black, xx + a + 3, yy)
+                    g3.DrawString(a2, fnti, Brushes.Black, xx + a + 3, yy)
                     a = a + a2.Length * 32
                     b = b + a2.Length
 
                 ElseIf Strings.Left(st, 1) = "Ò" Then
-                    g.DrawString("2", fonttype2, Brushes.Black, xx + a + 3, yy - 12)
+                    g3.DrawString("2", fonttype2, Brushes.Black, xx + a + 3, yy - 12)
                     a = a + 12
                     b = b + 1
 
                 ElseIf Strings.Left(st, 1) = "Ó" Then   '3のベクトル　ve3
-                    g.DrawString("3", fonttype2, Brushes.Black, xx + a + 3, yy - 12)
+                    g3.DrawString("3", fonttype2, Brushes.Black, xx + a + 3, yy - 12)
                     a = a + 12
                     b = b + 1
 
@@ -939,7 +942,7 @@ Public Class Form113
 
                                 For idx = 0 To bunsi.Length - 1
                                     If bunsi.Substring(idx, 1) = "√" Then
-                                        g3.DrawString("√", fonttype1, Brushes.Black, j, yy - 12)
+                                        g3.DrawString("√", fonttype1, Brushes.Black, j + shift, yy - 12)
                                         k = j + 15 + 5
 
                                         j = j + 15 + 2
