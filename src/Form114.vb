@@ -168,6 +168,8 @@ Public Class Form114
         g.FillRectangle(Brushes.White, 0, 0, 30, 60)
         g.DrawString("{", fntc, Brushes.Black, 0, 0)
         Me.g.DrawImage(img, xx - 10, yy - 13, 30, bai)
+        g.Dispose()
+        img.Dispose()
     End Sub
 
     ''' <summary>
@@ -488,7 +490,7 @@ Public Class Form114
                                 End If
                             End If
                         Next a
-                        If fn0.IndexOf("√") > 0 Then
+                        If fn0.IndexOf("√") >= 0 Then
 
                             g.DrawLine(pen1b, cls1 + rs, yy - 12 + 1, cls1 + rs + 15 * cls2 - 7, yy - 12 + 1)
                         End If
@@ -671,7 +673,8 @@ Public Class Form114
 
         Next
 
-
+        g1.Dispose()
+        img1.Dispose()
     End Sub
 
 
@@ -1579,7 +1582,7 @@ Public Class Form114
                 na2 = st.Substring(0, bbb)   '分母
                 na3 = st.Substring(bbb + 1)  '整数
                 If iti Mod 2 = 0 Then
-                    gyou2(650, m * iti - n, "(" + StrConv(iti.ToString, vbWide) + ")", 30)
+                    gyou2(650, m * iti - n + iti1 + dan, "(" + StrConv(iti.ToString, vbWide) + ")", 30)
                     gyou2(650 + 50, m * iti - n + iti1 + dan + 30, na2, 15)
                     gyou2(650 + 90, m * iti - n + iti1 + dan, na1, 15)
                     gyou2(650 + 90, m * iti - n + iti1 + dan + 30, na3, 15)
@@ -1587,7 +1590,7 @@ Public Class Form114
                     ' at 910 (260 in the left column). Cases 6 and 9 set it only later.
                     g.DrawLine(pen1b, 650 + 50, m * iti - n + iti1 + dan + 72, 910 + shu, m * iti - n + iti1 + dan + 72)
                 Else
-                    gyou2(0, m * iti + m - n, "(" + StrConv(iti.ToString, vbWide) + ")", 30)
+                    gyou2(0, m * iti + m - n + iti1 + dan, "(" + StrConv(iti.ToString, vbWide) + ")", 30)
                     gyou2(50, m * iti + m - n + iti1 + dan + 30, na2, 15)
                     gyou2(90, m * iti + m - n + iti1 + dan, na1, 15)
                     gyou2(90, m * iti + m - n + iti1 + dan + 30, na3, 15)
