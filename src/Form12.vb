@@ -820,6 +820,8 @@ Public Class Form12
             ' branch above must leave the character it finished on at the front of st.
             st = st.Remove(0, 1) 'stの先頭を一文字ずつ消して処理している
         Next
+        mg.Dispose()
+        mimg.Dispose()
         '----------------------------------------------------------------------
     End Sub
 
@@ -860,7 +862,7 @@ Public Class Form12
         For t = 1 To st.Length
             ' Here the letter test has an inclusive upper bound of "z". Markers above "z" still
             ' fall through to their own branches.
-            If (Strings.Left(st, 1) >= "a") And (Strings.Left(st, t) <= "z") Then
+            If (Strings.Left(st, 1) >= "a") And (Strings.Left(st, 1) <= "z") Then
 
                 g3.DrawString(Strings.Left(st, 1), fonttype3, Brushes.Black, xx + a, yy - 6 + 2)
 
@@ -883,20 +885,20 @@ Public Class Form12
                         st1 = st1 + " "              'katamariの終わりが＊＊＊ときは　初めの＞が残る
                     Next
                     st = st.Remove(0, tatesen1) + st1
-                    g.DrawString(katamari, fnti, Brushes.Black, xx + a + 3, yy)   ' 組み合わせの文字　＊＊＊
+                    g3.DrawString(katamari, fnti, Brushes.Black, xx + a + 3, yy)   ' 組み合わせの文字　＊＊＊
                     a = a + katamari.Length * 32
                     b = b + katamari.Length
 
                 Else
 
                     If Strings.Left(st, 1) = "Ò" Then
-                        g.DrawString("2", fonttype2, Brushes.Black, xx + a + 3, yy - 12)
+                        g3.DrawString("2", fonttype2, Brushes.Black, xx + a + 3, yy - 12)
                         a = a + 12
                         b = b + 1
                     Else
 
                         If Strings.Left(st, 1) = "Ó" Then
-                            g.DrawString("3", fonttype2, Brushes.Black, xx + a + 3, yy - 12)
+                            g3.DrawString("3", fonttype2, Brushes.Black, xx + a + 3, yy - 12)
                             a = a + 12
                             b = b + 1
                         Else
