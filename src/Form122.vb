@@ -134,6 +134,9 @@ Public Class Form122
                 pd.Print()
             End If
         End If
+        pd.Dispose()
+        dlg.Dispose()
+        pds.Dispose()
     End Sub
     Private Sub pd_PrintPage(ByVal sender As Object, _
             ByVal e As System.Drawing.Printing.PrintPageEventArgs)
@@ -526,7 +529,7 @@ Public Class Form122
                                                                                                             End If
                                                                                                         Next
 
-                                                                                                        If tmp_tmp.IndexOf("√") > 0 Then
+                                                                                                        If tmp_tmp.IndexOf("√") >= 0 Then
                                                                                                             ' The overline spans 15 px per counted character
                                                                                                             ' minus 7, measured from just after the √. For
                                                                                                             ' example, "2√3" gives na2 = 2 and a 23 px line.
@@ -744,6 +747,8 @@ Public Class Form122
             End If
             st = st.Remove(0, 1)
         Next
+        tmp_g.Dispose()
+        tmp_img.Dispose()
     End Sub
     ''' <summary>
     ''' A version of gyou2 that draws mostly on g3, the 300x600 img3. It has no "Þ"/"Ý" switch, and
@@ -772,7 +777,7 @@ Public Class Form122
         ' long.
         For xbp As Integer = 1 To st.Length
             ' Letters take 22 px for "m" or "w" and 15 px otherwise, as in gyou2.
-            If (Microsoft.VisualBasic.Left(st, 1) >= "a") And (Microsoft.VisualBasic.Left(st, xbp) <= "z") Then
+            If (Microsoft.VisualBasic.Left(st, 1) >= "a") And (Microsoft.VisualBasic.Left(st, 1) <= "z") Then
                 g3.DrawString(Microsoft.VisualBasic.Left(st, 1), fonttype3, Brushes.Black, xx + xa, yb - 6 + 2)
                 If Microsoft.VisualBasic.Left(st, 1) = "m" Or Microsoft.VisualBasic.Left(st, 1) = "w" Then
                     xa = xa + 22
@@ -791,18 +796,18 @@ Public Class Form122
                     Next
                     st = st.Remove(0, hkk) + zen_najs
 
-                    g.DrawString(pos_idx, fnti, Brushes.Black, xx + xa + 3, yb)
+                    g3.DrawString(pos_idx, fnti, Brushes.Black, xx + xa + 3, yb)
                     xa = xa + pos_idx.Length * 32
                     xb = xb + pos_idx.Length
                 Else
 
                     If Microsoft.VisualBasic.Left(st, 1) = "Ò" Then
-                        g.DrawString("2", fonttype2, Brushes.Black, xx + xa + 3, yb - 12)
+                        g3.DrawString("2", fonttype2, Brushes.Black, xx + xa + 3, yb - 12)
                         xa = xa + 12
                         xb = xb + 1
                     Else
                         If Microsoft.VisualBasic.Left(st, 1) = "Ó" Then
-                            g.DrawString("3", fonttype2, Brushes.Black, xx + xa + 3, yb - 12)
+                            g3.DrawString("3", fonttype2, Brushes.Black, xx + xa + 3, yb - 12)
                             xa = xa + 12
                             xb = xb + 1
                         Else
@@ -974,7 +979,7 @@ Public Class Form122
                                                                                                 tiza = 0
                                                                                                 For ar3 = 0 To tmp_tmp.Length - 1
                                                                                                     If tmp_tmp.Substring(ar3, 1) = "√" Then
-                                                                                                        g3.DrawString("√", fonttype1, Brushes.Black, xai, yb - 12)
+                                                                                                        g3.DrawString("√", fonttype1, Brushes.Black, xai + hk5, yb - 12)
                                                                                                         kyou = xai + 15 + 5
                                                                                                         xai = xai + 15 + 2
                                                                                                         yo = 6
@@ -1130,7 +1135,7 @@ Public Class Form122
 
     ''' <summary>
     ''' Runs the same token rules as gyou2 without drawing on img; the scratch-tile drawing never
-    ''' reaches the sheet. It returns the xa at which the last "," was met. Any advance changed in
+    ''' reaches the sheet. It returns the width at which the last "," was met. Any advance changed in
     ''' gyou2 must be changed here too, or the split decision in Form122_Load stops matching what is
     ''' drawn.
     ''' </summary>
@@ -1176,7 +1181,7 @@ Public Class Form122
                         ' callers append one ",", the result is the width up to the end of their
                         ' text.
                         If Microsoft.VisualBasic.Left(st, 1) = "," Then
-                            xxht = xa
+                            xxht = xxa + xa
                         Else
                             If Microsoft.VisualBasic.Left(st, 1) = "$" Then
                                 st = st.Remove(0, 1) + "   "
@@ -1479,8 +1484,8 @@ Public Class Form122
             End If
 
             ' The limits here are the caller's su. Form122_Load passes 35 (70 units or 945 px),
-            ' wider than the 30 it draws with. If a wrap still happens, xa restarts at 0 and the
-            ' result is the width of the final row only.
+            ' wider than the 30 it draws with. If a wrap still happens, xa restarts at 0 and xxa
+            ' keeps the widths of the earlier rows, so the result covers every row.
             If xb >= su * 2 Or xa > 27 * su Then
                 If Microsoft.VisualBasic.Mid(st, 2, 1) = "。" Or Microsoft.VisualBasic.Mid(st, 2, 1) = "，" _
         Or Microsoft.VisualBasic.Mid(st, 2, 1) = "," Or Microsoft.VisualBasic.Mid(st, 2, 1) = "｡" Then
@@ -1489,12 +1494,15 @@ Public Class Form122
                     st = st.Remove(0, 1)
                 End If
                 xr = xa
+                xxa = xxa + xa
                 xb = 0
                 yb = yb + yr
                 xa = 0
             End If
             st = st.Remove(0, 1)
         Next
+        tmp_g.Dispose()
+        tmp_img.Dispose()
         ' If st holds no ",", xxht is never set and 0 is returned.
         Return xxht   '最後の「,」の手前までの幅
     End Function
