@@ -134,6 +134,8 @@ Public Class Form124
         g4.FillRectangle(Brushes.White, 0, 0, 30, 60)
         g4.DrawString("{", fntc, Brushes.Black, 0, 0)
         g3.DrawImage(img4, xx - 10, yy - 13, 30, bai)
+        g4.Dispose()
+        img4.Dispose()
     End Sub
     ''' <summary>
     ''' This is the same brace as kakko, but drawn onto the sheet through g.
@@ -144,6 +146,8 @@ Public Class Form124
         g4.FillRectangle(Brushes.White, 0, 0, 30, 60)
         g4.DrawString("{", fntc, Brushes.Black, 0, 0)
         g.DrawImage(img4, xx - 10, yy - 13, 30, bai)
+        g4.Dispose()
+        img4.Dispose()
     End Sub
 
     ''' <summary>
@@ -418,7 +422,7 @@ Public Class Form124
                             End If
                         End If
                     Next
-                    If s2.IndexOf("√") > 0 Then
+                    If s2.IndexOf("√") >= 0 Then
                         g.DrawLine(pen1b, kk1 + keta, yy - 11, kk1 + keta + 15 * kk2 - 7, yy - 11 + 0)
                     End If
                     For k As Integer = 0 To s3.Length - 1
@@ -559,6 +563,8 @@ Public Class Form124
             End If
             st = st.Remove(0, 1)
         Next yi
+        g4.Dispose()
+        img4.Dispose()
     End Sub
 
     ''' <summary>
@@ -591,7 +597,7 @@ Public Class Form124
         kk = 0
         For yi = 1 To st.Length
 
-            If Strings.Left(st, 1) >= "a" And Strings.Left(st, yi) <= "z" Then
+            If Strings.Left(st, 1) >= "a" And Strings.Left(st, 1) <= "z" Then
                 g3.DrawString(Strings.Left(st, 1), fonttype3, Brushes.Black, xx + i, yy - 6 + 2)
                 If Strings.Left(st, 1) = "m" Or Strings.Left(st, 1) = "w" Then
                     i = i + 22
@@ -608,15 +614,15 @@ Public Class Form124
                     s3 = s3 & " "
                 Next
                 st = st.Remove(0, i1) & s3
-                g.DrawString(s2, fnti, Brushes.Black, xx + i + 3, yy)
+                g3.DrawString(s2, fnti, Brushes.Black, xx + i + 3, yy)
                 i = i + s2.Length * 32
                 j = j + s2.Length
             ElseIf Strings.Left(st, 1) = "Ò" Then
-                g.DrawString("2", fonttype2, Brushes.Black, xx + i + 3, yy - 12)
+                g3.DrawString("2", fonttype2, Brushes.Black, xx + i + 3, yy - 12)
                 i = i + 12
                 j = j + 1
             ElseIf Strings.Left(st, 1) = "Ó" Then
-                g.DrawString("3", fonttype2, Brushes.Black, xx + i + 3, yy - 12)
+                g3.DrawString("3", fonttype2, Brushes.Black, xx + i + 3, yy - 12)
                 i = i + 12
                 j = j + 1
             ElseIf Strings.Left(st, 1) = "~" Then
@@ -763,7 +769,7 @@ Public Class Form124
                         ketamax = 0
                         For k As Integer = 0 To s2.Length - 1
                             If s2.Substring(k, 1) = "√" Then
-                                g3.DrawString("√", fonttype1, Brushes.Black, px, yy - 12)
+                                g3.DrawString("√", fonttype1, Brushes.Black, px + keta, yy - 12)
                                 i3 = px + 15 + 5
                                 px = px + 15 + 2
                                 i2 = 6
@@ -883,6 +889,8 @@ Public Class Form124
             st = st.Remove(0, 1)
 
         Next yi
+        g4.Dispose()
+        img4.Dispose()
 
     End Sub
     ''' <summary>
@@ -1186,6 +1194,8 @@ Public Class Form124
             End If
             st = st.Remove(0, 1)
         Next yi
+        g4.Dispose()
+        img4.Dispose()
         GyouItiEnd = kk
     End Function
     ''' <summary>
