@@ -150,6 +150,8 @@ Public Class Form127
         gg.FillRectangle(Brushes.White, 0, 0, 30, 60)
         gg.DrawString("{", fntc, Brushes.Black, 0, 0)
         g3.DrawImage(p, xx - 10, yy - 13, 30, bai)
+        gg.Dispose()
+        p.Dispose()
     End Sub
 
     ''' <summary>
@@ -162,6 +164,8 @@ Public Class Form127
         gg.FillRectangle(Brushes.White, 0, 0, 30, 60)
         gg.DrawString("{", fntc, Brushes.Black, 0, 0)
         g.DrawImage(p, xx - 10, yy - 13, 30, bai)
+        gg.Dispose()
+        p.Dispose()
     End Sub
 
     ''' <summary>
@@ -671,7 +675,8 @@ Public Class Form127
             st = st.Remove(0, 1)
         Next
 
-
+        gg.Dispose()
+        p.Dispose()
     End Sub
 
     ''' <summary>
@@ -707,7 +712,7 @@ Public Class Form127
 
         For i As Integer = 1 To st.Length
 
-            If Strings.Left(st, 1) >= "a" And Strings.Left(st, i) <= "z" Then
+            If Strings.Left(st, 1) >= "a" And Strings.Left(st, 1) <= "z" Then
                 g3.DrawString(Strings.Left(st, 1), fonttype3, Brushes.Black, xx + hen0, yy - 6 + 2)
                 If Strings.Left(st, 1) = "m" Or Strings.Left(st, 1) = "w" Then
                     hen0 += 22
@@ -727,16 +732,16 @@ Public Class Form127
                     make2 += " "
                 Next
                 st = st.Remove(0, j3) & make2
-                g.DrawString(mojigx, fnti, Brushes.Black, xx + hen0 + 3, yy)
+                g3.DrawString(mojigx, fnti, Brushes.Black, xx + hen0 + 3, yy)
                 hen0 += mojigx.Length * 32
                 hen0x += mojigx.Length
 
             ElseIf Strings.Left(st, 1) = "Ò" Then '2　上
-                g.DrawString("2", fonttype2, Brushes.Black, xx + hen0 + 3, yy - 12)
+                g3.DrawString("2", fonttype2, Brushes.Black, xx + hen0 + 3, yy - 12)
                 hen0 += 12
                 hen0x += 1
             ElseIf Strings.Left(st, 1) = "Ó" Then '3　上
-                g.DrawString("3", fonttype2, Brushes.Black, xx + hen0 + 3, yy - 12)
+                g3.DrawString("3", fonttype2, Brushes.Black, xx + hen0 + 3, yy - 12)
                 hen0 += 12
                 hen0x += 1
             ElseIf Strings.Left(st, 1) = "~" Then '3 下
@@ -1116,6 +1121,8 @@ Public Class Form127
                 ' gyou2 draws "=" at exactly this offset, because its default branch draws first
                 ' and then advances.
                 shita1 = hen0
+                hen0 += 14
+                hen0x += 1
             ElseIf Strings.Left(st, 1) = "$" Then '上に2　ｎ をてーぶる
                 st = st.Remove(0, 1) & "   "
                 j3 = st.IndexOf("$")
@@ -1531,7 +1538,7 @@ Public Class Form127
                 make2 = gyoused.Substring(slash1 + 1)
 
                 If cout Mod 2 = 0 Then
-                    gyou2(650, (makey * cout) - srmo, "(" & StrConv(cout.ToString(), VbStrConv.Wide, 0) & ")", 30)
+                    gyou2(650, (makey * cout) - srmo + nag1 + kum1, "(" & StrConv(cout.ToString(), VbStrConv.Wide, 0) & ")", 30)
 
                     gyou2(650 + 50, (makey * cout) - srmo + nag1 + kum1 + 30, itemp, 15)
                     gyou2(650 + 90, (makey * cout) - srmo + nag1 + kum1, make1, 15)
@@ -1542,7 +1549,7 @@ Public Class Form127
                     g.DrawLine(pen1b, 650 + 50, (makey * cout) - srmo + nag1 + kum1 + 72, 650 + 260 + hen0, (makey * cout) - srmo + nag1 + kum1 + 72)
 
                 Else
-                    gyou2(0, (makey * cout) + makey - srmo, "(" & StrConv(cout.ToString(), VbStrConv.Wide, 0) & ")", 30)
+                    gyou2(0, (makey * cout) + makey - srmo + nag1 + kum1, "(" & StrConv(cout.ToString(), VbStrConv.Wide, 0) & ")", 30)
                     gyou2(0 + 50, (makey * cout) + makey - srmo + nag1 + kum1 + 30, itemp, 15)
                     gyou2(0 + 90, (makey * cout) + makey - srmo + nag1 + kum1, make1, 15)
                     gyou2(0 + 90, (makey * cout) + makey - srmo + nag1 + kum1 + 30, make2, 15)
