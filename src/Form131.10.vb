@@ -303,6 +303,7 @@ Partial Public Class Form131
         asi3 = "2直線の式と交点の座標を求めなさい。"
         mondai(1) = asi3
         Gyou2(0, 0, asi3, 20)
+        pen.Dispose()
         ' The equations and the intersection are added only when RadioButton5 is checked.
         ' mondai(1) keeps just the question.
         If RadioButton5.Checked = True Then
@@ -578,6 +579,7 @@ Partial Public Class Form131
         asi3 = "2直線の式と交点の座標を求めなさい。"
         mondai(1) = asi3
         Gyou2(0, 0, asi3, 20)
+        pen.Dispose()
         If RadioButton5.Checked = True Then
             Gyou2(30, 40, "式 " & monkotas(1) & "と" & monkotas(2) & " " & monkotas(5), 20)
         End If
