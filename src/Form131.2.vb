@@ -37,6 +37,8 @@ Partial Public Class Form131
         ' Stretches the 30x60 image to a height of bai, so bai 120 doubles the brace. The -10/-13
         ' offset shifts the brace up and left of (xx, yy).
         g3.DrawImage(bmp, xx - 10, yy - 13, 30, bai) '画面表示
+        g2.Dispose()
+        bmp.Dispose()
     End Sub
     Sub Gkakko(ByVal xx As Integer, ByVal yy As Integer, ByVal bai As Integer) '{}を(int座標, int座標,int大きさ)
         Dim bmp As Bitmap = New Bitmap(30, 60) '画像作成
@@ -45,6 +47,8 @@ Partial Public Class Form131
         g2.DrawString("{", fntc, Brushes.Black, 0, 0) '{の文字列表示
         ' Same as Kakko except it draws on g instead of g3.
         g.DrawImage(bmp, xx - 10, yy - 13, 30, bai) '画面表示
+        g2.Dispose()
+        bmp.Dispose()
     End Sub
 
 End Class
