@@ -13,7 +13,7 @@ Partial Public Class Form131
         Dim b As New Bitmap(50, 100)
         Dim c As Graphics = Graphics.FromImage(b)
 
-        If st = "" Then Exit Sub
+        If st = "" Then c.Dispose() : b.Dispose() : Exit Sub
         tate = False
         q = 40   '行の間隔
         yy = 12 + yy
@@ -295,7 +295,7 @@ Partial Public Class Form131
                                 End If
                             Next t
 
-                            If moji.IndexOf("√") > 0 Then
+                            If moji.IndexOf("√") >= 0 Then
                                 g.DrawLine(pen1b, ft + m, yy - 11, ft + m + 15 * fsta - 7, yy - 11)
                             End If
 
@@ -446,6 +446,9 @@ Partial Public Class Form131
             st = st.Remove(0, 1)
 
         Next i
+
+        c.Dispose()
+        b.Dispose()
 
     End Sub
 End Class
