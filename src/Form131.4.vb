@@ -219,7 +219,7 @@ Partial Public Class Form131
                     fff = 0
                     For z = 0 To stt.Length - 1
                         If stt.Substring(z, 1) = "√" Then
-                            g3.DrawString("√", fnt, Brushes.Black, ecou, yy - 12)
+                            g3.DrawString("√", fnt, Brushes.Black, ecou + sss, yy - 12)
                             ff = ecou + 15 + 5
                             ecou = ecou + 15 + 2
                             ' cou = 6 marks a root in the numerator and widens the fraction bar by
@@ -248,6 +248,14 @@ Partial Public Class Form131
                             End If
                         End If
                     Next
+                    If cou = 6 Then
+                        eeee = ecou + 5
+                        If eeee > fff And fff > 0 Then
+                            g3.DrawLine(pen1b, ff + sss, yy - 11, fff + sss, yy - 11)
+                        Else
+                            g3.DrawLine(pen1b, ff + sss, yy - 11, eeee + sss, yy - 11)
+                        End If
+                    End If
                     For z = 0 To ssss.Length - 1
                         If ssss.Substring(z, 1) >= "a" And ssss.Substring(z, 1) <= "z" Then
                             ' Denominator characters sit 23 pixels below the numerator on a fixed
@@ -383,6 +391,8 @@ Partial Public Class Form131
             End If
             st = st.Remove(0, 1)
         Next
+        graphic.Dispose()
+        bitmap.Dispose()
     End Sub
     ''' <summary>
     ''' Least common multiple of aa and bb computed as (aa/g)*(bb/g)*g, where g is the greatest
