@@ -351,6 +351,7 @@ Partial Public Class Form131
         Gyou2(20, 290, mon2a, 20)
 
         PictureBox1.Image = img
+        pen4b.Dispose()
     End Sub
 
 End Class
