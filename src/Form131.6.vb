@@ -55,10 +55,10 @@ Partial Public Class Form131
             End If
 
             kiyaku = 1
-            ' kiyaku ends as the largest c from 1 to 10 that divides both a and b. A zero
+            ' kiyaku ends as the largest c from 1 to 14 that divides both a and b. A zero
             ' numerator is divisible by every c, and kiyaku is never 0, so the division below
             ' never divides by zero, even for a vertical line where b = 0.
-            For c(0) = 1 To 10
+            For c(0) = 1 To 14
                 If a Mod c(0) = 0 And b Mod c(0) = 0 Then kiyaku = c(0)
             Next
 
@@ -242,7 +242,7 @@ Partial Public Class Form131
             End If
 
             kiyaku = 1
-            For c(0) = 1 To 10
+            For c(0) = 1 To 12
                 If a Mod c(0) = 0 And b Mod c(0) = 0 Then kiyaku = c(0)
             Next
 
@@ -366,6 +366,7 @@ Partial Public Class Form131
         monkotas(3) = "点(" & k.ToString & "," & i.ToString & ")と点(" & l.ToString & "," & j.ToString & ")を通る直線"
 
         PictureBox1.Image = img
+        penb.Dispose()
 
     End Sub
 
@@ -432,7 +433,8 @@ Partial Public Class Form131
         ' For example, i = 6 and j = 4 reduce by 2 to "y=#3/2#x".
         monkotas(1) = "y=" & w2 & "#" & Math.Abs(i).ToString & "/" & j.ToString & "#x"
 
-        ' Only slopes 1/1 and -1/1 are rewritten as y=x and y=-x.
+        ' Integer slopes are written without a denominator, and 1/1 and -1/1 as y=x and y=-x.
+        If j = 1 Then monkotas(1) = "y=" & i.ToString & "x"
         If j = 1 And i = 1 Then monkotas(1) = "y=x"
         If j = 1 And i = -1 Then monkotas(1) = "y=-x"
 
@@ -534,6 +536,7 @@ Partial Public Class Form131
 
         monkotas(2) = "y=" & w2 & "#" & Math.Abs(i).ToString & "/" & j.ToString & "#x"
 
+        If j = 1 Then monkotas(2) = "y=" & i.ToString & "x"
         If j = 1 And i = 1 Then monkotas(2) = "y=x"
         If j = 1 And i = -1 Then monkotas(2) = "y=-x"
 
@@ -576,6 +579,7 @@ Partial Public Class Form131
         Gyou2(20, 290, hensu, 20)
 
         PictureBox1.Image = img
+        penb.Dispose()
 
     End Sub
 
