@@ -272,7 +272,7 @@ Partial Public Class Form131
 
             ans(3) = xxx * ans(1) / yyy + yyb
             ans(4) = xxx * ans(2) / yyy + yyb
-        Loop Until ans(2) < 9 And ans(3) > -9 And ans(3) < 9 And ans(4) > -9 And ans(4) < 9 And monkotas(2) <> monkotas(1)
+        Loop Until ans(2) < 9 And ans(3) > -9 And ans(3) < 9 And ans(4) > -9 And ans(4) < 9 And monkotas(3) <> monkotas(1)
 
         ans(5) = 50 + xa + (ans(1) + 10) * 25
         ans(6) = 50 + xa + (ans(2) + 10) * 25
@@ -367,6 +367,7 @@ Partial Public Class Form131
         End If
         ' The pic image goes to the right of question 2 only when RadioButton5 is checked.
         If RadioButton5.Checked = True Then g.DrawImage(pic, 300, 325, 280, 280)
+        pen.Dispose()
 
         PictureBox1.Image = img
 
@@ -582,6 +583,7 @@ Partial Public Class Form131
         pg.DrawString("x", fntge, Brushes.Black, 553 + xa, 306 + ya)
         pg.DrawString("y", fntge, Brushes.Black, 293 + xa, 45 + ya)
         If RadioButton5.Checked = True Then g.DrawImage(pic, 300, 310, 280, 280)
+        pen.Dispose()
 
         PictureBox1.Image = img
 
