@@ -317,6 +317,7 @@ Partial Public Class Form131
             Form139.Label1.Update()
         Loop Until x6 < 10 And b1 < 10 And Not x6 = 1 And b1 = 1
         Form139.Close()
+        penk.Dispose()
         bun1 = "2直線の式と交点の座標を求めなさい。"
         mondai(1) = bun1
         Gyou2(0, 0, bun1, 20)
@@ -608,6 +609,7 @@ Partial Public Class Form131
             Form139.Label1.Update()
         Loop Until x6 < 10 And b1 < 10 And x6 = 1 And Not b1 = 1
         Form139.Close()
+        penk.Dispose()
         bun1 = "2直線の式と交点の座標を求めなさい。"
         mondai(1) = bun1
         Gyou2(0, 0, bun1, 20)
