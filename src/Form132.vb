@@ -119,6 +119,8 @@ Public Class Form132
         g6.FillRectangle(Brushes.White, 0, 0, 30, 60)
         g6.DrawString("{", fntc, Brushes.Black, 0, 0)
         g3.DrawImage(img6, xx - 10, yy - 13, 30, bai)
+        g6.Dispose()
+        img6.Dispose()
     End Sub
 
     Sub gkakko(xx As Integer, yy As Integer, bai As Integer)
@@ -127,6 +129,8 @@ Public Class Form132
         g6.FillRectangle(Brushes.White, 0, 0, 30, 60)
         g6.DrawString("{", fntc, Brushes.Black, 0, 0)
         g.DrawImage(img6, xx - 10, yy - 13, 30, bai)
+        g6.Dispose()
+        img6.Dispose()
     End Sub
 
     ''' <summary>
@@ -396,11 +400,11 @@ Public Class Form132
                                 End If 'qの位置でプラスマイナスが指定されている場合横線が書かれないことを保証している・Show3はマイナスの手前で止まることを保証
                             End If
                         Next
-                        ' Here the overline is drawn only when the root is not the numerator's
-                        ' first character. It runs 15 px per character from the root to the end of
+                        ' Here the overline is drawn whenever the numerator contains a root,
+                        ' including as its first character. It runs 15 px per character from the root to the end of
                         ' the numerator, less 7. Example: "2√3" has 2 such characters, so the line
                         ' is 23 px long.
-                        If aa.IndexOf("√") > 0 Then
+                        If aa.IndexOf("√") >= 0 Then
                             g.DrawLine(pen1b, Show1end + sb, yy - 11, Show1end + sb + 15 * Show1var - 7, yy - 11)
                         End If
                         For Show1 = 0 To bb.Length - 1
@@ -553,6 +557,8 @@ Public Class Form132
             ' themselves still rely on it to drop their closing marker.
             st = st.Remove(0, 1)
         Next
+        g6.Dispose()
+        img6.Dispose()
     End Sub
 
     ''' <summary>
@@ -572,7 +578,7 @@ Public Class Form132
         H = 0 '文字列カウント
         l = 0   '文字列カウント
         For K2 = 1 To st.Length
-            If Microsoft.VisualBasic.Left(st, 1) >= "a" And Microsoft.VisualBasic.Left(st, K2) <= "z" Then '小文字ならひらがなだとみなす
+            If Microsoft.VisualBasic.Left(st, 1) >= "a" And Microsoft.VisualBasic.Left(st, K2) < "{" Then '小文字ならひらがなだとみなす
                 g3.DrawString(Microsoft.VisualBasic.Left(st, 1), fonttype3, Brushes.Black, xx + H, yy - 6 + 2)  'ひらがなは1/4小さくしておく
                 If Microsoft.VisualBasic.Left(st, 1) = "m" Or Microsoft.VisualBasic.Left(st, 1) = "w" Then
                     H = H + 22
