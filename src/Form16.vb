@@ -145,6 +145,8 @@ Public Class Form16
         g1.FillRectangle(Brushes.White, 0, 0, 30, 60)
         g1.DrawString("{", fntc, Brushes.Black, 0, 0)
         g3.DrawImage(img1, xx - 10, yy - 13, 30, bai)
+        g1.Dispose()
+        img1.Dispose()
 
     End Sub
     ''' <summary>
@@ -156,6 +158,8 @@ Public Class Form16
         g1.FillRectangle(Brushes.White, 0, 0, 30, 60)
         g1.DrawString("{", fntc, Brushes.Black, 0, 0)
         g.DrawImage(img1, xx - 10, yy - 13, 30, bai)
+        g1.Dispose()
+        img1.Dispose()
 
     End Sub
 
@@ -504,12 +508,12 @@ Public Class Form16
                                                                                                                 End If
                                                                                                             End If
                                                                                                         Next
-                                                                                                        ' The overbar is drawn only when at least one
-                                                                                                        ' character comes before the √, and it is 15 px per
+                                                                                                        ' The overbar is drawn whenever the numerator holds
+                                                                                                        ' a √, and it is 15 px per
                                                                                                         ' covered character minus 7. For "2√3", heisura2 = 3
                                                                                                         ' - 1 = 2, giving a 23 px bar shifted by sa like the
                                                                                                         ' numerator.
-                                                                                                        If moji1.IndexOf("√") > 0 Then
+                                                                                                        If moji1.IndexOf("√") >= 0 Then
                                                                                                             g.DrawLine(pen1b, heisura1 + sa, yy - 11, heisura1 + sa + 15 * heisura2 - 7, yy - 11)
                                                                                                         End If
                                                                                                         For k = 0 To moji2.Length - 1
@@ -751,6 +755,8 @@ Public Class Form16
             ' trigger a wrap.
             st = st.Remove(0, 1)
         Next
+        g1.Dispose()
+        img.Dispose()
 
     End Sub
 
@@ -792,19 +798,19 @@ Public Class Form16
                     Next
                     st = st.Remove(0, tk) + moji1
 
-                    g.DrawString(moji, fnti, Brushes.Black, xx + kazu + 3, yy)
+                    g3.DrawString(moji, fnti, Brushes.Black, xx + kazu + 3, yy)
 
                     kazu = kazu + moji.Length * 32
                     kai = kai + moji.Length
 
                 Else
                     If Strings.Left(st, 1) = "Ò" Then
-                        g.DrawString("2", fonttype2, Brushes.Black, xx + kazu + 3, yy - 12)
+                        g3.DrawString("2", fonttype2, Brushes.Black, xx + kazu + 3, yy - 12)
                         kazu = kazu + 12
                         kai = kai + 1
                     Else
                         If Strings.Left(st, 1) = "Ó" Then
-                            g.DrawString("3", fonttype2, Brushes.Black, xx + kazu + 3, yy - 12)
+                            g3.DrawString("3", fonttype2, Brushes.Black, xx + kazu + 3, yy - 12)
                             kazu = kazu + 12
                             kai = kai + 1
                         Else
@@ -985,7 +991,7 @@ Public Class Form16
                                                                                                 ad = 0
                                                                                                 For k = 0 To moji1.Length - 1
                                                                                                     If moji1.Substring(k, 1) = "√" Then
-                                                                                                        g3.DrawString("√", fonttype1, Brushes.Black, tk, yy - 12)
+                                                                                                        g3.DrawString("√", fonttype1, Brushes.Black, tk + sa, yy - 12)
 
                                                                                                         shita = tk + 15 + 5
                                                                                                         tk = tk + 15 + 2
@@ -1016,6 +1022,9 @@ Public Class Form16
                                                                                                         End If
                                                                                                     End If
                                                                                                 Next
+                                                                                                If moji1.IndexOf("√") >= 0 Then
+                                                                                                    g3.DrawLine(pen1b, shita - 3 + sa, yy - 11, shita - 3 + sa + 15 * (moji1.Length - moji1.IndexOf("√")) - 7, yy - 11)
+                                                                                                End If
 
                                                                                                 For k = 0 To moji2.Length - 1
                                                                                                     If moji2.Substring(k, 1) >= "a" And moji2.Substring(k, 1) <= "z" Then
@@ -1151,6 +1160,8 @@ Public Class Form16
             ' this from running on an empty string.
             st = st.Remove(0, 1)
         Next
+        g1.Dispose()
+        img.Dispose()
 
     End Sub
 
