@@ -44,6 +44,8 @@ Partial Public Class Form21
         m1.FillRectangle(Brushes.White, 0, 0, 30, 60)
         m1.DrawString("{", fntc, Brushes.Black, 0, 0)
         g3.DrawImage(k1, xx - 10, yy - 13, 30, bai)
+        m1.Dispose()
+        k1.Dispose()
 
     End Sub
     ''' <summary>
@@ -58,6 +60,8 @@ Partial Public Class Form21
         m1.FillRectangle(Brushes.White, 0, 0, 30, 60)
         m1.DrawString("{", fntc, Brushes.Black, 0, 0)
         g.DrawImage(k1, xx - 10, yy - 13, 30, bai)
+        m1.Dispose()
+        k1.Dispose()
 
     End Sub
 End Class
