@@ -36,6 +36,8 @@ Partial Public Class Form21
 
         '----------------------------------------------------------------------
         If st = "" Then
+            gr.Dispose()
+            imgA.Dispose()
             Exit Sub
         End If
 
@@ -400,7 +402,7 @@ Partial Public Class Form21
                                                                                                     End If
                                                                                                 Next
 
-                                                                                                If kk1.IndexOf("√") > 0 Then
+                                                                                                If kk1.IndexOf("√") >= 0 Then
 
                                                                                                     g.DrawLine(pen1b, xx1 + q, yy - 11, (xx1 + q) + 15 * xx2 - 7, (yy - 11))
                                                                                                 End If
@@ -640,6 +642,8 @@ ry:
             st = st.Remove(0, 1)
         Next
 
+        gr.Dispose()
+        imgA.Dispose()
     End Sub
 
 End Class
