@@ -242,6 +242,14 @@ Partial Public Class Form21
                             End If
                         End If
                     Next
+                    If um = 6 Then
+                        l = j + k + 5
+                        If l > pm + k And pm > 0 Then
+                            g3.DrawLine(pen1b, m, yy - 12 + 1, pm + k, yy - 12 + 1)
+                        Else
+                            g3.DrawLine(pen1b, m, yy - 12 + 1, l, yy - 12 + 1)
+                        End If
+                    End If
                     For i = 0 To bunbo.Length - 1
                         If bunbo.Substring(i, 1) >= "a" And bunbo.Substring(i, 1) <= "z" Then
                             ' The denominator row sits 23 pixels below the numerator, and the bar
@@ -271,8 +279,8 @@ Partial Public Class Form21
                     ' The bar length follows the denominator here: 13 pixels per character plus 5.
                     ' For "12" that gives l = 31.
                     l = bunbo.ToString.Length * 13 + 5
-                    g3.DrawLine(pen1b, xx + x + 5, 25 + yy - 12, xx + x + l + 5 + 8, 25 + yy - 12)
-                    x = x + l + 7 + 5
+                    g3.DrawLine(pen1b, xx + x + 5, 25 + yy - 12, xx + x + l + 5 + 8 + um, 25 + yy - 12)
+                    x = x + l + 7 + 5 + um
                     x3 = x3 + bunbo.ToString.Length + 1
                 Else
                     k = (bunsi.ToString.Length - bunbo.ToString.Length) * 7
@@ -378,16 +386,18 @@ Partial Public Class Form21
             End If
             st = st.Remove(0, 1)
         Next
+        g7.Dispose()
+        bmp7.Dispose()
     End Sub
 
     ''' <summary>
-    ''' Least common multiple. j is the largest common divisor up to 200, and the result is (aa / j)
+    ''' Least common multiple. j is the largest common divisor found, and the result is (aa / j)
     ''' * (bb / j) * j. For 4 and 6: j = 2, giving 2 * 3 * 2 = 12. If both inputs are zero, j ends
     ''' at 200 and the result is 0.
     ''' </summary>
     Function Smallbai(aa As Integer, bb As Integer) As Integer
         Dim i, j As Integer
-        For i = 1 To 200
+        For i = 1 To Math.Max(200, Math.Min(Math.Abs(aa), Math.Abs(bb)))
             If aa Mod i = 0 And bb Mod i = 0 Then
                 j = i
             End If
