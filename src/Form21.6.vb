@@ -281,7 +281,7 @@ Partial Public Class Form21
                         mkota(x) = mozi1
                     End If
                 ElseIf h > 0 Then
-                    mkota(x) = mozi1 & "+#" & Math.Abs(h).ToString & "/" & j.ToString & "#" & mozi3
+                    mkota(x) = mozi1 & If(mozi1 = "", "#", "+#") & Math.Abs(h).ToString & "/" & j.ToString & "#" & mozi3
                 End If
             End If
 
@@ -391,7 +391,7 @@ Partial Public Class Form21
                 If h < 0 Then
                     kao1 = "-#" & Math.Abs(h).ToString & "/" & j.ToString & "#" & mozi2
                 Else
-                    kao1 = "#" & Math.Abs(h).ToString & "/" & j.ToString & "#" & mozi2
+                    kao1 = "+#" & Math.Abs(h).ToString & "/" & j.ToString & "#" & mozi2
                 End If
             End If
 
@@ -705,7 +705,7 @@ Partial Public Class Form21
             If c < 0 Then
                 su3 = "Í" & kao2 & "Ì"
             Else
-                su3 = kao2
+                su3 = kao2.Substring(1)
             End If
 
             ' Question form: e times the sum of the two fractional terms.
