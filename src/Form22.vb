@@ -130,6 +130,8 @@ Public Class Form22
         g.FillRectangle(Brushes.White, 0, 0, 30, 60)
         g.DrawString("{", fntc, Brushes.Black, 0, 0)
         g3.DrawImage(img, xx - 10, yy - 13, 30, bai)
+        g.Dispose()
+        img.Dispose()
     End Sub
     ''' <summary>
     ''' Draws the same stretched brace on the sheet bitmap g instead of g3.
@@ -140,6 +142,8 @@ Public Class Form22
         g1.FillRectangle(Brushes.White, 0, 0, 30, 60)
         g1.DrawString("{", fntc, Brushes.Black, 0, 0)
         g.DrawImage(img1, xx - 10, yy - 13, 30, bai)
+        g1.Dispose()
+        img1.Dispose()
     End Sub
 
     ''' <summary>
@@ -237,13 +241,13 @@ Public Class Form22
                 subtop2 = subtop2 + 12
                 tantop = tantop + 1
             ElseIf Strings.Left(st, 1) = "Í" Then '(
-                ' One scratch bitmap is reused for every bracket, so it is cleared to white before
+                ' One scratch bitmap is reused for every bracket, so it is cleared before
                 ' each glyph.
-                g1.FillRectangle(Brushes.White, 0, 0, 50, 100)
+                g1.Clear(Color.Transparent)
                 g1.DrawString("(", fonttype1, Brushes.Black, -7, 0)
                 ' The scratch bitmap is 50×100 but is drawn into a 50×200 box, stretching the
-                ' bracket to twice its height. Its white fill is copied too, so anything already
-                ' drawn inside that box is painted over. Text drawn afterwards stays visible.
+                ' bracket to twice its height. Its background is transparent, so anything already
+                ' drawn inside that box stays visible. Text drawn afterwards stays visible.
                 g.DrawImage(img1, xx + subtop2 + 5, yy - 12, 50, 200)
                 subtop2 = subtop2 + 11
                 tantop = tantop + 1
@@ -429,7 +433,7 @@ Public Class Form22
                                 End If
                             End If
                         Next hairetu
-                        If bunshi.IndexOf("√") > 0 Then
+                        If bunshi.IndexOf("√") >= 0 Then
                             g.DrawLine(pen1b, rutoiti + tantou, yy - 11, rutoiti + tantou + 15 * reibana2 - 7, yy - 11)
                         End If
 
@@ -589,6 +593,8 @@ Public Class Form22
             ' out of text before the loop ends and throws.
             st = st.Remove(0, 1)
         Next
+        g1.Dispose()
+        img1.Dispose()
 
     End Sub
 
@@ -596,7 +602,7 @@ Public Class Form22
     ''' <summary>
     ''' This follows the same layout rules as gyou2 but draws mostly on g3, the 300×600 bitmap,
     ''' instead of the sheet. It has no "Þ"/"Ý" toggle and no root handling in denominators. The
-    ''' "$", "Ò" and "Ó" branches draw on g.
+    ''' "$", "Ò" and "Ó" branches draw on g3 too.
     ''' </summary>
     Sub gyou23(xx As Integer, yy As Integer, st As String, su As Integer)
         Dim i As Integer
@@ -646,15 +652,15 @@ Public Class Form22
                 Next
                 st = st.Remove(0, retu1) & retu2
 
-                g.DrawString(retu, fnti, Brushes.Black, xx + subtop2 + 3, yy)
+                g3.DrawString(retu, fnti, Brushes.Black, xx + subtop2 + 3, yy)
                 subtop2 = subtop2 + retu.Length * 32
                 tantop = tantop + retu.Length
             ElseIf Strings.Left(st, 1) = "Ò" Then
-                g.DrawString("2", fonttype2, Brushes.Black, xx + subtop2 + 3, yy - 12)
+                g3.DrawString("2", fonttype2, Brushes.Black, xx + subtop2 + 3, yy - 12)
                 subtop2 = subtop2 + 12
                 tantop = tantop + 1
             ElseIf Strings.Left(st, 1) = "Ó" Then
-                g.DrawString("3", fonttype2, Brushes.Black, xx + subtop2 + 3, yy - 12)
+                g3.DrawString("3", fonttype2, Brushes.Black, xx + subtop2 + 3, yy - 12)
                 subtop2 = subtop2 + 12
                 tantop = tantop + 1
             ElseIf Strings.Left(st, 1) = "~" Then
@@ -807,7 +813,7 @@ Public Class Form22
                         For hairetu = 0 To bunshi.Length - 1
                             hanpatu = bunshi.Substring(hairetu, 1)
                             If hanpatu = "√" Then
-                                g3.DrawString("√", fonttype1, Brushes.Black, tanmatu, yy - 12)
+                                g3.DrawString("√", fonttype1, Brushes.Black, tanmatu + tantou, yy - 12)
                                 tanmatu0 = tanmatu + 15 + 5
                                 tanmatu = tanmatu + 15 + 2
                                 subtop1 = 6
