@@ -169,6 +169,8 @@ Public Class Form24
         g.DrawString("{", fntc, Brushes.Black, 0, 0)
 
         g3.DrawImage(img, xx - 10, yy - 13, 30, bai)
+        g.Dispose()
+        img.Dispose()
     End Sub
     ''' <summary>
     ''' Same brace as kakko, drawn on the sheet through Me.g. The local g draws only into the
@@ -181,6 +183,8 @@ Public Class Form24
         g.DrawString("{", fntc, Brushes.Black, 0, 0)
 
         Me.g.DrawImage(img, xx - 10, yy - 13, 30, bai)
+        g.Dispose()
+        img.Dispose()
     End Sub
     ''' <summary>
     ''' Lays out one markup string st on the sheet through g, starting at (xx, yy) and wrapping at
@@ -590,7 +594,7 @@ Public Class Form24
                                                                                                         End If
                                                                                                     End If
                                                                                                 Next
-                                                                                                If nufkot.IndexOf("√") > 0 Then
+                                                                                                If nufkot.IndexOf("√") >= 0 Then
                                                                                                     g.DrawLine(Me.pen1b, dmojix2 + zei, yy - 11, dmojix2 + zei + 15 * dmojiytoku - 7, yy - 11)
                                                                                                 End If
 
@@ -833,10 +837,12 @@ Public Class Form24
             st = st.Remove(0, 1)
 
         Next
+        g1.Dispose()
+        img.Dispose()
     End Sub
     ''' <summary>
-    ''' Lays out st with gyou2's markup and spacing, drawing through g3, except that the $, Ò and Ó
-    ''' branches draw through g. It has no Þ/Ý switch, and its denominators draw every character
+    ''' Lays out st with gyou2's markup and spacing, drawing through g3. It has no Þ/Ý switch,
+    ''' and its denominators draw every character
     ''' plainly, with no ß/á roots.
     ''' </summary>
     Public Sub gyou23(xx As Integer, yy As Integer, st As String, su As Integer)
@@ -871,7 +877,7 @@ Public Class Form24
 
         For bunmm As Integer = 1 To st.Length
 
-            If Microsoft.VisualBasic.Left(st, 1) >= "a" And Microsoft.VisualBasic.Left(st, bunmm) <= "z" Then
+            If Microsoft.VisualBasic.Left(st, 1) >= "a" And Microsoft.VisualBasic.Left(st, 1) <= "z" Then
                 g3.DrawString(Microsoft.VisualBasic.Left(st, 1), fonttype3, Brushes.Black, xx + dx, yy - 6 + 2)
                 If Microsoft.VisualBasic.Left(st, 1) = "m" Or Microsoft.VisualBasic.Left(st, 1) = "w" Then
                     dx += 22
@@ -893,13 +899,13 @@ Public Class Form24
 
                     st = st.Remove(0, linei) + bun2
 
-                    g.DrawString(bun, fnti, Brushes.Black, xx + dx + 3, yy)
+                    g3.DrawString(bun, fnti, Brushes.Black, xx + dx + 3, yy)
 
                     dx += bun.Length * 32
                     dy += bun.Length
                 Else
                     If Microsoft.VisualBasic.Left(st, 1) = "Ò" Then
-                        g.DrawString("2", fonttype2, Brushes.Black, xx + dx + 3, yy - 12)
+                        g3.DrawString("2", fonttype2, Brushes.Black, xx + dx + 3, yy - 12)
 
                         dx += 12
                         dy += 1
@@ -907,7 +913,7 @@ Public Class Form24
                     Else
 
                         If Microsoft.VisualBasic.Left(st, 1) = "Ó" Then
-                            g.DrawString("3", fonttype2, Brushes.Black, xx + dx + 3, yy - 12)
+                            g3.DrawString("3", fonttype2, Brushes.Black, xx + dx + 3, yy - 12)
                             dx += 12
                             dy += 1
 
@@ -1305,6 +1311,8 @@ Public Class Form24
             st = st.Remove(0, 1)
 
         Next
+        g1.Dispose()
+        img.Dispose()
     End Sub
 
     ''' <summary>
