@@ -139,10 +139,11 @@ Public Class Form26
         ' The print dialog opens first, then page setup; cancelling either one prints nothing.
         If dlg.ShowDialog() = DialogResult.OK Then
             If pdlg.ShowDialog() = DialogResult.OK Then
-                ' Print raises PrintPage, which stretches the whole image into the margin
-                ' rectangle on a single page. On A4 portrait that rectangle is 527 × 869
-                ' hundredths of an inch, proportionally narrower than 1310 × 1940, so the picture
-                ' is squeezed sideways. PictureBox1.Image must be set; Form26_Load sets it.
+                ' Print raises PrintPage, which scales the whole image to fit the margin
+                ' rectangle on a single page, keeping its proportions. On A4 portrait that
+                ' rectangle is 527 × 869 hundredths of an inch, proportionally narrower than
+                ' 1310 × 1940, so the picture fills its width. PictureBox1.Image must be set;
+                ' Form26_Load sets it.
                 pd.Print()
             End If
         End If
@@ -152,6 +153,9 @@ Public Class Form26
     Private Sub pd_PrintPage(ByVal sender As Object, ByVal e As PrintPageEventArgs)
         '余白を除いた印刷可能範囲を取得 
         Dim rect As Rectangle = e.MarginBounds
+        Dim pimg As Image = PictureBox1.Image
+        Dim scale As Double = Math.Min(rect.Width / pimg.Width, rect.Height / pimg.Height)
+        rect = New Rectangle(rect.X, rect.Y, CInt(pimg.Width * scale), CInt(pimg.Height * scale))
         '印刷可能範囲を使用して画像を印刷 
         e.Graphics.DrawImage(PictureBox1.Image, rect)
         '次のページがないことを知らせる 
@@ -169,6 +173,8 @@ Public Class Form26
         symbolg.FillRectangle(Brushes.White, 0, 0, 30, 60)
         symbolg.DrawString("{", fntc, Brushes.Black, 0, 0)
         g3.DrawImage(symbolbmp, xx - 10, yy - 13, 30, bai)
+        symbolg.Dispose()
+        symbolbmp.Dispose()
     End Sub
     ''' <summary>
     ''' Same as kakko, but draws onto the page bitmap through g.
@@ -179,6 +185,8 @@ Public Class Form26
         symbolg.FillRectangle(Brushes.White, 0, 0, 30, 60)
         symbolg.DrawString("{", fntc, Brushes.Black, 0, 0)
         g.DrawImage(symbolbmp, xx - 10, yy - 13, 30, bai)
+        symbolg.Dispose()
+        symbolbmp.Dispose()
     End Sub
 
     ''' <summary>
@@ -555,7 +563,7 @@ Public Class Form26
                                                                                                             End If
                                                                                                         Next
 
-                                                                                                        If temp.IndexOf("√") > 0 Then
+                                                                                                        If temp.IndexOf("√") >= 0 Then
                                                                                                             ' The overline is 15 px per character from √ onward,
                                                                                                             ' minus 7. For the numerator "2√3", rootlen is 2,
                                                                                                             ' giving a 23 px line at yy - 11.
@@ -783,6 +791,8 @@ Public Class Form26
             st = st.Remove(0, 1)
 
         Next
+        symbolg.Dispose()
+        symbolbmp.Dispose()
     End Sub
     ''' <summary>
     ''' Same markup and wrapping rules as gyou2, drawn mainly onto g3. Þ and Ý have no branch here
@@ -804,6 +814,8 @@ Public Class Form26
         Dim m2 As Integer
         Dim m3 As Integer
         Dim m4 As Integer
+        Dim rootx As Integer
+        Dim rootlen As Integer
         Dim temp As String
         Dim temp2 As String
         Dim sttemp As String
@@ -818,7 +830,7 @@ Public Class Form26
         ' for every swallowed run.
         For i As Integer = 1 To st.Length
             '変数の値の表示
-            If Strings.Left(st, 1) >= "a" And Strings.Left(st, i) <= "z" Then
+            If Strings.Left(st, 1) >= "a" And Strings.Left(st, 1) <= "z" Then
                 '変数の値の表示
                 g3.DrawString(Strings.Left(st, 1), fonttype3, Brushes.Black, xx + m, yy - 6 + 2)
                 If Strings.Left(st, 1) = "m" Or Strings.Left(st, 1) = "w" Then
@@ -839,17 +851,17 @@ Public Class Form26
                         temp2 = temp2 + " "
                     Next
                     st = st.Remove(0, time) + temp2
-                    g.DrawString(temp, fnti, Brushes.Black, xx + m + 3, yy)
+                    g3.DrawString(temp, fnti, Brushes.Black, xx + m + 3, yy)
                     m = m + temp.Length * 32
                     k = k + temp.Length
                 Else
                     If Strings.Left(st, 1) = "Ò" Then
-                        g.DrawString("2", fonttype2, Brushes.Black, xx + m + 3, yy - 12)
+                        g3.DrawString("2", fonttype2, Brushes.Black, xx + m + 3, yy - 12)
                         m = m + 12
                         k = k + 1
                     Else
                         If Strings.Left(st, 1) = "Ó" Then
-                            g.DrawString("3", fonttype2, Brushes.Black, xx + m + 3, yy - 12)
+                            g3.DrawString("3", fonttype2, Brushes.Black, xx + m + 3, yy - 12)
                             m = m + 12
                             k = k + 1
                         Else
@@ -1041,12 +1053,14 @@ Public Class Form26
                                                                                                 m2 = 0
                                                                                                 For i2 As Integer = 0 To temp.Length - 1
                                                                                                     If temp.Substring(i2, 1) = "√" Then
-                                                                                                        g3.DrawString("√", fonttype1, Brushes.Black, sx, yy - 12)
+                                                                                                        g3.DrawString("√", fonttype1, Brushes.Black, sx + n, yy - 12)
 
                                                                                                         m1 = sx + 15 + 5
                                                                                                         sx = sx + 15 + 2
                                                                                                         rootflg = 6
                                                                                                         m4 = 2
+                                                                                                        rootx = sx
+                                                                                                        rootlen = temp.Length - temp.IndexOf("√")
                                                                                                     Else
                                                                                                         If temp.Substring(i2, 1) = "Æ" Then
                                                                                                             g3.DrawString("+", fonttype1, Brushes.Black, sx + n, yy - 14)
@@ -1072,6 +1086,10 @@ Public Class Form26
                                                                                                         End If
                                                                                                     End If
                                                                                                 Next
+
+                                                                                                If temp.IndexOf("√") >= 0 Then
+                                                                                                    g3.DrawLine(pen1b, rootx + n, yy - 11, rootx + n + 15 * rootlen - 7, yy - 11)
+                                                                                                End If
 
                                                                                                 For i2 As Integer = 0 To temp2.Length - 1
                                                                                                     If temp2.Substring(i2, 1) >= "a" And temp2.Substring(i2, 1) <= "z" Then
