@@ -142,6 +142,8 @@ Public Class Form27
         g2.FillRectangle(Brushes.White, 0, 0, 30, 60)
         g2.DrawString("{", fntc, Brushes.Black, 0, 0)
         g3.DrawImage(bmp, xx - 10, yy - 13, 30, bai)
+        g2.Dispose()
+        bmp.Dispose()
     End Sub
 
     ''' <summary>
@@ -156,6 +158,8 @@ Public Class Form27
         g2.FillRectangle(Brushes.White, 0, 0, 30, 60)
         g2.DrawString("{", fntc, Brushes.Black, 0, 0)
         g.DrawImage(bmp, xx - 10, yy - 13, 30, bai)
+        g2.Dispose()
+        bmp.Dispose()
 
     End Sub
 
@@ -584,11 +588,13 @@ Public Class Form27
             st = st.Remove(0, 1)
 
         Next
+        g2.Dispose()
+        bmp.Dispose()
     End Sub
 
     ''' <summary>
-    ''' Same markup and wrapping as gyou2, but most drawing goes to g3 (the 300x600 img3). The "$"
-    ''' span and the first "Ò"/"Ó" branches still draw on g. Its fraction denominator knows only
+    ''' Same markup and wrapping as gyou2, but the drawing goes to g3 (the 300x600 img3).
+    ''' Its fraction denominator knows only
     ''' letters and plain characters, so "ß", "á" and zen are not used here.
     ''' </summary>
     Public Sub gyou23(ByVal xx As Integer, ByVal yy As Integer, ByVal st As String, ByVal su As Integer)
@@ -610,7 +616,7 @@ Public Class Form27
         For iii As Integer = 1 To st.Length '文字数分繰り返し
 
             'english
-            If Microsoft.VisualBasic.Left(st, 1) >= "a" And Microsoft.VisualBasic.Left(st, iii) <= "z" Then
+            If Microsoft.VisualBasic.Left(st, 1) >= "a" And Microsoft.VisualBasic.Left(st, 1) <= "z" Then
                 g3.DrawString(Microsoft.VisualBasic.Left(st, 1), fonttype3, Brushes.Black, xx + kisuu, yy - 6 + 2)
                 If Microsoft.VisualBasic.Left(st, 1) = "m" Or Microsoft.VisualBasic.Left(st, 1) = "w" Then
                     kisuu += 22
@@ -627,15 +633,15 @@ Public Class Form27
                     jsb = jsb + " "
                 Next
                 st = st.Remove(0, sho) + jsb
-                g.DrawString(jh, fnti, Brushes.Black, xx + kisuu + 3, yy)
+                g3.DrawString(jh, fnti, Brushes.Black, xx + kisuu + 3, yy)
                 kisuu = kisuu + jh.Length * 32
                 gousuu = gousuu + jh.Length
             ElseIf Microsoft.VisualBasic.Left(st, 1) = "Ò" Then
-                g.DrawString("2", fonttype2, Brushes.Black, xx + kisuu + 3, yy - 12)
+                g3.DrawString("2", fonttype2, Brushes.Black, xx + kisuu + 3, yy - 12)
                 kisuu = kisuu + 12
                 gousuu += 1
             ElseIf Microsoft.VisualBasic.Left(st, 1) = "Ó" Then
-                g.DrawString("3", fonttype2, Brushes.Black, xx + kisuu + 3, yy - 12)
+                g3.DrawString("3", fonttype2, Brushes.Black, xx + kisuu + 3, yy - 12)
                 kisuu = kisuu + 12
                 gousuu += 1
             ElseIf Microsoft.VisualBasic.Left(st, 1) = "~" Then
@@ -789,7 +795,7 @@ Public Class Form27
                     hnp = 0
                     For i As Integer = 0 To wa.Length - 1 Step 1
                         If wa.Substring(i, 1) = "√" Then
-                            g3.DrawString("√", fonttype1, Brushes.Black, CSU2, yy - 12)
+                            g3.DrawString("√", fonttype1, Brushes.Black, CSU2 + csu, yy - 12)
                             zx = CSU2 + 15 + 5
                             CSU2 = CSU2 + 15 + 2
                             hanu = 6
@@ -914,6 +920,8 @@ Public Class Form27
             st = st.Remove(0, 1)
 
         Next
+        g2.Dispose()
+        bmp.Dispose()
     End Sub
     ''' <summary>
     ''' Builds both pages into img before it is shown. The question page starts at y = 0 and the
