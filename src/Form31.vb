@@ -159,6 +159,8 @@ Public Class Form31
         Dim g5 As Graphics = Graphics.FromImage(img5)
         ' An empty string draws nothing and leaves img as it was.
         If st = "" Then
+            g5.Dispose()
+            img5.Dispose()
             Exit Sub
         End If
         ' gp draws denominator characters 4 pixels lower (yy - 8 instead of yy - 12). It starts
@@ -719,6 +721,8 @@ Public Class Form31
             ' and left their closing mark at the front, and this Remove deletes it.
             st = st.Remove(0, 1)
         Next
+        g5.Dispose()
+        img5.Dispose()
 
     End Sub
 
@@ -729,7 +733,7 @@ Public Class Form31
     ''' but nothing is drawn then either, because the loop runs zero times.
     ''' </summary>
     Sub Gyou23(xx As Integer, yy As Integer, st As String, su As Integer)
-        Dim x, h, ygen, ys, a, b, c, d, e, bb, yd1, ha, ns1, ns2, op, sp As Integer
+        Dim x, h, ygen, ys, a, b, c, d, e, bb, yd1, ha, ns1, ns2, op, sp, xxx, ssu As Integer
         Dim f, q, k As String
         Dim gp As Boolean
         Dim img5 As New Bitmap(50, 100)
@@ -769,17 +773,17 @@ Public Class Form31
                                 k = k & " "
                             Next
                             st = st.Remove(0, e) + k
-                            g.DrawString(f, fnti, Brushes.Black, xx + a + 3, yy)
+                            g3.DrawString(f, fnti, Brushes.Black, xx + a + 3, yy)
                             a += f.Length * 32
                             b += f.Length
                         Else
                             If Strings.Left(st, 1) = "Ò" Then
-                                g.DrawString("2", fntt, Brushes.Black, xx + a + 3, yy - 12)
+                                g3.DrawString("2", fntt, Brushes.Black, xx + a + 3, yy - 12)
                                 a += 12
                                 b += 1
                             Else
                                 If Strings.Left(st, 1) = "Ó" Then
-                                    g.DrawString("3", fntt, Brushes.Black, xx + a + 3, yy - 12)
+                                    g3.DrawString("3", fntt, Brushes.Black, xx + a + 3, yy - 12)
                                     a += 12
                                     b += 1
                                 Else
@@ -949,11 +953,13 @@ Public Class Form31
                                                                                                         For w = 0 To f.Length - 1
 
                                                                                                             If f.Substring(w, 1) = "√" Then
-                                                                                                                g3.DrawString("√", fnt, Brushes.Black, yd1, yy - 12)
+                                                                                                                g3.DrawString("√", fnt, Brushes.Black, yd1 + bb, yy - 12)
                                                                                                                 ns1 = yd1 + 15 + 5
                                                                                                                 yd1 += 15 + 2
                                                                                                                 ha = 6
                                                                                                                 sp = 2  '20210411追加
+                                                                                                                xxx = yd1
+                                                                                                                ssu = f.Length - f.IndexOf("√")
 
                                                                                                             Else
                                                                                                                 If f.Substring(w, 1) = "Æ" Then
@@ -980,6 +986,9 @@ Public Class Form31
                                                                                                                 End If
                                                                                                             End If
                                                                                                         Next
+                                                                                                        If f.IndexOf("√") >= 0 Then
+                                                                                                            g3.DrawLine(pen1b, xxx + bb, yy - 11, xxx + bb + 15 * ssu - 7, yy - 11)
+                                                                                                        End If
                                                                                                         For w = 0 To q.Length - 1
 
                                                                                                             If q.Substring(w, 1) >= "a" And q.Substring(w, 1) <= "z" Then '20211002変更
@@ -1191,6 +1200,8 @@ Public Class Form31
     ''' left out of the picture.
     ''' </summary>
     Sub syoki()
+        ' Whitens the whole of img, including any part past the 600-pixel view.
+        g.FillRectangle(Brushes.White, 0, 0, img.Width, img.Height)
         Button12.Hide()     '20211007追加
         If RadioButton6.Checked = True Then
             Button12.Show()  '20211007追加
@@ -1210,8 +1221,8 @@ Public Class Form31
         miti(1) = 1
         miti(10) = 3
 
-        ' Only the 600 × 610 area that PictureBox1 shows is whitened. img itself is 1300 pixels
-        ' wide.
+        ' syoki has already whitened the whole img; this whitens the 600 × 610 area that
+        ' PictureBox1 shows once more.
         g.FillRectangle(Brushes.White, 0, 0, 600, 610)
         monst(0) = "次の計算をしなさい。"
         Dim x As Integer = 1
@@ -3066,9 +3077,9 @@ Public Class Form31
     ''' </summary>
     Private Sub Button13_Click(sender As Object, e As EventArgs) Handles Button13.Click '選択6問印刷
         If TextBox3.Text <> "" Then
-            ' A number beyond the Integer range, such as eleven or more digits, makes
-            ' Integer.Parse throw OverflowException before the range check runs.
-            If (Integer.Parse(TextBox3.Text)) < 1 Or (Integer.Parse(TextBox3.Text)) > 10 Then
+            ' A number beyond the Integer range, such as eleven or more digits, or text that is
+            ' not a number, fails the check like any other value outside 1 to 10.
+            If OutOfRange(TextBox3.Text) Then
                 MessageBox.Show("1～10の数字を入力して下さい。")
                 TextBox3.Text = ""
                 TextBox3.Focus()
@@ -3076,7 +3087,7 @@ Public Class Form31
             End If
         End If
         If TextBox4.Text <> "" Then
-            If (Integer.Parse(TextBox4.Text)) < 1 Or (Integer.Parse(TextBox4.Text)) > 10 Then
+            If OutOfRange(TextBox4.Text) Then
                 MessageBox.Show("1～10の数字を入力して下さい。")
                 TextBox4.Text = ""
                 TextBox4.Focus()
@@ -3085,7 +3096,7 @@ Public Class Form31
         End If
 
         If TextBox5.Text <> "" Then
-            If (Integer.Parse(TextBox5.Text)) < 1 Or (Integer.Parse(TextBox5.Text)) > 10 Then
+            If OutOfRange(TextBox5.Text) Then
                 MessageBox.Show("1～10の数字を入力して下さい。")
                 TextBox5.Text = ""
                 TextBox5.Focus()
@@ -3093,7 +3104,7 @@ Public Class Form31
             End If
         End If
         If TextBox6.Text <> "" Then
-            If (Integer.Parse(TextBox6.Text)) < 1 Or (Integer.Parse(TextBox6.Text)) > 10 Then
+            If OutOfRange(TextBox6.Text) Then
                 MessageBox.Show("1～10の数字を入力して下さい。")
                 TextBox6.Text = ""
                 TextBox6.Focus()
@@ -3101,7 +3112,7 @@ Public Class Form31
             End If
         End If
         If TextBox7.Text <> "" Then
-            If (Integer.Parse(TextBox7.Text)) < 1 Or (Integer.Parse(TextBox7.Text)) > 10 Then
+            If OutOfRange(TextBox7.Text) Then
                 MessageBox.Show("1～10の数字を入力して下さい。")
                 TextBox7.Text = ""
                 TextBox7.Focus()
@@ -3109,7 +3120,7 @@ Public Class Form31
             End If
         End If
         If TextBox8.Text <> "" Then
-            If (Integer.Parse(TextBox8.Text)) < 1 Or (Integer.Parse(TextBox8.Text)) > 10 Then
+            If OutOfRange(TextBox8.Text) Then
                 MessageBox.Show("1～10の数字を入力して下さい。")
                 TextBox8.Text = ""
                 TextBox8.Focus()
@@ -3131,6 +3142,11 @@ Public Class Form31
         Form36.Close()
         Form36.Show()
     End Sub
+    Private Function OutOfRange(s As String) As Boolean
+        Dim n As Integer
+        Return Not Integer.TryParse(s, n) OrElse n < 1 OrElse n > 10
+    End Function
+
     '0502追加
     Private Sub TextBox_KeyPress(sender As Object, e As KeyPressEventArgs) _
     Handles TextBox8.KeyPress, TextBox7.KeyPress, TextBox6.KeyPress, TextBox5.KeyPress, _
@@ -3149,7 +3165,7 @@ Public Class Form31
     ''' </summary>
     Private Sub Button14_Click(sender As Object, e As EventArgs) Handles Button14.Click     '選択4問選択印刷
         If TextBox3.Text <> "" Then
-            If (Integer.Parse(TextBox3.Text)) < 1 Or (Integer.Parse(TextBox3.Text)) > 10 Then
+            If OutOfRange(TextBox3.Text) Then
                 MessageBox.Show("1～10の数字を入力して下さい。")
                 TextBox3.Text = ""
                 TextBox3.Focus()
@@ -3157,7 +3173,7 @@ Public Class Form31
             End If
         End If
         If TextBox4.Text <> "" Then
-            If (Integer.Parse(TextBox4.Text)) < 1 Or (Integer.Parse(TextBox4.Text)) > 10 Then
+            If OutOfRange(TextBox4.Text) Then
                 MessageBox.Show("1～10の数字を入力して下さい。")
                 TextBox4.Text = ""
                 TextBox4.Focus()
@@ -3166,7 +3182,7 @@ Public Class Form31
         End If
 
         If TextBox5.Text <> "" Then
-            If (Integer.Parse(TextBox5.Text)) < 1 Or (Integer.Parse(TextBox5.Text)) > 10 Then
+            If OutOfRange(TextBox5.Text) Then
                 MessageBox.Show("1～10の数字を入力して下さい。")
                 TextBox5.Text = ""
                 TextBox5.Focus()
@@ -3174,7 +3190,7 @@ Public Class Form31
             End If
         End If
         If TextBox6.Text <> "" Then
-            If (Integer.Parse(TextBox6.Text)) < 1 Or (Integer.Parse(TextBox6.Text)) > 10 Then
+            If OutOfRange(TextBox6.Text) Then
                 MessageBox.Show("1～10の数字を入力して下さい。")
                 TextBox6.Text = ""
                 TextBox6.Focus()
