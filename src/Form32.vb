@@ -770,6 +770,8 @@ Public Class Form32
             st = st.Remove(0, 1)
 
         Next
+        gz.Dispose()
+        imgz.Dispose()
 
     End Sub
     ''' <summary>
