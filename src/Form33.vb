@@ -178,6 +178,8 @@ Public Class Form33
         pg.DrawString("{", fntc, Brushes.Black, 0, 0)
 
         g3.DrawImage(pic, xx - 10, yy - 13, 30, bai)
+        pg.Dispose()
+        pic.Dispose()
 
     End Sub
 
@@ -193,6 +195,8 @@ Public Class Form33
         pg.DrawString("{", fntc, Brushes.Black, 0, 0)
 
         g.DrawImage(pic, xx - 10, yy - 13, 30, bai)
+        pg.Dispose()
+        pic.Dispose()
 
     End Sub
     ''' <summary>
@@ -585,7 +589,7 @@ Public Class Form33
                         End If
                     Next
 
-                    If moji2.IndexOf("√") > 0 Then
+                    If moji2.IndexOf("√") >= 0 Then
 
                         g.DrawLine(pen1b, w2 + aa1, yy - 11, w2 + aa1 + (15 * (syo) - 7), yy - 11)
                     End If
@@ -800,6 +804,8 @@ rrr:
 
             st = st.Remove(0, 1)
         Next
+        pgg.Dispose()
+        picc.Dispose()
 
     End Sub
     ''' <summary>
@@ -838,7 +844,7 @@ rrr:
         ' that every pass has a character to remove.
         For tr = 1 To st.Length
 
-            If Strings.Left(st, 1) >= "a" And Strings.Left(st, tr) <= "z" Then
+            If Strings.Left(st, 1) >= "a" And Strings.Left(st, 1) <= "z" Then
                 g3.DrawString(Strings.Left(st, 1), fonttype3, Brushes.Black, xx + px, yy - 6 + 2)
                 If Strings.Left(st, 1) = "m" Or Strings.Left(st, 1) = "w" Then
                     px = px + 22
@@ -859,18 +865,18 @@ rrr:
 
                     st = st.Remove(0, ytx) & moji
 
-                    g.DrawString(moji2, fnti, Brushes.Black, xx + px + 3, yy)
+                    g3.DrawString(moji2, fnti, Brushes.Black, xx + px + 3, yy)
                     px = px + moji2.Length * 32
                     py = py + moji2.Length
                 Else
 
                     If Strings.Left(st, 1) = "Ò" Then  '2乗
-                        g.DrawString("2", fonttype2, Brushes.Black, xx + px + 3, yy - 12)
+                        g3.DrawString("2", fonttype2, Brushes.Black, xx + px + 3, yy - 12)
                         px = px + 12
                         py = py + 1
                     Else
                         If Strings.Left(st, 1) = "Ó" Then  '3乗
-                            g.DrawString("3", fonttype2, Brushes.Black, xx + px + 3, yy - 12)
+                            g3.DrawString("3", fonttype2, Brushes.Black, xx + px + 3, yy - 12)
                             px = px + 12
                             py = py + 1
                         Else
@@ -1072,11 +1078,12 @@ rrr:
 
                                                                                             data2 = moji2.Substring(f2, 1)
                                                                                             If data2 = "√" Then
-                                                                                                g3.DrawString("√", fonttype1, Brushes.Black, lx, yy - 12)
+                                                                                                g3.DrawString("√", fonttype1, Brushes.Black, lx + aa1, yy - 12)
                                                                                                 p12 = lx + 15 + 5
                                                                                                 lx = lx + 15 + 2
                                                                                                 tensu = 6
                                                                                                 w4 = 2
+                                                                                                w2 = lx
                                                                                             Else
                                                                                                 If data2 = "Æ" Then
                                                                                                     g3.DrawString("+", fonttype1, Brushes.Black, lx + aa1, yy - 14)
@@ -1105,6 +1112,9 @@ rrr:
                                                                                             End If
                                                                                         Next
 
+                                                                                        If moji2.IndexOf("√") >= 0 Then
+                                                                                            g3.DrawLine(pen1b, w2 + aa1, yy - 11, w2 + aa1 + (15 * (moji2.Length - moji2.IndexOf("√")) - 7), yy - 11)
+                                                                                        End If
                                                                                         For f2 = 0 To moji0.Length - 1
                                                                                             data2 = moji0.Substring(f2, 1)
                                                                                             If data2 >= "a" And data2 <= "z" Then
@@ -1250,6 +1260,8 @@ rrr:
 
             st = st.Remove(0, 1)
         Next
+        pgg.Dispose()
+        picc.Dispose()
     End Sub
     Private Sub Form33_Load(sender As Object, e As EventArgs) Handles MyBase.Load
 
