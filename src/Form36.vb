@@ -447,7 +447,7 @@ Public Class Form36
 
                         End If
                     Next
-                    If ss1.IndexOf("√") > 0 Then
+                    If ss1.IndexOf("√") >= 0 Then
                         ' The overbar length here comes from rootlen, the count of characters from
                         ' √ to the end, at 15 px each less 7. For example, "√12" gives 38 px.
                         g.DrawLine(pen1b, rootx + len, yy - 11, rootx + len + 15 * rootlen - 7, yy - 11)
@@ -649,6 +649,8 @@ mm:
 
         Next
 
+        g0.Dispose()
+        img0.Dispose()
     End Sub
     ''' <summary>
     ''' This uses the same encoding as gyou2 with fewer cases. Þ and Ý are drawn as plain
@@ -685,7 +687,7 @@ mm:
         ' running out.
         For i = 1 To st.Length
 
-            If Strings.Left(st, 1) >= "a" And Strings.Left(st, i) <= "z" Then
+            If Strings.Left(st, 1) >= "a" And Strings.Left(st, 1) <= "z" Then
                 g3.DrawString(Strings.Left(st, 1), fonttype3, Brushes.Black, xx + xp, yy - 6 + 2)
                 If Strings.Left(st, 1) = "m" Or Strings.Left(st, 1) = "w" Then
                     xp = xp + 22
