@@ -640,6 +640,8 @@ Public Class Form37
             End If
             st = st.Remove(0, 1)
         Next z1
+        g5.Dispose()
+        img5.Dispose()
     End Sub
     ''' <summary>
     ''' Variant of gyou2 for the g3 surface. It has no Þ/Ý switch and no ß/á denominator roots, so
@@ -658,7 +660,7 @@ Public Class Form37
         Dim g5 As Graphics = Graphics.FromImage(img5)
         Dim lang As Integer = st.Length
         For z1 = 1 To lang
-            If Strings.Left(st, 1) >= "a" And Strings.Left(st, z1) <= "z" Then
+            If Strings.Left(st, 1) >= "a" And Strings.Left(st, 1) <= "z" Then
                 '１文字の斜体処理
                 g3.DrawString(Strings.Left(st, 1), fonttype3, Brushes.Black, xx + x, yy - 6 + 2)
                 If Strings.Left(st, 1) = "m" Or Strings.Left(st, 1) = "w" Then
@@ -679,17 +681,17 @@ Public Class Form37
                 Next
                 st = st.Remove(0, hhitigaku)
                 st = st & co
-                g.DrawString(do2, fnti, Brushes.Black, xx + x + 3, yy)
+                g3.DrawString(do2, fnti, Brushes.Black, xx + x + 3, yy)
                 x = x + do2.Length * 32
                 b = b + do2.Length 'x指数の行数とする
             ElseIf Strings.Left(st, 1) = "Ò" Then
                 '２乗 b=b+1
-                g.DrawString("2", fonttype2, Brushes.Black, xx + x + 3, yy - 12)
+                g3.DrawString("2", fonttype2, Brushes.Black, xx + x + 3, yy - 12)
                 x = x + 12
                 b = b + 1
             ElseIf Strings.Left(st, 1) = "Ó" Then
                 '３乗 b=b+1
-                g.DrawString("3", fonttype2, Brushes.Black, xx + x + 3, yy - 12)
+                g3.DrawString("3", fonttype2, Brushes.Black, xx + x + 3, yy - 12)
                 x = x + 12
                 b = b + 1
             ElseIf Strings.Left(st, 1) = "~" Then
