@@ -19,7 +19,7 @@ Partial Public Class Form41
         Dim bmp As New Bitmap(50, 100)
         Dim hoge As Graphics = Graphics.FromImage(bmp)
 
-        If st = "" Then Exit Sub
+        If st = "" Then hoge.Dispose() : bmp.Dispose() : Exit Sub
         Dim jou As Boolean = False
         WithH = 40
         ' Shifting down 12 lets a fraction numerator, drawn 12 px above this line, start at the
@@ -204,7 +204,7 @@ Partial Public Class Form41
                         End If
                         If ra = 6 Then If fa.Substring(za, 1) = "+" Or fa.Substring(za, 1) = "-" Then rc = f + 5 - 14
                     Next
-                    If fa.IndexOf("√") > 0 Then
+                    If fa.IndexOf("√") >= 0 Then
                         g.DrawLine(pen1b, rt + e, yy - 11, rt + e + 15 * ff - 7, yy - 11)
                     End If
                     For za = 0 To fb.Length - 1
@@ -335,6 +335,8 @@ Partial Public Class Form41
 
             st = st.Remove(0, 1)
         Next
+        hoge.Dispose()
+        bmp.Dispose()
     End Sub
 
 End Class
