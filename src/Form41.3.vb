@@ -387,6 +387,8 @@ Partial Public Class Form41
             End If
             st = st.Remove(0, 1)
         Next
+        g2.Dispose()
+        img.Dispose()
     End Sub
 
     ''' <summary>
