@@ -79,10 +79,10 @@ Partial Public Class Form41
                     monst3 = Math.Abs(kotaco1).ToString & "× " & monst2_1 & "× " & monst2_1 & "× " & monst4_1
                 Case -1
                     monst1 = "-" & monst2_1 & "^" & monst4_1
-                    monst3 = monst2_1 & "× " & monst2_1 & "× " & monst2_1 & "× " & monst4_1
+                    monst3 = monst2_1 & "× " & monst2_1 & "× " & monst4_1
                 Case 1
                     monst1 = monst2_1 & "^" & monst4_1
-                    monst3 = monst2_1 & "× " & monst2_1 & "× " & monst2_1 & "× " & monst4_1
+                    monst3 = monst2_1 & "× " & monst2_1 & "× " & monst4_1
                 Case Is > 1
                     monst1 = kotaco1.ToString & monst2_1 & "^" & monst4_1
                     monst3 = Math.Abs(kotaco1).ToString & "× " & monst2_1 & "× " & monst2_1 & "× " & monst4_1
@@ -199,10 +199,10 @@ Partial Public Class Form41
                     monst3 = Math.Abs(kotaco1).ToString & "× " & monst2_1 & "× " & monst4_1 & "× " & monst4_1
                 Case -1
                     monst1 = "-" & monst2_1 & monst4_1 & "^"
-                    monst3 = monst2_1 & "× " & monst2_1 & "× " & monst4_1 & "× " & monst4_1
+                    monst3 = monst2_1 & "× " & monst4_1 & "× " & monst4_1
                 Case 1
                     monst1 = monst2_1 & monst4_1 & "^"
-                    monst3 = monst2_1 & "× " & monst2_1 & "× " & monst4_1 & "× " & monst4_1
+                    monst3 = monst2_1 & "× " & monst4_1 & "× " & monst4_1
                 Case Is > 1
                     monst1 = kotaco1.ToString & monst2_1 & monst4_1 & "^"
                     monst3 = Math.Abs(kotaco1).ToString & "× " & monst2_1 & "× " & monst4_1 & "× " & monst4_1
