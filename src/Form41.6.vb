@@ -1028,7 +1028,7 @@ Partial Public Class Form41
             kama1 = (ya1 * ya1).ToString + "×"
             ' kama1 holds the squared coefficient, which is never negative, so unlike the other
             ' two it needs no parentheses.
-            If ya1 = 1 Then
+            If ya1 * ya1 = 1 Then
                 kama1 = ""
             End If
             If ya2 < 0 Then
