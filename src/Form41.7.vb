@@ -115,8 +115,9 @@ Partial Public Class Form41
     ''' that fails is cleared and focused, and nothing is copied or opened.
     ''' </summary>
     Private Sub Button13_Click(sender As Object, e As EventArgs) Handles Button13.Click
+        Dim n3 As Integer
         If TextBox3.Text <> "" Then
-            If Integer.Parse(TextBox3.Text) < 1 Or Integer.Parse(TextBox3.Text) > 10 Then
+            If Not Integer.TryParse(TextBox3.Text, n3) OrElse n3 < 1 OrElse n3 > 10 Then
                 MessageBox.Show("1～10の数字を入力して下さい。")
                 TextBox3.Text = ""
                 TextBox3.Focus()
