@@ -56,6 +56,8 @@ Public Class Form42
         gc.FillRectangle(Brushes.White, 0, 0, 30, 60)
         gc.DrawString("{", fntc, Brushes.Black, 0, 0)
         g3.DrawImage(image, xx - 10, yy - 13, 30, bai)
+        gc.Dispose()
+        image.Dispose()
     End Sub
 
     Sub gkakko(ByVal xx As Integer, ByVal yy As Integer, ByVal bai As Integer)
@@ -66,6 +68,8 @@ Public Class Form42
         gc.FillRectangle(Brushes.White, 0, 0, 30, 60)
         gc.DrawString("{", fntc, Brushes.Black, 0, 0)
         g.DrawImage(image, xx - 10, yy - 13, 30, bai)
+        gc.Dispose()
+        image.Dispose()
     End Sub
     ''' <summary>
     ''' Draws one line of marked-up text onto g (the sheet bitmap img), wrapping 40 px lower when
@@ -329,10 +333,10 @@ Public Class Form42
                                 End If
                             End If
                         Next
-                        ' Drawn only when the √ is not the first numerator character. The bar
+                        ' Drawn only when the numerator holds a √. The bar
                         ' covers 15 px per character from the √ to the end of the numerator, less
                         ' 7.
-                        If sdd.IndexOf("√") > 0 Then
+                        If sdd.IndexOf("√") >= 0 Then
                             g.DrawLine(pen1b, sqx + sq1, yy - 11, sqx + sq1 + (15 * sqn) - 7, yy - 11)
                         End If
                         For ii = 0 To stt.Length - 1
@@ -488,6 +492,8 @@ Public Class Form42
             End If
             st = st.Remove(0, 1)
         Next
+        gc.Dispose()
+        image.Dispose()
     End Sub
     ''' <summary>
     ''' Uses the same markup as gyou2 but draws mostly onto g3 (img3, 300x600). It has no "Þ"/"Ý"
@@ -509,7 +515,7 @@ Public Class Form42
         Dim sq1 As Integer
         Dim sq2 As Integer
         For i = 1 To st.Length()
-            If Microsoft.VisualBasic.Left(st, 1) >= "a" And Microsoft.VisualBasic.Left(st, i) <= "z" Then        ' 英字表示
+            If Microsoft.VisualBasic.Left(st, 1) >= "a" And Microsoft.VisualBasic.Left(st, 1) <= "z" Then        ' 英字表示
                 g3.DrawString(Microsoft.VisualBasic.Left(st, 1), fonttype3, Brushes.Black, xx + a, yy - 6 + 2)
                 If Microsoft.VisualBasic.Left(st, 1) = "m" Or Microsoft.VisualBasic.Left(st, 1) = "w" Then
                     a = a + 22
@@ -526,15 +532,15 @@ Public Class Form42
                     st2 = st2 & " "
                 Next
                 st = st.Remove(0, j) & st2
-                g.DrawString(st1, fnti, Brushes.Black, xx + a + 3, yy)
+                g3.DrawString(st1, fnti, Brushes.Black, xx + a + 3, yy)
                 a = a + st1.Length * 32
                 k = k + st1.Length
             ElseIf Microsoft.VisualBasic.Left(st, 1) = "Ò" Then
-                g.DrawString("2", fonttype2, Brushes.Black, xx + a + 3, yy - 12)
+                g3.DrawString("2", fonttype2, Brushes.Black, xx + a + 3, yy - 12)
                 a = a + 12
                 k = k + 1
             ElseIf Microsoft.VisualBasic.Left(st, 1) = "Ó" Then
-                g.DrawString("3", fonttype2, Brushes.Black, xx + a + 3, yy - 12)
+                g3.DrawString("3", fonttype2, Brushes.Black, xx + a + 3, yy - 12)
                 a = a + 12
                 k = k + 1
             ElseIf Microsoft.VisualBasic.Left(st, 1) = "~" Then
