@@ -137,6 +137,8 @@ Public Class Form43
         g10.FillRectangle(Brushes.White, 0, 0, 30, 60)
         g10.DrawString("{", fntc, Brushes.Black, 0, 0)
         g3.DrawImage(img10, xx - 10, yy - 13, 30, bai)
+        g10.Dispose()
+        img10.Dispose()
     End Sub
     ''' <summary>
     ''' Same as kakko, but draws onto g, the main sheet.
@@ -147,6 +149,8 @@ Public Class Form43
         g10.FillRectangle(Brushes.White, 0, 0, 30, 60)
         g10.DrawString("{", fntc, Brushes.Black, 0, 0)
         g.DrawImage(img10, xx - 10, yy - 13, 30, bai)
+        g10.Dispose()
+        img10.Dispose()
     End Sub
     ''' <summary>
     ''' Draws marked-up text onto g starting at (xx, yy). su sets the wrap width. The marker
@@ -446,7 +450,7 @@ Public Class Form43
                                 End If
                             End If
                         Next
-                        If shead.IndexOf("√") > 0 Then
+                        If shead.IndexOf("√") >= 0 Then
                             g.DrawLine(pen1b, w1 + moji, yy - 11, w1 + moji + 15 * w2 - 7, yy - 11)
 
                         End If
@@ -601,6 +605,8 @@ Public Class Form43
             End If
             st = st.Remove(0, 1)
         Next
+        g10.Dispose()
+        img10.Dispose()
     End Sub
     ''' <summary>
     ''' Same markup and wrapping rules as gyou2, drawn mainly onto g3, the 300x600 bitmap.
@@ -650,7 +656,7 @@ Public Class Form43
         ' with spaces.
         For i = 1 To st.Length
 
-            If Strings.Left(st, 1) >= "a" And Strings.Left(st, i) <= "z" Then
+            If Strings.Left(st, 1) >= "a" And Strings.Left(st, 1) <= "z" Then
                 g3.DrawString(Strings.Left(st, 1), fonttype3, Brushes.Black, xx + zind, yy - 6 + 2)
                 If Strings.Left(st, 1) = "m" Or Strings.Left(st, 1) = "w" Then
                     zind += 22
@@ -670,16 +676,16 @@ Public Class Form43
                 Next
 
                 st = st.Remove(0, sind) & dc
-                g.DrawString(shead, fnti, Brushes.Black, xx + zind + 3, yy)
+                g3.DrawString(shead, fnti, Brushes.Black, xx + zind + 3, yy)
                 zind += shead.Length * 32
                 w += shead.Length
 
             ElseIf Strings.Left(st, 1) = "Ò" Then
-                g.DrawString("2", fonttype2, Brushes.Black, xx + zind + 3, yy - 12)
+                g3.DrawString("2", fonttype2, Brushes.Black, xx + zind + 3, yy - 12)
                 zind += 12
                 w += 1
             ElseIf Strings.Left(st, 1) = "Ó" Then
-                g.DrawString("3", fonttype2, Brushes.Black, xx + zind + 3, yy - 12)
+                g3.DrawString("3", fonttype2, Brushes.Black, xx + zind + 3, yy - 12)
                 zind += 12
                 w += 1
             ElseIf Strings.Left(st, 1) = "~" Then
@@ -843,11 +849,13 @@ Public Class Form43
 
                         For k = 0 To shead.Length - 1
                             If shead.Substring(k, 1) = "√" Then
-                                g3.DrawString("√", fonttype1, Brushes.Black, p1, yy - 12)
+                                g3.DrawString("√", fonttype1, Brushes.Black, p1 + moji, yy - 12)
                                 p3 = p1 + 15 + 5
                                 p1 = p1 + 15 + 2
                                 p2 = 6
                                 pcon2 = 2
+                                w1 = p1
+                                w2 = shead.Length - shead.IndexOf("√")
                             ElseIf shead.Substring(k, 1) = "Æ" Then
                                 g3.DrawString("+", fonttype1, Brushes.Black, p1 + moji, yy - 14)
                                 g3.DrawString("-", fonttype1, Brushes.Black, p1 + moji, yy - 4)
@@ -870,6 +878,9 @@ Public Class Form43
                                 End If
                             End If
                         Next
+                        If shead.IndexOf("√") >= 0 Then
+                            g3.DrawLine(pen1b, w1 + moji, yy - 11, w1 + moji + 15 * w2 - 7, yy - 11)
+                        End If
                         For k = 0 To sfoot.Length - 1
                             If sfoot.Substring(k, 1) >= "a" And sfoot.Substring(k, 1) <= "z" Then
                                 g3.DrawString(sfoot.Substring(k, 1), fonttype3, Brushes.Black, xx + zind + 5 + 15 * k, 23 + yy - 12 - 5 + 2)
@@ -969,6 +980,8 @@ Public Class Form43
             End If
             st = st.Remove(0, 1)
         Next
+        g10.Dispose()
+        img10.Dispose()
     End Sub
 
 
