@@ -140,6 +140,8 @@ Public Class Form44
         mg.FillRectangle(Brushes.White, 0, 0, 30, 60)
         mg.DrawString("{", fntc, Brushes.Black, 0, 0)
         g3.DrawImage(memoryImage, xx - 10, yy - 13, 30, bai)
+        mg.Dispose()
+        memoryImage.Dispose()
     End Sub
 
     ''' <summary>
@@ -151,6 +153,8 @@ Public Class Form44
         mg.FillRectangle(Brushes.White, 0, 0, 30, 60)
         mg.DrawString("{", fntc, Brushes.Black, 0, 0)
         g.DrawImage(memoryImage, xx - 10, yy - 13, 30, bai)
+        mg.Dispose()
+        memoryImage.Dispose()
     End Sub
 
 
@@ -401,7 +405,7 @@ Public Class Form44
                             If word2.Substring(iv, 1) = "+" Or word2.Substring(iv, 1) = "-" Then xx2 = xxpos + 5 - 14
                         End If
                     Next
-                    If word2.IndexOf("√") > 0 Then g.DrawLine(pen1b, rootx + oldend, yy - 11, rootx + oldend + 15 * rootlen - 7, yy - 11)
+                    If word2.IndexOf("√") >= 0 Then g.DrawLine(pen1b, rootx + oldend, yy - 11, rootx + oldend + 15 * rootlen - 7, yy - 11)
                     '分母
                     For iword = 0 To words.Length - 1
                         If (words.Substring(iword, 1) >= "a") And (words.Substring(iword, 1) <= "z") Then
@@ -571,6 +575,8 @@ Public Class Form44
             End If
             st = st.Remove(0, 1)
         Next
+        mg.Dispose()
+        memoryImage.Dispose()
     End Sub
 
     ''' <summary>
@@ -589,7 +595,7 @@ Public Class Form44
         Dim Index, iword, oldend, iruui, xxpos, sqrt1, xx2, xx3, xx4, xxlast, ten, iv, irui As Integer
         Dim words, word2, words2, roots, newbun As String
         For Index = 1 To st.Length
-            If (Strings.Left(st, 1) >= "a") And (Strings.Left(st, Index) <= "z") Then
+            If (Strings.Left(st, 1) >= "a") And (Strings.Left(st, 1) <= "z") Then
                 g3.DrawString(Strings.Left(st, 1), fonttype3, Brushes.Black, xx + xxend, yy - 6 + 2)
                 If (Strings.Left(st, 1) = "m" Or Strings.Left(st, 1) = "w") Then xxend = xxend + 22 Else xxend = xxend + 15
                 mojicount = mojicount + 1
@@ -602,16 +608,16 @@ Public Class Form44
                     words2 = words2 + " "
                 Next
                 st = st.Remove(0, iword) + words2
-                g.DrawString(roots, fnti, Brushes.Black, xx + xxend + 3, yy)
+                g3.DrawString(roots, fnti, Brushes.Black, xx + xxend + 3, yy)
                 xxend = xxend + roots.Length * 32
                 mojicount = mojicount + roots.Length
 
             ElseIf Strings.Left(st, 1) = "Ò" Then
-                g.DrawString("2", fonttype2, Brushes.Black, xx + xxend + 3, yy - 12)
+                g3.DrawString("2", fonttype2, Brushes.Black, xx + xxend + 3, yy - 12)
                 xxend = xxend + 12
                 mojicount = mojicount + 1
             ElseIf Strings.Left(st, 1) = "Ó" Then
-                g.DrawString("3", fonttype2, Brushes.Black, xx + xxend + 3, yy - 12)
+                g3.DrawString("3", fonttype2, Brushes.Black, xx + xxend + 3, yy - 12)
                 xxend = xxend + 12
                 mojicount = mojicount + 1
             ElseIf Strings.Left(st, 1) = "~" Then
