@@ -138,6 +138,8 @@ Public Class Form46
         g4.FillRectangle(Brushes.White, 0, 0, 30, 60)
         g4.DrawString("{", fntc, Brushes.Black, 0, 0)
         g3.DrawImage(img4, xx - 10, yy - 13, 30, bai)
+        g4.Dispose()
+        img4.Dispose()
     End Sub
     Public Sub gkakko(ByVal xx As Integer, ByVal yy As Integer, ByVal bai As Integer)
         Dim img4 As New Bitmap(30, 60)
@@ -145,6 +147,8 @@ Public Class Form46
         g4.FillRectangle(Brushes.White, 0, 0, 30, 60)
         g4.DrawString("{", fntc, Brushes.Black, 0, 0)
         g.DrawImage(img4, xx - 10, yy - 13, 30, bai)
+        g4.Dispose()
+        img4.Dispose()
     End Sub
     ''' <summary>
     ''' Lays out one markup string on the sheet g, starting at (xx, yy) and wrapping by su. st must
@@ -409,9 +413,9 @@ Public Class Form46
                             End If
                         Next
                         ' In this branch the overline spans 15 px for each numerator character
-                        ' from the "√" to the end. It is drawn only when IndexOf("√") > 0, so not
-                        ' for a root in first position.
-                        If s1.IndexOf("√") > 0 Then
+                        ' from the "√" to the end. It is drawn only when the numerator contains a
+                        ' "√", including one in first position.
+                        If s1.IndexOf("√") >= 0 Then
                             g.DrawLine(pen1b, x3Has + alA1, (yy) - 11, x3Has + alA1 + 15 * (x3Has2) - 7, (yy) - 11)
                         End If
                         ' Denominator characters sit on a fixed 15 px grid whatever the glyph.
@@ -564,6 +568,8 @@ Public Class Form46
             End If
             st = st.Remove(0, 1)
         Next
+        gu.Dispose()
+        imgu.Dispose()
     End Sub
 
     ''' <summary>
@@ -578,7 +584,7 @@ Public Class Form46
         Dim jidu As Integer = 0
         Dim suu As Integer = 0
         For i As Integer = 1 To st.Length
-            If Microsoft.VisualBasic.Left(st, 1) >= "a" And Microsoft.VisualBasic.Left(st, i) <= "z" Then
+            If Microsoft.VisualBasic.Left(st, 1) >= "a" And Microsoft.VisualBasic.Left(st, 1) <= "z" Then
                 g3.DrawString(Microsoft.VisualBasic.Left(st, 1), fonttype3, Brushes.Black, xx + jidu, yy - 6 + 2)
                 If Microsoft.VisualBasic.Left(st, 1) = "m" Or Microsoft.VisualBasic.Left(st, 1) = "w" Then
                     jidu += 22
@@ -595,15 +601,15 @@ Public Class Form46
                     x2 = x2 + " "
                 Next
                 st = st.Remove(0, m) + x2
-                g.DrawString(x1, fnti, Brushes.Black, xx + jidu + 3, yy)
+                g3.DrawString(x1, fnti, Brushes.Black, xx + jidu + 3, yy)
                 jidu += (x1.Length) * 32
                 suu += x1.Length
             ElseIf Microsoft.VisualBasic.Left(st, 1) = "Ò" Then
-                g.DrawString("2", fonttype2, Brushes.Black, xx + jidu + 3, yy - 12)
+                g3.DrawString("2", fonttype2, Brushes.Black, xx + jidu + 3, yy - 12)
                 jidu += 12
                 suu += 1
             ElseIf Microsoft.VisualBasic.Left(st, 1) = "Ó" Then
-                g.DrawString("3", fonttype2, Brushes.Black, xx + jidu + 3, yy - 12)
+                g3.DrawString("3", fonttype2, Brushes.Black, xx + jidu + 3, yy - 12)
                 jidu += 12
                 suu += 1
             ElseIf Microsoft.VisualBasic.Left(st, 1) = "~" Then
@@ -751,7 +757,7 @@ Public Class Form46
                         Dim alHasiT As Integer = 0
                         For i5 As Integer = 0 To s1.Length - 1
                             If s1.Substring(i5, 1) = "√" Then
-                                g3.DrawString("√", fonttype1, Brushes.Black, alX, yy - 12)
+                                g3.DrawString("√", fonttype1, Brushes.Black, alX + alA1, yy - 12)
                                 alS = alX + 15 + 5 '下の横線の長さ
                                 alX = alX + 15 + 2 '√の間隔
                                 alT = 6
