@@ -465,7 +465,6 @@ Public Class Form47
                                                     Else
                                                         If fracmae = False Then
                                                             g.DrawString(fracd.Substring(tsa, 1), fonttype1, Brushes.Black, xx + tyxx + 5 + 15 * tsa, yy + 23 - 12)
-                                                            g.DrawString(fracd.Substring(tsa, 1), fonttype1, Brushes.Black, xx + tyxx + 5 + 15 * tsa, yy + 23 - 12)
                                                         Else
                                                             g.DrawString(fracd.Substring(tsa, 1), fonttype1, Brushes.Black, xx + tyxx + 5 + 15 * tsa, yy + 23 - 8)
                                                         End If
@@ -609,6 +608,8 @@ Public Class Form47
             End If
             st = st.Remove(0, 1)
         Next
+        g1.Dispose()
+        img1.Dispose()
     End Sub
 
     ''' <summary>
@@ -638,7 +639,7 @@ Public Class Form47
         tyxx = 0
         stuti = 0
         For x = 1 To st.Length
-            If Microsoft.VisualBasic.Left(st, 1) >= "a" And Microsoft.VisualBasic.Left(st, x) <= "z" Then
+            If Microsoft.VisualBasic.Left(st, 1) >= "a" And Microsoft.VisualBasic.Left(st, 1) <= "z" Then
                 g3.DrawString(Microsoft.VisualBasic.Left(st, 1), fonttype3, Brushes.Black, xx + tyxx, yy - 6 + 2)
                 If Microsoft.VisualBasic.Left(st, 1) = "m" Or Microsoft.VisualBasic.Left(st, 1) = "w" Then
                     tyxx += 22
@@ -1109,7 +1110,7 @@ Public Class Form47
         tx = 1040
         ty = 0
         If moniti(1) = 4 Then
-            gyou2(0, 90, mondai(0), 20)
+            gyou2(0, 90 + tx, mondai(0), 20)
             For gyou = 1 To 4
                 Dim tyw1 As String = ""
                 Dim tyw2 As String = ""
