@@ -1015,8 +1015,8 @@ Partial Public Class Form104
 
         mkota0 = monst2 + "=" + monst5 + monst4
         If h = 1 Then
-            ' With a = -1 the step reads X = -Y + b, the same text as mkota0, so stkota1 is left
-            ' empty. The check below then sets stkota2 to mkota0.
+            ' With a = -1 the step reads X = -Y + b, the same text as mkota0, so stkota1 and
+            ' stkota2 are left empty.
             If stkota0 = mkota0 Then
                 stkota1 = ""
                 stkota2 = ""
@@ -1028,7 +1028,7 @@ Partial Public Class Form104
 
             stkota1 = monst2 + "=" + "#" + "-" + monst3 + stkota07 + "/" + h.ToString + "#"
         End If
-        If stkota1 = mkota0 Then
+        If stkota1 = mkota0 Or h = 1 Then
             stkota2 = ""
         Else
             stkota2 = mkota0
