@@ -968,9 +968,8 @@ Partial Public Class Form111
 
         End If
 
-        ' This overrides the stkota2 set in the h = 1 branch. If stkota1 was cleared there, the
-        ' answer moves to stkota2, so it is shown exactly once.
-        If stkota1 = mkota0 Then
+        ' This keeps the stkota2 cleared in the h = 1 branch, where the answer is already shown.
+        If stkota1 = mkota0 Or h = 1 Then
             stkota2 = ""
         Else
             stkota2 = mkota0
