@@ -254,7 +254,7 @@ Partial Public Class Form105
 
         ' Back-substitution x = -b*i + e. A negative i is already wrapped in parentheses in st31.
         stkota1 = stxi + "=" + (-1 * b).ToString + "×" + st31 + stx1
-        stkota2 = st18
+        stkota2 = st16
 
     End Sub
     ''' <summary>
