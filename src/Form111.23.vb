@@ -199,9 +199,9 @@ Partial Public Class Form111
         End If
 
 
-        ' This is the back-substitution line x = -b × j + e. stkota2 carries the y answer.
+        ' This is the back-substitution line x = -b × j + e. stkota2 carries the x answer.
         stkota1 = xs & "=" & (-1 * b).ToString & "×" & cs6 & bs2
-        stkota2 = cs4
+        stkota2 = cs3
     End Sub
     '------------------
     Public Sub HoSiki7()
