@@ -565,7 +565,7 @@ Partial Public Class Form105
             '分母が1の時
             If e > 0 Then
                 ky2 = "+" + e.ToString
-            Else
+            ElseIf e < 0 Then
                 ky2 = (e).ToString
             End If
         Else
