@@ -182,4 +182,38 @@ Public Class Form101Tests
             Assert.EndsWith(a.Substring(a.Length - 2), f.stkota0)
         Next
     End Sub
+
+    ''' <summary>
+    ''' The equation working of each front end: MoSiki2 with a = -1 (the moved step stkota0 is
+    ''' already the answer) leaves both later steps empty; in HoSiki6 the back-substitution x = …
+    ''' is followed by the value of x; HoSiki19 with a second intercept of 0 has no "0" glued to
+    ''' an x term.
+    ''' </summary>
+    Friend Shared Sub CheckEquationWorking(f As Object)
+        Dim bare = 0
+        For run = 1 To 300
+            f.SikiAtai(202)
+            If CStr(f.stkota1) = "" Then
+                bare += 1
+                Assert.Equal("", CStr(f.stkota2))
+            End If
+        Next
+        Assert.True(bare > 0, "MoSiki2 drew no a = -1")
+        For run = 1 To 5
+            f.SikiAtai(306)
+            Assert.Equal(CStr(f.mkota0).Split("\"c)(0), CStr(f.stkota2))
+        Next
+        Dim noConstant = 0
+        For run = 1 To 400
+            f.SikiAtai(319)
+            If CStr(f.monst0).EndsWith("x") Then noConstant += 1
+            Assert.DoesNotMatch("x0", CStr(f.stkota0))
+        Next
+        Assert.True(noConstant > 0, "HoSiki19 drew no zero intercept")
+    End Sub
+
+    <Fact>
+    Public Sub EquationWorkingShowsEachSolvedValueOnceAndWellFormed()
+        CheckEquationWorking(Shown())
+    End Sub
 End Class

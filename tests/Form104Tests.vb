@@ -172,4 +172,9 @@ Public Class Form104Tests
             Assert.Matches("(xy\^z|ab\^c)~$", f.mkota0)
         Next
     End Sub
+
+    <Fact>
+    Public Sub EquationWorkingShowsEachSolvedValueOnceAndWellFormed()
+        Form101Tests.CheckEquationWorking(Shown())
+    End Sub
 End Class

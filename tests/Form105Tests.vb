@@ -139,4 +139,11 @@ Public Class Form105Tests
         Assert.EndsWith(z & "~", f.mkota0)
         Assert.EndsWith(z & "~", f.stkota0)
     End Sub
+
+    <Fact>
+    Public Sub EquationWorkingShowsEachSolvedValueOnceAndWellFormed()
+        Dim f = _2年小テスト.My.MyProject.Forms.Form105
+        f.Show()
+        Form101Tests.CheckEquationWorking(f)
+    End Sub
 End Class

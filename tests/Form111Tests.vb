@@ -141,4 +141,11 @@ Public Class Form111Tests
             Assert.Matches("[xa][yb]\^[zc]~$", f.mkota0)
         Next
     End Sub
+
+    <Fact>
+    Public Sub EquationWorkingShowsEachSolvedValueOnceAndWellFormed()
+        Dim f = _2年小テスト.My.MyProject.Forms.Form111
+        f.Show()
+        Form101Tests.CheckEquationWorking(f)
+    End Sub
 End Class
