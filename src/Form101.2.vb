@@ -330,8 +330,9 @@ Partial Public Class Form101
                                                                                                         Next
                                                                                                         ' The overline is drawn only when √ appears anywhere
                                                                                                         ' in the numerator, including the first character.
+                                                                                                        ' It stops at a sign that followed the root, if any.
                                                                                                         If s1.IndexOf("√") >= 0 Then
-                                                                                                            g.DrawLine(pen1b, xxx1 + n1, yy - 11, xxx1 + n1 + (15 * cnt3) - 7, yy - 11)
+                                                                                                            g.DrawLine(pen1b, xxx1 + n1, yy - 11, If(nt > 0, nt + n1, xxx1 + n1 + (15 * cnt3) - 7), yy - 11)
 
                                                                                                         End If
                                                                                                         For i2 As Integer = 0 To s2.Length - 1
@@ -363,7 +364,6 @@ Partial Public Class Form101
 
                                                                                                                         Else
                                                                                                                             If Not flg Then
-                                                                                                                                g.DrawString(s2.Substring(i2, 1), fnt, Brushes.Black, xx + xl + 5 + (15 * i2), 23 + yy - 12)
                                                                                                                                 g.DrawString(s2.Substring(i2, 1), fnt, Brushes.Black, xx + xl + 5 + (15 * i2), 23 + yy - 12)
                                                                                                                             Else
                                                                                                                                 g.DrawString(s2.Substring(i2, 1), fnt, Brushes.Black, xx + xl + 5 + (15 * i2), 23 + yy - 8)
