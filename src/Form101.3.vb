@@ -43,16 +43,16 @@ Partial Public Class Form101
                     k = k + " "
                 Next
                 st = st.Remove(0, nn) + k
-                g.DrawString(cc, fnti, Brushes.Black, xx + sx + 3, yy)
-                ' The "$" group is drawn on g with fnti, at 32 px per character.
+                g3.DrawString(cc, fnti, Brushes.Black, xx + sx + 3, yy)
+                ' The "$" group is drawn on g3 with fnti, at 32 px per character.
                 sx = sx + cc.Length * 32
                 x = x + cc.Length
             ElseIf Microsoft.VisualBasic.Left(st, 1) = "Ò" Then  '^2乗
-                g.DrawString("2", fntt, Brushes.Black, xx + sx + 3, yy - 12)
+                g3.DrawString("2", fntt, Brushes.Black, xx + sx + 3, yy - 12)
                 sx = sx + 12
                 x = x + 1
             ElseIf Microsoft.VisualBasic.Left(st, 1) = "Ó" Then  '^3乗
-                g.DrawString("3", fntt, Brushes.Black, xx + sx + 3, yy - 12)
+                g3.DrawString("3", fntt, Brushes.Black, xx + sx + 3, yy - 12)
                 sx = sx + 12
                 x = x + 1
             ElseIf Microsoft.VisualBasic.Left(st, 1) = "~" Then  '^3乗ルート
@@ -264,7 +264,6 @@ Partial Public Class Form101
                             g3.DrawLine(pen1b, xx + sx + 15 + 15 * (bb + 1), yy + 25 - 9, xx + sx + 15 + 15 * (bb + 1) + 25, yy + 25 - 9)
                         Else
                             If HH = False Then
-                                g3.DrawString(dd.Substring(bb, 1), fnt, Brushes.Black, xx + sx + 5 + 15 * bb, yy + 23 - 12)
                                 g3.DrawString(dd.Substring(bb, 1), fnt, Brushes.Black, xx + sx + 5 + 15 * bb, yy + 23 - 12)
                             Else
                                 g3.DrawString(dd.Substring(bb, 1), fnt, Brushes.Black, xx + sx + 5 + 15 * bb, yy + 23 - 8)
