@@ -276,7 +276,7 @@ Partial Public Class Form104
                                     End If
                                 Next a
                                 If sta1.IndexOf("√") >= 0 Then
-                                    g.DrawLine(pen1b, getsu + m, yy - 11, getsu + m + 15 * jushi - 7, yy - 11)
+                                    g.DrawLine(pen1b, getsu + m, yy - 11, If(cnt > 0, cnt + m, getsu + m + 15 * jushi - 7), yy - 11)
                                 End If
                                 For b As Integer = 0 To sta2.Length - 1
                                     If sta2.Substring(b, 1) >= "a" And sta2.Substring(b, 1) <= "z" Then
@@ -296,7 +296,6 @@ Partial Public Class Form104
                                         g.DrawLine(pen1b, xx + k + 15 + 15 * (b + 1), 25 + yy - 9, xx + k + 15 + 15 * (b + 1) + 25, 25 + yy - 9)
                                     Else
                                         If ijo = False Then
-                                            g.DrawString(sta2.Substring(b, 1), fnt, Brushes.Black, CSng(xx + k + 5 + 15 * b), CSng(23 + yy - 12))
                                             g.DrawString(sta2.Substring(b, 1), fnt, Brushes.Black, CSng(xx + k + 5 + 15 * b), CSng(23 + yy - 12))
                                         Else
                                             g.DrawString(sta2.Substring(b, 1), fnt, Brushes.Black, CSng(xx + k + 5 + 15 * b), CSng(23 + yy - 8))
