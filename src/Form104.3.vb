@@ -3,7 +3,7 @@ Partial Public Class Form104
     Inherits System.Windows.Forms.Form
 
     ''' <summary>
-    ''' Draws the marked-up line st at (xx, yy), wrapping at su characters. g, g3, the fonts and
+    ''' Draws the marked-up line st at (xx, yy), wrapping at su characters. g3, the fonts and
     ''' pen1b must be set before this is called.
     ''' </summary>
     Public Sub Gyou23(ByVal xx As Integer, ByVal yy As Integer, ByVal st As String, ByVal su As Integer)
@@ -48,15 +48,15 @@ Partial Public Class Form104
                     r += " "
                 Next
                 st = st.Remove(0, n2) + r
-                g.DrawString(c, fnti, Brushes.Black, xx + cr + 3, yy)
+                g3.DrawString(c, fnti, Brushes.Black, xx + cr + 3, yy)
                 cr = cr + c.Length * 32
                 ccr += c.Length
             ElseIf VB.Left(st, 1) = "Ò" Then
-                ' Raised small digits are drawn on g, while most other marks go to g3.
-                g.DrawString("2", fntt, Brushes.Black, xx + cr + 3, yy - 12)
+                ' Raised small digits are drawn on g3, like the other marks.
+                g3.DrawString("2", fntt, Brushes.Black, xx + cr + 3, yy - 12)
                 cr += 12 : ccr += 1
             ElseIf VB.Left(st, 1) = "Ó" Then
-                g.DrawString("3", fntt, Brushes.Black, xx + cr + 3, yy - 12)
+                g3.DrawString("3", fntt, Brushes.Black, xx + cr + 3, yy - 12)
                 cr += 12 : ccr += 1
 
             ElseIf VB.Left(st, 1) = "~" Then
@@ -208,8 +208,8 @@ Partial Public Class Form104
                     i = xx + cr + 5 : p = 0 : j = 0 : n2 = 0 : n4 = 0 : n3 = 0
                     For n1 = 0 To q.Length - 1 '√ + -の左詰めで一の位を合わせる
                         If q.Substring(n1, 1) = "√" Then
-                            g3.DrawString("√", fnt, Brushes.Black, i, yy - 12)
-                            j = i + 15 + 5
+                            g3.DrawString("√", fnt, Brushes.Black, i + aa, yy - 12)
+                            j = i + aa + 15 + 5
                             i = i + 15 + 2
                             ' p = 6 marks a root in the numerator. It widens the bar and the
                             ' advance, and n4 shifts the denominator 2 px right.
@@ -265,7 +265,6 @@ Partial Public Class Form104
                             g3.DrawLine(pen1b, xx + cr + 15 + n4 + 15 * (n1 + 1), 25 + yy - 12 + 3, xx + cr + 15 + n4 + 15 * (n1 + 1) + 25, 25 + yy - 12 + 3)
                         Else
                             If kk = False Then
-                                g3.DrawString(rr.Substring(n1, 1), fnt, Brushes.Black, xx + cr + 5 + n4 + 15 * n1, yy - 12 + 23)
                                 g3.DrawString(rr.Substring(n1, 1), fnt, Brushes.Black, xx + cr + 5 + n4 + 15 * n1, yy - 12 + 23)
                             Else
                                 g3.DrawString(rr.Substring(n1, 1), fnt, Brushes.Black, xx + cr + 5 + n4 + 15 * n1, yy - 12 + 23 + 4)
@@ -393,14 +392,13 @@ Partial Public Class Form104
         bmp.Dispose()
     End Sub
     ''' <summary>
-    ''' Returns aa * bb divided by the largest common divisor found up to 200. For example, 12 and
-    ''' 18 give dd = 6 and a result of 36. The result is the least common multiple only while the
-    ''' greatest common divisor is 200 or less.
+    ''' Returns aa * bb divided by their largest common divisor, the least common multiple. For
+    ''' example, 12 and 18 give dd = 6 and a result of 36.
     ''' </summary>
     Function Smallbai(ByVal aa As Integer, ByVal bb As Integer) As Integer
         Dim base, dd As Integer
         ' base = 1 always divides, so dd is at least 1. If one input is 0, the result is 0.
-        For base = 1 To 200
+        For base = 1 To Math.Max(200, Math.Max(Math.Abs(aa), Math.Abs(bb)))
             If aa Mod base = 0 And bb Mod base = 0 Then
                 dd = base
             End If
