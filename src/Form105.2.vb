@@ -20,7 +20,7 @@ Partial Public Class Form105
         Dim gr As Graphics = Graphics.FromImage(gp)
 
         ' Empty text draws nothing.
-        If st = "" Then Exit Sub
+        If st = "" Then gr.Dispose() : gp.Dispose() : Exit Sub
         Dim fflg As Boolean = False
 
         ' Line pitch is 40 px, enough for a fraction's numerator, bar and denominator.
@@ -392,12 +392,13 @@ Partial Public Class Form105
                                                                                                                 End If
                                                                                                             End If
                                                                                                         Next
-                                                                                                        ' The overline is drawn only when √ is not the first
-                                                                                                        ' numerator character. Its length is 15 px per
-                                                                                                        ' character from the √, less 7.
-                                                                                                        If stMAE.IndexOf("√") > 0 Then
+                                                                                                        ' The overline is drawn whenever the numerator holds a
+                                                                                                        ' √, the first character included. Its length is 15 px
+                                                                                                        ' per character from the √, less 7, or it stops at a
+                                                                                                        ' sign that followed the √.
+                                                                                                        If stMAE.IndexOf("√") >= 0 Then
                                                                                                             '###############  spase (-7) γの線 #################################
-                                                                                                            g.DrawLine(pen1b, GETX1 + spase, yy - 11, GETX1 + spase + 15 * LENGX - 7, yy - 11)
+                                                                                                            g.DrawLine(pen1b, GETX1 + spase, yy - 11, If(LENGPM > 0, LENGPM + spase, GETX1 + spase + 15 * LENGX - 7), yy - 11)
                                                                                                         End If
 
                                                                                                         For i = 0 To stAT.Length - 1
@@ -431,7 +432,6 @@ Partial Public Class Form105
                                                                                                                             ' stays set, and lowers later denominators too,
                                                                                                                             ' until a "Ý" is read.
                                                                                                                             If fflg = False Then
-                                                                                                                                g.DrawString(stAT.Substring(i, 1), fnt, Brushes.Black, xx + GETX + 5 + 15 * i, 23 + yy - 12)
                                                                                                                                 g.DrawString(stAT.Substring(i, 1), fnt, Brushes.Black, xx + GETX + 5 + 15 * i, 23 + yy - 12)
                                                                                                                             Else
                                                                                                                                 g.DrawString(stAT.Substring(i, 1), fnt, Brushes.Black, xx + GETX + 5 + 15 * i, 23 + yy - 8)
@@ -654,6 +654,8 @@ Partial Public Class Form105
             ' character it has just handled at the front of st.
             st = st.Remove(0, 1)
         Next
+        gr.Dispose()
+        gp.Dispose()
 
     End Sub
 End Class
