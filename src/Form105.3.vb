@@ -50,7 +50,7 @@ Partial Public Class Form105
                 n = n + 1
                 GoTo jump
             End If
-            ' $text$ is drawn on g in fnti at 32 px per character. The closing $ must be present:
+            ' $text$ is drawn on g3 in fnti at 32 px per character. The closing $ must be present:
             ' without it IndexOf returns -1 and Left raises an error.
             If Strings.Left(st, 1) = "$" Then 'VL,2√,n√
                 st = st.Remove(0, 1) & "   "
@@ -64,20 +64,20 @@ Partial Public Class Form105
                 ' This leaves the closing $ at the front, so the Remove at the end of the pass
                 ' consumes it.
                 st = st.Remove(0, x) & st3
-                g.DrawString(st2, fnti, Brushes.Black, xx + m + 3, yy)
+                g3.DrawString(st2, fnti, Brushes.Black, xx + m + 3, yy)
                 m = m + st2.Length * 32
                 n = n + st2.Length
                 GoTo jump
             End If
-            ' These two superscripts are drawn on g, 12 px above the baseline.
+            ' These two superscripts are drawn on g3, 12 px above the baseline.
             If Strings.Left(st, 1) = "Ò" Then
-                g.DrawString("2", fntt, Brushes.Black, xx + m + 3, yy - 12)
+                g3.DrawString("2", fntt, Brushes.Black, xx + m + 3, yy - 12)
                 m = m + 12
                 n = n + 1
                 GoTo jump
             End If
             If Strings.Left(st, 1) = "Ó" Then
-                g.DrawString("3", fntt, Brushes.Black, xx + m + 3, yy - 12)
+                g3.DrawString("3", fntt, Brushes.Black, xx + m + 3, yy - 12)
                 m = m + 12
                 n = n + 1
                 GoTo jump
@@ -282,8 +282,8 @@ Partial Public Class Form105
                     vn = 0
                     For j = 0 To st2.Length - 1
                         If st2.Substring(j, 1) = "√" Then
-                            g3.DrawString("√", fnt, Brushes.Black, txt2, yy - 12)
-                            kk = txt2 + 15 + 5
+                            g3.DrawString("√", fnt, Brushes.Black, txt2 + vv, yy - 12)
+                            kk = txt2 + vv + 15 + 5
                             txt2 = txt2 + 15 + 2
                             v = 6
                             vn = 2
@@ -339,7 +339,6 @@ Partial Public Class Form105
                                         g3.DrawLine(pen1b, xx + m + 15 + 15 * (j + 1), 25 + yy - 9, xx + m + 15 + 15 * (j + 1) + 25, 25 + yy - 9)
                                     Else
                                         If hab = False Then
-                                            g3.DrawString(st3.Substring(j, 1), fnt, Brushes.Black, xx + m + 5 + 15 * j, 23 + yy - 12)
                                             g3.DrawString(st3.Substring(j, 1), fnt, Brushes.Black, xx + m + 5 + 15 * j, 23 + yy - 12)
                                         Else
                                             g3.DrawString(st3.Substring(j, 1), fnt, Brushes.Black, xx + m + 5 + 15 * j, 23 + yy - 8)
@@ -484,13 +483,13 @@ jump:
         bmp.Dispose()
     End Sub
     ''' <summary>
-    ''' Returns the least common multiple, using the largest common divisor no greater than 200.
+    ''' Returns the least common multiple, using the largest common divisor.
     ''' Example: 12 and 18 give ret = 6, then 2 * 3 * 6 = 36. ret is at least 1, since 1 divides
     ''' everything.
     ''' </summary>
     Function Smallbai(ByVal aa As Integer, ByVal bb As Integer) As Integer
         Dim ret As Integer
-        For i As Integer = 1 To 200
+        For i As Integer = 1 To Math.Max(200, Math.Max(Math.Abs(aa), Math.Abs(bb)))
             If aa Mod i = 0 And bb Mod i = 0 Then
                 ret = i
             End If
