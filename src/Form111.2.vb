@@ -295,7 +295,7 @@ Partial Public Class Form111
                         End If
                     Next ip
                     If p.IndexOf("√") >= 0 Then
-                        g.DrawLine(pen1b, xx2 + f, yy - 11, xx2 + f + 15 * e - 7, yy - 11)
+                        g.DrawLine(pen1b, xx2 + f, yy - 11, If(m > 0, m + f, xx2 + f + 15 * e - 7), yy - 11)
                     End If
 
                     For i = 0 To q.Length - 1
