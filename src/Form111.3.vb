@@ -62,20 +62,20 @@ Partial Public Class Form111
 
                 st = st.Remove(0, si) & zyo
 
-                g.DrawString(bar, fnti, Brushes.Black, xx + sa + 3, yy)
+                g3.DrawString(bar, fnti, Brushes.Black, xx + sa + 3, yy)
                 sa = sa + bar.Length * 32
                 s = s + bar.Length
                 'x2　 setubunsu×２の文字前にＯＮ
             ElseIf Strings.Left(st, 1) = "Ò" Then
 
-                g.DrawString("2", fntt, Brushes.Black, xx + sa + 3, yy - 12)
+                g3.DrawString("2", fntt, Brushes.Black, xx + sa + 3, yy - 12)
 
                 sa = sa + 12
                 s = s + 1
                 'x3　 setubunsu×３の文字前にＯＮ
             ElseIf Strings.Left(st, 1) = "Ó" Then
 
-                g.DrawString("3", fntt, Brushes.Black, xx + sa + 3, yy - 12)
+                g3.DrawString("3", fntt, Brushes.Black, xx + sa + 3, yy - 12)
 
                 sa = sa + 12
                 s = s + 1
@@ -385,7 +385,6 @@ Partial Public Class Form111
                         Else
                             If flag = False Then
                                 g3.DrawString(bun2.Substring(a, 1), fnt, Brushes.Black, xx + sa + 5 + (15 * a), 23 + yy - 12)
-                                g3.DrawString(bun2.Substring(a, 1), fnt, Brushes.Black, xx + sa + 5 + (15 * a), 23 + yy - 12)
 
                             Else
                                 g3.DrawString(bun2.Substring(a, 1), fnt, Brushes.Black, xx + sa + 5 + (15 * a), 23 + yy - 8)
@@ -556,9 +555,8 @@ Partial Public Class Form111
     End Sub
 
     ''' <summary>
-    ''' This returns the least common multiple as aa * bb / divisor. Only divisors up to 200 are
-    ''' tried, so pp is the greatest common divisor only when that is at most 200. Since 1 always
-    ''' divides, pp is never zero.
+    ''' This returns the least common multiple as aa * bb / pp, where pp is the greatest common
+    ''' divisor. Since 1 always divides, pp is never zero.
     ''' </summary>
     Public Function Smallbai(ByVal aa As Integer, ByVal bb As Integer) As Integer
 
@@ -566,7 +564,7 @@ Partial Public Class Form111
 
         Dim i, pp As Integer
 
-        For i = 1 To 200
+        For i = 1 To Math.Max(200, Math.Max(Math.Abs(aa), Math.Abs(bb)))
             If aa Mod i = 0 And bb Mod i = 0 Then pp = i
         Next i
 
