@@ -296,7 +296,7 @@ Partial Public Class Form131
                             Next t
 
                             If moji.IndexOf("√") >= 0 Then
-                                g.DrawLine(pen1b, ft + m, yy - 11, ft + m + 15 * fsta - 7, yy - 11)
+                                g.DrawLine(pen1b, ft + m, yy - 11, If(o > 0, o + m, ft + m + 15 * fsta - 7), yy - 11)
                             End If
 
                             For t = 0 To moji2.Length - 1
@@ -317,7 +317,6 @@ Partial Public Class Form131
                                     g.DrawLine(pen1b, xx + p + 15 + 15 * (t + 1), 25 + yy - 9, xx + p + 15 + 15 * (t + 1) + 25, 25 + yy - 9)
                                 Else
                                     If tate = False Then    '分母が2行の時　＃×{a+b/b-c} {｜」　＃{a+b\b-c　＃｛a＋ｂ／ｂ－ｃ｝係数が２桁なら＃
-                                        g.DrawString(moji2.Substring(t, 1), fnt, Brushes.Black, xx + p + 5 + 15 * t, 23 + yy - 12)
                                         g.DrawString(moji2.Substring(t, 1), fnt, Brushes.Black, xx + p + 5 + 15 * t, 23 + yy - 12)
                                     Else
                                         g.DrawString(moji2.Substring(t, 1), fnt, Brushes.Black, xx + p + 5 + 15 * t, 23 + yy - 8)
