@@ -45,16 +45,16 @@ Partial Public Class Form131
                     stt = stt & " "
                 Next
                 st = st.Remove(0, ee) + stt
-                g.DrawString(mozi, fnti, Brushes.Black, xx + ss + 3, yy)
+                g3.DrawString(mozi, fnti, Brushes.Black, xx + ss + 3, yy)
                 ' Text in fnti advances 32 pixels per character.
                 ss = ss + mozi.Length * 32
                 bb = bb + mozi.Length
             ElseIf Strings.Left(st, 1) = "Ò" Then
-                g.DrawString("2", fntt, Brushes.Black, xx + ss + 3, yy - 12)
+                g3.DrawString("2", fntt, Brushes.Black, xx + ss + 3, yy - 12)
                 ss = ss + 12
                 bb = bb + 1
             ElseIf Strings.Left(st, 1) = "Ó" Then
-                g.DrawString("3", fntt, Brushes.Black, xx + ss + 3, yy - 12)
+                g3.DrawString("3", fntt, Brushes.Black, xx + ss + 3, yy - 12)
                 ss = ss + 12
                 bb = bb + 1
             ElseIf Strings.Left(st, 1) = "~" Then
@@ -276,7 +276,6 @@ Partial Public Class Form131
                         Else
                             If Not bl Then
                                 g3.DrawString(ssss.Substring(z, 1), fnt, Brushes.Black, xx + ss + 5 + 15 * z, 23 + yy - 12)
-                                g3.DrawString(ssss.Substring(z, 1), fnt, Brushes.Black, xx + ss + 5 + 15 * z, 23 + yy - 12)
                             Else
                                 g3.DrawString(ssss.Substring(z, 1), fnt, Brushes.Black, xx + ss + 5 + 15 * z, 23 + yy - 8)
                             End If
@@ -400,9 +399,8 @@ Partial Public Class Form131
     ''' </summary>
     Function Smallbai(ByVal aa As Integer, ByVal bb As Integer) As Integer
         Dim cc, ee As Integer
-        ' Only divisors up to 200 are tried, so the result is the true LCM only when the greatest
-        ' common divisor is at most 200. Since 1 always divides, ee is never zero.
-        For cc = 1 To 200
+        ' Since 1 always divides, ee is never zero.
+        For cc = 1 To Math.Max(200, Math.Max(Math.Abs(aa), Math.Abs(bb)))
             If aa Mod cc = 0 And bb Mod cc = 0 Then ee = cc
         Next
         ' Both divisions are exact because ee divides each value, so converting back to Integer
