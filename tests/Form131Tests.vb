@@ -172,4 +172,21 @@ Public Class Form131Tests
         Click(f, "Button9")
         Assert.True(Not f.monkotas(3).Contains("#") AndAlso f.monkotas(4).Contains("#"), f.monkotas(5))
     End Sub
+
+    ' Gyou2, fractions whose numerator is shorter than the denominator and starts with a root: the
+    ' root's overline (at y = yy + 1) is drawn, and it stops at a sign that follows the root.
+    <Fact>
+    Public Sub Gyou2DrawsTheRootOverlineOfAShortNumerator()
+        Dim f = Shown()
+        Click(f, "Button1")
+        Dim bmp = CType(f.PictureBox1.Image, Bitmap)
+        Using gr = Graphics.FromImage(bmp)
+            gr.FillRectangle(Brushes.White, 600, 400, 300, 100)
+        End Using
+        f.Gyou2(620, 420, "#√3/123#", 20)
+        f.Gyou2(760, 420, "#√3+1/12345#", 20)
+        Assert.True(Dark(bmp, 648, 421, 672, 422) > 15, "no overline over √3")
+        Assert.True(Dark(bmp, 790, 421, 808, 422) > 15, "no overline over √3+1")
+        Assert.Equal(0, Dark(bmp, 815, 421, 845, 422))
+    End Sub
 End Class
