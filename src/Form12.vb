@@ -156,15 +156,18 @@ Public Class Form12
         End If
     End Sub
     ''' <summary>
-    ''' Stretches the whole sheet into the margin rectangle. The aspect ratio is kept only when the
-    ''' margin box has the same 1310:1940 proportion. Otherwise the quiz is squeezed in one
-    ''' direction. PictureBox1.Image is set in Form12_Load, before the button can be clicked.
+    ''' Scales the whole sheet to fit the margin rectangle, keeping its 1310:1940 proportion, so the
+    ''' quiz is not squeezed in either direction. PictureBox1.Image is set in Form12_Load, before
+    ''' the button can be clicked.
     ''' </summary>
     Private Sub pd_PrintPage(ByVal sender As Object, _
        ByVal e As System.Drawing.Printing.PrintPageEventArgs)
 
         '余白内に印刷
         Dim r As Rectangle = e.MarginBounds
+        Dim pimg As Image = PictureBox1.Image
+        Dim scale As Double = Math.Min(r.Width / pimg.Width, r.Height / pimg.Height)
+        r = New Rectangle(r.X, r.Y, CInt(pimg.Width * scale), CInt(pimg.Height * scale))
 
         '画像の内容を印刷
         e.Graphics.DrawImage(PictureBox1.Image, r)
@@ -191,6 +194,8 @@ Public Class Form12
         ' The -10 and -13 offsets line the stretched brace up with text drawn at (xx, yy).
         g3.DrawImage(mimg, xx - 10, yy - 13, 30, bai)
 
+        mg.Dispose()
+        mimg.Dispose()
         Exit Sub
     End Sub
     '---------- 括弧 ２段の括弧 --------------------------------------------------------
@@ -208,6 +213,8 @@ Public Class Form12
         mg.DrawString("{", fntc, Brushes.Black, 0, 0)
         g.DrawImage(mimg, xx - 10, yy - 13, 30, bai)
 
+        mg.Dispose()
+        mimg.Dispose()
         Exit Sub
     End Sub
     '-------------------------------
@@ -1084,7 +1091,7 @@ Public Class Form12
                                                                                                 tatesen5 = 0
                                                                                                 For i2 = 0 To st1.Length - 1
                                                                                                     If st1.Substring(i2, 1) = "√" Then
-                                                                                                        g3.DrawString("√", fonttype1, Brushes.Black, tatesen1, yy - 12)
+                                                                                                        g3.DrawString("√", fonttype1, Brushes.Black, tatesen1 + tatesen3, yy - 12)
                                                                                                         tatesen2 = tatesen1 + 15 + 5
                                                                                                         tatesen1 = tatesen1 + 15 + 2
                                                                                                         tatesen4 = 6
@@ -1122,6 +1129,9 @@ Public Class Form12
                                                                                                     End If
 
                                                                                                 Next
+                                                                                                If st1.IndexOf("√") >= 0 Then
+                                                                                                    g3.DrawLine(pen1b, tatesen2 - 3 + tatesen3, yy - 11, tatesen2 - 3 + tatesen3 + 15 * (st1.Length - st1.IndexOf("√")) - 7, yy - 11)
+                                                                                                End If
 
                                                                                                 ' Denominator characters here are plain: "^", "ß"
                                                                                                 ' and "á" are drawn as ordinary characters.
@@ -1266,6 +1276,8 @@ Public Class Form12
 
             st = st.Remove(0, 1) 'stの先頭を一文字ずつ消して処理している
         Next
+        mg.Dispose()
+        mimg.Dispose()
         '----------------------------------------------------------------------
     End Sub
 
