@@ -127,9 +127,12 @@ Public Class Form13
     ''' The sheet always prints on a single page.
     ''' </summary>
     Private Sub pd_PrintPage(ByVal sender As Object, ByVal e As System.Drawing.Printing.PrintPageEventArgs)
-        ' The whole sheet bitmap is stretched into the margin rectangle, so its aspect ratio
-        ' follows the page rather than the 1310x1940 image.
+        ' The whole sheet bitmap is scaled to fit the margin rectangle, keeping the 1310x1940
+        ' image's aspect ratio.
         Dim myRect As Rectangle = e.MarginBounds
+        Dim pimg As Image = PictureBox1.Image
+        Dim scale As Double = Math.Min(myRect.Width / pimg.Width, myRect.Height / pimg.Height)
+        myRect = New Rectangle(myRect.X, myRect.Y, CInt(pimg.Width * scale), CInt(pimg.Height * scale))
         e.Graphics.DrawImage(PictureBox1.Image, myRect)
         e.HasMorePages = False
     End Sub
@@ -144,6 +147,8 @@ Public Class Form13
         g.FillRectangle(Brushes.White, 0, 0, 30, 60)
         g.DrawString("{", fntc, Brushes.Black, 0, 0)
         g3.DrawImage(img, xx - 10, yy - 13, 30, bai)
+        g.Dispose()
+        img.Dispose()
     End Sub
     ''' <summary>
     ''' Same as kakko but draws onto the sheet graphics g.
@@ -155,6 +160,8 @@ Public Class Form13
         kg.FillRectangle(Brushes.White, 0, 0, 30, 60)
         kg.DrawString("{", fntc, Brushes.Black, 0, 0)
         g.DrawImage(kimg, xx - 10, yy - 13, 30, bai)
+        kg.Dispose()
+        kimg.Dispose()
     End Sub
     ''' <summary>
     ''' Draws a coded string onto the sheet graphics g starting at (xx, yy), wrapping by su. Marker
@@ -410,7 +417,7 @@ Public Class Form13
                         Next
                         ' moj5 is the number of characters from the root sign to the end of the
                         ' numerator, and the overline spans about 15 px for each of them.
-                        If mons1.IndexOf("√") > 0 Then g.DrawLine(pen1b, rootx + de, yy - 11, rootx + de + 15 * moj5 - 7, yy - 11)
+                        If mons1.IndexOf("√") >= 0 Then g.DrawLine(pen1b, rootx + de, yy - 11, rootx + de + 15 * moj5 - 7, yy - 11)
                         For j = 0 To mons2.Length - 1
                             If mons2.Substring(j, 1) >= "a" And mons2.Substring(j, 1) <= "z" Then
                                 g.DrawString(mons2.Substring(j, 1), fonttype3, Brushes.Black, xx + ox + 5 + 15 * j, 23 + yy - 12 - 5 + 2)
@@ -549,11 +556,12 @@ Public Class Form13
             End If
             st = st.Remove(0, 1)
         Next
+        gu.Dispose()
+        gg.Dispose()
     End Sub
     ''' <summary>
-    ''' Uses the same notation and wrap rules as gyou2 but draws mainly onto g3, the 300x600 img3.
-    ''' The "$", "Ò" and "Ó" branches draw onto g instead, and denominators here get no root
-    ''' handling.
+    ''' Uses the same notation and wrap rules as gyou2 but draws onto g3, the 300x600 img3.
+    ''' Denominators here get no root handling.
     ''' </summary>
     Sub gyou23(xx As Integer, yy As Integer, st As String, su As Integer)
         Dim ox As Integer, bi As Integer, gi As Integer, mol2 As Integer, moj2 As Integer
@@ -569,7 +577,7 @@ Public Class Form13
         For i = 1 To st.Length
             ' Letters use fonttype3 drawn 4 px higher, and "m" and "w" get the wider 22 px
             ' advance.
-            If Strings.Left(st, 1) >= "a" And Strings.Left(st, i) <= "z" Then
+            If Strings.Left(st, 1) >= "a" And Strings.Left(st, 1) <= "z" Then
                 g3.DrawString(Strings.Left(st, 1), fonttype3, Brushes.Black, xx + ox, yy - 6 + 2)
                 If Strings.Left(st, 1) = "m" Or Strings.Left(st, 1) = "w" Then
                     ox = ox + 22
@@ -586,15 +594,15 @@ Public Class Form13
                     mons = mons & " "
                 Next
                 st = st.Remove(0, mol2) + mons
-                g.DrawString(moj1, fnti, Brushes.Black, xx + ox + 3, yy)
+                g3.DrawString(moj1, fnti, Brushes.Black, xx + ox + 3, yy)
                 ox = ox + moj1.Length * 32
                 bi = bi + moj1.Length
             ElseIf Strings.Left(st, 1) = "Ò" Then
-                g.DrawString("2", fonttype2, Brushes.Black, xx + ox + 3, yy - 12)
+                g3.DrawString("2", fonttype2, Brushes.Black, xx + ox + 3, yy - 12)
                 ox = ox + 12
                 bi = bi + 1
             ElseIf Strings.Left(st, 1) = "Ó" Then
-                g.DrawString("3", fonttype2, Brushes.Black, xx + ox + 3, yy - 12)
+                g3.DrawString("3", fonttype2, Brushes.Black, xx + ox + 3, yy - 12)
                 ox = ox + 12
                 bi = bi + 1
             ElseIf Strings.Left(st, 1) = "~" Then
@@ -741,7 +749,7 @@ Public Class Form13
                         moneb = 0
                         For j = 0 To mons1.Length - 1
                             If mons1.Substring(j, 1) = "√" Then
-                                g3.DrawString("√", fonttype1, Brushes.Black, pkx1, yy - 12)
+                                g3.DrawString("√", fonttype1, Brushes.Black, pkx1 + de, yy - 12)
                                 pkx2 = pkx1 + 15 + 5
                                 pkx1 = pkx1 + 15 + 2
                                 pk = 6
@@ -764,6 +772,7 @@ Public Class Form13
                                 If mons1.Substring(j, 1) = "+" Or mons1.Substring(j, 1) = "-" Then moneb = pkx1 + 5 - 14
                             End If
                         Next
+                        If mons1.IndexOf("√") >= 0 Then g3.DrawLine(pen1b, pkx2 - 3 + de, yy - 11, pkx2 - 3 + de + 15 * (mons1.Length - mons1.IndexOf("√")) - 7, yy - 11)
                         For j = 0 To mons2.Length - 1
                             If mons2.Substring(j, 1) >= "a" And mons2.Substring(j, 1) <= "z" Then
                                 g3.DrawString(mons2.Substring(j, 1), fonttype3, Brushes.Black, xx + ox + 5 + 15 * j, 23 + yy - 12 - 5 + 2)
@@ -856,6 +865,8 @@ Public Class Form13
             End If
             st = st.Remove(0, 1)
         Next
+        gu.Dispose()
+        gg.Dispose()
     End Sub
 
     Private Sub Form13_Load(sender As Object, e As EventArgs) Handles MyBase.Load
