@@ -129,9 +129,12 @@ Public Class Form14
 
         rec = e.MarginBounds
 
-        ' The sheet is stretched to fill the margin box, so its 1310:1940 shape is not kept.
-        ' Example: on Letter the box is 550 × 800 hundredths of an inch, close to the sheet's
-        ' ratio; taller paper squeezes it sideways. Only one page is ever produced.
+        ' The sheet is scaled to fit the margin box, keeping its 1310:1940 shape. Example: on A4
+        ' the box is 527 × 869 hundredths of an inch, so the sheet fills its width and leaves
+        ' room below. Only one page is ever produced.
+        Dim pimg As Image = PictureBox1.Image
+        Dim scale As Double = Math.Min(rec.Width / pimg.Width, rec.Height / pimg.Height)
+        rec = New Rectangle(rec.X, rec.Y, CInt(pimg.Width * scale), CInt(pimg.Height * scale))
         e.Graphics.DrawImage(PictureBox1.Image, rec)
 
         e.HasMorePages = False
@@ -149,6 +152,8 @@ Public Class Form14
         g3.FillRectangle(Brushes.White, 0, 0, 30, 60)
         g3.DrawString("{", fntc, Brushes.Black, 0, 0)
         Me.g3.DrawImage(img3, xx - 10, yy - 13, 30, bai)
+        g3.Dispose()
+        img3.Dispose()
     End Sub
 
     ''' <summary>
@@ -160,6 +165,8 @@ Public Class Form14
         g3.FillRectangle(Brushes.White, 0, 0, 30, 60)
         g3.DrawString("{", fntc, Brushes.Black, 0, 0)
         Me.g.DrawImage(img3, xx - 10, yy - 13, 30, bai)
+        g3.Dispose()
+        img3.Dispose()
 
     End Sub
 
@@ -531,9 +538,8 @@ Public Class Form14
                                     End If
                                 Next
                                 ' This overline runs t characters at 15 px from just after the √.
-                                ' It is drawn only when the √ is not the first numerator
-                                ' character.
-                                If stsi.IndexOf("√") > 0 Then
+                                ' It is drawn whenever the numerator holds a √.
+                                If stsi.IndexOf("√") >= 0 Then
                                     Me.g.DrawLine(pen1b, s + ls, yy - 11, s + ls + 15 * t - 7, yy - 11)
                                 End If
 
@@ -709,6 +715,8 @@ Public Class Form14
             End If
             st = st.Remove(0, 1)
         Next
+        g3.Dispose()
+        img3.Dispose()
     End Sub
     ''' <summary>
     ''' Same markup walk as gyou2, with Me.g3 as the target of most tokens. It has no sei state, so
@@ -751,7 +759,7 @@ Public Class Form14
         Dim i As Integer
         i = st.Length
         For gg = 1 To i
-            If Strings.Left(st, 1) >= "a" And Strings.Left(st, gg) <= "z" Then
+            If Strings.Left(st, 1) >= "a" And Strings.Left(st, 1) <= "z" Then
 
 
                 Me.g3.DrawString(Strings.Left(st, 1), fonttype3, Brushes.Black, xx + x, yy - 6 + 2)
@@ -778,18 +786,18 @@ Public Class Form14
 
                 st = st.Remove(0, le) + stue
 
-                Me.g.DrawString(st1, fnti, Brushes.Black, xx + x + 3, yy)
+                Me.g3.DrawString(st1, fnti, Brushes.Black, xx + x + 3, yy)
 
                 x = x + st1.Length * 32
                 bb = bb + st1.Length
 
             ElseIf Strings.Left(st, 1) = "Ò" Then
-                Me.g.DrawString("2", fonttype2, Brushes.Black, xx + x + 3, yy - 12)
+                Me.g3.DrawString("2", fonttype2, Brushes.Black, xx + x + 3, yy - 12)
                 x = x + 12
                 bb = bb + 1
 
             ElseIf Strings.Left(st, 1) = "Ó" Then
-                Me.g.DrawString("3", fonttype2, Brushes.Black, xx + x + 3, yy - 12)
+                Me.g3.DrawString("3", fonttype2, Brushes.Black, xx + x + 3, yy - 12)
                 x = x + 12
                 bb = bb + 1
             ElseIf Strings.Left(st, 1) = "~" Then
@@ -983,7 +991,7 @@ Public Class Form14
 
                         For jj = 0 To stsi.Length - 1
                             If stsi.Substring(jj, 1) = "√" Then
-                                Me.g3.DrawString("√", fonttype1, Brushes.Black, aa, yy - 12)
+                                Me.g3.DrawString("√", fonttype1, Brushes.Black, aa + ls, yy - 12)
                                 x1 = aa + 15 + 5
                                 aa = aa + 15 + 2
                                 y1 = 6
@@ -1012,6 +1020,9 @@ Public Class Form14
                                 End If
                             End If
                         Next
+                        If stsi.IndexOf("√") >= 0 Then
+                            Me.g3.DrawLine(pen1b, x1 - 3 + ls, yy - 11, x1 - 3 + ls + 15 * (stsi.Length - stsi.IndexOf("√")) - 7, yy - 11)
+                        End If
 
                         For jj = 0 To stsisi.Length - 1
                             If stsisi.Substring(jj, 1) >= "a" And stsisi.Substring(jj, 1) <= "z" Then
@@ -1130,6 +1141,8 @@ Public Class Form14
             End If
             st = st.Remove(0, 1)
         Next
+        g3.Dispose()
+        img3.Dispose()
     End Sub
 
     ''' <summary>
