@@ -125,10 +125,13 @@ Public Class Form16
 
     End Sub
     Private Sub pd_PrintPage(sender As Object, e As PrintPageEventArgs)
-        ' The sheet is stretched into the margin rectangle, so its 1310:1940 shape is kept only if
-        ' the printable area has the same ratio. The whole image goes on a single page.
+        ' The sheet is scaled to fit the margin rectangle, keeping its 1310:1940 shape. The whole
+        ' image goes on a single page.
         Dim r As Rectangle = e.MarginBounds
         ' PictureBox1.Image is set only at the end of Form16_Load; before then it is Nothing.
+        Dim pimg As Image = Me.PictureBox1.Image
+        Dim scale As Double = Math.Min(r.Width / pimg.Width, r.Height / pimg.Height)
+        r = New Rectangle(r.X, r.Y, CInt(pimg.Width * scale), CInt(pimg.Height * scale))
         e.Graphics.DrawImage(Me.PictureBox1.Image, r)
         e.HasMorePages = False
     End Sub
