@@ -128,8 +128,11 @@ Public Class Form17
         Dim pt = e.Graphics
         Dim rect = e.MarginBounds
 
-        ' The whole 1310×1940 image is stretched into the margin rectangle on one page, so its
-        ' aspect ratio holds only when the margins match it.
+        ' The whole 1310×1940 image is scaled to fit the margin rectangle on one page, keeping its
+        ' aspect ratio.
+        Dim pimg As Image = PictureBox1.Image
+        Dim scale As Double = Math.Min(rect.Width / pimg.Width, rect.Height / pimg.Height)
+        rect = New Rectangle(rect.X, rect.Y, CInt(pimg.Width * scale), CInt(pimg.Height * scale))
         pt.DrawImage(PictureBox1.Image, rect)
 
         e.HasMorePages = False
@@ -145,6 +148,8 @@ Public Class Form17
         g4.FillRectangle(Brushes.White, 0, 0, 30, 60)
         g4.DrawString("{", fntc, Brushes.Black, 0, 0)
         g3.DrawImage(img4, xx - 10, yy - 13, 30, bai)
+        g4.Dispose()
+        img4.Dispose()
     End Sub
     Sub gkakko(ByVal xx As Integer, ByVal yy As Integer, ByVal bai As Integer)
         Dim img4 As New Bitmap(30, 60)
@@ -152,6 +157,8 @@ Public Class Form17
         g4.FillRectangle(Brushes.White, 0, 0, 30, 60)
         g4.DrawString("{", fntc, Brushes.Black, 0, 0)
         g.DrawImage(img4, xx - 10, yy - 13, 30, bai)
+        g4.Dispose()
+        img4.Dispose()
     End Sub
     ''' <summary>
     ''' Draws st onto g (the page bitmap img) from (xx, yy), one character or one marker-delimited
@@ -400,9 +407,9 @@ Public Class Form17
                                 End If
                             End If
                         Next s
-                        ' The overline is drawn only when √ is not the first numerator character.
+                        ' The overline is drawn whenever the numerator holds a √.
                         ' It spans 15 px for each character from the √ to the end, less 7.
-                        If w.IndexOf("√") > 0 Then
+                        If w.IndexOf("√") >= 0 Then
                             g.DrawLine(pen1b, tst + sa, yy - 11, tst + sa + 15 * ich - 7, yy - 11)
                         End If
                         For s As Integer = 0 To e.Length - 1
@@ -550,6 +557,8 @@ Public Class Form17
             End If
             st = st.Remove(0, 1)
         Next n
+        g4.Dispose()
+        img4.Dispose()
     End Sub
     ''' <summary>
     ''' Same token layout as gyou2, but drawing mainly onto g3 (the 300×600 img3). There is no Þ/Ý
@@ -567,7 +576,7 @@ Public Class Form17
         i = 0
         su3 = 0
         For n = 1 To st.Length
-            If Strings.Left(st, 1) >= "a" And Strings.Left(st, n) <= "z" Then		'英単語の表示なら
+            If Strings.Left(st, 1) >= "a" And Strings.Left(st, 1) <= "z" Then		'英単語の表示なら
                 g3.DrawString(Strings.Left(st, 1), fonttype3, Brushes.Black, xx + i, yy - 6 + 2)
                 If Strings.Left(st, 1) = "m" Or Strings.Left(st, 1) = "w" Then
                     i = i + 22
@@ -584,15 +593,15 @@ Public Class Form17
                     rrp = rrp + " "
                 Next ini
                 st = st.Remove(0, ich) + rrp
-                g.DrawString(w, fnti, Brushes.Black, xx + i + 3, yy)
+                g3.DrawString(w, fnti, Brushes.Black, xx + i + 3, yy)
                 i = i + w.Length * 32
                 su3 = su3 + w.Length
             ElseIf Strings.Left(st, 1) = "Ò" Then		'数学の太指数表示なら
-                g.DrawString("2", fonttype2, Brushes.Black, xx + i + 3, yy - 12)
+                g3.DrawString("2", fonttype2, Brushes.Black, xx + i + 3, yy - 12)
                 i = i + 12
                 su3 = su3 + 1
             ElseIf Strings.Left(st, 1) = "Ó" Then		'数学の太指数表示なら
-                g.DrawString("3", fonttype2, Brushes.Black, xx + i + 3, yy - 12)
+                g3.DrawString("3", fonttype2, Brushes.Black, xx + i + 3, yy - 12)
                 i = i + 12
                 su3 = su3 + 1
             ElseIf Strings.Left(st, 1) = "~" Then		'数学の下付指数表示なら
@@ -740,7 +749,7 @@ Public Class Form17
                         gostx3 = 0
                         For s As Integer = 0 To w.Length - 1
                             If w.Substring(s, 1) = "√" Then
-                                g3.DrawString("√", fonttype1, Brushes.Black, gostx, yy - 12)
+                                g3.DrawString("√", fonttype1, Brushes.Black, gostx + sa, yy - 12)
                                 gostx2 = gostx + 15 + 5
                                 gostx = gostx + 15 + 2
                                 t = 6
@@ -765,6 +774,9 @@ Public Class Form17
                                 End If
                             End If
                         Next s
+                        If w.IndexOf("√") >= 0 Then
+                            g3.DrawLine(pen1b, gostx2 - 3 + sa, yy - 11, gostx2 - 3 + sa + 15 * (w.Length - w.IndexOf("√")) - 7, yy - 11)
+                        End If
                         For s As Integer = 0 To e.Length - 1
                             If e.Substring(s, 1) >= "a" And e.Substring(s, 1) <= "z" Then
                                 g3.DrawString(e.Substring(s, 1), fonttype3, Brushes.Black, xx + i + 5 + 15 * s, 23 + yy - 12 - 5 + 2)
@@ -861,6 +873,8 @@ Public Class Form17
             End If
             st = st.Remove(0, 1)
         Next n
+        g4.Dispose()
+        img4.Dispose()
     End Sub
 
     ''' <summary>
