@@ -109,12 +109,14 @@ Public Class Form22
         End If
     End Sub
     ''' <summary>
-    ''' The whole sheet is stretched into the margin rectangle, so its 1310:1940 shape is kept only
-    ''' when the margin box has the same proportions.
+    ''' The whole sheet is scaled to fit the margin rectangle, keeping its 1310:1940 shape.
     ''' </summary>
     Private Sub pd_PrintPage(sender As Object, e As PrintPageEventArgs)
         '描画のときのように、マージンに納まるように設定されている
         Dim margin As Rectangle = e.MarginBounds
+        Dim pimg As Image = PictureBox1.Image
+        Dim scale As Double = Math.Min(margin.Width / pimg.Width, margin.Height / pimg.Height)
+        margin = New Rectangle(margin.X, margin.Y, CInt(pimg.Width * scale), CInt(pimg.Height * scale))
         e.Graphics.DrawImage(PictureBox1.Image, margin)
         ' The question and answer sheets share one bitmap, so a single page holds both.
         e.HasMorePages = False             'ページは一枚だけ印刷する
@@ -839,6 +841,9 @@ Public Class Form22
                                 End If
                             End If
                         Next hairetu
+                        If bunshi.IndexOf("√") >= 0 Then
+                            g3.DrawLine(pen1b, tanmatu0 - 3 + tantou, yy - 11, tanmatu0 - 3 + tantou + 15 * (bunshi.Length - bunshi.IndexOf("√")) - 7, yy - 11)
+                        End If
 
 
                         '分母
@@ -944,6 +949,8 @@ Public Class Form22
             End If
             st = st.Remove(0, 1)
         Next
+        g1.Dispose()
+        img1.Dispose()
 
     End Sub
 
