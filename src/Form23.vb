@@ -119,12 +119,15 @@ Public Class Form23
     End Sub
 
     ''' <summary>
-    ''' Stretches the whole sheet into the margin box on one page. The 1310x1940 proportions are
-    ''' kept only when the box has the same ratio.
+    ''' Scales the whole sheet to fit the margin box on one page, keeping its 1310x1940
+    ''' proportions.
     ''' </summary>
     Private Sub pd_PrintPage(sender As Object, e As PrintPageEventArgs)
         ' 印刷する領域を取得
         Dim rect As Rectangle = e.MarginBounds   'マージン内を指定
+        Dim pimg As Image = PictureBox1.Image
+        Dim scale As Double = Math.Min(rect.Width / pimg.Width, rect.Height / pimg.Height)
+        rect = New Rectangle(rect.X, rect.Y, CInt(pimg.Width * scale), CInt(pimg.Height * scale))
         ' 画像を描画
         e.Graphics.DrawImage(PictureBox1.Image, rect)
         ' 次ページは無し
@@ -141,6 +144,8 @@ Public Class Form23
         g4.FillRectangle(Brushes.White, 0, 0, 30, 60)
         g4.DrawString("{", fntc, Brushes.Black, 0, 0)
         g3.DrawImage(img4, xx - 10, yy - 13, 30, bai)
+        g4.Dispose()
+        img4.Dispose()
     End Sub
     ''' <summary>
     ''' Same as kakko, but drawn onto g.
@@ -151,6 +156,8 @@ Public Class Form23
         g3.FillRectangle(Brushes.White, 0, 0, 30, 60)
         g3.DrawString("{", fntc, Brushes.Black, 0, 0)
         g.DrawImage(img3, xx - 10, yy - 13, 30, bai)
+        g3.Dispose()
+        img3.Dispose()
     End Sub
     ''' <summary>
     ''' Draws one marked-up problem string onto g (the sheet image), starting at (xx, yy) and
@@ -418,7 +425,7 @@ Public Class Form23
                                 End If
                             Next
 
-                            If bun1.IndexOf("√") > 0 Then g.DrawLine(pen1b, kk + teni, yy - 11, kk + teni + 15 * ritu - 7, yy - 11)
+                            If bun1.IndexOf("√") >= 0 Then g.DrawLine(pen1b, kk + teni, yy - 11, kk + teni + 15 * ritu - 7, yy - 11)
 
                             For i = 0 To bun2.Length - 1
                                 If bun2.Substring(i, 1) >= "a" And bun2.Substring(i, 1) <= "z" Then
@@ -553,10 +560,12 @@ yyy:
             End If
             st = st.Remove(0, 1)
         Next
+        g3.Dispose()
+        img3.Dispose()
     End Sub
     ''' <summary>
-    ''' Same markup as gyou2, but most marks are drawn onto g3 (the 300x600 image). The "$", "Ò" and
-    ''' "Ó" handlers draw onto g, and there is no lowered denominator mode.
+    ''' Same markup as gyou2, but the marks are drawn onto g3 (the 300x600 image), and there is no
+    ''' lowered denominator mode.
     ''' </summary>
     Sub gyou23(ByVal xx As Integer, ByVal yy As Integer, ByVal st As String, ByVal su As Integer) 'su:最大文字数
         Dim x, y, dy, i2, kk, bun_kari2, ten, teni, tenx, teny, ritu, baix, tenito, tenitoi As Integer
@@ -572,7 +581,7 @@ yyy:
         y = 0
         For lll = 1 To st.Length
             '説明文字
-            If Strings.Left(st, 1) >= "a" And Strings.Left(st, lll) <= "z" Then
+            If Strings.Left(st, 1) >= "a" And Strings.Left(st, 1) <= "z" Then
                 g3.DrawString(Strings.Left(st, 1), fonttype3, Brushes.Black, xx + x, yy - 6 + 2)
                 If Strings.Left(st, 1) = "m" Or Strings.Left(st, 1) = "w" Then x += 22 Else x += 15
                 y += 1
@@ -584,19 +593,19 @@ yyy:
                 bun_kari = Strings.Left(st, i2)
                 Dim smp As String = "" : For i = 1 To bun_kari.Length + 2 : smp &= " " : Next
                 st = st.Remove(0, i2) & smp
-                g.DrawString(bun_kari, fnti, Brushes.Black, xx + x + 3, yy)
+                g3.DrawString(bun_kari, fnti, Brushes.Black, xx + x + 3, yy)
                 x += bun_kari.Length * 32
                 y += bun_kari.Length
                 GoTo yyy
             End If
             If Strings.Left(st, 1) = "Ò" Then
-                g.DrawString("2", fonttype2, Brushes.Black, xx + x + 3, yy - 12)
+                g3.DrawString("2", fonttype2, Brushes.Black, xx + x + 3, yy - 12)
                 x += 12
                 y += 1
                 GoTo yyy
             End If
             If Strings.Left(st, 1) = "Ó" Then
-                g.DrawString("3", fonttype2, Brushes.Black, xx + x + 3, yy - 12)
+                g3.DrawString("3", fonttype2, Brushes.Black, xx + x + 3, yy - 12)
                 x += 12
                 y += 1
                 GoTo yyy
@@ -753,7 +762,7 @@ yyy:
                             baix = xx + x + 5 : teny = 0 : tenx = 0 : tenito = 0 : ten = 0 : tenitoi = 0
                             For i = 0 To bun1.Length - 1
                                 If bun1.Substring(i, 1) = "√" Then
-                                    g3.DrawString("√", fonttype1, Brushes.Black, baix, yy - 12) : tenx = baix + 15 + 5 : baix = baix + 15 + 2 : teny = 6 : ten = 2
+                                    g3.DrawString("√", fonttype1, Brushes.Black, baix + teni, yy - 12) : tenx = baix + 15 + 5 : baix = baix + 15 + 2 : teny = 6 : ten = 2
                                 ElseIf bun1.Substring(i, 1) = "Æ" Then
                                     g3.DrawString("+", fonttype1, Brushes.Black, baix + teni, yy - 14) : g3.DrawString("-", fonttype1, Brushes.Black, baix + teni, yy - 4) : baix = baix + 14
                                 Else
@@ -772,6 +781,7 @@ yyy:
                                     If bun1.Substring(i, 1) = "+" Or bun1.Substring(i, 1) = "-" Then tenitoi = baix + 5 - 14
                                 End If
                             Next
+                            If bun1.IndexOf("√") >= 0 Then g3.DrawLine(pen1b, tenx - 3 + teni, yy - 11, tenx - 3 + teni + 15 * (bun1.Length - bun1.IndexOf("√")) - 7, yy - 11)
                             For i = 0 To bun2.Length - 1
                                 If bun2.Substring(i, 1) >= "a" And bun2.Substring(i, 1) <= "z" Then
                                     g3.DrawString(bun2.Substring(i, 1), fonttype3, Brushes.Black, xx + x + 5 + 15 * i, 23 + yy - 12 - 5 + 2)
@@ -858,6 +868,8 @@ yyy:
             End If
             st = st.Remove(0, 1)
         Next
+        g4.Dispose()
+        img4.Dispose()
 
     End Sub
 
