@@ -150,9 +150,12 @@ Public Class Form24
         ByVal e As System.Drawing.Printing.PrintPageEventArgs)
         '余白の内側に描画する
         Dim mrect As Rectangle = e.MarginBounds
-        ' DrawImage with a Rectangle stretches the image to fill the margin bounds, which need not
-        ' keep the sheet's 1310:1940 proportions. PictureBox1.Image is the img that Form24_Load
-        ' assigns.
+        ' DrawImage with a Rectangle stretches the image to fill it, so mrect is first cut down to
+        ' the sheet's 1310:1940 proportions inside the margin bounds. PictureBox1.Image is the img
+        ' that Form24_Load assigns.
+        Dim pimg As Image = Me.PictureBox1.Image
+        Dim scale As Double = Math.Min(mrect.Width / pimg.Width, mrect.Height / pimg.Height)
+        mrect = New Rectangle(mrect.X, mrect.Y, CInt(pimg.Width * scale), CInt(pimg.Height * scale))
         e.Graphics.DrawImage(Me.PictureBox1.Image, mrect)
         e.HasMorePages = False
 
@@ -1137,7 +1140,7 @@ Public Class Form24
 
                                                                                                 For i2 As Integer = 0 To nufkot.Length - 1
                                                                                                     If nufkot.Substring(i2, 1) = "√" Then
-                                                                                                        g3.DrawString("√", fonttype1, Brushes.Black, dmojix, yy - 12)
+                                                                                                        g3.DrawString("√", fonttype1, Brushes.Black, dmojix + zei, yy - 12)
                                                                                                         dx2 = dmojix + 15 + 5
                                                                                                         dmojix = dmojix + 15 + 2
                                                                                                         dx3 = 6
@@ -1168,6 +1171,9 @@ Public Class Form24
                                                                                                         End If
                                                                                                     End If
                                                                                                 Next
+                                                                                                If nufkot.IndexOf("√") >= 0 Then
+                                                                                                    g3.DrawLine(Me.pen1b, dx2 - 3 + zei, yy - 11, dx2 - 3 + zei + 15 * (nufkot.Length - nufkot.IndexOf("√")) - 7, yy - 11)
+                                                                                                End If
                                                                                                 ' Denominator letters use fonttype3 and everything
                                                                                                 ' else fonttype1, at the same 15 px pitch as in
                                                                                                 ' gyou2.
