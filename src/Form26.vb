@@ -1218,6 +1218,8 @@ Public Class Form26
             st = st.Remove(0, 1)
 
         Next
+        symbolg.Dispose()
+        symbolbmp.Dispose()
     End Sub
     ''' <summary>
     ''' Builds the whole picture once: the test sheet from y = 0 and the answer sheet from y = 1040
