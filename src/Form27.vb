@@ -116,12 +116,15 @@ Public Class Form27
     End Sub
 
     ''' <summary>
-    ''' Stretches the whole two-page image into the margin rectangle without keeping its aspect
-    ''' ratio, so one printed sheet always holds both pages.
+    ''' Scales the whole two-page image to fit the margin rectangle, keeping its aspect ratio, so
+    ''' one printed sheet always holds both pages.
     ''' </summary>
     Private Sub pd_PrintPage(sender As Object, e As PrintPageEventArgs)
         '余白の内側に描画範囲を決定
         Dim r As Rectangle = e.MarginBounds
+        Dim pimg As Image = PictureBox1.Image
+        Dim scale As Double = Math.Min(r.Width / pimg.Width, r.Height / pimg.Height)
+        r = New Rectangle(r.X, r.Y, CInt(pimg.Width * scale), CInt(pimg.Height * scale))
         '描画範囲に画像を描画
         e.Graphics.DrawImage(PictureBox1.Image, r)
 
@@ -438,8 +441,8 @@ Public Class Form27
                         End If
                     Next
                     ' The overline starts after the √ and spans 15 px for each character from the
-                    ' √ to the end of wa. It is drawn only when the √ is not at index 0.
-                    If wa.IndexOf("√") > 0 Then
+                    ' √ to the end of wa. It is drawn whenever wa holds a √.
+                    If wa.IndexOf("√") >= 0 Then
                         g.DrawLine(pen1b, k1 + csu, yy - 11, k1 + csu + 15 * k2 - 7, yy - 11)
                     End If
                     For i As Integer = 0 To bu.Length - 1
@@ -820,6 +823,9 @@ Public Class Form27
                             End If
                         End If
                     Next
+                    If wa.IndexOf("√") >= 0 Then
+                        g3.DrawLine(pen1b, zx - 3 + csu, yy - 11, zx - 3 + csu + 15 * (wa.Length - wa.IndexOf("√")) - 7, yy - 11)
+                    End If
                     For i As Integer = 0 To bu.Length - 1
                         If bu.Substring(i, 1) >= "a" And bu.Substring(i, 1) <= "z" Then
                             g3.DrawString(bu.Substring(i, 1), fonttype3, Brushes.Black, xx + kisuu + 5 + 15 * i, 23 + yy - 12 - 5 + 2)
