@@ -138,14 +138,16 @@ Public Class Form32
         End If
     End Sub
     ''' <summary>
-    ''' Stretches the whole bitmap to fill MarginBounds with no aspect correction. For example, A4
-    ''' (827×1169) with 150 margins gives a 527×869 box (ratio 0.61) for a 1310×1940 image (ratio
-    ''' 0.68), so the sheet prints slightly narrowed. HasMorePages is always False, so this is
-    ''' always a single page.
+    ''' Scales the whole bitmap to fit MarginBounds, keeping its shape. For example, A4 (827×1169)
+    ''' with 150 margins gives a 527×869 box for a 1310×1940 image, so the sheet prints 527 wide.
+    ''' HasMorePages is always False, so this is always a single page.
     ''' </summary>
     Private Sub pd_PrintPage(sender As Object, e As System.Drawing.Printing.PrintPageEventArgs)
         '印刷範囲
         Dim bounds As Rectangle = e.MarginBounds
+        Dim pimg As Image = PictureBox1.Image
+        Dim scale As Double = Math.Min(bounds.Width / pimg.Width, bounds.Height / pimg.Height)
+        bounds = New Rectangle(bounds.X, bounds.Y, CInt(pimg.Width * scale), CInt(pimg.Height * scale))
         '画像の印刷
         e.Graphics.DrawImage(PictureBox1.Image, bounds)
         '印刷するページがまだあるか
@@ -164,6 +166,8 @@ Public Class Form32
         g9.DrawString("{", fntc, Brushes.Black, 0, 0)
         ' The source is 30×60, so for example bai = 120 doubles the brace's height.
         g3.DrawImage(img9, xx - 10, yy - 13, 30, bai)
+        g9.Dispose()
+        img9.Dispose()
     End Sub
     ''' <summary>
     ''' Same as kakko, but draws on the page bitmap (g).
@@ -175,6 +179,8 @@ Public Class Form32
 
         g9.DrawString("{", fntc, Brushes.Black, 0, 0)
         g.DrawImage(img9, xx - 10, yy - 13, 30, bai)
+        g9.Dispose()
+        img9.Dispose()
     End Sub
     ''' <summary>
     ''' Lays out one text item at (xx, yy) on the page bitmap, reading inline markup one character
@@ -550,9 +556,8 @@ Public Class Form32
                                                                                                         Next
                                                                                                         ' Root bar for this branch: from rootx + wx, running
                                                                                                         ' 15·rootn − 7 px. For example, rootn = 2 gives 23
-                                                                                                        ' px. It is drawn only when the √ is not the first
-                                                                                                        ' numerator character.
-                                                                                                        If bunsih.IndexOf("√") > 0 Then
+                                                                                                        ' px, drawn whenever the numerator holds a √.
+                                                                                                        If bunsih.IndexOf("√") >= 0 Then
                                                                                                             g.DrawLine(pen1b, rootx + wx, yy - 12 + 1, rootx + wx + 15 * rootn - 7, yy - 12 + 1)
                                                                                                         End If
                                                                                                         ' Denominator row, 11 px below the text line. Each
@@ -585,7 +590,6 @@ Public Class Form32
                                                                                                                             ' root sign.
                                                                                                                             If bunsiF = False Then
                                                                                                                                 g.DrawString(bunmoh.Substring(i1, 1), fonttype1, Brushes.Black, xx + rukot1 + 5 + 15 * i1, 23 + yy - 12)
-                                                                                                                                g.DrawString(bunmoh.Substring(i1, 1), fonttype1, Brushes.Black, xx + rukot1 + 5 + 15 * i1, 23 + yy - 12 + 0)
                                                                                                                             Else
                                                                                                                                 g.DrawString(bunmoh.Substring(i1, 1), fonttype1, Brushes.Black, xx + rukot1 + 5 + 15 * i1, 23 + yy - 12 + 4)
                                                                                                                             End If
@@ -797,6 +801,8 @@ Public Class Form32
         Dim bunmo As Integer
         Dim wx As Integer
         Dim haba As Integer
+        Dim rootx As Integer
+        Dim rootn As Integer
         Dim bunsino As Integer
         Dim bunmono As Integer
         Dim bunsih As String
@@ -810,7 +816,7 @@ Public Class Form32
         rukot1 = 0
         rukot2 = 0
         For i = 1 To st.Length
-            If Strings.Left(st, 1) >= "a" And Strings.Left(st, i) <= "z" Then
+            If Strings.Left(st, 1) >= "a" And Strings.Left(st, 1) <= "z" Then
 
                 g3.DrawString(Strings.Left(st, 1), fonttype3, Brushes.Black, xx + rukot1, yy - 6 + 2)
                 If Strings.Left(st, 1) = "m" Or Strings.Left(st, 1) = "w" Then
@@ -829,19 +835,19 @@ Public Class Form32
                         bunsis = bunsis + " "
                     Next
                     st = st.Remove(0, i1) + bunsis
-                    g.DrawString(bunsih, fnti, Brushes.Black, xx + rukot1 + 3, yy)
+                    g3.DrawString(bunsih, fnti, Brushes.Black, xx + rukot1 + 3, yy)
                     rukot1 = rukot1 + bunsih.Length * 32
                     rukot2 = rukot2 + bunsih.Length
 
                 Else
                     If Strings.Left(st, 1) = "Ò" Then
 
-                        g.DrawString("2", fonttype2, Brushes.Black, xx + rukot1 + 3, yy - 12)
+                        g3.DrawString("2", fonttype2, Brushes.Black, xx + rukot1 + 3, yy - 12)
                         rukot1 = rukot1 + 12
                         rukot2 = rukot2 + 1
                     Else
                         If Strings.Left(st, 1) = "Ó" Then
-                            g.DrawString("3", fonttype2, Brushes.Black, xx + rukot1 + 3, yy - 12)
+                            g3.DrawString("3", fonttype2, Brushes.Black, xx + rukot1 + 3, yy - 12)
                             rukot1 = rukot1 + 12
                             rukot2 = rukot2 + 1
                         Else
@@ -1019,11 +1025,13 @@ Public Class Form32
                                                                                                 jj = 0
                                                                                                 For bunsi = 0 To bunsih.Length - 1 Step 1
                                                                                                     If bunsih.Substring(bunsi, 1) = "√" Then
-                                                                                                        g3.DrawString("√", fonttype1, Brushes.Black, bunsino, yy - 12)
+                                                                                                        g3.DrawString("√", fonttype1, Brushes.Black, bunsino + wx, yy - 12)
                                                                                                         i2 = bunsino + 15 + 5
                                                                                                         bunsino = bunsino + 15 + 2
                                                                                                         ii1 = 6
                                                                                                         i4 = 2
+                                                                                                        rootx = bunsino
+                                                                                                        rootn = bunsih.Length - bunsih.IndexOf("√")
                                                                                                     Else
                                                                                                         If bunsih.Substring(bunsi, 1) = "Æ" Then
                                                                                                             g3.DrawString("+", fonttype1, Brushes.Black, bunsino + wx, yy - 14)
@@ -1049,6 +1057,9 @@ Public Class Form32
                                                                                                         End If
                                                                                                     End If
                                                                                                 Next
+                                                                                                If bunsih.IndexOf("√") >= 0 Then
+                                                                                                    g3.DrawLine(pen1b, rootx + wx, yy - 12 + 1, rootx + wx + 15 * rootn - 7, yy - 12 + 1)
+                                                                                                End If
 
                                                                                                 ' Denominator characters are drawn plain, except for
                                                                                                 ' lowercase letters.
@@ -1179,6 +1190,8 @@ Public Class Form32
             st = st.Remove(0, 1)
 
         Next
+        gz.Dispose()
+        imgz.Dispose()
 
     End Sub
     ''' <summary>
