@@ -159,8 +159,10 @@ Public Class Form33
     Private Sub pd_PrintPage(sender As Object, e As System.Drawing.Printing.PrintPageEventArgs)
 
         Dim Area As Rectangle = e.MarginBounds
-        ' DrawImage with a rectangle stretches the bitmap to the margin bounds, so the 1310x1940
-        ' aspect ratio is not kept on other paper shapes.
+        Dim pimg As Image = PictureBox1.Image
+        Dim scale As Double = Math.Min(Area.Width / pimg.Width, Area.Height / pimg.Height)
+        Area = New Rectangle(Area.X, Area.Y, CInt(pimg.Width * scale), CInt(pimg.Height * scale))
+        ' The bitmap is scaled to fit the margin bounds, keeping its 1310x1940 aspect ratio.
         e.Graphics.DrawImage(Me.PictureBox1.Image, Area)
         e.HasMorePages = False
 
@@ -622,8 +624,6 @@ Public Class Form33
                                         g.DrawLine(pen1b, xx + px + 15 + 15 * (f2 + 1), 25 + yy - 9, xx + px + 15 + 15 * (f2 + 1) + 25, 25 + yy - 9)
                                     Else
                                         If ryutuflg = False Then
-                                            g.DrawString(data2, fonttype1, Brushes.Black,
-                                            xx + px + 5 + (15) * f2, 23 + yy - 12)
                                             g.DrawString(data2, fonttype1, Brushes.Black,
                                             xx + px + 5 + (15) * f2, 23 + yy - 12)
                                         Else
