@@ -108,15 +108,17 @@ Public Class Form34
         End If
     End Sub
     ''' <summary>
-    ''' The whole sheet is stretched into the margin bounds as one page. Its 1310x1940 proportions
-    ''' are kept only if the margin area has the same ratio. This depends on Image having been set
-    ''' in Form34_Load.
+    ''' The whole sheet is scaled to fit the margin bounds as one page, keeping its 1310x1940
+    ''' proportions. This depends on Image having been set in Form34_Load.
     ''' </summary>
     Private Sub pd_PrintPage(
         ByVal sender As Object, ByVal e As Printing.PrintPageEventArgs)
 
         '印刷するイメージと印刷先の四角形を指定
         Dim rct As Rectangle = e.MarginBounds
+        Dim pimg As Image = PictureBox1.Image
+        Dim scale As Double = Math.Min(rct.Width / pimg.Width, rct.Height / pimg.Height)
+        rct = New Rectangle(rct.X, rct.Y, CInt(pimg.Width * scale), CInt(pimg.Height * scale))
         '印刷する
         e.Graphics.DrawImage(PictureBox1.Image, rct)
 
@@ -134,6 +136,8 @@ Public Class Form34
         g4.FillRectangle(System.Drawing.Brushes.White, 0, 0, 30, 60)
         g4.DrawString("{", fntc, Brushes.Black, 0, 0)
         g3.DrawImage(img4, xx - 10, yy - 13, 30, bai)
+        g4.Dispose()
+        img4.Dispose()
     End Sub
     ''' <summary>
     ''' Same as kakko, but draws onto g.
@@ -144,6 +148,8 @@ Public Class Form34
         g4.FillRectangle(System.Drawing.Brushes.White, 0, 0, 30, 60)
         g4.DrawString("{", fntc, Brushes.Black, 0, 0)
         g.DrawImage(img4, xx - 10, yy - 13, 30, bai)
+        g4.Dispose()
+        img4.Dispose()
     End Sub
     ''' <summary>
     ''' Draws one string of inline markup onto g (img), starting at (xx, yy). su sets the wrap
@@ -418,9 +424,9 @@ Public Class Form34
                                     End If
                                 End If
                             Next
-                            ' This overline is drawn only when √ is not the first numerator
-                            ' character. It covers ssn characters at 15 px each, starting from ss.
-                            If fbun1.IndexOf("√") > 0 Then
+                            ' This overline is drawn when the numerator holds a √. It covers ssn
+                            ' characters at 15 px each, starting from ss.
+                            If fbun1.IndexOf("√") >= 0 Then
                                 g.DrawLine(pen1b, ss + ri, yy - 11, ss + ri + 15 * ssn - 7, yy - 11)
                             End If
                             For l = 0 To fbun2.Length - 1
@@ -440,7 +446,6 @@ Public Class Form34
                                     g.DrawLine(pen1b, xx + i + 15 + 15 * (l + 1), 25 + yy - 9, xx + i + 15 + 15 * (l + 1) + 25, 25 + yy - 9)
                                 Else
                                     If waru = False Then
-                                        g.DrawString(fbun2.Substring(l, 1), fonttype1, Brushes.Black, xx + i + 5 + 15 * l, 23 + yy - 12)
                                         g.DrawString(fbun2.Substring(l, 1), fonttype1, Brushes.Black, xx + i + 5 + 15 * l, 23 + yy - 12)
                                     Else
                                         g.DrawString(fbun2.Substring(l, 1), fonttype1, Brushes.Black, xx + i + 5 + 15 * l, 23 + yy - 8)
@@ -579,15 +584,16 @@ Public Class Form34
             ' there for this line to remove.
             st = st.Remove(0, 1)
         Next
+        g4.Dispose()
+        img4.Dispose()
     End Sub
     ''' <summary>
-    ''' Uses the same markup as gyou2, but most output goes to g3 (img3, 300x600). The "$" branch
-    ''' and the first "Ò"/"Ó" branches draw onto g. There is no Þ/Ý switching, and denominators
-    ''' treat only a–z specially.
+    ''' Uses the same markup as gyou2, but draws onto g3 (img3, 300x600). There is no Þ/Ý
+    ''' switching, and denominators treat only a–z specially.
     ''' </summary>
     Public Sub gyou23(xx As Integer, yy As Integer, st As String, su As Integer)  ''複文字当
         Dim fbun1, fbun2, fbun2blank1, fbun2blank2 As String
-        Dim i, j, k, kok, kbun1WaveLeng, l, ri, sj2, aj, sj0, sj3, asj, jj, qq As Integer
+        Dim i, j, k, kok, kbun1WaveLeng, l, ri, sj2, aj, sj0, sj3, asj, jj, ss, ssn, qq As Integer
         Dim img4 As Bitmap = New Bitmap(50, 100)
         Dim g4 As Graphics = Graphics.FromImage(img4)
         j = 40
@@ -617,15 +623,15 @@ Public Class Form34
                     fbun2blank2 &= " "
                 Next
                 st = st.Remove(0, kok) & fbun2blank2
-                g.DrawString(fbun2blank1, fnti, Brushes.Black, xx + i + 3, yy)
+                g3.DrawString(fbun2blank1, fnti, Brushes.Black, xx + i + 3, yy)
                 i += fbun2blank1.Length * 32 'fnti
                 k += fbun2blank1.Length
             ElseIf Strings.Left(st, 1) = "Ò" Then
-                g.DrawString("2", fonttype2, Brushes.Black, xx + i + 3, yy - 12)
+                g3.DrawString("2", fonttype2, Brushes.Black, xx + i + 3, yy - 12)
                 i += 12
                 k += 1
             ElseIf Strings.Left(st, 1) = "Ó" Then
-                g.DrawString("3", fonttype2, Brushes.Black, xx + i + 3, yy - 12)
+                g3.DrawString("3", fonttype2, Brushes.Black, xx + i + 3, yy - 12)
                 i += 12
                 k += 1
             ElseIf Strings.Left(st, 1) = "~" Then
@@ -777,11 +783,13 @@ Public Class Form34
                             asj = 0
                             For l = 0 To fbun1.Length - 1
                                 If fbun1.Substring(l, 1) = "√" Then
-                                    g3.DrawString("√", fonttype1, Brushes.Black, sj2, yy - 12)
+                                    g3.DrawString("√", fonttype1, Brushes.Black, sj2 + ri, yy - 12)
                                     sj0 = sj2 + 15 + 5
                                     sj2 += 15 + 2
                                     aj = 6
                                     jj = 2
+                                    ss = sj2
+                                    ssn = fbun1.Length - fbun1.IndexOf("√")
                                 ElseIf fbun1.Substring(l, 1) = "Æ" Then
                                     g3.DrawString("+", fonttype1, Brushes.Black, sj2 + ri, yy - 14)
                                     g3.DrawString("-", fonttype1, Brushes.Black, sj2 + ri, yy - 4)
@@ -803,6 +811,9 @@ Public Class Form34
                                     End If
                                 End If
                             Next
+                            If fbun1.IndexOf("√") >= 0 Then
+                                g3.DrawLine(pen1b, ss + ri, yy - 11, ss + ri + 15 * ssn - 7, yy - 11)
+                            End If
 
                             For l = 0 To fbun2.Length - 1
                                 If fbun2.Substring(l, 1) >= "a" And fbun2.Substring(l, 1) <= "z" Then
@@ -903,6 +914,8 @@ Public Class Form34
             End If
             st = st.Remove(0, 1)
         Next
+        g4.Dispose()
+        img4.Dispose()
     End Sub
     Private Sub Form34_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         'ここから問題作成ソフト8/29（時間合わせ 問題多く作る）
