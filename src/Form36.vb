@@ -113,11 +113,14 @@ Public Class Form36
         End If
     End Sub
     ''' <summary>
-    ''' The whole sheet is stretched to the margin rectangle, so its proportions follow the paper
-    ''' rather than the image. It always prints as one page.
+    ''' The whole sheet is scaled to fit the margin rectangle, keeping the image's proportions. It
+    ''' always prints as one page.
     ''' </summary>
     Private Sub pd_PrintPage(ByVal sender As Object, ByVal e As System.Drawing.Printing.PrintPageEventArgs)
         Dim rect As Rectangle = e.MarginBounds ' get margines from pagesetupdialog
+        Dim pimg As Image = PictureBox1.Image
+        Dim scale As Double = Math.Min(rect.Width / pimg.Width, rect.Height / pimg.Height)
+        rect = New Rectangle(rect.X, rect.Y, CInt(pimg.Width * scale), CInt(pimg.Height * scale))
         e.Graphics.DrawImage(PictureBox1.Image, rect)
         e.HasMorePages = False
     End Sub
@@ -131,6 +134,8 @@ Public Class Form36
         g0.FillRectangle(Brushes.White, 0, 0, 30, 60)
         g0.DrawString("{", fntc, Brushes.Black, 0, 0)
         g3.DrawImage(img0, xx - 10, yy - 13, 30, bai)
+        g0.Dispose()
+        img0.Dispose()
     End Sub
     ''' <summary>
     ''' This does the same as kakko but draws on the sheet image through g.
@@ -141,6 +146,8 @@ Public Class Form36
         g0.FillRectangle(Brushes.White, 0, 0, 30, 60)
         g0.DrawString("{", fntc, Brushes.Black, 0, 0)
         g.DrawImage(img0, xx - 10, yy - 13, 30, bai)
+        g0.Dispose()
+        img0.Dispose()
     End Sub
     ''' <summary>
     ''' This draws the encoded text st onto the sheet at (xx, yy), wrapping by su. Marker characters
@@ -479,7 +486,6 @@ Public Class Form36
                                     Else
                                         If bunsu = False Then
                                             g.DrawString(ss2.Substring(i2, 1), fonttype1, Brushes.Black, xx + xp + 5 + 15 * i2, 23 + yy - 12)
-                                            g.DrawString(ss2.Substring(i2, 1), fonttype1, Brushes.Black, xx + xp + 5 + 15 * i2, 23 + yy - 12)
                                         Else
                                             g.DrawString(ss2.Substring(i2, 1), fonttype1, Brushes.Black, xx + xp + 5 + 15 * i2, 23 + yy - 8)
                                         End If
@@ -654,8 +660,7 @@ mm:
     End Sub
     ''' <summary>
     ''' This uses the same encoding as gyou2 with fewer cases. Þ and Ý are drawn as plain
-    ''' characters, and denominators have no ß or á handling. Output goes to g3 (img3, 300x600),
-    ''' except the $ branch and the first Ò and Ó branches, which draw on g.
+    ''' characters, and denominators have no ß or á handling. Output goes to g3 (img3, 300x600).
     ''' </summary>
     Sub gyou23(xx As Integer, yy As Integer, st As String, su As Integer)
 
@@ -679,6 +684,8 @@ mm:
         Dim xx2 As Integer
         Dim xx3 As Integer
         Dim rootw As Integer
+        Dim rootx As Integer
+        Dim rootlen As Integer
         pitch = 40
         yy = 12 + yy
         xp = 0
@@ -704,17 +711,17 @@ mm:
                     s5 = s5 + " "
                 Next
                 st = st.Remove(0, c) + s5
-                g.DrawString(s3, fnti, Brushes.Black, xx + xp + 3, yy)
+                g3.DrawString(s3, fnti, Brushes.Black, xx + xp + 3, yy)
                 xp = xp + s3.Length * 32
 
                 yp = yp + s3.Length
 
             ElseIf Strings.Left(st, 1) = "Ò" Then
-                g.DrawString("2", fonttype2, Brushes.Black, xx + xp + 3, yy - 12)
+                g3.DrawString("2", fonttype2, Brushes.Black, xx + xp + 3, yy - 12)
                 xp = xp + 12
                 yp = yp + 1
             ElseIf Strings.Left(st, 1) = "Ó" Then
-                g.DrawString("3", fonttype2, Brushes.Black, xx + xp + 3, yy - 12)
+                g3.DrawString("3", fonttype2, Brushes.Black, xx + xp + 3, yy - 12)
                 xp = xp + 12
                 yp = yp + 1
             ElseIf Strings.Left(st, 1) = "~" Then
@@ -879,11 +886,13 @@ mm:
                     xx3 = 0
                     For i2 As Integer = 0 To ss1.Length - 1
                         If (ss1.Substring(i2, 1) = "√") Then
-                            g3.DrawString("√", fonttype1, Brushes.Black, xst, yy - 12)
+                            g3.DrawString("√", fonttype1, Brushes.Black, xst + len, yy - 12)
                             xx1 = xst + 15 + 5
                             xst = xst + 15 + 2
                             rootw = 6
                             n = 2
+                            rootx = xst
+                            rootlen = ss1.Length - ss1.IndexOf("√")
                         Else
                             If (ss1.Substring(i2, 1) = "Æ") Then
                                 g3.DrawString("+", fonttype1, Brushes.Black, xst + len, yy - 14)
@@ -910,6 +919,9 @@ mm:
                             End If
                         End If
                     Next
+                    If ss1.IndexOf("√") >= 0 Then
+                        g3.DrawLine(pen1b, rootx + len, yy - 11, rootx + len + 15 * rootlen - 7, yy - 11)
+                    End If
                     For i2 As Integer = 0 To ss2.Length - 1
 
                         If (ss2.Substring(i2, 1) >= "a" And ss2.Substring(i2, 1) <= "z") Then
@@ -1022,6 +1034,8 @@ mm:
             st = st.Remove(0, 1)
         Next
 
+        g0.Dispose()
+        img0.Dispose()
     End Sub
     ''' <summary>
     ''' This builds the sheet from Form31's current state, so Form31 must already hold the data. The
