@@ -137,8 +137,10 @@ Public Class Form37
 
         '余白
         Dim marginRect = e.MarginBounds
-        ' The image is stretched to fill the margin rectangle exactly, so its 1310:1940 ratio is
-        ' kept only if the margins match it.
+        Dim pimg As Image = PictureBox1.Image
+        Dim scale As Double = Math.Min(marginRect.Width / pimg.Width, marginRect.Height / pimg.Height)
+        marginRect = New Rectangle(marginRect.X, marginRect.Y, CInt(pimg.Width * scale), CInt(pimg.Height * scale))
+        ' The image is scaled to fit the margin rectangle, keeping its 1310:1940 ratio.
         e.Graphics.DrawImage(Me.PictureBox1.Image, marginRect)
         ' The sheet is always one page.
         e.HasMorePages = False
@@ -155,6 +157,8 @@ Public Class Form37
         g5.FillRectangle(Brushes.White, 0, 0, 30, 60)
         g5.DrawString("{", fntc, Brushes.Black, 0, 0)
         g3.DrawImage(img5, xx - 10, yy - 13, 30, bai)
+        g5.Dispose()
+        img5.Dispose()
     End Sub
     ''' <summary>
     ''' Same as kakko, but it draws on g, the sheet image.
@@ -165,6 +169,8 @@ Public Class Form37
         g5.FillRectangle(Brushes.White, 0, 0, 30, 60)
         g5.DrawString("{", fntc, Brushes.Black, 0, 0)
         g.DrawImage(img5, xx - 10, yy - 13, 30, bai)
+        g5.Dispose()
+        img5.Dispose()
     End Sub
 
     ''' <summary>
@@ -476,9 +482,9 @@ Public Class Form37
                         Next
 
                         ' kkxx2 counts the characters from the root to the end. The overline runs
-                        ' 15 px for each of them, less 7, and is drawn only when √ is not the
-                        ' first character.
-                        If do1.IndexOf("√") > 0 Then
+                        ' 15 px for each of them, less 7, and is drawn whenever the numerator
+                        ' holds a √.
+                        If do1.IndexOf("√") >= 0 Then
                             g.DrawLine(pen1b, kkxx1 + hhitigaku - 0, yy - 11, kkxx1 + hhitigaku + 15 * kkxx2 - 7, yy - 11)
                         End If
 
@@ -501,7 +507,6 @@ Public Class Form37
                                 ' Plain denominator characters use the upper position unless a
                                 ' root or Þ has set rutoflg.
                                 If rutoflg = False Then
-                                    g.DrawString(do2.Substring(hh, 1), fonttype1, Brushes.Black, xx + x + 5 + 15 * hh, 23 + (yy - 12))
                                     g.DrawString(do2.Substring(hh, 1), fonttype1, Brushes.Black, xx + x + 5 + 15 * hh, 23 + (yy - 12))
                                 Else
                                     g.DrawString(do2.Substring(hh, 1), fonttype1, Brushes.Black, xx + x + 5 + 15 * hh, 23 + yy - 8)
@@ -658,6 +663,7 @@ Public Class Form37
         b = 0
         Dim img5 As New Bitmap(50, 100)
         Dim g5 As Graphics = Graphics.FromImage(img5)
+        Dim kkxx1, kkxx2 As Integer
         Dim lang As Integer = st.Length
         For z1 = 1 To lang
             If Strings.Left(st, 1) >= "a" And Strings.Left(st, 1) <= "z" Then
@@ -872,12 +878,14 @@ Public Class Form37
 
                         For hh = 0 To do1.Length - 1
                             If do1.Substring(hh, 1) = "√" Then
-                                g3.DrawString("√", fonttype1, Brushes.Black, hhbun, yy - 12)
+                                g3.DrawString("√", fonttype1, Brushes.Black, hhbun + hhitigaku, yy - 12)
                                 hhco = hhbun + 15 + 5
                                 hhbun = hhbun + 15 + 2
 
                                 hhbo = 6
                                 hhbun2 = 2
+                                kkxx1 = hhbun
+                                kkxx2 = do1.Length - do1.IndexOf("√")
                             ElseIf do1.Substring(hh, 1) = "Æ" Then
                                 g3.DrawString("+", fonttype1, Brushes.Black, hhbun + hhitigaku, yy - 14)
                                 g3.DrawString("-", fonttype1, Brushes.Black, hhbun + hhitigaku, yy - 4)
@@ -898,6 +906,10 @@ Public Class Form37
                                 End If
                             End If
                         Next
+
+                        If do1.IndexOf("√") >= 0 Then
+                            g3.DrawLine(pen1b, kkxx1 + hhitigaku, yy - 11, kkxx1 + hhitigaku + 15 * kkxx2 - 7, yy - 11)
+                        End If
 
                         For hh = 0 To do2.Length - 1
                             If do2.Substring(hh, 1) >= "a" And do2.Substring(hh, 1) <= "z" Then
@@ -1004,6 +1016,8 @@ Public Class Form37
             End If
             st = st.Remove(0, 1)
         Next z1
+        g5.Dispose()
+        img5.Dispose()
     End Sub
 
     Private Sub Form37_Load(sender As Object, e As EventArgs) Handles MyBase.Load
