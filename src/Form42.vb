@@ -361,7 +361,6 @@ Public Class Form42
                                         Else
                                             If sqr = False Then
                                                 g.DrawString(stt.Substring(ii, 1), fonttype1, Brushes.Black, xx + a + 5 + (15 * ii), 23 + yy - 12)
-                                                g.DrawString(stt.Substring(ii, 1), fonttype1, Brushes.Black, xx + a + 5 + (15 * ii), 23 + yy - 12)
                                             Else
                                                 g.DrawString(stt.Substring(ii, 1), fonttype1, Brushes.Black, xx + a + 5 + (15 * ii), 23 + yy - 8)
                                             End If
@@ -514,6 +513,8 @@ Public Class Form42
         Dim lin As Integer
         Dim sq1 As Integer
         Dim sq2 As Integer
+        Dim sqx As Integer
+        Dim sqn As Integer
         For i = 1 To st.Length()
             If Microsoft.VisualBasic.Left(st, 1) >= "a" And Microsoft.VisualBasic.Left(st, 1) <= "z" Then        ' 英字表示
                 g3.DrawString(Microsoft.VisualBasic.Left(st, 1), fonttype3, Brushes.Black, xx + a, yy - 6 + 2)
@@ -687,11 +688,13 @@ Public Class Form42
                         m = 0
                         For ii = 0 To sdd.Length - 1
                             If sdd.Substring(ii, 1) = "√" Then
-                                g3.DrawString("√", fonttype1, Brushes.Black, ly, yy - 12)
+                                g3.DrawString("√", fonttype1, Brushes.Black, ly + sq1, yy - 12)
                                 sq2 = ly + 15 + 5
                                 ly = ly + 15 + 2
                                 lin = 6
                                 n = 2
+                                sqx = ly
+                                sqn = sdd.Length - sdd.IndexOf("√")
                             ElseIf sdd.Substring(ii, 1) = "Æ" Then
                                 g3.DrawString("+", fonttype1, Brushes.Black, ly + sq1, yy - 14)
                                 g3.DrawString("-", fonttype1, Brushes.Black, ly + sq1, yy - 4)
@@ -713,6 +716,9 @@ Public Class Form42
                                 End If
                             End If
                         Next
+                        If sdd.IndexOf("√") >= 0 Then
+                            g3.DrawLine(pen1b, sqx + sq1, yy - 11, sqx + sq1 + (15 * sqn) - 7, yy - 11)
+                        End If
                         For ii = 0 To stt.Length - 1
                             If stt.Substring(ii, 1) >= "a" And stt.Substring(ii, 1) <= "z" Then
                                 g3.DrawString(stt.Substring(ii, 1), fonttype3, Brushes.Black, xx + a + 5 + (15 * ii), 23 + yy - 12 - 5 + 2)
@@ -808,6 +814,8 @@ Public Class Form42
             End If
             st = st.Remove(0, 1)
         Next
+        gc.Dispose()
+        image.Dispose()
     End Sub
     ''' <summary>
     ''' Returns the Shift_JIS byte count: 1 for half-width characters and 2 for full-width ones.
@@ -864,11 +872,14 @@ Public Class Form42
         End If
     End Sub
     ''' <summary>
-    ''' Stretches the whole 1310x1940 sheet into the margin bounds as a single page. The aspect
-    ''' ratio follows the margins, not the image.
+    ''' Scales the whole 1310x1940 sheet to fit the margin bounds as a single page, keeping its
+    ''' aspect ratio.
     ''' </summary>
     Private Sub pd_PrintPage(ByVal sender As Object, ByVal e As Printing.PrintPageEventArgs)
         Dim rect As Rectangle = e.MarginBounds
+        Dim pimg As Image = PictureBox1.Image
+        Dim scale As Double = Math.Min(rect.Width / pimg.Width, rect.Height / pimg.Height)
+        rect = New Rectangle(rect.X, rect.Y, CInt(pimg.Width * scale), CInt(pimg.Height * scale))
         e.Graphics.DrawImage(Me.PictureBox1.Image, rect)
         e.HasMorePages = False
     End Sub
