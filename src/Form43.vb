@@ -117,10 +117,12 @@ Public Class Form43
     Private Sub pd_PrintPage(ByVal sender As Object _
          , ByVal e As System.Drawing.Printing.PrintPageEventArgs)
         Dim rect As Rectangle = e.MarginBounds
+        Dim pimg As Image = PictureBox1.Image
+        Dim scale As Double = Math.Min(rect.Width / pimg.Width, rect.Height / pimg.Height)
+        rect = New Rectangle(rect.X, rect.Y, CInt(pimg.Width * scale), CInt(pimg.Height * scale))
         'Graphics オブジェクトを作成
         Dim g As Graphics = e.Graphics
-        ' The whole sheet is stretched to fill the margin rectangle. Its 1310x1940 shape is kept
-        ' only when the printable area has the same proportions.
+        ' The whole sheet is scaled to fit the margin rectangle, keeping its 1310x1940 shape.
         g.DrawImage(PictureBox1.Image, rect)
 
         '印刷が複数ページになる場合は、
@@ -469,7 +471,6 @@ Public Class Form43
                                 g.DrawLine(pen1b, xx + zind + 15 + 15 * (k + 1), 25 + yy - 9, xx + zind + 15 + 15 * (k + 1) + 25, 25 + yy - 9)
                             Else
                                 If zsoukatuka = False Then
-                                    g.DrawString(sfoot.Substring(k, 1), fonttype1, Brushes.Black, xx + zind + 5 + 15 * k, 23 + yy - 12)
                                     g.DrawString(sfoot.Substring(k, 1), fonttype1, Brushes.Black, xx + zind + 5 + 15 * k, 23 + yy - 12)
                                 Else
                                     g.DrawString(sfoot.Substring(k, 1), fonttype1, Brushes.Black, xx + zind + 5 + 15 * k, 23 + yy - 8)
