@@ -119,10 +119,13 @@ Public Class Form44
 
     Private Sub pd_PrintPage(ByVal sender As Object,
         ByVal e As System.Drawing.Printing.PrintPageEventArgs)
-        ' The page image is scaled to fill the margin rectangle, and its 1310:1940 shape is not
-        ' kept. Example: Letter paper with 1.5 inch margins gives 550x800 hundredths of an inch,
-        ' so on other paper shapes the sheet is stretched.
+        ' The page image is scaled to fit the margin rectangle, keeping its 1310:1940 shape.
+        ' Example: Letter paper with 1.5 inch margins gives 550x800 hundredths of an inch, so
+        ' the sheet prints 540 wide.
         Dim rect As Rectangle = e.MarginBounds
+        Dim pimg As Image = PictureBox1.Image
+        Dim scale As Double = Math.Min(rect.Width / pimg.Width, rect.Height / pimg.Height)
+        rect = New Rectangle(rect.X, rect.Y, CInt(pimg.Width * scale), CInt(pimg.Height * scale))
         '倍率を設定して描画する
         e.Graphics.DrawImage(PictureBox1.Image, rect)
         '1ページだけ印刷する
@@ -426,7 +429,6 @@ Public Class Form44
                             Else
                                 If kok = False Then
                                     g.DrawString(words.Substring(iword, 1), fonttype1, Brushes.Black, xx + xxend + 5 + 15 * iword, 23 + yy - 12)
-                                    g.DrawString(words.Substring(iword, 1), fonttype1, Brushes.Black, xx + xxend + 5 + 15 * iword, 23 + yy - 12)
                                 Else
                                     g.DrawString(words.Substring(iword, 1), fonttype1, Brushes.Black, xx + xxend + 5 + 15 * iword, 23 + yy - 8)
                                 End If
@@ -592,7 +594,7 @@ Public Class Form44
         margin = 40
         yy = 12 + yy
         xxend = 0 : mojicount = 0
-        Dim Index, iword, oldend, iruui, xxpos, sqrt1, xx2, xx3, xx4, xxlast, ten, iv, irui As Integer
+        Dim Index, iword, oldend, iruui, xxpos, sqrt1, xx2, xx3, xx4, xxlast, rootx, rootlen, ten, iv, irui As Integer
         Dim words, word2, words2, roots, newbun As String
         For Index = 1 To st.Length
             If (Strings.Left(st, 1) >= "a") And (Strings.Left(st, 1) <= "z") Then
@@ -761,11 +763,13 @@ Public Class Form44
 
                     For iv = 0 To word2.Length - 1
                         If word2.Substring(iv, 1) = "√" Then
-                            g3.DrawString("√", fonttype1, Brushes.Black, xxpos, yy - 12)
+                            g3.DrawString("√", fonttype1, Brushes.Black, xxpos + oldend, yy - 12)
                             xx3 = xxpos + 15 + 5
                             xxpos = xxpos + 15 + 2
                             sqrt1 = 6
                             xx4 = 2
+                            rootx = xxpos
+                            rootlen = word2.Length - word2.IndexOf("√")
                         ElseIf word2.Substring(iv, 1) = "Æ" Then
                             g3.DrawString("+", fonttype1, Brushes.Black, xxpos + oldend, yy - 14)
                             g3.DrawString("-", fonttype1, Brushes.Black, xxpos + oldend, yy - 4)
@@ -786,6 +790,7 @@ Public Class Form44
                             If word2.Substring(iv, 1) = "+" Or word2.Substring(iv, 1) = "-" Then xx2 = xxpos + 5 - 14
                         End If
                     Next
+                    If word2.IndexOf("√") >= 0 Then g3.DrawLine(pen1b, rootx + oldend, yy - 11, rootx + oldend + 15 * rootlen - 7, yy - 11)
                     '分母
                     For iword = 0 To words.Length - 1
                         If (words.Substring(iword, 1) >= "a") And (words.Substring(iword, 1) <= "z") Then
@@ -889,6 +894,8 @@ Public Class Form44
             End If
             st = st.Remove(0, 1)
         Next
+        mg.Dispose()
+        memoryImage.Dispose()
     End Sub
 
     ''' <summary>
