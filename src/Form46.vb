@@ -118,11 +118,14 @@ Public Class Form46
 
     End Sub
     ''' <summary>
-    ''' Stretches the whole sheet to fill the margin rectangle on a single page, so its proportions
-    ''' follow the page. It relies on Load having set PictureBox1.Image.
+    ''' Scales the whole sheet to fit the margin rectangle on a single page, keeping its
+    ''' proportions. It relies on Load having set PictureBox1.Image.
     ''' </summary>
     Private Sub pd_PrintPage(ByVal sender As Object, ByVal e As System.Drawing.Printing.PrintPageEventArgs)
         Dim marginBounds As Rectangle = e.MarginBounds
+        Dim pimg As Image = PictureBox1.Image
+        Dim scale As Double = Math.Min(marginBounds.Width / pimg.Width, marginBounds.Height / pimg.Height)
+        marginBounds = New Rectangle(marginBounds.X, marginBounds.Y, CInt(pimg.Width * scale), CInt(pimg.Height * scale))
 
         ' 印刷する
         e.Graphics.DrawImage(Me.PictureBox1.Image, marginBounds)
@@ -436,7 +439,6 @@ Public Class Form46
                             Else
                                 If ff = False Then
                                     g.DrawString(s2.Substring(i6, 1), fonttype1, Brushes.Black, xx + jidu + 5 + 15 * i6, 23 + yy - 12)
-                                    g.DrawString(s2.Substring(i6, 1), fonttype1, Brushes.Black, xx + jidu + 5 + 15 * i6, 23 + yy - 12)
                                 Else
                                     g.DrawString(s2.Substring(i6, 1), fonttype1, Brushes.Black, xx + jidu + 5 + 15 * i6, 23 + yy - 8)
                                 End If
@@ -583,6 +585,8 @@ Public Class Form46
         yy = 12 + yy
         Dim jidu As Integer = 0
         Dim suu As Integer = 0
+        Dim x3Has As Integer
+        Dim x3Has2 As Integer
         For i As Integer = 1 To st.Length
             If Microsoft.VisualBasic.Left(st, 1) >= "a" And Microsoft.VisualBasic.Left(st, 1) <= "z" Then
                 g3.DrawString(Microsoft.VisualBasic.Left(st, 1), fonttype3, Brushes.Black, xx + jidu, yy - 6 + 2)
@@ -762,6 +766,8 @@ Public Class Form46
                                 alX = alX + 15 + 2 '√の間隔
                                 alT = 6
                                 alR = 2
+                                x3Has = alX
+                                x3Has2 = s1.Length - s1.IndexOf("√")
                             ElseIf s1.Substring(i5, 1) = "Æ" Then
                                 g3.DrawString("+", fonttype1, Brushes.Black, alX + alA1, yy - 14)
                                 g3.DrawString("-", fonttype1, Brushes.Black, alX + alA1, yy - 4)
@@ -782,6 +788,9 @@ Public Class Form46
                                 End If
                             End If
                         Next
+                        If s1.IndexOf("√") >= 0 Then
+                            g3.DrawLine(pen1b, x3Has + alA1, (yy) - 11, x3Has + alA1 + 15 * (x3Has2) - 7, (yy) - 11)
+                        End If
                         For i6 As Integer = 0 To s2.Length - 1
                             If s2.Substring(i6, 1) >= "a" And s2.Substring(i6, 1) <= "z" Then
                                 g3.DrawString(s2.Substring(i6, 1), fonttype3, Brushes.Black, xx + jidu + 5 + 15 * i6, 23 + yy - 12 - 5 + 2)
@@ -878,6 +887,8 @@ Public Class Form46
             End If
             st = st.Remove(0, 1)
         Next
+        gu.Dispose()
+        imgu.Dispose()
     End Sub
 
     ''' <summary>
