@@ -132,13 +132,16 @@ Public Class Form47
     End Sub
 
     ''' <summary>
-    ''' The whole sheet is stretched into the margin rectangle without keeping its 1310:1940 ratio,
-    ''' and always onto one page.
+    ''' The whole sheet is scaled to fit the margin rectangle, keeping its 1310:1940 ratio, and
+    ''' always onto one page.
     ''' </summary>
     Private Sub pd_PrintPage(ByVal sender As Object, _
             ByVal e As PrintPageEventArgs)
         'イメージを印刷する
         Dim rc As Rectangle = e.MarginBounds
+        Dim pimg As Image = PictureBox1.Image
+        Dim scale As Double = Math.Min(rc.Width / pimg.Width, rc.Height / pimg.Height)
+        rc = New Rectangle(rc.X, rc.Y, CInt(pimg.Width * scale), CInt(pimg.Height * scale))
         e.Graphics.DrawImage(PictureBox1.Image, rc)
         'これ以上印刷しない
         e.HasMorePages = False
@@ -155,6 +158,8 @@ Public Class Form47
         g1.FillRectangle(Brushes.White, 0, 0, 30, 60)
         g1.DrawString("{", fntc, Brushes.Black, 0, 0)
         g3.DrawImage(img1, xx - 10, yy - 13, 30, bai)
+        g1.Dispose()
+        img1.Dispose()
     End Sub
     ''' <summary>
     ''' Same as kakko, but draws on g, the page bitmap.
@@ -165,6 +170,8 @@ Public Class Form47
         g1.FillRectangle(Brushes.White, 0, 0, 30, 60)
         g1.DrawString("{", fntc, Brushes.Black, 0, 0)
         g.DrawImage(img1, xx - 10, yy - 13, 30, bai)
+        g1.Dispose()
+        img1.Dispose()
     End Sub
 
     ''' <summary>
@@ -434,10 +441,10 @@ Public Class Form47
                                     Next
                                     ' tyxx1 and tyxx2 hold where the numerator's root starts and
                                     ' how many characters it spans, √ included. The overline is 15
-                                    ' px per character less 7, and it is drawn only when √ is not
-                                    ' the first numerator character. Example: for "2√3", tyxx2 =
+                                    ' px per character less 7, and it is drawn whenever the
+                                    ' numerator holds a √. Example: for "2√3", tyxx2 =
                                     ' 2, so the bar is 23 px.
-                                    If fracn.IndexOf("√") > 0 Then
+                                    If fracn.IndexOf("√") >= 0 Then
                                         g.DrawLine(pen1b, tyxx1 + tyw, yy - 11, tyxx1 + tyw + 15 * tyxx2 - 7, yy - 11)
                                     End If
 
@@ -614,7 +621,7 @@ Public Class Form47
 
     ''' <summary>
     ''' Same markup and wrapping as gyou2, but without the Þ/Ý markers or the ß/á denominator roots.
-    ''' Most output goes to g3 (img3, 300×600); the "$" branch and the first Ò/Ó branches draw on g.
+    ''' Output goes to g3 (img3, 300×600).
     ''' Root bodies use fntcc and fnt instead of fonttype3 and fonttype1.
     ''' </summary>
     Sub gyou23(xx As Integer, yy As Integer, st As String, su As Integer)
@@ -627,6 +634,8 @@ Public Class Form47
         Dim tyst As Integer
         Dim tyxx As Integer
         Dim tyy2 As Integer
+        Dim tyxx1 As Integer
+        Dim tyxx2 As Integer
         Dim stuti As Integer
         Dim fracn As String
         Dim fracd As String
@@ -657,15 +666,15 @@ Public Class Form47
                         stt = stt & " "
                     Next
                     st = st.Remove(0, tys) & stt
-                    g.DrawString(fracn, fnti, Brushes.Black, xx + tyxx + 3, yy)
+                    g3.DrawString(fracn, fnti, Brushes.Black, xx + tyxx + 3, yy)
                     tyxx += fracn.Length * 32
                     stuti += fracn.Length
                 ElseIf Microsoft.VisualBasic.Left(st, 1) = "Ò" Then
-                    g.DrawString("2", fonttype2, Brushes.Black, xx + tyxx + 3, yy - 12)
+                    g3.DrawString("2", fonttype2, Brushes.Black, xx + tyxx + 3, yy - 12)
                     tyxx += 12
                     stuti += 1
                 ElseIf Microsoft.VisualBasic.Left(st, 1) = "Ó" Then
-                    g.DrawString("3", fonttype2, Brushes.Black, xx + tyxx + 3, yy - 12)
+                    g3.DrawString("3", fonttype2, Brushes.Black, xx + tyxx + 3, yy - 12)
                     tyxx += 12
                     stuti += 1
                 ElseIf Microsoft.VisualBasic.Left(st, 1) = "~" Then
@@ -816,11 +825,13 @@ Public Class Form47
 
                             For tsa = 0 To fracn.Length - 1
                                 If fracn.Substring(tsa, 1) = "√" Then
-                                    g3.DrawString("√", fonttype1, Brushes.Black, tyx1, yy - 12)
+                                    g3.DrawString("√", fonttype1, Brushes.Black, tyx1 + tyw, yy - 12)
                                     tyym1 = tyx1 + 15 + 5
                                     tyx1 += 15 + 2
                                     tym = 6
                                     mmn = 2
+                                    tyxx1 = tyx1
+                                    tyxx2 = fracn.Length - fracn.IndexOf("√")
                                 Else
                                     If fracn.Substring(tsa, 1) = "Æ" Then
                                         g3.DrawString("+", fonttype1, Brushes.Black, tyx1 + tyw, yy - 12 - 2)
@@ -846,6 +857,9 @@ Public Class Form47
                                     End If
                                 End If
                             Next
+                            If fracn.IndexOf("√") >= 0 Then
+                                g3.DrawLine(pen1b, tyxx1 + tyw, yy - 11, tyxx1 + tyw + 15 * tyxx2 - 7, yy - 11)
+                            End If
 
                             For tsa = 0 To fracd.Length - 1
                                 If fracd.Substring(tsa, 1) >= "a" And fracd.Substring(tsa, 1) <= "z" Then
@@ -948,6 +962,8 @@ Public Class Form47
             End If
             st = st.Remove(0, 1)
         Next
+        g1.Dispose()
+        img1.Dispose()
     End Sub
 
     ''' <summary>
