@@ -20,4 +20,13 @@ Public Class Chapter4Tests
             Assert.Equal(Poly((c, String.Concat(g("v").Captures.Cast(Of Text.RegularExpressions.Capture).Select(Function(x) x.Value).OrderBy(Function(x) x)))), p.Answer)
         Next
     End Sub
+
+    ''' <summary>Chapter 4's sheets, as Chapter3Tests.AssertSheetsPrintAndDrawFractions says.</summary>
+    <Fact>
+    Public Sub SheetsPrintInProportionAndDrawFractionsAsTheyShould()
+        Chapter3Tests.AssertSheetsPrintAndDrawFractions(Chapter3Tests.Sheets(Shown(),
+            Function() _2年小テスト.My.MyProject.Forms.Form42, Function() _2年小テスト.My.MyProject.Forms.Form43,
+            Function() _2年小テスト.My.MyProject.Forms.Form44, Function() _2年小テスト.My.MyProject.Forms.Form46,
+            Function() _2年小テスト.My.MyProject.Forms.Form47))
+    End Sub
 End Class
