@@ -447,7 +447,7 @@ Public Class Form102
                             End If
                         Next
                         If sd.IndexOf("√") >= 0 Then
-                            g.DrawLine(pen1b, ib + iki, yy - 11, ib + iki + 15 * va1 - 7, yy - 11)
+                            g.DrawLine(pen1b, ib + iki, yy - 11, If(iwa2 > 0, iwa2 + iki, ib + iki + 15 * va1 - 7), yy - 11)
                         End If
 
                         For ip = 0 To se.Length - 1
@@ -467,7 +467,6 @@ Public Class Form102
                                 g.DrawLine(pen1b, xx + x + 15 + 15 * (ip + 1), 25 + yy - 9, xx + x + 15 + 15 * (ip + 1) + 25, 25 + yy - 9)
                             Else
                                 If ten = False Then
-                                    g.DrawString(se.Substring(ip, 1), fonttype1, Brushes.Black, xx + x + 5 + 15 * ip, 23 + yy - 12)
                                     g.DrawString(se.Substring(ip, 1), fonttype1, Brushes.Black, xx + x + 5 + 15 * ip, 23 + yy - 12)
                                 Else
                                     g.DrawString(se.Substring(ip, 1), fonttype1, Brushes.Black, xx + x + 5 + 15 * ip, 23 + yy - 8)
@@ -969,11 +968,13 @@ Public Class Form102
                 ' +_で英語の場合,随意にこの処理を入れると，0+7-3のところ0と+が干渉する
                 y = y + 1 ' 通常は移動
             Else
-                ' A comma adds no width here, so the returned value is the width of everything
-                ' before it. Callers append "," for exactly this purpose.
+                ' A comma records the width of everything before it, then adds 14 px and one
+                ' unit as in gyou2. Callers append "," for exactly this purpose.
                 If Strings.Left(st, 1) = "," Then
                     ' ,で終わったのを返す
                     y2 = xw + x
+                    x = x + 14
+                    y = y + 1
                 ElseIf Strings.Left(st, 1) = "$" Then
                     st = st.Remove(0, 1) + "   "
                     ieq = st.IndexOf("$")
