@@ -581,7 +581,6 @@ lab3:
                                     Else
                                         If flg = False Then
                                             g.DrawString(moji2.Substring(i, 1), fonttype1, Brushes.Black, xx + x + 5 + 15 * i, 23 + yy - 12)
-                                            g.DrawString(moji2.Substring(i, 1), fonttype1, Brushes.Black, xx + x + 5 + 15 * i, 23 + yy - 12)
                                         Else
                                             g.DrawString(moji2.Substring(i, 1), fonttype1, Brushes.Black, xx + x + 5 + 15 * i, 23 + yy - 8)
 
