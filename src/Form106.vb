@@ -470,7 +470,7 @@ Public Class Form106
 
                     Next
                     If bp.IndexOf("√") >= 0 Then
-                        g.DrawLine(pen1b, sqp + spw, yy - 11, sqp + spw + 15 * nb3 - 7, yy - 11)
+                        g.DrawLine(pen1b, sqp + spw, yy - 11, If(kp > 0, kp + spw, sqp + spw + 15 * nb3 - 7), yy - 11)
                     End If
                     ' Denominator glyphs sit at yy + 11 and the bar at yy + 13, 15 pixels apart
                     ' per character. Numerator glyphs are at yy - 12.
@@ -489,7 +489,6 @@ Public Class Form106
                             g.DrawLine(pen1b, xx + hp + 15 + 15 * (n2 + 1), 25 + yy - 9, xx + hp + 15 + 15 * (n2 + 1) + 25, 25 + yy - 9)
                         Else
                             If mFlg = False Then
-                                g.DrawString(bp2.Substring(n2, 1), fonttype1, Brushes.Black, xx + hp + 5 + 15 * n2, 23 + yy - 12)
                                 g.DrawString(bp2.Substring(n2, 1), fonttype1, Brushes.Black, xx + hp + 5 + 15 * n2, 23 + yy - 12)
                             Else
                                 g.DrawString(bp2.Substring(n2, 1), fonttype1, Brushes.Black, xx + hp + 5 + 15 * n2, 23 + yy - 8)
@@ -1010,8 +1009,8 @@ tugi:
     ''' <summary>
     ''' Walks st with the same advances as gyou2 without drawing on the page. gT only touches the
     ''' scratch bitmap. Returns hp at the last "," seen, measured from the start of the line it fell
-    ''' on, since hp resets at each wrap. Returns 0 when there is no comma. A comma adds no width
-    ''' here.
+    ''' on, since hp resets at each wrap. Returns 0 when there is no comma. A comma then adds 14 px
+    ''' as in gyou2.
     ''' </summary>
     Public Function GyouItiEnd(xx As Integer, yy As Integer, st As String, su As Integer) As Integer
         Dim imgT As Bitmap, gT As Graphics
@@ -1047,6 +1046,8 @@ tugi:
 
             If Microsoft.VisualBasic.Left(st, 1) = "," Then
                 nb2 = hp
+                hp = hp + 14
+                gp = gp + 1
                 GoTo tugi
             End If
             If Microsoft.VisualBasic.Left(st, 1) = "$" Then '正誤問題のリスト20191104
