@@ -412,7 +412,7 @@ Public Class Form107
                     If ss1.IndexOf("√") >= 0 Then
                         ' The overline runs from just after the radical over kk characters at 15
                         ' px each. kk counts the numerator characters from the "√" to the end.
-                        g.DrawLine(pen1b, sqrtX + kaikomi, yy - 11, sqrtX + kaikomi + 15 * kk - 7, yy - 11)
+                        g.DrawLine(pen1b, sqrtX + kaikomi, yy - 11, If(x3 > 0, x3 + kaikomi, sqrtX + kaikomi + 15 * kk - 7), yy - 11)
                     End If
 
                     For i1 = 0 To ss2.Length - 1
@@ -440,7 +440,6 @@ Public Class Form107
                             ' clear a radical's overline. "Þ" or a radical in the denominator sets
                             ' it, and "Ý" clears it. It stays set for the rest of this call.
                             If lineflag = False Then
-                                g.DrawString(ss2.Substring(i1, 1), fonttype1, Brushes.Black, xx + i + 5 + 15 * i1, 23 + yy - 12)
                                 g.DrawString(ss2.Substring(i1, 1), fonttype1, Brushes.Black, xx + i + 5 + 15 * i1, 23 + yy - 12)
                             Else
                                 g.DrawString(ss2.Substring(i1, 1), fonttype1, Brushes.Black, xx + i + 5 + 15 * i1, 23 + yy - 8)
@@ -601,7 +600,7 @@ Public Class Form107
 
         For k = 1 To st.Length
 
-            If Strings.Left(st, 1) >= "a" And Strings.Left(st, k) <= "z" Then
+            If Strings.Left(st, 1) >= "a" And Strings.Left(st, 1) <= "z" Then
                 g3.DrawString(Strings.Left(st, 1), fonttype3, Brushes.Black, xx + i, yy - 6 + 2)
                 If Strings.Left(st, 1) = "m" Or Strings.Left(st, 1) = "w" Then
                     i = i + 22
@@ -782,7 +781,7 @@ Public Class Form107
 
                     For i1 = 0 To ss1.Length - 1
                         If ss1.Substring(i1, 1) = "√" Then
-                            g3.DrawString("√", fonttype1, Brushes.Black, x1, yy - 12)
+                            g3.DrawString("√", fonttype1, Brushes.Black, x1 + kaikomi, yy - 12)
                             x2n = x1 + 15 + 5
                             x1 = x1 + 15 + 2
 
@@ -1722,7 +1721,7 @@ Public Class Form107
                         gyou2(86 + yy + 650, ys * ii + x - offset, n1, 20)
                         gyou2(86 + yy + 650, ys * ii + x - offset + 20 + 35, n2, 20)
                         gyou2(86 + yy + 650 + 80 + 80, ys * ii + x - offset, name1, 20)
-                        x1 = GyouIti(86 + yy + 650 + 80 + 80, ys * ii + x - offset, name1, 35)
+                        x1 = GyouIti(86 + yy + 650 + 80 + 80, ys * ii + x - offset, name1, 20)
                         x2 = GyouIti(86 + yy + 650 + 80 + 80, ys * ii + x - offset + 50, name2, 35)
                         ' These steps are drawn with su = 35, so their lines wrap later than the
                         ' equations above them.
@@ -1744,7 +1743,7 @@ Public Class Form107
                         gyou2(86 + yy, ys * ii + ys + x - offset, n1, 20)
                         gyou2(86 + yy, ys * ii + ys + x - offset + 20 + 35, n2, 20)
                         gyou2(86 + yy + 80 + 80, ys * ii + ys + x - offset, name1, 20)
-                        x1 = GyouIti(86 + yy + 80 + 80, ys * ii + ys + x - offset, name1, 35)
+                        x1 = GyouIti(86 + yy + 80 + 80, ys * ii + ys + x - offset, name1, 20)
                         x2 = GyouIti(86 + yy + 80 + 80, ys * ii + ys + x - offset + 50, name2, 35)
                         gyou2(86 + yy + x1 - x2 + 80 + 80, ys * ii + ys + x - offset + 50, name2, 35)
 
