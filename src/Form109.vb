@@ -136,6 +136,8 @@ Public Class Form109
         g.FillRectangle(Brushes.White, 0, 0, 30, 60)
         g.DrawString("{", fntc, Brushes.Black, 0, 0)
         g3.DrawImage(img, xx - 10, yy - 13, 30, bai)
+        g.Dispose()
+        img.Dispose()
 
     End Sub
     ''' <summary>
@@ -148,6 +150,8 @@ Public Class Form109
         g1.FillRectangle(Brushes.White, 0, 0, 30, 60)
         g1.DrawString("{", fntc, Brushes.Black, 0, 0)
         g.DrawImage(img, xx - 10, yy - 13, 30, bai)
+        g1.Dispose()
+        img.Dispose()
 
     End Sub
     ''' <summary>
@@ -418,8 +422,8 @@ Public Class Form109
                                     End If
                                 Next i
 
-                                If memory1.IndexOf("√") > 0 Then
-                                    g.DrawLine(pen1b, ruutodouiW + warimod, yy - 11, ruutodouiW + warimod + 15 * ruutodouiX - 7, yy - 11)
+                                If memory1.IndexOf("√") >= 0 Then
+                                    g.DrawLine(pen1b, ruutodouiW + warimod, yy - 11, If(kugiri > 0, kugiri + warimod, ruutodouiW + warimod + 15 * ruutodouiX - 7), yy - 11)
                                 End If
                                 'ルート判定終
                                 For i = 0 To memory2.Length - 1
@@ -439,7 +443,6 @@ Public Class Form109
                                         g.DrawLine(pen1b, xx + k + 15 + 15 * (i + 1), 25 + yy - 9, xx + k + 15 + 15 * (i + 1) + 25, 25 + yy - 9)
                                     Else
                                         If hanbetu = False Then
-                                            g.DrawString(memory2.Substring(i, 1), fonttype1, Brushes.Black, xx + k + 5 + 15 * i, 23 + yy - 12)
                                             g.DrawString(memory2.Substring(i, 1), fonttype1, Brushes.Black, xx + k + 5 + 15 * i, 23 + yy - 12)
                                         Else
                                             g.DrawString(memory2.Substring(i, 1), fonttype1, Brushes.Black, xx + k + 5 + 15 * i, 23 + yy - 8)
@@ -578,9 +581,11 @@ Public Class Form109
 
             st = st.Remove(0, 1)
         Next n
+        g2.Dispose()
+        img.Dispose()
     End Sub
     ''' <summary>
-    ''' Same layout rules as gyou2, but most drawing goes onto g3, the 300 x 600 scratch image.
+    ''' Same layout rules as gyou2, but drawing goes onto g3, the 300 x 600 scratch image.
     ''' There are no Þ or Ý markers and no roots in denominators.
     ''' </summary>
     Public Sub gyou23(ByVal xx As Integer, ByVal yy As Integer, ByVal st As String, ByVal su As Integer)
@@ -595,7 +600,7 @@ Public Class Form109
         k = 0
         m = 0
         For n = 1 To st.Length
-            If Strings.Left(st, 1) >= "a" And Strings.Left(st, n) <= "z" Then
+            If Strings.Left(st, 1) >= "a" And Strings.Left(st, 1) <= "z" Then
                 g3.DrawString(Strings.Left(st, 1), fonttype3, Brushes.Black, xx + k, yy - 6 + 2)
                 If Strings.Left(st, 1) = "m" Or Strings.Left(st, 1) = "w" Then
                     k = k + 22
@@ -612,15 +617,15 @@ Public Class Form109
                     su1 = su1 & " "
                 Next iti
                 st = st.Remove(0, b) & su1
-                g.DrawString(memory1, fnti, Brushes.Black, xx + k + 3, yy)
+                g3.DrawString(memory1, fnti, Brushes.Black, xx + k + 3, yy)
                 k = k + memory1.Length * 32
                 m = m + memory1.Length
             ElseIf Strings.Left(st, 1) = "Ò" Then
-                g.DrawString("2", fonttype2, Brushes.Black, xx + k + 3, yy - 12)
+                g3.DrawString("2", fonttype2, Brushes.Black, xx + k + 3, yy - 12)
                 k = k + 12
                 m = m + 1
             ElseIf Strings.Left(st, 1) = "Ó" Then
-                g.DrawString("3", fonttype2, Brushes.Black, xx + k + 3, yy - 12)
+                g3.DrawString("3", fonttype2, Brushes.Black, xx + k + 3, yy - 12)
                 k = k + 12
                 m = m + 1
             ElseIf Strings.Left(st, 1) = "~" Then
@@ -767,7 +772,7 @@ Public Class Form109
                         kugiri = 0
                         For i = 0 To memory1.Length - 1
                             If memory1.Substring(i, 1) = "√" Then
-                                g3.DrawString("√", fonttype1, Brushes.Black, mariL, yy - 12)
+                                g3.DrawString("√", fonttype1, Brushes.Black, mariL + warimod, yy - 12)
                                 kk = mariL + 15 + 5
                                 mariL = mariL + 15 + 2
                                 iti = 6
@@ -889,6 +894,8 @@ Public Class Form109
 
             st = st.Remove(0, 1)
         Next n
+        g2.Dispose()
+        img.Dispose()
     End Sub
     ''' <summary>
     ''' Measures a line the way gyou2 lays it out, but draws nothing on the page. It returns the
@@ -926,10 +933,11 @@ Public Class Form109
                         m = m + 1
                     Else
                         If Strings.Left(st, 1) = "=" Then
-                            ' Records the offset just before the "=". No width is added for the
-                            ' "=" itself, while gyou2 advances 14 for it. Later positions on the
-                            ' same line therefore come out 14 px short of where gyou2 draws them.
+                            ' Records the offset just before the "=", then advances 14 for the
+                            ' "=" itself as gyou2 does.
                             kai = k
+                            k = k + 14
+                            m = m + 1
                         ElseIf Strings.Left(st, 1) = "$" Then
                             st = st.Remove(0, 1) & "   "
                             b = st.IndexOf("$")
@@ -1221,6 +1229,8 @@ Public Class Form109
 
             st = st.Remove(0, 1)
         Next n
+        g2.Dispose()
+        img.Dispose()
         Return kai
     End Function
     ''' <summary>
