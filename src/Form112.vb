@@ -441,7 +441,7 @@ Public Class Form112
                         Next
 
                         If st1.IndexOf("√") >= 0 Then
-                            g.DrawLine(pen1b, x1 + p, yy - 11, x1 + p + 15 * y1 - 7, yy - 11)
+                            g.DrawLine(pen1b, x1 + p, yy - 11, If(m > 0, m + p, x1 + p + 15 * y1 - 7), yy - 11)
                         End If
                         For c = 0 To st2.Length - 1
                             If st2.Substring(c, 1) >= "a" And st2.Substring(c, 1) <= "z" Then
@@ -458,7 +458,6 @@ Public Class Form112
                                 g.DrawLine(pen1b, xx + a + 15 + 15 * (c + 1), 25 + yy - 9, xx + a + 15 + 15 * (c + 1) + 25, 25 + yy - 9)
                             Else
                                 If r2 = False Then
-                                    g.DrawString(st2.Substring(c, 1), fonttype1, Brushes.Black, xx + a + 5 + 15 * c, 23 + yy - 12)
                                     g.DrawString(st2.Substring(c, 1), fonttype1, Brushes.Black, xx + a + 5 + 15 * c, 23 + yy - 12)
                                 Else
                                     g.DrawString(st2.Substring(c, 1), fonttype1, Brushes.Black, xx + a + 5 + 15 * c, 23 + yy - 8)
@@ -612,7 +611,7 @@ Public Class Form112
         b = 0
         z = st.Length
         For y = 1 To z
-            If Strings.Left(st, 1) >= "a" And Strings.Left(st, y) <= "z" Then
+            If Strings.Left(st, 1) >= "a" And Strings.Left(st, 1) <= "z" Then
                 g3.DrawString(Strings.Left(st, 1), fonttype3, Brushes.Black, xx + a, yy - 6 + 2)
                 If Strings.Left(st, 1) = "m" Or Strings.Left(st, 1) = "w" Then
                     a = a + 22
@@ -785,7 +784,7 @@ Public Class Form112
                         m = 0
                         For c = 0 To st1.Length - 1
                             If st1.Substring(c, 1) = "√" Then
-                                g3.DrawString("√", fonttype1, Brushes.Black, i, yy - 12)
+                                g3.DrawString("√", fonttype1, Brushes.Black, i + p, yy - 12)
                                 k = i + 15 + 5
                                 i = i + 15 + 2
                                 j = 6
@@ -908,13 +907,14 @@ Public Class Form112
         Next y
     End Sub
     ''' <summary>
-    ''' Runs the same width and wrap rules as gyou2 without drawing anything. It returns the value a
-    ''' had when the last "," was met as a leading character. Its advances must stay equal to
-    ''' gyou2's, or Form112_Load picks the wrong layout.
+    ''' Runs the same width and wrap rules as gyou2 without drawing anything. It returns the width
+    ''' up to the last "," met as a leading character, wrapped lines included. Its advances must
+    ''' stay equal to gyou2's, or Form112_Load picks the wrong layout.
     ''' </summary>
     Function GyouItiEnd(xx As Integer, yy As Integer, st As String, su As Integer) As Integer
 
         Dim z As Integer, y As Integer, x As Integer, w As Integer, p As Integer
+        Dim aw As Integer = 0
         Dim a As Integer, b As Integer, c As Integer, d As Integer, e As Integer, f As Integer
         Dim h As Integer, i As Integer, j As Integer, k As Integer, l As Integer, m As Integer, n As Integer, q As Integer
         Dim x1 As Integer, y1 As Integer
@@ -944,7 +944,7 @@ Public Class Form112
                 ' A comma records the position, then takes 14 px and one unit as in gyou2. Later
                 ' commas overwrite q, so the one Form112_Load appends at the
                 ' end wins.
-                q = a
+                q = aw + a
                 a = a + 14
                 b = b + 1
             ElseIf Strings.Left(st, 1) = "$" Then
@@ -1229,6 +1229,7 @@ Public Class Form112
                     st = st & " "
                     st = st.Remove(0, 1)
                 End If
+                aw = aw + a
                 d = a
                 b = 0
                 yy = yy + e
@@ -1237,8 +1238,8 @@ Public Class Form112
             End If
             st = st.Remove(0, 1)
         Next y
-        ' q is 0 when no comma was reached. It is measured from the start of the last wrapped
-        ' line, because a wrap resets a.
+        ' q is 0 when no comma was reached. A wrap resets a, and aw keeps the widths of the
+        ' finished lines, so q covers them too.
         Return q
     End Function
     ''' <summary>
