@@ -495,11 +495,12 @@ Public Class Form113
                                     Next
 
 
-                                    ' This overline is drawn only when the root sign is not the
-                                    ' numerator's first character. It is 15 px per character from
-                                    ' the sign on, less 7. Example: rootLen 2 gives a 23 px line.
-                                    If bunsi.IndexOf("√") > 0 Then
-                                        g.DrawLine(pen1b, hh + shift, yy - 11, hh + shift + 15 * rootLen - 7, yy - 11)
+                                    ' This overline is drawn whenever the numerator has a root
+                                    ' sign, first character included. It is 15 px per character from
+                                    ' the sign on, less 7, or it stops at o, a sign after the root.
+                                    ' Example: rootLen 2 gives a 23 px line.
+                                    If bunsi.IndexOf("√") >= 0 Then
+                                        g.DrawLine(pen1b, hh + shift, yy - 11, If(o > 0, o + shift, hh + shift + 15 * rootLen - 7), yy - 11)
                                     End If
 
 
@@ -1126,10 +1127,12 @@ Public Class Form113
                     b = b + 1
                 Else
                     If Strings.Left(st, 1) = "," Then
-                        ' A comma only records the current offset and adds no width or units here.
-                        ' A later comma overwrites the value, and a wrap resets a, so the value is
-                        ' relative to the comma's own line.
+                        ' A comma records the current offset, then adds 14 px and one unit as in
+                        ' gyou2. A later comma overwrites the value, and a wrap resets a, so the
+                        ' value is relative to the comma's own line.
                         GyouItiEnd = a
+                        a = a + 14
+                        b = b + 1
                     ElseIf Strings.Left(st, 1) = "$" Then
                         ' Same padding as gyou2, so the fixed loop count never empties st.
                         st = st.Remove(0, 1) & "   "
