@@ -492,7 +492,7 @@ Public Class Form114
                         Next a
                         If fn0.IndexOf("√") >= 0 Then
 
-                            g.DrawLine(pen1b, cls1 + rs, yy - 12 + 1, cls1 + rs + 15 * cls2 - 7, yy - 12 + 1)
+                            g.DrawLine(pen1b, cls1 + rs, yy - 12 + 1, If(shu1 > 0, shu1 + rs, cls1 + rs + 15 * cls2 - 7), yy - 12 + 1)
                         End If
 
 
@@ -515,7 +515,6 @@ Public Class Form114
                                 g.DrawLine(pen1b, xx + ls + 15 + 15 * (a + 1), 0 + 25 + yy - 12 + 3, xx + ls + 15 + 15 * (a + 1) + 25, 0 + 25 + yy - 12 + 3)
                             Else
                                 If shyouhi = False Then
-                                    g.DrawString(fn.Substring(a, 1), fonttype1, Brushes.Black, xx + ls + 5 + 15 * a, 0 + 23 + yy - 12)
                                     g.DrawString(fn.Substring(a, 1), fonttype1, Brushes.Black, xx + ls + 5 + 15 * a, 0 + 23 + yy - 12)
                                 Else
                                     g.DrawString(fn.Substring(a, 1), fonttype1, Brushes.Black, xx + ls + 5 + 15 * a, 0 + 23 + yy - 12 + 4)
@@ -679,7 +678,7 @@ Public Class Form114
 
 
     ''' <summary>
-    ''' Uses the same token grammar and wrap rules as gyou2, but most tokens draw onto g3 instead of
+    ''' Uses the same token grammar and wrap rules as gyou2, but the tokens draw onto g3 instead of
     ''' the page. It has no Þ/Ý handling, and denominators draw only letters and plain characters.
     ''' </summary>
     Sub gyou23(ByVal xx As Integer, ByVal yy As Integer, ByVal st As String, ByVal su As Integer)
@@ -702,7 +701,7 @@ Public Class Form114
         Dim ls2 As Integer
         Dim lb2 As Integer
         For i = 1 To l
-            If Strings.Left(st, 1) >= "a" And Strings.Left(st, i) <= "z" Then
+            If Strings.Left(st, 1) >= "a" And Strings.Left(st, 1) <= "z" Then
                 g3.DrawString(Strings.Left(st, 1), fonttype3, Brushes.Black, xx + ls, yy - 6 + 2)
 
                 If Strings.Left(st, 1) = "m" Or Strings.Left(st, 1) = "w" Then
@@ -722,15 +721,15 @@ Public Class Form114
                     st4 &= " "
                 Next
                 st = st.Remove(0, bbb) + st4
-                g.DrawString(st3, fnti, Brushes.Black, xx + ls + 3, yy)
+                g3.DrawString(st3, fnti, Brushes.Black, xx + ls + 3, yy)
                 ls = ls + st3.Length * 32
                 lb = lb + st3.Length
             ElseIf Strings.Left(st, 1) = "Ò" Then
-                g.DrawString("2", fonttype2, Brushes.Black, xx + ls + 3, yy - 12)
+                g3.DrawString("2", fonttype2, Brushes.Black, xx + ls + 3, yy - 12)
                 ls = ls + 12
                 lb = lb + 1
             ElseIf Strings.Left(st, 1) = "Ó" Then
-                g.DrawString("3", fonttype2, Brushes.Black, xx + ls + 3, yy - 12)
+                g3.DrawString("3", fonttype2, Brushes.Black, xx + ls + 3, yy - 12)
                 ls = ls + 12
                 lb = lb + 1
             ElseIf Strings.Left(st, 1) = "~" Then
@@ -916,7 +915,7 @@ Public Class Form114
                         ls9 = 0
                         For a = 0 To fn0.Length - 1
                             If fn0.Substring(a, 1) = "√" Then
-                                g3.DrawString("√", fonttype1, Brushes.Black, ls2, yy - 12)
+                                g3.DrawString("√", fonttype1, Brushes.Black, ls2 + rs, yy - 12)
                                 rei = ls2 + 15 + 5
                                 ls2 = ls2 + 15 + 2
                                 shu = 6
@@ -1113,9 +1112,11 @@ Public Class Form114
 
                 lb = lb + 1
             ElseIf Strings.Left(st, 1) = "=" Then
-                ' = is given no width here, while gyou2 draws it as a 14 px half-width character.
-                ' Offsets up to and including the first = therefore agree with gyou2.
+                ' The offset to the = is kept, and the = then advances 14 px as a half-width
+                ' character, as in gyou2.
                 ls11 = ls
+                ls = ls + 14
+                lb = lb + 1
 
             ElseIf Strings.Left(st, 1) = "$" Then
                 st = st.Remove(0, 1) + "   "
@@ -1829,11 +1830,11 @@ Public Class Form114
                         gyou2(650 + 30 + 56 + iti2, m * iti + iti1 - n + 55, na2, 20)
                         gyou2(650 + 30 + 56 + iti2 + 400, m * iti + iti1 - n + 130, st1 + "," + st2, 20)
                         gyou2(650 + 30 + 56 + iti2 + 220, m * iti + iti1 - n, st3, 20)        '1行目
-                        shu = GyouIti(650 + 30 + 56 + iti2 + 220, m * iti + iti1 - n, st3, 35)
-                        ls11 = GyouIti(650 + 30 + 56 + iti2 + 220, m * iti + iti1 - n, st4, 35)
+                        shu = GyouIti(650 + 30 + 56 + iti2 + 220, m * iti + iti1 - n, st3, 20)
+                        ls11 = GyouIti(650 + 30 + 56 + iti2 + 220, m * iti + iti1 - n, st4, 20)
                         gyou2(650 + 30 + 56 + iti2 + 220 + shu - ls11, m * iti + iti1 - n + 30, st4, 20)        '2行目
 
-                        ls11 = GyouIti(650 + 30 + 56 + iti2 + 220, m * iti + iti1 - n + 60, st5, 35)
+                        ls11 = GyouIti(650 + 30 + 56 + iti2 + 220, m * iti + iti1 - n + 60, st5, 20)
                         gyou2(650 + 30 + 56 + iti2 + 220 + shu - ls11, m * iti + iti1 - n + 60, st5, 20)        '3行目
                         gyou2(650 + 30 + 56 + iti2 + 220, m * iti + iti1 - n + 90, monstkota1(iti), 20)
 
@@ -1845,11 +1846,11 @@ Public Class Form114
 
 
                         gyou2(30 + 56 + iti2 + 220, m * iti + m + iti1 - n, st3, 20)        '1行目
-                        shu = GyouIti(30 + 56 + iti2 + 220, m * iti - n + iti1, st3, 35)
-                        ls11 = GyouIti(30 + 56 + iti2 + 220, m * iti - n + iti1 + m + 30, st4, 35)
+                        shu = GyouIti(30 + 56 + iti2 + 220, m * iti - n + iti1, st3, 20)
+                        ls11 = GyouIti(30 + 56 + iti2 + 220, m * iti - n + iti1 + m + 30, st4, 20)
                         gyou2(30 + 56 + iti2 + 220 + shu - ls11, m * iti + m + iti1 - n + 30, st4, 20)        '2行目
 
-                        ls11 = GyouIti(30 + 56 + iti2 + 220, m * iti - n + iti1 + m + 60, st5, 35)
+                        ls11 = GyouIti(30 + 56 + iti2 + 220, m * iti - n + iti1 + m + 60, st5, 20)
                         gyou2(30 + 56 + iti2 + 220 + shu - ls11, m * iti + m + iti1 - n + 60, st5, 20)        '3行目
 
                         gyou2(30 + 56 + iti2 + 220, m * iti + m + iti1 - n + 90, monstkota1(iti), 20)
@@ -2073,7 +2074,7 @@ Public Class Form114
                         gyou2(650 + 30 + 56 + iti2, m * iti + iti1 - n, na1, 20)
                         gyou2(650 + 30 + 56 + iti2, m * iti + iti1 - n + 55, na2, 20)
                         gyou2(650 + 30 + 56 + iti2 + 160, m * iti + iti1 - n, st3, 20)
-                        shu = GyouIti(650 + 30 + 56 + iti2 + 160, m * iti + iti1 - n, st3, 35)
+                        shu = GyouIti(650 + 30 + 56 + iti2 + 160, m * iti + iti1 - n, st3, 20)
                         ls11 = GyouIti(650 + 30 + 56 + iti2 + 160, m * iti + iti1 - n + 50, st4, 35)
                         gyou2(650 + 30 + 56 + iti2 + shu - ls11 + 160, m * iti + iti1 - n + 50, st4, 35)
                         ls11 = GyouIti(650 + 30 + 56 + iti2 + 160, m * iti + iti1 - n + 100, st8, 35)
@@ -2090,7 +2091,7 @@ Public Class Form114
                         gyou2(30 + 56 + iti2, m * iti + m + iti1 - n, na1, 20)
                         gyou2(30 + 56 + iti2, m * iti + m + iti1 - n + 55, na2, 20)
                         gyou2(30 + 56 + iti2 + 160, m * iti + m + iti1 - n, st3, 20)
-                        shu = GyouIti(30 + 56 + iti2 + 160, m * iti + m + iti1 - n, st3, 35)
+                        shu = GyouIti(30 + 56 + iti2 + 160, m * iti + m + iti1 - n, st3, 20)
                         ls11 = GyouIti(30 + 56 + iti2 + 160, m * iti + m + iti1 - n + 50, st4, 35)
                         gyou2(30 + 56 + iti2 + shu - ls11 + 160, m * iti + m + iti1 - n + 50, st4, 35)
                         ls11 = GyouIti(30 + 56 + iti2 + 160, m * iti + m + iti1 - n + 100, st8, 35)
