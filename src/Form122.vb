@@ -532,8 +532,9 @@ Public Class Form122
                                                                                                         If tmp_tmp.IndexOf("√") >= 0 Then
                                                                                                             ' The overline spans 15 px per counted character
                                                                                                             ' minus 7, measured from just after the √. For
-                                                                                                            ' example, "2√3" gives na2 = 2 and a 23 px line.
-                                                                                                            g.DrawLine(pen1b, xtmp + hk5, yb - 11, xtmp + hk5 + (15 * na2) - 7, yb - 11)
+                                                                                                            ' example, "2√3" gives na2 = 2 and a 23 px line. A sign
+                                                                                                            ' after the √ (tiza) ends it there instead.
+                                                                                                            g.DrawLine(pen1b, xtmp + hk5, yb - 11, If(tiza > 0, tiza + hk5, xtmp + hk5 + (15 * na2) - 7), yb - 11)
                                                                                                         End If
 
                                                                                                         ' Denominator characters are placed 15 px apart from
@@ -562,7 +563,6 @@ Public Class Form122
                                                                                                                             g.DrawLine(pen1b, xx + xa + 15 + (15 * (ar3 + 1)), 25 + yb - 9, xx + xa + 15 + (15 * (ar3 + 1)) + 25, 25 + yb - 9)
                                                                                                                         Else
                                                                                                                             If tyoss = False Then
-                                                                                                                                g.DrawString(str_hk.Substring(ar3, 1), fonttype1, Brushes.Black, xx + xa + 5 + 15 * ar3, 23 + yb - 12)
                                                                                                                                 g.DrawString(str_hk.Substring(ar3, 1), fonttype1, Brushes.Black, xx + xa + 5 + 15 * ar3, 23 + yb - 12)
                                                                                                                             Else
                                                                                                                                 g.DrawString(str_hk.Substring(ar3, 1), fonttype1, Brushes.Black, xx + xa + 5 + 15 * ar3, 23 + yb - 8)
@@ -1177,11 +1177,13 @@ Public Class Form122
                         End If
                         xb = xb + 1
                     Else
-                        ' A "," records the current width and adds nothing to xa or xb. Because
-                        ' callers append one ",", the result is the width up to the end of their
-                        ' text.
+                        ' A "," records the current width, then adds 14 px to xa and one to xb as
+                        ' in gyou2. Because callers append one ",", the result is the width up to
+                        ' the end of their text.
                         If Microsoft.VisualBasic.Left(st, 1) = "," Then
                             xxht = xxa + xa
+                            xa = xa + 14
+                            xb = xb + 1
                         Else
                             If Microsoft.VisualBasic.Left(st, 1) = "$" Then
                                 st = st.Remove(0, 1) + "   "
