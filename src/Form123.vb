@@ -151,6 +151,8 @@ Public Class Form123
         ' The 30×60 brace tile is stretched to a height of bai at (xx − 10, yy − 13). Inside this
         ' method, img and g are locals. Output goes to the form's g3.
         g3.DrawImage(img, xx - 10, yy - 13, 30, bai)
+        g.Dispose()
+        img.Dispose()
     End Sub
     ''' <summary>
     ''' Draws a curly brace of height bai on the question sheet. Load passes 150 so the brace spans
@@ -164,6 +166,8 @@ Public Class Form123
         ' Same brace as kakko, but drawn onto the question sheet through the form-level g. The
         ' tile is opaque white, so it must be drawn before the text beside it.
         g.DrawImage(imgk, xx - 10, yy - 13, 30, bai)
+        gk.Dispose()
+        imgk.Dispose()
 
 
     End Sub
@@ -445,8 +449,8 @@ Public Class Form123
                                     End If
                                 End If
                             Next
-                            If stt.IndexOf("√") > 0 Then
-                                g.DrawLine(pen1b, ista3 + space10, yy - 11, ista3 + space10 + 15 * ista2 - 7, yy - 11)
+                            If stt.IndexOf("√") >= 0 Then
+                                g.DrawLine(pen1b, ista3 + space10, yy - 11, If(space5 > 0, space5 + space10, ista3 + space10 + 15 * ista2 - 7), yy - 11)
                             End If
                             For j = 0 To stw.Length - 1
                                 If stw.Substring(j, 1) >= "a" And stw.Substring(j, 1) <= "z" Then
@@ -467,7 +471,6 @@ Public Class Form123
                                     g.DrawLine(pen1b, xx + mjl + 15 + 15 * (j + 1), 25 + yy - 9, xx + mjl + 15 + 15 * (j + 1) + 25, 25 + yy - 9)
                                 Else
                                     If san = False Then
-                                        g.DrawString(stw.Substring(j, 1), fonttype1, Brushes.Black, xx + mjl + 5 + 15 * j, 23 + yy - 12)
                                         g.DrawString(stw.Substring(j, 1), fonttype1, Brushes.Black, xx + mjl + 5 + 15 * j, 23 + yy - 12)
                                     Else
                                         g.DrawString(stw.Substring(j, 1), fonttype1, Brushes.Black, xx + mjl + 5 + 15 * j, 23 + yy - 8)
@@ -599,6 +602,8 @@ Public Class Form123
             End If
             st = st.Remove(0, 1)
         Next
+        gc.Dispose()
+        imgc.Dispose()
     End Sub
 
     ''' <summary>
@@ -621,7 +626,7 @@ Public Class Form123
         mjl = 0
         mojiline = 0
         For i = 1 To st.Length
-            If Strings.Left(st, 1) >= "a" And Strings.Left(st, i) <= "z" Then                                                '数式文字列
+            If Strings.Left(st, 1) >= "a" And Strings.Left(st, 1) <= "z" Then                                                '数式文字列
                 g3.DrawString(Strings.Left(st, 1), fonttype3, Brushes.Black, xx + mjl, yy - 6 + 2)
                 If Strings.Left(st, 1) = "m" Or Strings.Left(st, 1) = "w" Then
                     mjl = mjl + 22
@@ -639,15 +644,15 @@ Public Class Form123
                         ot = ot + " "
                     Next
                     st = st.Remove(0, ista1) + ot
-                    g.DrawString(stt, fnti, Brushes.Black, xx + mjl + 3, yy)
+                    g3.DrawString(stt, fnti, Brushes.Black, xx + mjl + 3, yy)
                     mjl = mjl + stt.Length * 32
                     mojiline = mojiline + stt.Length
                 ElseIf Strings.Left(st, 1) = "Ò" Then                                                                   '２乗式
-                    g.DrawString("2", fonttype2, Brushes.Black, xx + mjl + 3, yy - 12)
+                    g3.DrawString("2", fonttype2, Brushes.Black, xx + mjl + 3, yy - 12)
                     mjl = mjl + 12
                     mojiline = mojiline + 1
                 ElseIf Strings.Left(st, 1) = "Ó" Then                                                                   '3乗式
-                    g.DrawString("3", fonttype2, Brushes.Black, xx + mjl + 3, yy - 12)
+                    g3.DrawString("3", fonttype2, Brushes.Black, xx + mjl + 3, yy - 12)
                     mjl = mjl + 12
                     mojiline = mojiline + 1
                 ElseIf Strings.Left(st, 1) = "~" Then                                                                   '3乗式
@@ -796,7 +801,7 @@ Public Class Form123
                             space5 = 0
                             For j = 0 To stt.Length - 1
                                 If stt.Substring(j, 1) = "√" Then
-                                    g3.DrawString("√", fonttype1, Brushes.Black, space2, yy - 12)
+                                    g3.DrawString("√", fonttype1, Brushes.Black, space2 + space10, yy - 12)
                                     space8 = space2 + 15 + 5
                                     space2 = space2 + 15 + 2
                                     space7 = 6
@@ -917,6 +922,8 @@ Public Class Form123
             End If
             st = st.Remove(0, 1)
         Next
+        gc.Dispose()
+        imgc.Dispose()
     End Sub
 
     ''' <summary>
@@ -952,10 +959,11 @@ Public Class Form123
                 End If
                 mojiline = mojiline + 1
             Else
-                ' A comma records the current offset but adds no width here. Offsets after it are
-                ' measured as if the comma took no space.
+                ' A comma records the current offset, then adds 14 px and one unit as in gyou2.
                 If Strings.Left(st, 1) = "," Then
                     mspace = mjl
+                    mjl = mjl + 14
+                    mojiline = mojiline + 1
                 ElseIf Strings.Left(st, 1) = "$" Then                                                                        '数式2段表示 "$a+b$/1+2"・・a+b/1+2と表示
                     st = st.Remove(0, 1) + "   "
                     ista1 = st.IndexOf("$")
@@ -1215,6 +1223,8 @@ Public Class Form123
             End If
             st = st.Remove(0, 1)
         Next
+        gc.Dispose()
+        imgc.Dispose()
         ' mjl resets to 0 on each wrap, so this value is relative to the start of its own line,
         ' not to xx.
         Return mspace
