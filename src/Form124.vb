@@ -423,7 +423,7 @@ Public Class Form124
                         End If
                     Next
                     If s2.IndexOf("√") >= 0 Then
-                        g.DrawLine(pen1b, kk1 + keta, yy - 11, kk1 + keta + 15 * kk2 - 7, yy - 11 + 0)
+                        g.DrawLine(pen1b, kk1 + keta, yy - 11, If(ketamax > 0, ketamax + keta, kk1 + keta + 15 * kk2 - 7), yy - 11 + 0)
                     End If
                     For k As Integer = 0 To s3.Length - 1
                         If s3.Substring(k, 1) >= "a" And s3.Substring(k, 1) <= "z" Then
@@ -442,7 +442,6 @@ Public Class Form124
                             ' SIMATA is set by Þ, ß or á and stays set until a Ý. While it is set,
                             ' plain denominator characters are drawn 4 px lower.
                             If SIMATA = False Then
-                                g.DrawString(s3.Substring(k, 1), fonttype1, Brushes.Black, xx + i + 5 + 15 * k, 23 + yy - 12)
                                 g.DrawString(s3.Substring(k, 1), fonttype1, Brushes.Black, xx + i + 5 + 15 * k, 23 + yy - 12)
                             Else
                                 g.DrawString(s3.Substring(k, 1), fonttype1, Brushes.Black, xx + i + 5 + 15 * k, 23 + yy - 8)
@@ -895,8 +894,8 @@ Public Class Form124
     End Sub
     ''' <summary>
     ''' This walks the same markup with the same advances as gyou2 but draws nothing. It returns kk,
-    ''' the x advance from the line start at the last "," seen, or 0 when there is none. Here a ","
-    ''' adds no width itself, and kk is not reset when the line wraps.
+    ''' the x advance from the line start at the last "," seen, or 0 when there is none. A "," then
+    ''' adds 14 px as in gyou2, and kk is not reset when the line wraps.
     ''' </summary>
     Public Function GyouItiEnd(xx As Integer, yy As Integer, st As String, su As Integer) As Integer
         Dim cls As Integer
@@ -937,6 +936,8 @@ Public Class Form124
                 j = j + 1
             ElseIf Strings.Left(st, 1) = "," Then
                 kk = i
+                i = i + 14
+                j = j + 1
             ElseIf Strings.Left(st, 1) = "$" Then '文字
                 st = st.Remove(0, 1) & "   "
                 i1 = st.IndexOf("$")
