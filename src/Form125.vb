@@ -154,6 +154,8 @@ Public Class Form125
         g22.FillRectangle(Brushes.White, 0, 0, 30, 60)
         g22.DrawString("{", fntc, Brushes.Black, 0, 0)
         g3.DrawImage(img22, xx - 10, yy - 13, 30, bai)
+        g22.Dispose()
+        img22.Dispose()
     End Sub
 
     ''' <summary>
@@ -165,6 +167,8 @@ Public Class Form125
         g22.FillRectangle(Brushes.White, 0, 0, 30, 60)
         g22.DrawString("{", fntc, Brushes.Black, 0, 0)
         g.DrawImage(img22, xx - 10, yy - 13, 30, bai)
+        g22.Dispose()
+        img22.Dispose()
     End Sub
     Sub gyou2(xx As Integer, yy As Integer, st As String, su As Integer)
         Dim img22 = New Bitmap(50, 100)
@@ -527,15 +531,16 @@ Public Class Form125
                                                                                                                 End If
                                                                                                             End If
                                                                                                         Next
-                                                                                                        ' In this branch only a root that is not the first
-                                                                                                        ' numerator character gets an overline. The line
+                                                                                                        ' In this branch a root anywhere in the numerator,
+                                                                                                        ' first character included, gets an overline. The line
                                                                                                         ' runs from the radicand start for 15 * kb - 7
                                                                                                         ' pixels, 1 pixel below the numerator top. Example:
                                                                                                         ' 2√3 over a four-character denominator has the sign
                                                                                                         ' at index 1, so kb = 3 - 1 = 2 and the line is 23
-                                                                                                        ' pixels long.
-                                                                                                        If bnox1.IndexOf("√") > 0 Then
-                                                                                                            g.DrawLine(pen1b, bx + bb, yy - 11, bx + bb + 15 * kb - 7, yy - 11)
+                                                                                                        ' pixels long. A sign after the root (gbox1moji) ends
+                                                                                                        ' it there instead.
+                                                                                                        If bnox1.IndexOf("√") >= 0 Then
+                                                                                                            g.DrawLine(pen1b, bx + bb, yy - 11, If(gbox1moji > 0, gbox1moji + bb, bx + bb + 15 * kb - 7), yy - 11)
                                                                                                         End If
                                                                                                         ' Denominator positions come from the index c, 15
                                                                                                         ' pixels per slot, not from glyph widths. The row is
@@ -566,7 +571,6 @@ Public Class Form125
                                                                                                                             ' Plain denominator characters are drawn at yy + 11
                                                                                                                             ' while jnhj is off and at yy + 15 once it is on.
                                                                                                                             If jnhj = False Then
-                                                                                                                                g.DrawString(bnox2.Substring(c, 1), fonttype1, Brushes.Black, xx + iti + 5 + 15 * c, 23 + yy - 12)
                                                                                                                                 g.DrawString(bnox2.Substring(c, 1), fonttype1, Brushes.Black, xx + iti + 5 + 15 * c, 23 + yy - 12)
                                                                                                                             Else
                                                                                                                                 g.DrawString(bnox2.Substring(c, 1), fonttype1, Brushes.Black, xx + iti + 5 + 15 * c, 23 + yy - 8)
@@ -765,9 +769,11 @@ Public Class Form125
             End If
             st = st.Remove(0, 1)
         Next
+        g22.Dispose()
+        img22.Dispose()
     End Sub
     ''' <summary>
-    ''' Uses the same token rules, widths and line breaking as gyou2, but draws mainly into the 300
+    ''' Uses the same token rules, widths and line breaking as gyou2, but draws into the 300
     ''' by 600 bitmap img3 through g3, so xx and yy are in that bitmap's coordinates. It has no Þ/Ý
     ''' switch and no ß/á roots in denominators. Inside roots, letters use fntcc and other
     ''' characters use fnt, whatever the bold choice.
@@ -782,7 +788,7 @@ Public Class Form125
         ' As in gyou2, the loop count is fixed here from the starting length, and the
         ' paired-marker tokens pad st with spaces to keep it supplied.
         For i = 1 To st.Length
-            If Strings.Left(st, 1) >= "a" And Strings.Left(st, i) <= "z" Then
+            If Strings.Left(st, 1) >= "a" And Strings.Left(st, 1) <= "z" Then
                 g3.DrawString(Strings.Left(st, 1), fonttype3, Brushes.Black, xx + iti, yy - 6 + 2)
                 If Strings.Left(st, 1) = "m" Or Strings.Left(st, 1) = "w" Then
                     iti = iti + 22
@@ -801,17 +807,17 @@ Public Class Form125
                         box03 &= " "
                     Next
                     st = st.Remove(0, le) & box03
-                    g.DrawString(box, fnti, Brushes.Black, xx + iti + 3, yy)
+                    g3.DrawString(box, fnti, Brushes.Black, xx + iti + 3, yy)
                     iti = iti + box.Length * 32
                     kosuu = kosuu + box.Length
                 Else
                     If Strings.Left(st, 1) = "Ò" Then
-                        g.DrawString("2", fonttype2, Brushes.Black, xx + iti + 3, yy - 12)
+                        g3.DrawString("2", fonttype2, Brushes.Black, xx + iti + 3, yy - 12)
                         iti = iti + 12
                         kosuu = kosuu + 1
                     Else
                         If Strings.Left(st, 1) = "Ó" Then
-                            g.DrawString("3", fonttype2, Brushes.Black, xx + iti + 3, yy - 12)
+                            g3.DrawString("3", fonttype2, Brushes.Black, xx + iti + 3, yy - 12)
                             iti = iti + 12
                             kosuu = kosuu + 1
                         Else
@@ -990,7 +996,7 @@ Public Class Form125
                                                                                                 Dim boxka As Integer = 0
                                                                                                 For c = 0 To bnox1.Length - 1
                                                                                                     If bnox1.Substring(c, 1) = "√" Then
-                                                                                                        g3.DrawString("√", fonttype1, Brushes.Black, gx, yy - 12)
+                                                                                                        g3.DrawString("√", fonttype1, Brushes.Black, gx + bb, yy - 12)
                                                                                                         bgx1 = gx + 15 + 5
                                                                                                         gx = gx + 15 + 2
                                                                                                         gxx = 6
@@ -1147,6 +1153,8 @@ Public Class Form125
             End If
             st = st.Remove(0, 1)
         Next
+        g22.Dispose()
+        img22.Dispose()
     End Sub
 
     ''' <summary>
@@ -1181,11 +1189,12 @@ Public Class Form125
                         End If
                         kosuu = kosuu + 1
                     Else
-                        ' The comma is consumed here without adding width or units. gyou2 gives a
-                        ' comma 14 pixels and 1 unit, so positions measured past a comma come out
-                        ' 14 pixels smaller per comma than where gyou2 draws them.
+                        ' The comma records the current offset, then takes 14 pixels and 1 unit as
+                        ' gyou2 gives it.
                         If Strings.Left(st, 1) = "," Then
                             kinxi = iti
+                            iti = iti + 14
+                            kosuu = kosuu + 1
                         Else
                             If Strings.Left(st, 1) = "$" Then
                                 st = st.Remove(0, 1) & "   "
@@ -1525,6 +1534,8 @@ Public Class Form125
             End If
             st = st.Remove(0, 1)
         Next
+        g22.Dispose()
+        img22.Dispose()
         ' kinxi is not cleared on a line break, so a comma on an earlier line stays the answer
         ' until a later comma replaces it.
         Return kinxi
