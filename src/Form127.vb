@@ -501,10 +501,10 @@ Public Class Form127
                             End Select
                         Next
 
-                        ' The overline is drawn only when the √ follows at least one numerator
-                        ' character. It starts at fbln, just after the radical.
-                        If make1.IndexOf("√") > 0 Then
-                            g.DrawLine(pen1b, fbln + xw, yy - 11, fbln + xw + (15 * kub) - 7, yy - 11)
+                        ' The overline is drawn whenever the numerator has a √, first character
+                        ' included. It starts at fbln, just after the radical.
+                        If make1.IndexOf("√") >= 0 Then
+                            g.DrawLine(pen1b, fbln + xw, yy - 11, If(maxhirue > 0, maxhirue + xw, fbln + xw + (15 * kub) - 7), yy - 11)
                         End If
 
                         For cout = 0 To make2.Length - 1
@@ -527,7 +527,6 @@ Public Class Form127
                             Else
                                 'z≦1より1≦z≦3
                                 If hen = False Then
-                                    g.DrawString(make2.Substring(cout, 1), fonttype1, Brushes.Black, xx + hen0 + 5 + (15 * cout), 23 + yy - 12)
                                     g.DrawString(make2.Substring(cout, 1), fonttype1, Brushes.Black, xx + hen0 + 5 + (15 * cout), 23 + yy - 12)
                                 Else
                                     g.DrawString(make2.Substring(cout, 1), fonttype1, Brushes.Black, xx + hen0 + 5 + (15 * cout), 23 + yy - 8)
@@ -917,7 +916,7 @@ Public Class Form127
                         For cout = 0 To make1.Length - 1
                             If make1.Substring(cout, 1) = "√" Then
                                 'ルート
-                                g3.DrawString("√", fonttype1, Brushes.Black, myjijinx, yy - 12)
+                                g3.DrawString("√", fonttype1, Brushes.Black, myjijinx + xw, yy - 12)
                                 gyy = myjijinx + 15 + 5
                                 myjijinx += 15 + 2
 
@@ -1856,9 +1855,8 @@ Public Class Form127
                         End If
 
                     ' monstkota0 must hold two "\" (three parts), all aligned on the "=" of make3.
-                    ' They are measured with su 35 but drawn with su 20. The offsets agree only
-                    ' while each part fits on one 20-unit line, which is 40 half-width units or
-                    ' 540 px.
+                    ' They are measured and drawn with su 20, so the offsets agree even when a
+                    ' part wraps past 40 half-width units or 540 px.
                     Case 6
                         gyoused = mondai(cout)
                         slash1 = gyoused.IndexOf("\")
@@ -1893,12 +1891,12 @@ Public Class Form127
 
                             ' make3 is the reference line. makezs1 and switemp are shifted by
                             ' slash1 - kubunn so that their "=" sits under the "=" of make3.
-                            slash1 = GyouIti(86 + (nag2 + 650) + 220, (makey * cout) + nag1 - srmo, make3, 35)
-                            kubunn = GyouIti(86 + (nag2 + 650) + 220, (makey * cout) + nag1 - srmo, makezs1, 35)
+                            slash1 = GyouIti(86 + (nag2 + 650) + 220, (makey * cout) + nag1 - srmo, make3, 20)
+                            kubunn = GyouIti(86 + (nag2 + 650) + 220, (makey * cout) + nag1 - srmo, makezs1, 20)
 
                             gyou2(86 + (nag2 + 650) + 220 + slash1 - kubunn, (makey * cout) + nag1 - srmo + 30, makezs1, 20)
 
-                            kubunn = GyouIti(86 + (nag2 + 650) + 220, (makey * cout) + nag1 - srmo + 60, switemp, 35)
+                            kubunn = GyouIti(86 + (nag2 + 650) + 220, (makey * cout) + nag1 - srmo + 60, switemp, 20)
                             gyou2(86 + (nag2 + 650) + 220 + slash1 - kubunn, (makey * cout) + nag1 - srmo + 60, switemp, 20)
 
 
@@ -1910,11 +1908,11 @@ Public Class Form127
                             gyou2(86 + nag2, (makey * cout) + makey + nag1 - srmo + 55, make2, 20)
                             gyou2(86 + (nag2) + 400, (makey * cout) + makey + nag1 - srmo + 130, ban0 & "," & ban1, 20)
                             gyou2(86 + (nag2) + 220, (makey * cout) + makey + nag1 - srmo, make3, 20)
-                            slash1 = GyouIti(86 + (nag2) + 220, (makey * cout) + nag1 - srmo, make3, 35)
-                            kubunn = GyouIti(86 + (nag2) + 220, (makey * cout) + makey + nag1 - srmo + 30, makezs1, 35)
+                            slash1 = GyouIti(86 + (nag2) + 220, (makey * cout) + nag1 - srmo, make3, 20)
+                            kubunn = GyouIti(86 + (nag2) + 220, (makey * cout) + makey + nag1 - srmo + 30, makezs1, 20)
                             gyou2(86 + (nag2) + 220 + slash1 - kubunn, (makey * cout) + makey + nag1 - srmo + 30, makezs1, 20)
 
-                            kubunn = GyouIti(86 + (nag2) + 220, (makey * cout) + makey + nag1 - srmo + 60, switemp, 35)
+                            kubunn = GyouIti(86 + (nag2) + 220, (makey * cout) + makey + nag1 - srmo + 60, switemp, 20)
                             gyou2(86 + (nag2) + 220 + slash1 - kubunn, (makey * cout) + makey + nag1 - srmo + 60, switemp, 20)
 
                             gyou2(86 + (nag2) + 220, (makey * cout) + makey + nag1 - srmo + 90, monstkota1(cout), 20)
@@ -2168,7 +2166,7 @@ Public Class Form127
                             gyou2(86 + (nag2 + 650), (makey * cout) + nag1 - srmo + 55, make2, 20)
 
                             gyou2(86 + (nag2 + 650) + 160, (makey * cout) + nag1 - srmo, make3, 20)
-                            slash1 = GyouIti(86 + (nag2 + 650) + 160, (makey * cout) + nag1 - srmo, make3, 35)
+                            slash1 = GyouIti(86 + (nag2 + 650) + 160, (makey * cout) + nag1 - srmo, make3, 20)
                             kubunn = GyouIti(86 + (nag2 + 650) + 160, (makey * cout) + nag1 - srmo + 50, makezs1, 35)
                             ' Measured and drawn with su 35, so the alignment holds even for lines
                             ' longer than 20 units.
@@ -2188,7 +2186,7 @@ Public Class Form127
                             gyou2(86 + nag2, (makey * cout) + makey + nag1 - srmo + 55, make2, 20)
 
                             gyou2(86 + nag2 + 160, (makey * cout) + makey + nag1 - srmo, make3, 20)
-                            slash1 = GyouIti(86 + nag2 + 160, (makey * cout) + makey + nag1 - srmo, make3, 35)
+                            slash1 = GyouIti(86 + nag2 + 160, (makey * cout) + makey + nag1 - srmo, make3, 20)
                             kubunn = GyouIti(86 + nag2 + 160, (makey * cout) + makey + nag1 - srmo + 50, makezs1, 35)
                             gyou2(86 + nag2 + slash1 - kubunn + 160, (makey * cout) + makey + nag1 - srmo + 50, makezs1, 35)
 
@@ -2329,12 +2327,12 @@ Public Class Form127
 
                             gyou2(86 + (nag2 + 650) + 220, (makey * cout) + nag1 - srmo, make3, 20)
 
-                            slash1 = GyouIti(86 + (nag2 + 650) + 220, (makey * cout) + nag1 - srmo, make3, 35)
-                            kubunn = GyouIti(86 + (nag2 + 650) + 220, (makey * cout) + nag1 - srmo, makezs1, 35)
+                            slash1 = GyouIti(86 + (nag2 + 650) + 220, (makey * cout) + nag1 - srmo, make3, 20)
+                            kubunn = GyouIti(86 + (nag2 + 650) + 220, (makey * cout) + nag1 - srmo, makezs1, 20)
 
                             gyou2(86 + (nag2 + 650) + 220 + slash1 - kubunn, (makey * cout) + nag1 - srmo + 30, makezs1, 20)
 
-                            kubunn = GyouIti(86 + (nag2 + 650) + 220, (makey * cout) + nag1 - srmo + 60, switemp, 35)
+                            kubunn = GyouIti(86 + (nag2 + 650) + 220, (makey * cout) + nag1 - srmo + 60, switemp, 20)
                             gyou2(86 + (nag2 + 650) + 220 + slash1 - kubunn, (makey * cout) + nag1 - srmo + 60, switemp, 20)
 
                             gyou2(86 + (nag2 + 650) + 220, (makey * cout) + nag1 - srmo + 90, monstkota1(cout + 1), 20)
@@ -2344,11 +2342,11 @@ Public Class Form127
                             gyou2(86 + nag2, (makey * cout) + makey + nag1 - srmo + 55, make2, 20)
                             gyou2(86 + (nag2) + 400, (makey * cout) + makey + nag1 - srmo + 130, ban0 & "," & ban1, 20)
                             gyou2(86 + (nag2) + 220, (makey * cout) + makey + nag1 - srmo, make3, 20)
-                            slash1 = GyouIti(86 + (nag2) + 220, (makey * cout) + nag1 - srmo, make3, 35)
-                            kubunn = GyouIti(86 + (nag2) + 220, (makey * cout) + makey + nag1 - srmo + 30, makezs1, 35)
+                            slash1 = GyouIti(86 + (nag2) + 220, (makey * cout) + nag1 - srmo, make3, 20)
+                            kubunn = GyouIti(86 + (nag2) + 220, (makey * cout) + makey + nag1 - srmo + 30, makezs1, 20)
                             gyou2(86 + (nag2) + 220 + slash1 - kubunn, (makey * cout) + makey + nag1 - srmo + 30, makezs1, 20)
 
-                            kubunn = GyouIti(86 + (nag2) + 220, (makey * cout) + makey + nag1 - srmo + 60, switemp, 35)
+                            kubunn = GyouIti(86 + (nag2) + 220, (makey * cout) + makey + nag1 - srmo + 60, switemp, 20)
                             gyou2(86 + (nag2) + 220 + slash1 - kubunn, (makey * cout) + makey + nag1 - srmo + 60, switemp, 20)
 
                             gyou2(86 + (nag2) + 220, (makey * cout) + makey + nag1 - srmo + 90, monstkota1(cout + 1), 20)
@@ -2579,7 +2577,7 @@ Public Class Form127
                             gyou2(86 + (nag2 + 650), (makey * cout) + nag1 - srmo + 55, make2, 20)
 
                             gyou2(86 + (nag2 + 650) + 160, (makey * cout) + nag1 - srmo, make3, 20)
-                            slash1 = GyouIti(86 + (nag2 + 650) + 160, (makey * cout) + nag1 - srmo, make3, 35)
+                            slash1 = GyouIti(86 + (nag2 + 650) + 160, (makey * cout) + nag1 - srmo, make3, 20)
                             kubunn = GyouIti(86 + (nag2 + 650) + 160, (makey * cout) + nag1 - srmo + 50, makezs1, 35)
                             gyou2(86 + (nag2 + 650) + slash1 - kubunn + 160, (makey * cout) + nag1 - srmo + 50, makezs1, 35)
 
@@ -2596,7 +2594,7 @@ Public Class Form127
                             gyou2(86 + nag2, (makey * cout) + makey + nag1 - srmo + 55, make2, 20)
 
                             gyou2(86 + nag2 + 160, (makey * cout) + makey + nag1 - srmo, make3, 20)
-                            slash1 = GyouIti(86 + nag2 + 160, (makey * cout) + makey + nag1 - srmo, make3, 35)
+                            slash1 = GyouIti(86 + nag2 + 160, (makey * cout) + makey + nag1 - srmo, make3, 20)
                             kubunn = GyouIti(86 + nag2 + 160, (makey * cout) + makey + nag1 - srmo + 50, makezs1, 35)
                             gyou2(86 + nag2 + slash1 - kubunn + 160, (makey * cout) + makey + nag1 - srmo + 50, makezs1, 35)
 
