@@ -402,10 +402,10 @@ Public Class Form132
                         Next
                         ' Here the overline is drawn whenever the numerator contains a root,
                         ' including as its first character. It runs 15 px per character from the root to the end of
-                        ' the numerator, less 7. Example: "2√3" has 2 such characters, so the line
-                        ' is 23 px long.
+                        ' the numerator, less 7, or to Show3 when a sign follows the root. Example:
+                        ' "2√3" has 2 such characters, so the line is 23 px long.
                         If aa.IndexOf("√") >= 0 Then
-                            g.DrawLine(pen1b, Show1end + sb, yy - 11, Show1end + sb + 15 * Show1var - 7, yy - 11)
+                            g.DrawLine(pen1b, Show1end + sb, yy - 11, If(Show3 > 0, Show3 + sb, Show1end + sb + 15 * Show1var - 7), yy - 11)
                         End If
                         For Show1 = 0 To bb.Length - 1
                             If bb.Substring(Show1, 1) >= "a" And bb.Substring(Show1, 1) <= "z" Then
@@ -427,7 +427,6 @@ Public Class Form132
                                 ' denominator characters sit 4 px lower. The flag only clears at
                                 ' Ý, so it carries into later fractions in the same call.
                                 If flgf = False Then
-                                    g.DrawString(bb.Substring(Show1, 1), fonttype1, Brushes.Black, xx + H + 5 + 15 * Show1, 23 + yy - 12)
                                     g.DrawString(bb.Substring(Show1, 1), fonttype1, Brushes.Black, xx + H + 5 + 15 * Show1, 23 + yy - 12)
                                 Else
                                     g.DrawString(bb.Substring(Show1, 1), fonttype1, Brushes.Black, xx + H + 5 + 15 * Show1, 23 + yy - 8)
@@ -563,7 +562,7 @@ Public Class Form132
 
     ''' <summary>
     ''' Lays out the same markup as gyou2, with the same widths, but has no Þ/Ý and no roots in
-    ''' denominators. Its drawing calls target g3, apart from the $, Ò and Ó cases, which draw on g.
+    ''' denominators. Its drawing calls target g3.
     ''' </summary>
     Sub gyou23(ByVal xx As Integer, ByVal yy As Integer, ByVal st As String, ByVal su As Integer)
         Dim H As Integer, l As Integer, h2 As Integer, K2 As Integer, K3 As Integer, B As Integer, neno As Integer, ten As Integer
@@ -595,15 +594,15 @@ Public Class Form132
                     buff = buff + " "
                 Next
                 st = st.Remove(0, K3) + buff
-                g.DrawString(keisan, fnti, Brushes.Black, xx + H + 3, yy)  'ふつうの大きさは小さくしておく
+                g3.DrawString(keisan, fnti, Brushes.Black, xx + H + 3, yy)  'ふつうの大きさは小さくしておく
                 H = H + keisan.Length * 32
                 l = l + keisan.Length
             ElseIf Microsoft.VisualBasic.Left(st, 1) = "Ò" Then
-                g.DrawString("2", fonttype2, Brushes.Black, xx + H + 3, yy - 12)
+                g3.DrawString("2", fonttype2, Brushes.Black, xx + H + 3, yy - 12)
                 H = H + 12
                 l = l + 1
             ElseIf Microsoft.VisualBasic.Left(st, 1) = "Ó" Then
-                g.DrawString("3", fonttype2, Brushes.Black, xx + H + 3, yy - 12)
+                g3.DrawString("3", fonttype2, Brushes.Black, xx + H + 3, yy - 12)
                 H = H + 12
                 l = l + 1
             ElseIf Microsoft.VisualBasic.Left(st, 1) = "~" Then
@@ -750,7 +749,7 @@ Public Class Form132
                         Show3 = 0
                         For Show1 = 0 To aa.Length - 1
                             If aa.Substring(Show1, 1) = "√" Then
-                                g3.DrawString("√", fonttype1, Brushes.Black, hikari, yy - 12)
+                                g3.DrawString("√", fonttype1, Brushes.Black, hikari + sb, yy - 12)
                                 sc = hikari + 15 + 5 'ルートの範囲の横棒の記号を表示するとこ
                                 hikari = hikari + 15 + 2 '下の●は関係ない
                                 hikaridouki = 6 'hikaridoukiを１にすることで、この表示を境に、数式が横線にかかるようにする
