@@ -148,4 +148,24 @@ Public Class Form111Tests
         f.Show()
         Form101Tests.CheckEquationWorking(f)
     End Sub
+
+    <Fact>
+    Public Sub QuizSheetNumbersAVerticalDivisionOnItsOwnRow()
+        ' Types 5 and 8 are drawn as a vertical division. Their numbers (3) and (4) go on the row
+        ' the division is drawn on, raised 20 + 50 px like it (y 330), not 70 px below (y 400).
+        Dim f = _2年小テスト.My.MyProject.Forms.Form111
+        f.Show()
+        Dim types = {"1", "20", "8", "5", "301", "318"}
+        Dim boxes = {f.TextBox1, f.TextBox2, f.TextBox3, f.TextBox4, f.TextBox5, f.TextBox6}
+        For i = 0 To 5
+            boxes(i).Text = types(i)
+        Next
+        f.RadioButton5.Checked = True
+        f.Button2.PerformClick()
+        Dim sheet = CType(_2年小テスト.My.MyProject.Forms.Form114.PictureBox1.Image, Bitmap)
+        For Each x In {0, 650}
+            Assert.True(Inked(sheet, x, 335, x + 45, 370), "number at x " & x)
+            Assert.False(Inked(sheet, x, 405, x + 45, 445), "number below its row at x " & x)
+        Next
+    End Sub
 End Class

@@ -67,4 +67,23 @@ Public Class Form121Tests
         f.RadioButton3.Checked = True
         f.RadioButton1.Checked = True
     End Sub
+
+    <Fact>
+    Public Sub QuizSheetNumbersAVerticalDivisionOnItsOwnRow()
+        ' Types 5 and 8 are drawn as a vertical division on Form127. Their numbers (3) and (4) go
+        ' on the row the division is drawn on (y 330), not 70 px below it (y 400).
+        Dim f = _2年小テスト.My.MyProject.Forms.Form121
+        f.Show()
+        Dim types = {"1", "20", "8", "5", "301", "305"}
+        Dim boxes = {f.TextBox1, f.TextBox2, f.TextBox3, f.TextBox4, f.TextBox5, f.TextBox6}
+        For i = 0 To 5
+            boxes(i).Text = types(i)
+        Next
+        f.Button2.PerformClick()
+        Dim sheet = CType(_2年小テスト.My.MyProject.Forms.Form127.PictureBox1.Image, Bitmap)
+        For Each x In {0, 650}
+            Assert.True(Inked(sheet, x, 335, x + 45, 370) > 0, "number at x " & x)
+            Assert.Equal(0, Inked(sheet, x, 405, x + 45, 445))
+        Next
+    End Sub
 End Class
