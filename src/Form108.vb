@@ -453,7 +453,7 @@ Public Class Form108
                                         End If
                                     Next
                                     If s1.IndexOf("√") >= 0 Then
-                                        g.DrawLine(pen1b, ii1 + hh, yy - 11, ii1 + hh + 15 * jj - 7, yy - 11)
+                                        g.DrawLine(pen1b, ii1 + hh, yy - 11, If(mm > 0, mm + hh, ii1 + hh + 15 * jj - 7), yy - 11)
                                     End If
                                     For ik = 0 To s2.Length - 1
                                         If (s2.Substring(ik, 1) >= "a" And s2.Substring(ik, 1) <= "z") Then
