@@ -129,9 +129,11 @@ Partial Public Class Form52
 
     Private Sub pd_PrintPage(ByVal sender As Object, ByVal e As Printing.PrintPageEventArgs)
         Dim target As Rectangle = e.MarginBounds
+        Dim pimg As Image = PictureBox1.Image
+        Dim scale As Double = Math.Min(target.Width / pimg.Width, target.Height / pimg.Height)
+        target = New Rectangle(target.X, target.Y, CInt(pimg.Width * scale), CInt(pimg.Height * scale))
 
-        ' DrawImage with a rectangle stretches the sheet to fill the margin bounds, so its
-        ' proportions follow the page rather than the bitmap.
+        ' The sheet is scaled to fit the margin bounds, keeping the proportions of the bitmap.
         e.Graphics.DrawImage(PictureBox1.Image, target)
         ' The whole sheet, questions and answers, always goes on a single page.
         e.HasMorePages = False
@@ -147,6 +149,8 @@ Partial Public Class Form52
         Img4Graphics6.FillRectangle(Brushes.White, 0, 0, 30, 60)
         Img4Graphics6.DrawString("{", fntc, Brushes.Black, 0, 0)
         g3.DrawImage(Img4BitMap5, xx - 10, yy - 13, 30, bai)
+        Img4Graphics6.Dispose()
+        Img4BitMap5.Dispose()
     End Sub
     ''' <summary>
     ''' Same as kakko, but draws onto g, the sheet itself.
@@ -157,6 +161,8 @@ Partial Public Class Form52
         Img4Graphics6.FillRectangle(Brushes.White, 0, 0, 30, 60)
         Img4Graphics6.DrawString("{", fntc, Brushes.Black, 0, 0)
         g.DrawImage(Img4BitMap5, xx - 10, yy - 13, 30, bai)
+        Img4Graphics6.Dispose()
+        Img4BitMap5.Dispose()
     End Sub
 
 
@@ -437,7 +443,7 @@ Partial Public Class Form52
                                 If s1.Substring(i, 1) = "+" Or s1.Substring(i, 1) = "-" Then iout1n2 = iout1 + 5 - 14
                             End If
                         Next i
-                        If s1.IndexOf("√") > 0 Then
+                        If s1.IndexOf("√") >= 0 Then
                             g.DrawLine(pen1b, rootx + iout1n1, yy - 11, rootx + iout1n1 + 15 * rootn - 7, yy - 11)
                         End If
                         For i = 0 To s2.Length - 1
@@ -457,7 +463,6 @@ Partial Public Class Form52
                                 g.DrawLine(pen1b, xx + nn + 15 + 15 * (i + 1), 25 + yy - 9, xx + nn + 15 + 15 * (i + 1) + 25, 25 + yy - 9)
                             Else
                                 If Not bnn Then
-                                    g.DrawString(s2.Substring(i, 1), fonttype1, Brushes.Black, xx + nn + 5 + 15 * i, 23 + yy - 12)
                                     g.DrawString(s2.Substring(i, 1), fonttype1, Brushes.Black, xx + nn + 5 + 15 * i, 23 + yy - 12)
                                 Else
                                     g.DrawString(s2.Substring(i, 1), fonttype1, Brushes.Black, xx + nn + 5 + 15 * i, 23 + yy - 8)
@@ -594,6 +599,8 @@ Partial Public Class Form52
             ' marker at the front, so it is removed here.
             st = st.Remove(0, 1)
         Next
+        Img4Graphics.Dispose()
+        Img4BitMap.Dispose()
     End Sub
     ''' <summary>
     ''' Uses the same layout rules as gyou2 and draws mostly through g3 onto img3. It has no Þ/Ý
@@ -602,6 +609,7 @@ Partial Public Class Form52
     Sub gyou23(ByVal xx As Integer, ByVal yy As Integer, ByVal st As String, ByVal su As Integer)
 
         Dim nn, bb, bai1, k1s, i, iout1, iout1n1, iout1n2, iout1n2n, iout1n3, iout1s, iout1e, haba As Integer
+        Dim rootx, rootn As Integer
         Dim s1, s2, s3 As String
         Dim Img4BitMap As Bitmap = New Bitmap(50, 100)
         Dim Img4Graphics As Graphics = Graphics.FromImage(Img4BitMap)
@@ -612,7 +620,7 @@ Partial Public Class Form52
         bb = 0
 
         For k1s = 1 To st.Length
-            If Strings.Left(st, 1) >= "a" And Strings.Left(st, k1s) <= "z" Then
+            If Strings.Left(st, 1) >= "a" And Strings.Left(st, 1) <= "z" Then
                 g3.DrawString(Strings.Left(st, 1), fonttype3, Brushes.Black, xx + nn, yy - 6 + 2)
 
                 If Strings.Left(st, 1) = "m" Or Strings.Left(st, 1) = "w" Then
@@ -632,15 +640,15 @@ Partial Public Class Form52
                     s3 = s3 & " "
                 Next
                 st = st.Remove(0, iout1) & s3
-                g.DrawString(s1, fnti, Brushes.Black, xx + nn + 3, yy)
+                g3.DrawString(s1, fnti, Brushes.Black, xx + nn + 3, yy)
                 nn = nn + s1.Length * 32
                 bb = bb + s1.Length
             ElseIf Strings.Left(st, 1) = "Ò" Then
-                g.DrawString("2", fonttype2, Brushes.Black, xx + nn + 3, yy - 12)
+                g3.DrawString("2", fonttype2, Brushes.Black, xx + nn + 3, yy - 12)
                 nn = nn + 12
                 bb = bb + 1
             ElseIf Strings.Left(st, 1) = "Ó" Then
-                g.DrawString("3", fonttype2, Brushes.Black, xx + nn + 3, yy - 12)
+                g3.DrawString("3", fonttype2, Brushes.Black, xx + nn + 3, yy - 12)
                 nn = nn + 12
                 bb = bb + 1
             ElseIf Strings.Left(st, 1) = "~" Then
@@ -790,11 +798,13 @@ Partial Public Class Form52
                         iout1n2 = 0
                         For i = 0 To s1.Length - 1
                             If s1.Substring(i, 1) = "√" Then
-                                g3.DrawString("√", fonttype1, Brushes.Black, iout1, yy - 12)
+                                g3.DrawString("√", fonttype1, Brushes.Black, iout1 + iout1n1, yy - 12)
                                 iout1s = iout1 + 15 + 5
                                 iout1 = iout1 + 15 + 2
                                 iout1n2n = 6
                                 iout1n3 = 2
+                                rootx = iout1
+                                rootn = s1.Length - s1.IndexOf("√")
                             ElseIf s1.Substring(i, 1) = "Æ" Then
                                 g3.DrawString("+", fonttype1, Brushes.Black, iout1 + iout1n1, yy - 14)
                                 g3.DrawString("-", fonttype1, Brushes.Black, iout1 + iout1n1, yy - 4)
@@ -813,6 +823,9 @@ Partial Public Class Form52
                                 If s1.Substring(i, 1) = "+" Or s1.Substring(i, 1) = "-" Then iout1n2 = iout1 + 5 - 14
                             End If
                         Next
+                        If s1.IndexOf("√") >= 0 Then
+                            g3.DrawLine(pen1b, rootx + iout1n1, yy - 11, rootx + iout1n1 + 15 * rootn - 7, yy - 11)
+                        End If
                         For i = 0 To s2.Length - 1
                             If s2.Substring(i, 1) >= "a" And s2.Substring(i, 1) <= "z" Then
                                 g3.DrawString(s2.Substring(i, 1), fonttype3, Brushes.Black, xx + nn + 5 + 15 * i, 23 + yy - 12 - 5 + 2)
@@ -915,6 +928,8 @@ Partial Public Class Form52
 
             st = st.Remove(0, 1)
         Next
+        Img4Graphics.Dispose()
+        Img4BitMap.Dispose()
     End Sub
 
     Private Sub Form52_Load(sender As Object, e As EventArgs) Handles MyBase.Load
