@@ -119,12 +119,15 @@ Public Class Form53
 
     End Sub
     ''' <summary>
-    ''' Stretches the whole sheet into the margin rectangle, so its aspect ratio follows the
-    ''' margins, not 1310:1940. The output is always a single page.
+    ''' Scales the whole sheet to fit the margin rectangle, keeping its 1310:1940 aspect ratio.
+    ''' The output is always a single page.
     ''' </summary>
     Private Sub pd_PrintPage(ByVal sender As Object, ByVal e As System.Drawing.Printing.PrintPageEventArgs)
         '　ページ全体に描画
         Dim rect As System.Drawing.Rectangle = e.MarginBounds
+        Dim pimg As Image = PictureBox1.Image
+        Dim scale As Double = Math.Min(rect.Width / pimg.Width, rect.Height / pimg.Height)
+        rect = New Rectangle(rect.X, rect.Y, CInt(pimg.Width * scale), CInt(pimg.Height * scale))
         e.Graphics.DrawImage(PictureBox1.Image, rect)
         e.HasMorePages = False
     End Sub
@@ -142,6 +145,8 @@ Public Class Form53
         g3a.DrawString("{", fntc, Brushes.Black, 0, 0)
 
         g3.DrawImage(img3a, xx - 10, yy - 13, 30, bai)
+        g3a.Dispose()
+        img3a.Dispose()
 
     End Sub
 
@@ -159,6 +164,8 @@ Public Class Form53
         g3a.DrawString("{", fntc, Brushes.Black, 0, 0)
 
         g.DrawImage(img3a, xx - 10, yy - 13, 30, bai)
+        g3a.Dispose()
+        img3a.Dispose()
 
     End Sub
 
@@ -471,10 +478,10 @@ Public Class Form53
                                 End If
                             End If
                         Next
-                        ' In this branch the overline is drawn only when √ is not the first
-                        ' character. Its length is 15 px per character from √ to the end, minus 7.
+                        ' In this branch the overline is drawn whenever the numerator holds a √.
+                        ' Its length is 15 px per character from √ to the end, minus 7.
                         ' For example, three characters give 38 px.
-                        If sous.IndexOf("√") > 0 Then
+                        If sous.IndexOf("√") >= 0 Then
                             g.DrawLine(pen1b, r9 + sat1, yy - 11, r9 + sat1 + 15 * r8 - 7, yy - 11)
                         End If
 
@@ -496,7 +503,6 @@ Public Class Form53
                                     g.DrawLine(pen1b, xx + m1 + 15 + 15 * (x3 + 1), 25 + yy - 9, xx + m1 + 15 + 15 * (x3 + 1) + 25, 25 + yy - 9)
                                 Else
                                     If hituby = False Then
-                                        g.DrawString(sous1.Substring(x3, 1), fonttype1, Brushes.Black, xx + m1 + 5 + 15 * x3, 23 + yy - 12)
                                         g.DrawString(sous1.Substring(x3, 1), fonttype1, Brushes.Black, xx + m1 + 5 + 15 * x3, 23 + yy - 12)
                                     Else
                                         g.DrawString(sous1.Substring(x3, 1), fonttype1, Brushes.Black, xx + m1 + 5 + 15 * x3, 23 + yy - 8)
@@ -659,10 +665,12 @@ Public Class Form53
             End If
             st = st.Remove(0, 1)
         Next
+        g3a.Dispose()
+        img3a.Dispose()
     End Sub
     ''' <summary>
-    ''' Uses the same marker notation as gyou2 with the same wrap rule. Most output goes to g3/img3,
-    ''' but the $, Ò and Ó branches draw on g. In fraction denominators, this version handles only
+    ''' Uses the same marker notation as gyou2 with the same wrap rule. Output goes to g3/img3.
+    ''' In fraction denominators, this version handles only
     ''' letters and plain characters.
     ''' </summary>
     Public Sub gyou23(ByVal xx As Integer, ByVal yy As Integer, ByVal st As String, ByVal su As Integer)
@@ -671,7 +679,7 @@ Public Class Form53
 
         Dim i, m1 As Integer, sat As Integer, sat1 As Integer, sat2 As Integer, sat5 As Integer, sous As String, sous1 As String
         Dim yobi As String, r As Integer
-        Dim r0 As Integer, r2 As Integer, See1 As Integer, yonbun As Integer, yori As Integer
+        Dim r0 As Integer, r2 As Integer, r8 As Integer, r9 As Integer, See1 As Integer, yonbun As Integer, yori As Integer
 
         Dim sa As Integer
 
@@ -698,15 +706,15 @@ Public Class Form53
                     yobi = yobi + " "
                 Next
                 st = st.Remove(0, sat2) + yobi
-                g.DrawString(sous, fnti, Brushes.Black, xx + m1 + 3, yy)
+                g3.DrawString(sous, fnti, Brushes.Black, xx + m1 + 3, yy)
                 m1 += sous.Length * 32
                 sa = sa + sous.Length
             ElseIf Microsoft.VisualBasic.Left(st, 1) = "Ò" Then
-                g.DrawString("2", fonttype2, Brushes.Black, xx + m1 + 3, (yy - 12))
+                g3.DrawString("2", fonttype2, Brushes.Black, xx + m1 + 3, (yy - 12))
                 m1 += 12
                 sa = sa + 1
             ElseIf Microsoft.VisualBasic.Left(st, 1) = "Ó" Then
-                g.DrawString("3", fonttype2, Brushes.Black, xx + m1 + 3, (yy - 12))
+                g3.DrawString("3", fonttype2, Brushes.Black, xx + m1 + 3, (yy - 12))
                 m1 += 12
                 sa = sa + 1
             ElseIf Microsoft.VisualBasic.Left(st, 1) = "~" Then
@@ -895,11 +903,13 @@ Public Class Form53
                         See1 = 0
                         For i = 0 To sous.Length - 1
                             If sous.Substring(i, 1) = "√" Then
-                                g3.DrawString("√", fonttype1, Brushes.Black, sat2, yy - 12)
+                                g3.DrawString("√", fonttype1, Brushes.Black, sat2 + sat1, yy - 12)
                                 r0 = sat2 + 15 + 5
                                 sat2 = sat2 + 15 + 2
                                 r = 6
                                 yonbun = 2
+                                r9 = sat2
+                                r8 = sous.Length - sous.IndexOf("√")
                             ElseIf sous.Substring(i, 1) = "Æ" Then
 
                                 g3.DrawString("+", fonttype1, Brushes.Black, sat2 + sat1, yy - 14)
@@ -926,6 +936,9 @@ Public Class Form53
                                 End If
                             End If
                         Next
+                        If sous.IndexOf("√") >= 0 Then
+                            g3.DrawLine(pen1b, r9 + sat1, yy - 11, r9 + sat1 + 15 * r8 - 7, yy - 11)
+                        End If
 
                         For x3 As Integer = 0 To sous1.Length - 1
                             If sous1.Substring(x3, 1) >= "a" And sous1.Substring(x3, 1) <= "z" Then
@@ -1045,6 +1058,8 @@ Public Class Form53
             End If
             st = st.Remove(0, 1)
         Next
+        g3a.Dispose()
+        img3a.Dispose()
     End Sub
 
     ''' <summary>
