@@ -143,11 +143,14 @@ Public Class Form54
         End If
     End Sub
     ''' <summary>
-    ''' Stretches the whole sheet into the margin rectangle, so its aspect ratio is not kept.
+    ''' Scales the whole sheet to fit the margin rectangle, keeping its aspect ratio.
     ''' Everything is printed on one page.
     ''' </summary>
     Private Sub pd_PrintPage(ByVal sender As Object, ByVal e As System.Drawing.Printing.PrintPageEventArgs)
         Dim drawRect As System.Drawing.Rectangle = e.MarginBounds
+        Dim pimg As Image = PictureBox1.Image
+        Dim scale As Double = Math.Min(drawRect.Width / pimg.Width, drawRect.Height / pimg.Height)
+        drawRect = New Rectangle(drawRect.X, drawRect.Y, CInt(pimg.Width * scale), CInt(pimg.Height * scale))
 
         'PictureBox1のイメージを描く
         e.Graphics.DrawImage(PictureBox1.Image, drawRect)
@@ -167,6 +170,8 @@ Public Class Form54
         g4.DrawString("{", fntc, Brushes.Black, 0, 0)
 
         g3.DrawImage(img4, xx - 10, yy - 13, 30, bai)
+        g4.Dispose()
+        img4.Dispose()
     End Sub
     ''' <summary>
     ''' Same as kakko, but it draws on the sheet g.
@@ -178,6 +183,8 @@ Public Class Form54
         g4.DrawString("{", fntc, Brushes.Black, 0, 0)
 
         g.DrawImage(img4, xx - 10, yy - 13, 30, bai)
+        g4.Dispose()
+        img4.Dispose()
     End Sub
 
     ''' <summary>
@@ -491,7 +498,7 @@ Public Class Form54
                             End If
 
                         Next
-                        If s2.IndexOf("√") > 0 Then
+                        If s2.IndexOf("√") >= 0 Then
                             g.DrawLine(pen1b, xink1 + xpos2, yy - 11, xink1 + xpos2 + 15 * xnum2 - 7, yy - 11)
                         End If
                         For j = 0 To s3.Length - 1
@@ -520,7 +527,6 @@ Public Class Form54
 
                             Else
                                 If flag = False Then
-                                    g.DrawString(s3.Substring(j, 1), fonttype1, Brushes.Black, xx + xpos + 5 + 15 * j, 23 + yy - 12)
                                     g.DrawString(s3.Substring(j, 1), fonttype1, Brushes.Black, xx + xpos + 5 + 15 * j, 23 + yy - 12)
 
                                 Else
@@ -674,6 +680,8 @@ Public Class Form54
             ' Removes the character handled in this pass.
             st = st.Remove(0, 1)
         Next cnt
+        gm.Dispose()
+        imgm.Dispose()
     End Sub
 
     ''' <summary>
@@ -692,6 +700,8 @@ Public Class Form54
         Dim xpos2 As Integer
         Dim xnum1 As Integer
         Dim xink As Integer
+        Dim xnum2 As Integer
+        Dim xink1 As Integer
         Dim ichi As Integer
         '>>>20200203
         Dim i, j, k, l, m, n As Integer
@@ -699,7 +709,7 @@ Public Class Form54
         '<<<20200203
         For cnt As Integer = 1 To st.Length
 
-            If Microsoft.VisualBasic.Left(st, 1) >= "a" And Microsoft.VisualBasic.Left(st, cnt) <= "z" Then
+            If Microsoft.VisualBasic.Left(st, 1) >= "a" And Microsoft.VisualBasic.Left(st, 1) <= "z" Then
                 g3.DrawString(Microsoft.VisualBasic.Left(st, 1), fonttype3, Brushes.Black, xx + xpos, yy - 6 + 2)
                 If Microsoft.VisualBasic.Left(st, 1) = "m" Or Microsoft.VisualBasic.Left(st, 1) = "w" Then
                     xpos = xpos + 22
@@ -719,15 +729,15 @@ Public Class Form54
                 Next
                 st = st.Remove(0, i)
                 st = st & s2
-                g.DrawString(s1, fnti, Brushes.Black, xx + xpos + 3, yy)
+                g3.DrawString(s1, fnti, Brushes.Black, xx + xpos + 3, yy)
                 xpos = xpos + s1.Length * 32
                 xnum = xnum + s1.Length
             ElseIf Microsoft.VisualBasic.Left(st, 1) = "Ò" Then
-                g.DrawString("2", fonttype2, Brushes.Black, xx + xpos + 3, yy - 12)
+                g3.DrawString("2", fonttype2, Brushes.Black, xx + xpos + 3, yy - 12)
                 xpos = xpos + 12
                 xnum = xnum + 1
             ElseIf Microsoft.VisualBasic.Left(st, 1) = "Ó" Then
-                g.DrawString("3", fonttype2, Brushes.Black, xx + xpos + 3, yy - 12)
+                g3.DrawString("3", fonttype2, Brushes.Black, xx + xpos + 3, yy - 12)
                 xpos = xpos + 12
                 xnum = xnum + 1
             ElseIf Microsoft.VisualBasic.Left(st, 1) = "~" Then
@@ -898,11 +908,13 @@ Public Class Form54
                         n = 0
                         For j = 0 To s2.Length - 1
                             If s2.Substring(j, 1) = "√" Then
-                                g3.DrawString("√", fonttype1, Brushes.Black, xink, yy - 12)
+                                g3.DrawString("√", fonttype1, Brushes.Black, xink + xpos2, yy - 12)
                                 xpos1 = xink + 15 + 5
                                 xink = xink + 15 + 2
                                 l = 6
                                 m = 2
+                                xink1 = xink
+                                xnum2 = s2.Length - s2.IndexOf("√")
                             ElseIf s2.Substring(j, 1) = "Æ" Then
                                 g3.DrawString("+", fonttype1, Brushes.Black, xink + xpos2, yy - 14)
                                 g3.DrawString("-", fonttype1, Brushes.Black, xink + xpos2, yy - 4)
@@ -929,6 +941,9 @@ Public Class Form54
                             End If
 
                         Next
+                        If s2.IndexOf("√") >= 0 Then
+                            g3.DrawLine(pen1b, xink1 + xpos2, yy - 11, xink1 + xpos2 + 15 * xnum2 - 7, yy - 11)
+                        End If
                         For j = 0 To s3.Length - 1
                             If s3.Substring(j, 1) >= "a" And s3.Substring(j, 1) <= "z" Then
                                 g3.DrawString(s3.Substring(j, 1), fonttype3, Brushes.Black, xx + xpos + 5 + 15 * j, 23 + yy - 12 - 5 + 2)
@@ -1037,6 +1052,8 @@ Public Class Form54
             End If
             st = st.Remove(0, 1)
         Next cnt
+        gm.Dispose()
+        imgm.Dispose()
     End Sub
 
     ''' <summary>
@@ -1245,7 +1262,7 @@ Public Class Form54
         p3 = 0
         If moniti(1) = 4 Then
 
-            gyou2(0, 90, mondai(0), 20)
+            gyou2(0, 90 + p2, mondai(0), 20)
             For j As Integer = 1 To 4
                 Dim s1 As String
                 s1 = ""
