@@ -132,14 +132,17 @@ Public Class Form56
     End Sub
 
     ''' <summary>
-    ''' Prints a single page, with the sheet stretched to the margin rectangle. The 1310:1940 ratio
-    ''' is kept only if the margins have that shape. This relies on Load having set
+    ''' Prints a single page, with the sheet scaled to fit the margin rectangle, keeping its
+    ''' 1310:1940 ratio. This relies on Load having set
     ''' PictureBox1.Image.
     ''' </summary>
     Private Sub pd_PrintPage(ByVal sender As Object, ByVal e As System.Drawing.Printing.PrintPageEventArgs)
 
         '印刷する矩形領域(マージン)を取得
         Dim marginRect As Rectangle = e.MarginBounds
+        Dim pimg As Image = PictureBox1.Image
+        Dim scale As Double = Math.Min(marginRect.Width / pimg.Width, marginRect.Height / pimg.Height)
+        marginRect = New Rectangle(marginRect.X, marginRect.Y, CInt(pimg.Width * scale), CInt(pimg.Height * scale))
 
         '印刷
         e.Graphics.DrawImage(PictureBox1.Image, marginRect)
@@ -159,6 +162,8 @@ Public Class Form56
         g.FillRectangle(Brushes.White, 0, 0, 30, 60)
         g.DrawString("{", fntc, Brushes.Black, 0, 0)
         g3.DrawImage(img, xx - 10, yy - 13, 30, bai)
+        g.Dispose()
+        img.Dispose()
 
     End Sub
     ''' <summary>
@@ -171,6 +176,8 @@ Public Class Form56
         gg.FillRectangle(Brushes.White, 0, 0, 30, 60)
         gg.DrawString("{", fntc, Brushes.Black, 0, 0)
         g.DrawImage(img, xx - 10, yy - 13, 30, bai)
+        gg.Dispose()
+        img.Dispose()
 
     End Sub
 
@@ -448,7 +455,7 @@ Public Class Form56
                         Next
 
                         '根号の上線
-                        If buf.IndexOf("√") > 0 Then
+                        If buf.IndexOf("√") >= 0 Then
                             g.DrawLine(pen1b, ch10 + ch4, yy - 11, ch10 + ch4 + 15 * ch12 - 7, yy - 11)
                         End If
 
@@ -469,7 +476,6 @@ Public Class Form56
                                 smallflag = True
                                 g.DrawLine(pen1b, xx + ch1 + 5 + 10 + 15 + 15 * u, 25 + yy - 9, xx + ch1 + 5 + 10 + 15 + 15 * u + 25, 25 + yy - 9)
                             ElseIf smallflag = False Then
-                                g.DrawString(st2.Substring(u, 1), fonttype1, Brushes.Black, xx + ch1 + 5 + 15 * u, 23 + yy - 12)
                                 g.DrawString(st2.Substring(u, 1), fonttype1, Brushes.Black, xx + ch1 + 5 + 15 * u, 23 + yy - 12)
                             Else
                                 g.DrawString(st2.Substring(u, 1), fonttype1, Brushes.Black, xx + ch1 + 5 + 15 * u, 23 + yy - 8)
@@ -604,18 +610,19 @@ Public Class Form56
             ' advances the input. Span handlers leave their closing marker here to be dropped.
             st = st.Remove(0, 1)
         Next
+        gg.Dispose()
+        img.Dispose()
 
     End Sub
 
     ''' <summary>
-    ''' Same layout as gyou2 with fewer markers: no Þ/Ý, and no roots in denominators. Most output
-    ''' goes to g3, a 300x600 bitmap, so anything beyond that size is clipped. The $, Ò and Ó
-    ''' handlers draw on the sheet g instead.
+    ''' Same layout as gyou2 with fewer markers: no Þ/Ý, and no roots in denominators. Output
+    ''' goes to g3, a 300x600 bitmap, so anything beyond that size is clipped.
     ''' </summary>
     Public Sub gyou23(xx As Integer, yy As Integer, st As String, su As Integer)
 
         Dim ch1, ch2, ch3, i, j, k As Integer
-        Dim ch4, ch5, ch6, ch7, ch8, ch9, ch11 As Integer
+        Dim ch4, ch5, ch6, ch7, ch8, ch9, ch10, ch11, ch12 As Integer
         Dim buf, st2 As String
 
         Dim img As Bitmap = New Bitmap(50, 100)
@@ -628,7 +635,7 @@ Public Class Form56
         ch2 = 0
 
         For oo As Integer = 1 To st.Length
-            If Strings.Left(st, 1) >= "a" And Strings.Left(st, oo) <= "z" Then
+            If Strings.Left(st, 1) >= "a" And Strings.Left(st, 1) <= "z" Then
                 g3.DrawString(Strings.Left(st, 1), fonttype3, Brushes.Black, xx + ch1, yy - 6 + 2)
                 If Strings.Left(st, 1) = "m" Or Strings.Left(st, 1) = "w" Then
                     ch1 = ch1 + 22
@@ -646,16 +653,16 @@ Public Class Form56
                     st2 = st2 + " "
                 Next
                 st = st.Remove(0, i) + st2
-                g.DrawString(buf, fnti, Brushes.Black, xx + ch1 + 3, yy)
+                g3.DrawString(buf, fnti, Brushes.Black, xx + ch1 + 3, yy)
                 ch1 = ch1 + buf.Length * 32
                 ch2 = ch2 + buf.Length
 
             ElseIf Strings.Left(st, 1) = "Ò" Then '二乗テキスト係
-                g.DrawString("2", fonttype2, Brushes.Black, xx + ch1 + 3, yy - 12)
+                g3.DrawString("2", fonttype2, Brushes.Black, xx + ch1 + 3, yy - 12)
                 ch1 = ch1 + 12
                 ch2 = ch2 + 1
             ElseIf Strings.Left(st, 1) = "Ó" Then '三乗テキスト係
-                g.DrawString("3", fonttype2, Brushes.Black, xx + ch1 + 3, yy - 12)
+                g3.DrawString("3", fonttype2, Brushes.Black, xx + ch1 + 3, yy - 12)
                 ch1 = ch1 + 12
                 ch2 = ch2 + 1
             ElseIf Strings.Left(st, 1) = "~" Then '三乗
@@ -824,11 +831,13 @@ Public Class Form56
                         For o As Integer = 0 To buf.Length - 1
                             If buf.Substring(o, 1) = "√" Then
                                 'テキスト内根号
-                                g3.DrawString("√", fonttype1, Brushes.Black, ch5, yy - 12)
+                                g3.DrawString("√", fonttype1, Brushes.Black, ch5 + ch4, yy - 12)
                                 ch7 = ch5 + 15 + 5
                                 ch5 = ch5 + 15 + 2
                                 ch6 = 6
                                 ch11 = 2
+                                ch10 = ch5
+                                ch12 = buf.Length - buf.IndexOf("√")
                             ElseIf buf.Substring(o, 1) = "Æ" Then '+-
                                 g3.DrawString("+", fonttype1, Brushes.Black, ch5 + ch4, yy - 14)
                                 g3.DrawString("-", fonttype1, Brushes.Black, ch5 + ch4, yy - 4)
@@ -849,6 +858,11 @@ Public Class Form56
                                 End If
                             End If
                         Next
+
+                        '根号の上線
+                        If buf.IndexOf("√") >= 0 Then
+                            g3.DrawLine(pen1b, ch10 + ch4, yy - 11, ch10 + ch4 + 15 * ch12 - 7, yy - 11)
+                        End If
 
                         '子供文字  
                         For u As Integer = 0 To st2.Length - 1
@@ -949,6 +963,8 @@ Public Class Form56
             End If
             st = st.Remove(0, 1)
         Next
+        gg.Dispose()
+        img.Dispose()
 
     End Sub
 
