@@ -117,8 +117,10 @@ Public Class Form57
     Private Sub pd_PrintPage(ByVal sender As Object, ByVal e As PrintPageEventArgs)
         'PictureBox1のImageを印刷する
         Dim img As Rectangle = e.MarginBounds   '「余白を含めない部分」に図を印刷する
-        ' DrawImage into a Rectangle scales the 1310x1940 sheet to fill the margin box exactly, so
-        ' its aspect ratio follows the paper and margins, not the bitmap.
+        Dim pimg As Image = PictureBox1.Image
+        Dim scale As Double = Math.Min(img.Width / pimg.Width, img.Height / pimg.Height)
+        img = New Rectangle(img.X, img.Y, CInt(pimg.Width * scale), CInt(pimg.Height * scale))
+        ' The 1310x1940 sheet is scaled to fit the margin box, keeping the bitmap's aspect ratio.
         e.Graphics.DrawImage(PictureBox1.Image, img)
 
         '２ページ目以降を印刷しない
@@ -135,6 +137,8 @@ Public Class Form57
         g4.FillRectangle(Brushes.White, 0, 0, 30, 60)
         g4.DrawString("{", fntc, Brushes.Black, 0, 0)
         g3.DrawImage(img4, xx - 10, yy - 13, 30, bai)
+        g4.Dispose()
+        img4.Dispose()
     End Sub
 
     ''' <summary>
@@ -146,6 +150,8 @@ Public Class Form57
         g4.FillRectangle(Brushes.White, 0, 0, 30, 60)
         g4.DrawString("{", fntc, Brushes.Black, 0, 0)
         g.DrawImage(img4, xx - 10, yy - 13, 30, bai)
+        g4.Dispose()
+        img4.Dispose()
     End Sub
 
     ''' <summary>
@@ -427,7 +433,7 @@ Public Class Form57
                             End If
                         End If
                     Next
-                    If moji1.IndexOf("√") > 0 Then
+                    If moji1.IndexOf("√") >= 0 Then
                         ' Overline starts after √ and spans 15 px per character from √ to the end
                         ' of the numerator, minus 7. Example: √ plus one digit gives xx9 = 2 and a
                         ' 23 px line.
@@ -450,7 +456,6 @@ Public Class Form57
                             g.DrawLine(pen1b, xx + moji + 15 + 15 * (i + 1), 25 + yy - 9, xx + moji + 15 + 15 * (i + 1) + 25, 25 + yy - 9)
                         Else
                             If tyouml = False Then
-                                g.DrawString(moji2.Substring(i, 1), fonttype1, Brushes.Black, xx + moji + 5 + 15 * i, 23 + yy - 12)    '文字の出力
                                 g.DrawString(moji2.Substring(i, 1), fonttype1, Brushes.Black, xx + moji + 5 + 15 * i, 23 + yy - 12)    '文字の出力
                             Else
                                 g.DrawString(moji2.Substring(i, 1), fonttype1, Brushes.Black, xx + moji + 5 + 15 * i, 23 + yy - 8)   'ルートあり
@@ -584,6 +589,8 @@ Public Class Form57
             End If
             st = st.Remove(0, 1)
         Next
+        g9.Dispose()
+        img9.Dispose()
 
         '----------------注意 分数固有のpen1bは分数の直線を描く時は太さはつけずpen1bのまま。
     End Sub
@@ -624,15 +631,15 @@ Public Class Form57
                     moji2 = moji2 & " "
                 Next
                 st = st.Remove(0, xx1) & moji2                      '取り除かれた分の文字数分、空白を末尾に追加
-                g.DrawString(moji1, fnti, Brushes.Black, xx + moji + 3, yy)   'イタリック
+                g3.DrawString(moji1, fnti, Brushes.Black, xx + moji + 3, yy)   'イタリック
                 moji = moji + moji1.Length * 32
                 x = x + moji1.Length
             ElseIf Strings.Left(st, 1) = "Ò" Then
-                g.DrawString("2", fonttype2, Brushes.Black, xx + moji + 3, yy - 12)    '文字の出力
+                g3.DrawString("2", fonttype2, Brushes.Black, xx + moji + 3, yy - 12)    '文字の出力
                 moji = moji + 12
                 x = x + 1
             ElseIf Strings.Left(st, 1) = "Ó" Then
-                g.DrawString("3", fonttype2, Brushes.Black, xx + moji + 3, yy - 12)    '文字の出力
+                g3.DrawString("3", fonttype2, Brushes.Black, xx + moji + 3, yy - 12)    '文字の出力
                 moji = moji + 12
                 x = x + 1
             ElseIf Strings.Left(st, 1) = "~" Then
@@ -789,11 +796,13 @@ Public Class Form57
                     xx3 = 0
                     For i = 0 To moji1.Length - 1     '分子の分数部分文字を１文字ずつ描く
                         If moji1.Substring(i, 1) = "√" Then
-                            g3.DrawString("√", fonttype1, Brushes.Black, xx4, yy - 12)
+                            g3.DrawString("√", fonttype1, Brushes.Black, xx4 + xx1, yy - 12)
                             xx7 = xx4 + 15 + 5                       '線の原点
                             xx4 = xx4 + 15 + 2                       '次の文字の原点
                             xx6 = 6                                  '根号があったときフラグ
                             xx2 = 2                                  '根号分のズレ
+                            xx8 = xx4
+                            xx9 = moji1.Length - moji1.IndexOf("√")
                         ElseIf moji1.Substring(i, 1) = "Æ" Then
                             g3.DrawString("+", fonttype1, Brushes.Black, xx4 + xx1, yy - 14)    '文字の出力
                             g3.DrawString("-", fonttype1, Brushes.Black, xx4 + xx1, yy - 4)    '文字の出力
@@ -814,6 +823,9 @@ Public Class Form57
                             End If
                         End If
                     Next
+                    If moji1.IndexOf("√") >= 0 Then
+                        g3.DrawLine(pen1b, xx8 + xx1, yy - 11, xx8 + xx1 + 15 * xx9 - 7, yy - 11)
+                    End If
                     For i = 0 To moji2.Length - 1    '分母の分数部分文字を１文字ずつ描く。分分母の場合、文字間隔を調べ、大きいほうで補正
                         If moji2.Substring(i, 1) >= "a" And moji2.Substring(i, 1) <= "z" Then
                             g3.DrawString(moji2.Substring(i, 1), fonttype3, Brushes.Black, xx + moji + 5 + 15 * i, 23 + yy - 12 - 5 + 2)    '文字の出力
@@ -910,6 +922,8 @@ Public Class Form57
             End If
             st = st.Remove(0, 1)
         Next
+        g9.Dispose()
+        img9.Dispose()
 
         '----------------注意 分数固有のpen1bは分数の直線を描く時は太さはつけずpen1bのまま。
 
@@ -1076,7 +1090,7 @@ Public Class Form57
         bv = 0
 
         If moniti(1) = 4 Then
-            gyou2(0, 90, mondai(0), 20)
+            gyou2(0, 90 + av, mondai(0), 20)
             For i = 1 To 4
                 moji1 = ""
                 moji2 = ""
