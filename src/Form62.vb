@@ -217,9 +217,12 @@ Public Class Form62
 
         Dim ms As Rectangle
         ms = e.MarginBounds
+        Dim pimg As Image = PictureBox1.Image
+        Dim scale As Double = Math.Min(ms.Width / pimg.Width, ms.Height / pimg.Height)
+        ms = New Rectangle(ms.X, ms.Y, CInt(pimg.Width * scale), CInt(pimg.Height * scale))
 
-        ' The image is stretched to fill the margin rectangle, so the sheet's aspect ratio follows
-        ' the paper and margins. Everything goes on one page.
+        ' The image is scaled to fit the margin rectangle, keeping the sheet's aspect ratio.
+        ' Everything goes on one page.
         e.Graphics.DrawImage(PictureBox1.Image, ms)
 
         '次のページがない
@@ -239,6 +242,8 @@ Public Class Form62
         g5.DrawString("{", fntc, Brushes.Black, 0, 0)
 
         g3.DrawImage(img3, xx - 10, yy - 13, 30, bai)
+        g5.Dispose()
+        img3.Dispose()
     End Sub
 
     ''' <summary>
@@ -253,6 +258,8 @@ Public Class Form62
         g5.DrawString("{", fntc, Brushes.Black, 0, 0)
 
         g.DrawImage(img3, xx - 10, yy - 13, 30, bai)
+        g5.Dispose()
+        img3.Dispose()
     End Sub
 
     ''' <summary>
@@ -560,9 +567,8 @@ Public Class Form62
 
                     Next
 
-                    ' The overline is drawn only when the root sign is not the first numerator
-                    ' character.
-                    If x1.IndexOf("√") > 0 Then
+                    ' The overline is drawn whenever the numerator holds a root sign.
+                    If x1.IndexOf("√") >= 0 Then
                         g.DrawLine(pen1b, gx7 + gx4, yy - 11, gx7 + gx4 + (15 * pn3 - 7), yy - 11)
                     End If
                     '弦の長い方
@@ -589,7 +595,6 @@ Public Class Form62
                             g.DrawString(x2.Substring(k, 1), fonttype1, Brushes.Black, xx + gx2 + 5 + 15 * k, 23 + yy - 8)
 
                         Else
-                            g.DrawString(x2.Substring(k, 1), fonttype1, Brushes.Black, xx + gx2 + 5 + 15 * k, 23 + yy - 12)
                             g.DrawString(x2.Substring(k, 1), fonttype1, Brushes.Black, xx + gx2 + 5 + 15 * k, 23 + yy - 12)
                         End If
                     Next
@@ -729,12 +734,14 @@ a:
             End If
             st = st.Remove(0, 1)
         Next
+        g3.Dispose()
+        img3.Dispose()
 
     End Sub
 
     ''' <summary>
-    ''' Takes the same markup as gyou2 but draws mostly onto the 300x600 field img3 through g3. The
-    ''' $, Ò and Ó branches still draw on the worksheet g. Þ and Ý are not markers here.
+    ''' Takes the same markup as gyou2 but draws onto the 300x600 field img3 through g3.
+    ''' Þ and Ý are not markers here.
     ''' </summary>
     Public Sub gyou23(xx As Integer, yy As Integer, st As String, su As Integer)
         Dim pn As Integer
@@ -748,7 +755,9 @@ a:
         Dim gx5 As Integer
         Dim pnn As Integer
         Dim gx6 As Integer
+        Dim gx7 As Integer
         Dim gx8 As Integer
+        Dim pn3 As Integer
         Dim pn4 As Integer
         Dim pn5 As Integer
         Dim rr As Integer
@@ -765,7 +774,7 @@ a:
         gx3 = 0
 
         For i = 1 To st.Length
-            If Strings.Left(st, 1) >= "a" And Strings.Left(st, i) <= "z" Then
+            If Strings.Left(st, 1) >= "a" And Strings.Left(st, 1) <= "z" Then
                 g3.DrawString(Strings.Left(st, 1), fonttype3, Brushes.Black, xx + gx2, yy - 6 + 2)
                 If Strings.Left(st, 1) = "m" Or Strings.Left(st, 1) = "w" Then
                     gx2 = gx2 + 22 '11
@@ -783,15 +792,15 @@ a:
                     sp &= " "
                 Next
                 st = st.Remove(0, spe) & sp
-                g.DrawString(x1, fnti, Brushes.Black, xx + gx2 + 3, yy)
+                g3.DrawString(x1, fnti, Brushes.Black, xx + gx2 + 3, yy)
                 gx2 = gx2 + x1.Length * 32 '20180718
                 gx3 = gx3 + x1.Length
             ElseIf Strings.Left(st, 1) = "Ò" Then
-                g.DrawString("2", fonttype2, Brushes.Black, xx + gx2 + 3, yy - 12)
+                g3.DrawString("2", fonttype2, Brushes.Black, xx + gx2 + 3, yy - 12)
                 gx2 = gx2 + 12 ' 12
                 gx3 = gx3 + 1
             ElseIf Strings.Left(st, 1) = "Ó" Then
-                g.DrawString("3", fonttype2, Brushes.Black, xx + gx2 + 3, yy - 12)
+                g3.DrawString("3", fonttype2, Brushes.Black, xx + gx2 + 3, yy - 12)
                 gx2 = gx2 + 12 ' 12
                 gx3 = gx3 + 1
             ElseIf Strings.Left(st, 1) = "~" Then
@@ -955,12 +964,14 @@ a:
                         'やたTは根号
 
                         If x1.Substring(k, 1) = "√" Then
-                            g3.DrawString("√", fonttype1, Brushes.Black, gx5, yy - 12)
+                            g3.DrawString("√", fonttype1, Brushes.Black, gx5 + gx4, yy - 12)
                             gx6 = gx5 + 15 + 5
                             gx5 = gx5 + 15 + 2
 
                             pnn = 6
                             pn4 = 2
+                            gx7 = gx5
+                            pn3 = x1.Length - x1.IndexOf("√")
 
                         ElseIf x1.Substring(k, 1) = "Æ" Then
                             g3.DrawString("+", fonttype1, Brushes.Black, gx5 + gx4, yy - 14)
@@ -987,6 +998,9 @@ a:
 
                     Next
 
+                    If x1.IndexOf("√") >= 0 Then
+                        g3.DrawLine(pen1b, gx7 + gx4, yy - 11, gx7 + gx4 + (15 * pn3 - 7), yy - 11)
+                    End If
                     '弦の長い方
                     For k = 0 To x2.Length - 1
                         If x2.Substring(k, 1) >= "a" And x2.Substring(k, 1) <= "z" Then
@@ -1092,6 +1106,8 @@ a:
             End If
             st = st.Remove(0, 1)
         Next
+        g4.Dispose()
+        img4.Dispose()
 
     End Sub
     ''' <summary>
