@@ -136,11 +136,14 @@ Public Class Form63
     End Sub
 
     ''' <summary>
-    ''' The whole sheet, both halves, is stretched into the margin rectangle of one page. Its
-    ''' 1310:1940 shape is kept only when the margins match that ratio.
+    ''' The whole sheet, both halves, is scaled to fit the margin rectangle of one page, keeping
+    ''' its 1310:1940 shape.
     ''' </summary>
     Private Sub pd_PrintPage(sender As Object, e As System.Drawing.Printing.PrintPageEventArgs)
         Dim r As Rectangle = e.MarginBounds
+        Dim pimg As Image = PictureBox1.Image
+        Dim scale As Double = Math.Min(r.Width / pimg.Width, r.Height / pimg.Height)
+        r = New Rectangle(r.X, r.Y, CInt(pimg.Width * scale), CInt(pimg.Height * scale))
         e.Graphics.DrawImage(PictureBox1.Image, r)
         e.HasMorePages = False
     End Sub
@@ -156,6 +159,8 @@ Public Class Form63
         g.FillRectangle(Brushes.White, 0, 0, 30, 60)
         g.DrawString("{", fntc, Brushes.Black, 0, 0)
         g3.DrawImage(img, xx - 10, yy - 13, 30, bai)
+        g.Dispose()
+        img.Dispose()
 
     End Sub
 
@@ -169,6 +174,8 @@ Public Class Form63
         gk.FillRectangle(Brushes.White, 0, 0, 30, 60)
         gk.DrawString("{", fntc, Brushes.Black, 0, 0)
         g.DrawImage(img, xx - 10, yy - 13, 30, bai)
+        gk.Dispose()
+        img.Dispose()
 
     End Sub
 
@@ -429,9 +436,9 @@ Public Class Form63
                         End If
                     Next
 
-                    ' In this branch the overline is drawn only when √ is not the first numerator
-                    ' character. It spans 15 px per character from the √ to the end, less 7.
-                    If s1.IndexOf("√") > 0 Then
+                    ' In this branch the overline is drawn whenever the numerator holds a √.
+                    ' It spans 15 px per character from the √ to the end, less 7.
+                    If s1.IndexOf("√") >= 0 Then
                         g.DrawLine(pen1b, rw + siki, yy - 11, rw + siki + 15 * rx - 7, yy - 11)
                     End If
                     For jj = 0 To s2.Length - 1
@@ -451,7 +458,6 @@ Public Class Form63
                             g.DrawLine(pen1b, xx + x + 15 + 15 * (jj + 1), 25 + yy - 9, xx + x + 15 + 15 * (jj + 1) + 25, 25 + yy - 9)
                         Else
                             If ruuto = False Then
-                                g.DrawString(s2.Substring(jj, 1), fonttype1, Brushes.Black, xx + x + 5 + 15 * jj, 23 + yy - 12)
                                 g.DrawString(s2.Substring(jj, 1), fonttype1, Brushes.Black, xx + x + 5 + 15 * jj, 23 + yy - 12)
                             Else
                                 g.DrawString(s2.Substring(jj, 1), fonttype1, Brushes.Black, xx + x + 5 + 15 * jj, 23 + yy - 8)
@@ -586,6 +592,8 @@ Public Class Form63
             st = st.Remove(0, 1)
 
         Next
+        ig.Dispose()
+        img.Dispose()
 
     End Sub
 
@@ -606,7 +614,7 @@ Public Class Form63
         x = 0
         i = 0
         Dim a As Integer, b As Integer
-        Dim c, jj, ix, rt, ny As Integer
+        Dim c, jj, ix, rt, ny, rw, rx As Integer
         For ii = 1 To st.Length
             If Strings.Left(st, 1) >= "a" And Strings.Left(st, 1) <= "z" Then
                 g3.DrawString(Strings.Left(st, 1), fonttype3, Brushes.Black, xx + x, yy - 6 + 2)
@@ -625,15 +633,15 @@ Public Class Form63
                     s3 = s3 + " "
                 Next
                 st = st.Remove(0, siki) + s3
-                g.DrawString(s1, fnti, Brushes.Black, xx + x + 3, yy)
+                g3.DrawString(s1, fnti, Brushes.Black, xx + x + 3, yy)
                 x = x + s1.Length * 32
                 i = i + s1.Length
             ElseIf Strings.Left(st, 1) = "Ò" Then
-                g.DrawString("2", fonttype2, Brushes.Black, xx + x + 3, yy - 12)
+                g3.DrawString("2", fonttype2, Brushes.Black, xx + x + 3, yy - 12)
                 x = x + 12
                 i = i + 1
             ElseIf Strings.Left(st, 1) = "Ó" Then
-                g.DrawString("3", fonttype2, Brushes.Black, xx + x + 3, yy - 12)
+                g3.DrawString("3", fonttype2, Brushes.Black, xx + x + 3, yy - 12)
                 x = x + 12
                 i = i + 1
             ElseIf Strings.Left(st, 1) = "~" Then
@@ -781,11 +789,13 @@ Public Class Form63
                     b = 0
                     For jj = 0 To s1.Length - 1
                         If s1.Substring(jj, 1) = "√" Then
-                            g3.DrawString("√", fonttype1, Brushes.Black, ix, yy - 12)
+                            g3.DrawString("√", fonttype1, Brushes.Black, ix + siki, yy - 12)
                             a = ix + 15 + 5
                             ix = ix + 15 + 2
                             rt = 6
                             ny = 2
+                            rw = ix
+                            rx = s1.Length - s1.IndexOf("√")
                         ElseIf s1.Substring(jj, 1) = "Æ" Then
                             g3.DrawString("+", fonttype1, Brushes.Black, ix + siki, yy - 14)
                             g3.DrawString("-", fonttype1, Brushes.Black, ix + siki, yy - 4)
@@ -806,6 +816,9 @@ Public Class Form63
                             End If
                         End If
                     Next
+                    If s1.IndexOf("√") >= 0 Then
+                        g3.DrawLine(pen1b, rw + siki, yy - 11, rw + siki + 15 * rx - 7, yy - 11)
+                    End If
 
                     For jj = 0 To s2.Length - 1
                         If s2.Substring(jj, 1) >= "a" And s2.Substring(jj, 1) <= "z" Then
@@ -905,6 +918,8 @@ Public Class Form63
             st = st.Remove(0, 1)
 
         Next
+        ig.Dispose()
+        img.Dispose()
 
     End Sub
 
