@@ -138,15 +138,17 @@ Public Class Form64
 
     '印刷イベントプロシージャ'
     Private Sub pd_PrintPage(ByVal sender As Object, ByVal e As PrintPageEventArgs)
-        ' The whole bitmap, question half and answer half together, is scaled to fill the margin
-        ' rectangle in both directions and printed as one page. Its 1310:1940 shape therefore
-        ' follows the paper's shape.
+        ' The whole bitmap, question half and answer half together, is scaled to fit the margin
+        ' rectangle and printed as one page, keeping its 1310:1940 shape.
         Dim i As Integer
         Dim buf As Rectangle
 
 
         '印刷のマージン部分を取得'
         buf = e.MarginBounds
+        Dim pimg As Image = Me.PictureBox1.Image
+        Dim scale As Double = Math.Min(buf.Width / pimg.Width, buf.Height / pimg.Height)
+        buf = New Rectangle(buf.X, buf.Y, CInt(pimg.Width * scale), CInt(pimg.Height * scale))
 
         '余白の内側に合わせて印刷'
         e.Graphics.DrawImage(Me.PictureBox1.Image, buf)
@@ -167,6 +169,8 @@ Public Class Form64
         g4.FillRectangle(Brushes.White, 0, 0, 30, 60)
         g4.DrawString("{", fntc, Brushes.Black, 0, 0)
         g3.DrawImage(img4, xx - 10, yy - 13, 30, bai)
+        g4.Dispose()
+        img4.Dispose()
     End Sub
     ''' <summary>
     ''' Same as kakko, but draws onto the page bitmap through g.
@@ -177,6 +181,8 @@ Public Class Form64
         g4.FillRectangle(Brushes.White, 0, 0, 30, 60)
         g4.DrawString("{", fntc, Brushes.Black, 0, 0)
         g.DrawImage(img4, xx - 10, yy - 13, 30, bai)
+        g4.Dispose()
+        img4.Dispose()
     End Sub
 
     Public Sub gyou2(xx As Integer, yy As Integer, st As String, su As Integer)
@@ -432,7 +438,7 @@ Public Class Form64
                             End If
                         End If
                     Next
-                    If dm1.IndexOf("√") > 0 Then
+                    If dm1.IndexOf("√") >= 0 Then
                         ' The overbar length is 15 px per character, from the √ to the end of the
                         ' numerator, counting the √ itself.
                         g.DrawLine(pen1b, root1x0 + col2, yy - 11, root1x0 + col2 + 15 * rootlen - 7, yy - 11)
@@ -453,7 +459,6 @@ Public Class Form64
                             kotaflg = True
                             g.DrawLine(pen1b, xx + col + 15 + (15 * (loop2 + 1)), 25 + yy - 9, xx + col + 15 + (15 * (loop2 + 1)) + 25, 25 + yy - 9)
                         ElseIf kotaflg = False Then
-                            g.DrawString(dm2.Substring(loop2, 1), fonttype1, Brushes.Black, xx + col + 5 + (15 * loop2), 23 + yy - 12)
                             g.DrawString(dm2.Substring(loop2, 1), fonttype1, Brushes.Black, xx + col + 5 + (15 * loop2), 23 + yy - 12)
                         Else
                             g.DrawString(dm2.Substring(loop2, 1), fonttype1, Brushes.Black, xx + col + 5 + (15 * loop2), 23 + yy - 8)
@@ -581,6 +586,8 @@ Public Class Form64
             End If
             st = st.Remove(0, 1)
         Next
+        g4.Dispose()
+        img4.Dispose()
     End Sub
 
     ''' <summary>
@@ -600,12 +607,14 @@ Public Class Form64
         Dim g4 As Graphics = Graphics.FromImage(img4)
         Dim root1x As Integer
         Dim root1y As Integer
+        Dim root1x0 As Integer
+        Dim rootlen As Integer
         kai = 40
         yy = 12 + yy
         col = 0
         n = 0
         For loop1 = 1 To st.Length 'charの数だけ繰り返す
-            If Microsoft.VisualBasic.Left(st, 1) >= "a" And Microsoft.VisualBasic.Left(st, loop1) <= "z" Then
+            If Microsoft.VisualBasic.Left(st, 1) >= "a" And Microsoft.VisualBasic.Left(st, 1) <= "z" Then
                 g3.DrawString(Microsoft.VisualBasic.Left(st, 1), fonttype3, Brushes.Black, xx + col, yy - 6 + 2)
                 If Microsoft.VisualBasic.Left(st, 1) = "m" Or Microsoft.VisualBasic.Left(st, 1) = "w" Then
                     col = col + 22
@@ -624,15 +633,15 @@ Public Class Form64
                     mini += " "
                 Next
                 st = st.Remove(0, aki) + mini
-                g.DrawString(dm1, fnti, Brushes.Black, xx + col + 3, yy)
+                g3.DrawString(dm1, fnti, Brushes.Black, xx + col + 3, yy)
                 col = col + dm1.Length * 32
                 n = n + dm1.Length
             ElseIf Microsoft.VisualBasic.Left(st, 1) = "Ò" Then
-                g.DrawString("2", fonttype2, Brushes.Black, xx + col + 3, yy - 12)
+                g3.DrawString("2", fonttype2, Brushes.Black, xx + col + 3, yy - 12)
                 col = col + 12
                 n = n + 1
             ElseIf Microsoft.VisualBasic.Left(st, 1) = "Ó" Then
-                g.DrawString("3", fonttype2, Brushes.Black, xx + col + 3, yy - 12)
+                g3.DrawString("3", fonttype2, Brushes.Black, xx + col + 3, yy - 12)
                 col = col + 12
                 n = n + 1
             ElseIf Microsoft.VisualBasic.Left(st, 1) = "~" Then
@@ -778,11 +787,13 @@ Public Class Form64
                     aki = 0
                     For loop2 = 0 To dm1.Length - 1
                         If dm1.Substring(loop2, 1) = "√" Then
-                            g3.DrawString("√", fonttype1, Brushes.Black, root1x, yy - 12)
+                            g3.DrawString("√", fonttype1, Brushes.Black, root1x + col2, yy - 12)
                             ruby1 = root1x + 5 + 15
                             root1x = root1x + 15 + 2
                             ruby = 6
                             root1y = 2
+                            root1x0 = root1x
+                            rootlen = dm1.Length - dm1.IndexOf("√")
                         ElseIf dm1.Substring(loop2, 1) = "Æ" Then
                             g3.DrawString("+", fonttype1, Brushes.Black, root1x + col2, yy - 14)
                             g3.DrawString("-", fonttype1, Brushes.Black, root1x + col2, yy - 4)
@@ -803,6 +814,9 @@ Public Class Form64
                             End If
                         End If
                     Next
+                    If dm1.IndexOf("√") >= 0 Then
+                        g3.DrawLine(pen1b, root1x0 + col2, yy - 11, root1x0 + col2 + 15 * rootlen - 7, yy - 11)
+                    End If
                     For loop2 = 0 To dm2.Length - 1
                         If dm2.Substring(loop2, 1) >= "a" And dm2.Substring(loop2, 1) <= "z" Then
                             g3.DrawString(dm2.Substring(loop2, 1), fonttype3, Brushes.Black, xx + col + 5 + (15 * loop2), 23 + yy - 12 - 5 + 2)
@@ -899,6 +913,8 @@ Public Class Form64
             End If
             st = st.Remove(0, 1)
         Next
+        g4.Dispose()
+        img4.Dispose()
     End Sub
 
     ''' <summary>
