@@ -100,12 +100,15 @@ Public Class Form66
     End Sub
 
     ''' <summary>
-    ''' The whole sheet is stretched into the margin rectangle on one page. Its 1310:1940
-    ''' proportions hold only if the margin area has the same shape.
+    ''' The whole sheet is scaled to fit the margin rectangle on one page, keeping its 1310:1940
+    ''' proportions.
     ''' </summary>
     Private Sub pd_PrintPage(sender As Object, e As PrintPageEventArgs)
         '印刷する範囲を取得する（印刷するマージン内の範囲）
         Dim rect As Rectangle = e.MarginBounds
+        Dim pimg As Image = PictureBox1.Image
+        Dim scale As Double = Math.Min(rect.Width / pimg.Width, rect.Height / pimg.Height)
+        rect = New Rectangle(rect.X, rect.Y, CInt(pimg.Width * scale), CInt(pimg.Height * scale))
 
         '描画する
         e.Graphics.DrawImage(PictureBox1.Image, rect)
@@ -125,6 +128,8 @@ Public Class Form66
         g.FillRectangle(Brushes.White, 0, 0, 30, 60)
         g.DrawString("{", fntc, Brushes.Black, 0, 0)
         g3.DrawImage(img, xx - 10, yy - 13, 30, bai)
+        g.Dispose()
+        img.Dispose()
     End Sub
     Sub gkakko(ByVal xx As Integer, ByVal yy As Integer, ByVal bai As Integer)  '$
         Dim img As New Bitmap(30, 60)
@@ -133,6 +138,8 @@ Public Class Form66
         kg.FillRectangle(Brushes.White, 0, 0, 30, 60)
         kg.DrawString("{", fntc, Brushes.Black, 0, 0)
         g.DrawImage(img, xx - 10, yy - 13, 30, bai)
+        kg.Dispose()
+        img.Dispose()
     End Sub
 
 #Region "改行処理"
@@ -428,8 +435,8 @@ Public Class Form66
                         End If
                     Next
                     ' In this branch the overline runs 15 px per character from the root to the
-                    ' numerator's end, less 7. It is drawn only when the root is not at index 0.
-                    If fus1.IndexOf("√") > 0 Then
+                    ' numerator's end, less 7. It is drawn whenever the numerator holds a root.
+                    If fus1.IndexOf("√") >= 0 Then
                         g.DrawLine(pen1b, rw + madd, yy - 12 + 1, rw + madd + (15 * rl) - 7, yy - 12 + 1)
                     End If
                     For ii As Integer = 0 To fus2.Length - 1
@@ -451,7 +458,6 @@ Public Class Form66
                             g.DrawLine(pen1b, xx + xxxx + 15 + (15 * (ii + 1)), 25 + yy - 9, xx + xxxx + 15 + (15 * (ii + 1)) + 25, 25 + yy - 9)
 
                         ElseIf fus = False Then
-                            g.DrawString(fus2.Substring(ii, 1), fonttype1, Brushes.Black, xx + xxxx + 5 + (15 * ii), 23 + yy - 12)
                             g.DrawString(fus2.Substring(ii, 1), fonttype1, Brushes.Black, xx + xxxx + 5 + (15 * ii), 23 + yy - 12)
                         Else
                             g.DrawString(fus2.Substring(ii, 1), fonttype1, Brushes.Black, xx + xxxx + 5 + (15 * ii), 23 + yy - 8)
@@ -589,6 +595,8 @@ Public Class Form66
             End If
             st = st.Remove(0, 1)
         Next
+        kg.Dispose()
+        kimg.Dispose()
 
 
     End Sub
@@ -613,7 +621,7 @@ Public Class Form66
 
         For i As Integer = 1 To madd  '文字数分繰り返し
 
-            If Strings.Left(st, 1) >= "a" And Strings.Left(st, i) <= "z" Then  '印刷文字
+            If Strings.Left(st, 1) >= "a" And Strings.Left(st, 1) <= "z" Then  '印刷文字
                 g3.DrawString(Strings.Left(st, 1), fonttype3, Brushes.Black, xx + xxxx, yy - 6 + 2)
                 If Strings.Left(st, 1) = "m" Or Strings.Left(st, 1) = "w" Then
                     xxxx = xxxx + 22
@@ -632,16 +640,16 @@ Public Class Form66
                     s2 = s2 & " "
                 Next
                 st = st.Remove(0, iyy) + s2
-                g.DrawString(fus1, fnti, Brushes.Black, xx + xxxx + 3, yy)
+                g3.DrawString(fus1, fnti, Brushes.Black, xx + xxxx + 3, yy)
                 xxxx = xxxx + (fus1.Length * 32)
                 Line = Line + (fus1.Length * 1)
 
             ElseIf Strings.Left(st, 1) = "Ò" Then  '２乗
-                g.DrawString("2", fonttype2, Brushes.Black, xx + xxxx + 3, yy - 12)
+                g3.DrawString("2", fonttype2, Brushes.Black, xx + xxxx + 3, yy - 12)
                 xxxx = xxxx + 12
                 Line = Line + 1
             ElseIf Strings.Left(st, 1) = "Ó" Then  '3乗
-                g.DrawString("3", fonttype2, Brushes.Black, xx + xxxx + 3, yy - 12)
+                g3.DrawString("3", fonttype2, Brushes.Black, xx + xxxx + 3, yy - 12)
                 xxxx = xxxx + 12
                 Line = Line + 1
 
@@ -798,7 +806,7 @@ Public Class Form66
 
                 ElseIf fus1.ToString.Length < fus2.ToString.Length Then
                     madd = (fus2.ToString.Length - fus1.ToString.Length) * 7
-                    Dim w, ruo, naga As Integer
+                    Dim w, ruo, naga, rw, rl As Integer
                     Dim yy2, im, m As Integer
 
                     w = xx + xxxx + 5
@@ -809,11 +817,13 @@ Public Class Form66
                     yy2 = 0
                     For ii As Integer = 0 To fus1.Length - 1
                         If fus1.Substring(ii, 1) = "√" Then
-                            g3.DrawString("√", fonttype1, Brushes.Black, w, yy - 12)
+                            g3.DrawString("√", fonttype1, Brushes.Black, w + madd, yy - 12)
                             ruo = w + 15 + 5
                             w = w + 15 + 2
                             m = 6
                             yy2 = 2
+                            rw = w
+                            rl = fus1.Length - fus1.IndexOf("√")
 
                         ElseIf fus1.Substring(ii, 1) = "Æ" Then '±
                             g3.DrawString("+", fonttype1, Brushes.Black, w + madd, yy - 12 - 2)
@@ -835,6 +845,9 @@ Public Class Form66
                             End If
                         End If
                     Next
+                    If fus1.IndexOf("√") >= 0 Then
+                        g3.DrawLine(pen1b, rw + madd, yy - 12 + 1, rw + madd + (15 * rl) - 7, yy - 12 + 1)
+                    End If
 
                     For ii As Integer = 0 To fus2.Length - 1
                         If fus2.Substring(ii, 1) >= "a" And fus2.Substring(ii, 1) <= "z" Then  '印刷文字（英数）
@@ -937,6 +950,8 @@ Public Class Form66
             End If
             st = st.Remove(0, 1)
         Next
+        kg.Dispose()
+        kimg.Dispose()
 
     End Sub
 #End Region
