@@ -109,12 +109,15 @@ Public Class Form67
     End Sub
 
     ''' <summary>
-    ''' Stretches the page image to fill the margin rectangle without keeping its aspect ratio.
+    ''' Scales the page image to fit the margin rectangle, keeping its aspect ratio.
     ''' PictureBox1.Image must be set, which Load does.
     ''' </summary>
     Private Sub pd_PrintPage(sender As Object, e As System.Drawing.Printing.PrintPageEventArgs)
         'Margins（）は、余白、ページの戦闘を起点とした座標を入れる。
         Dim bounds As Rectangle = e.MarginBounds
+        Dim pimg As Image = PictureBox1.Image
+        Dim scale As Double = Math.Min(bounds.Width / pimg.Width, bounds.Height / pimg.Height)
+        bounds = New Rectangle(bounds.X, bounds.Y, CInt(pimg.Width * scale), CInt(pimg.Height * scale))
 
         ' 印刷するイメージを余白内に描画
         e.Graphics.DrawImage(PictureBox1.Image, bounds)
@@ -135,6 +138,8 @@ Public Class Form67
         g8.FillRectangle(Brushes.White, 0, 0, 30, 60)
         g8.DrawString("{", fntc, Brushes.Black, 0, 0)
         g3.DrawImage(img8, xx - 10, yy - 13, 30, bai)
+        g8.Dispose()
+        img8.Dispose()
     End Sub
     ''' <summary>
     ''' Same as kakko but draws onto g, the page image.
@@ -147,6 +152,8 @@ Public Class Form67
         g8.FillRectangle(Brushes.White, 0, 0, 30, 60)
         g8.DrawString("{", fntc, Brushes.Black, 0, 0)
         g.DrawImage(img8, xx - 10, yy - 13, 30, bai)
+        g8.Dispose()
+        img8.Dispose()
 
     End Sub
 
@@ -413,9 +420,9 @@ Public Class Form67
                             End If
                         End If
                     Next
-                    ' In this branch the numerator's root overline is drawn only when √ is not the
-                    ' first character of the numerator.
-                    If kigouh.IndexOf("√") > 0 Then
+                    ' In this branch the numerator's root overline is drawn whenever the numerator
+                    ' holds a √.
+                    If kigouh.IndexOf("√") >= 0 Then
                         g.DrawLine(pen1b, x2 + h, yy - 11, x2 + h + 15 * f - 7, yy - 11)
                     End If
                     For a2 As Integer = 0 To kigour.Length - 1
@@ -435,7 +442,6 @@ Public Class Form67
                             g.DrawLine(pen1b, xx + a + 15 + 15 * (a2 + 1), 25 + yy - 9, xx + a + 15 + 15 * (a2 + 1) + 15 + 10, 25 + yy - 9)    '14/12/23追加
                             '2015/7/24 追加 
                         ElseIf flg = False Then
-                            g.DrawString(kigour.Substring(a2, 1), fonttype1, Brushes.Black, xx + a + 5 + 15 * a2, 23 + yy - 12) '14/12/23追加
                             g.DrawString(kigour.Substring(a2, 1), fonttype1, Brushes.Black, xx + a + 5 + 15 * a2, 23 + yy - 12) '14/12/23追加
                         Else
                             g.DrawString(kigour.Substring(a2, 1), fonttype1, Brushes.Black, xx + a + 5 + 15 * a2, 23 + yy - 8) '14/12/23追加
@@ -565,6 +571,8 @@ Public Class Form67
             ' marker at the front so that this line removes it.
             st = st.Remove(0, 1) '14/5/30追加
         Next
+        g13.Dispose()
+        img13.Dispose()
     End Sub
     ''' <summary>
     ''' Same markup as gyou2 but most elements are drawn into g3. It has no Þ/Ý toggle, so those
@@ -582,7 +590,7 @@ Public Class Form67
         a = 0
         b = 0
         For f1 As Integer = 1 To st.Length
-            If Strings.Left(st, 1) >= "a" And Strings.Left(st, f1) <= "z" Then   'aからzのアルファベットであれば
+            If Strings.Left(st, 1) >= "a" And Strings.Left(st, 1) <= "z" Then   'aからzのアルファベットであれば
                 g3.DrawString(Strings.Left(st, 1), fonttype3, Brushes.Black, xx + a, yy - 6 + 2)
                 If Strings.Left(st, 1) = "m" Or Strings.Left(st, 1) = "w" Then
                     a = a + 22
@@ -599,15 +607,15 @@ Public Class Form67
                     stmin += " "
                 Next
                 st = st.Remove(0, e) & stmin
-                g.DrawString(kigouh, fnti, Brushes.Black, xx + a + 3, yy)
+                g3.DrawString(kigouh, fnti, Brushes.Black, xx + a + 3, yy)
                 a = a + kigouh.Length * 32
                 b = b + kigouh.Length
             ElseIf Strings.Left(st, 1) = "Ò" Then
-                g.DrawString("2", fonttype2, Brushes.Black, xx + a + 3, yy - 12)
+                g3.DrawString("2", fonttype2, Brushes.Black, xx + a + 3, yy - 12)
                 a = a + 12
                 b = b + 1
             ElseIf Strings.Left(st, 1) = "Ó" Then
-                g.DrawString("3", fonttype2, Brushes.Black, xx + a + 3, yy - 12)
+                g3.DrawString("3", fonttype2, Brushes.Black, xx + a + 3, yy - 12)
                 a = a + 12
                 b = b + 1
             ElseIf Strings.Left(st, 1) = "~" Then
@@ -756,11 +764,13 @@ Public Class Form67
                     m = 0
                     For a1 As Integer = 0 To kigouh.Length - 1
                         If kigouh.Substring(a1, 1) = "√" Then '2014/6/30
-                            g3.DrawString("√", fonttype1, Brushes.Black, i, yy - 12) '14/12/23追加
+                            g3.DrawString("√", fonttype1, Brushes.Black, i + h, yy - 12) '14/12/23追加
                             k = i + 15 + 5
                             i = i + 15 + 2
                             j = 6
                             n = 2
+                            x2 = i
+                            f = kigouh.Length - kigouh.IndexOf("√")
                         ElseIf kigouh.Substring(a1, 1) = "Æ" Then   '2014/6/2
                             g3.DrawString("+", fonttype1, Brushes.Black, i + h, yy - 14)
                             g3.DrawString("-", fonttype1, Brushes.Black, i + h, yy - 4)
@@ -781,6 +791,9 @@ Public Class Form67
                             End If
                         End If
                     Next
+                    If kigouh.IndexOf("√") >= 0 Then
+                        g3.DrawLine(pen1b, x2 + h, yy - 11, x2 + h + 15 * f - 7, yy - 11)
+                    End If
                     For a2 As Integer = 0 To kigour.Length - 1
                         If kigour.Substring(a2, 1) >= "a" And kigour.Substring(a2, 1) <= "z" Then
                             g3.DrawString(kigour.Substring(a2, 1), fonttype3, Brushes.Black, xx + a + 5 + 15 * a2, 23 + yy - 12 - 5 + 2)   '14/12/23追加
@@ -878,6 +891,8 @@ Public Class Form67
             End If
             st = st.Remove(0, 1) '14/5/30追加
         Next
+        g13.Dispose()
+        img13.Dispose()
     End Sub
 
     Private Sub Form67_Load(sender As Object, e As EventArgs) Handles MyBase.Load
