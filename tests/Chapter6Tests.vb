@@ -11,4 +11,12 @@ Public Class Chapter6Tests
 
     Protected Overrides ReadOnly Property ShapeType As Integer = 1
     Protected Overrides ReadOnly Property Shape As New Text.RegularExpressions.Regex("^(?:[×÷]?\(?-?\d*[a-z^]+\)?\^?){3}$")
+
+    <Fact>
+    Public Sub SheetsPrintInProportionAndDrawTheOverlineOfARootStartingANumerator()
+        Chapter5Tests.AssertSheetsPrintInProportionAndDrawRoots(_2年小テスト.My.MyProject.Forms.Form61,
+            {Function() _2年小テスト.My.MyProject.Forms.Form62, Function() _2年小テスト.My.MyProject.Forms.Form63,
+             Function() _2年小テスト.My.MyProject.Forms.Form64, Function() _2年小テスト.My.MyProject.Forms.Form66,
+             Function() _2年小テスト.My.MyProject.Forms.Form67})
+    End Sub
 End Class
