@@ -132,12 +132,15 @@ Public Class Form102
         End If
     End Sub
     ''' <summary>
-    ''' Draws the whole sheet stretched to the margin rectangle. The picture's aspect ratio is not
+    ''' Draws the whole sheet scaled to fit the margin rectangle. The picture's aspect ratio is
     ''' kept.
     ''' </summary>
     Private Sub pd_PrintPage(sender As Object, e As PrintPageEventArgs)
         'ページの余白を省いた領域を取得する
         Dim marginRect As Rectangle = e.MarginBounds
+        Dim pimg As Image = PictureBox1.Image
+        Dim scale As Double = Math.Min(marginRect.Width / pimg.Width, marginRect.Height / pimg.Height)
+        marginRect = New Rectangle(marginRect.X, marginRect.Y, CInt(pimg.Width * scale), CInt(pimg.Height * scale))
 
         '余白を省いた領域に表示する
         e.Graphics.DrawImage(PictureBox1.Image, marginRect)
