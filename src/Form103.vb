@@ -141,10 +141,13 @@ Public Class Form103
     ByVal e As System.Drawing.Printing.PrintPageEventArgs)
 
         Dim mr As Rectangle = e.MarginBounds
+        Dim pimg As Image = PictureBox1.Image
+        Dim scale As Double = Math.Min(mr.Width / pimg.Width, mr.Height / pimg.Height)
+        mr = New Rectangle(mr.X, mr.Y, CInt(pimg.Width * scale), CInt(pimg.Height * scale))
 
 
-        ' The whole sheet is stretched into MarginBounds without keeping its 1310:1940 ratio, and
-        ' always prints as a single page.
+        ' The whole sheet is scaled to fit MarginBounds, keeping its 1310:1940 ratio, and always
+        ' prints as a single page.
         e.Graphics.DrawImage(PictureBox1.Image, mr) '印字領域に倍率を適用する
         e.HasMorePages = False
 
