@@ -70,9 +70,11 @@ Public Class Form106
     Public monkotas(120), mondai(120), monstkota0(120), monstkota1(120), monstkota2(120) As String
     Private Sub pd_PrintPage(sender As Object, e As System.Drawing.Printing.PrintPageEventArgs)
 
-        ' The image is stretched to fill the margin bounds exactly, so its proportions follow the
-        ' page, not the image.
+        ' The image is scaled to fit the margin bounds, keeping its own proportions.
         Dim rect As Rectangle = e.MarginBounds
+        Dim pimg As Image = PictureBox1.Image
+        Dim scale As Double = Math.Min(rect.Width / pimg.Width, rect.Height / pimg.Height)
+        rect = New Rectangle(rect.X, rect.Y, CInt(pimg.Width * scale), CInt(pimg.Height * scale))
         e.Graphics.DrawImage(PictureBox1.Image, rect)
         ' The sheet always prints as a single page.
         e.HasMorePages = False
