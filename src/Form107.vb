@@ -111,9 +111,12 @@ Public Class Form107
     End Sub
 
     Private Sub pd_PrintPage(ByVal sender As Object, ByVal e As System.Drawing.Printing.PrintPageEventArgs)
-        ' The whole 1310×1940 sheet is stretched into the margin rectangle, so it is scaled to fit
-        ' without keeping its aspect ratio. HasMorePages is False, so this always prints one page.
+        ' The whole 1310×1940 sheet is scaled to fit the margin rectangle, keeping its aspect
+        ' ratio. HasMorePages is False, so this always prints one page.
         Dim rect As Rectangle = e.MarginBounds
+        Dim pimg As Image = Me.PictureBox1.Image
+        Dim scale As Double = Math.Min(rect.Width / pimg.Width, rect.Height / pimg.Height)
+        rect = New Rectangle(rect.X, rect.Y, CInt(pimg.Width * scale), CInt(pimg.Height * scale))
         '用紙の印刷可能領域に画像を描画する
         e.Graphics.DrawImage(Me.PictureBox1.Image, rect)
         'ページを続行するかフラグを立てる
