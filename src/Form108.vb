@@ -117,15 +117,17 @@ Public Class Form108
     End Sub
 
     ''' <summary>
-    ''' Stretches the whole image into MarginBounds without keeping its 1300:1940 ratio. On A4
-    ''' portrait (827 x 1169 hundredths) with 150 margins, the area is 527 x 869, so the sheet is
-    ''' squeezed horizontally by about a tenth. HasMorePages = False always limits the job to this
-    ''' one page.
+    ''' Scales the whole image to fit MarginBounds, keeping its 1300:1940 ratio. On A4 portrait
+    ''' (827 x 1169 hundredths) with 150 margins, the area is 527 x 869, so the sheet fills its
+    ''' width. HasMorePages = False always limits the job to this one page.
     ''' </summary>
     Private Sub pd_PrintPage(ByVal sender As Object, _
         ByVal e As PrintPageEventArgs)
         'e.MarginBoundsで印刷可能範囲が取得できる
         Dim area As Rectangle = e.MarginBounds
+        Dim pimg As Image = Me.PictureBox1.Image
+        Dim scale As Double = Math.Min(area.Width / pimg.Width, area.Height / pimg.Height)
+        area = New Rectangle(area.X, area.Y, CInt(pimg.Width * scale), CInt(pimg.Height * scale))
         'PictureBoxのイメージを印刷ページに描画する
         e.Graphics.DrawImage(Me.PictureBox1.Image, area)
         '印刷ページの続きが無いことを通知
