@@ -114,12 +114,15 @@ Public Class Form109
     End Sub
 
     ''' <summary>
-    ''' Scales the whole page into the margin rectangle, stretching width and height independently.
+    ''' Scales the whole page to fit the margin rectangle, width and height by the same factor.
     ''' It always prints a single page.
     ''' </summary>
     Private Sub pd_PrintPage(ByVal sender As Object, ByVal e As System.Drawing.Printing.PrintPageEventArgs)
 
         Dim rect As Rectangle = e.MarginBounds
+        Dim pimg As Image = PictureBox1.Image
+        Dim scale As Double = Math.Min(rect.Width / pimg.Width, rect.Height / pimg.Height)
+        rect = New Rectangle(rect.X, rect.Y, CInt(pimg.Width * scale), CInt(pimg.Height * scale))
         e.Graphics.DrawImage(PictureBox1.Image, rect)
 
         e.HasMorePages = False
