@@ -133,14 +133,16 @@ Public Class Form112
     End Sub
 
     ''' <summary>
-    ''' Prints PictureBox1.Image as a single page, stretched into MarginBounds. Its 1300:1940
-    ''' proportions are kept only if the margin box has the same shape. Form112_Load must have set
-    ''' the image first.
+    ''' Prints PictureBox1.Image as a single page, scaled to fit MarginBounds with its 1300:1940
+    ''' proportions kept. Form112_Load must have set the image first.
     ''' </summary>
     Private Sub pd_PrintPage(sender As Object, ev As PrintPageEventArgs)
         'PictureBox1に表示している画像を印刷する
         '余白の内側に縮小して印刷する
         Dim rect As System.Drawing.Rectangle = ev.MarginBounds
+        Dim pimg As Image = PictureBox1.Image
+        Dim scale As Double = Math.Min(rect.Width / pimg.Width, rect.Height / pimg.Height)
+        rect = New Rectangle(rect.X, rect.Y, CInt(pimg.Width * scale), CInt(pimg.Height * scale))
         ev.Graphics.DrawImage(PictureBox1.Image, rect)
         '次のページはない
         ev.HasMorePages = False
