@@ -140,8 +140,11 @@ Public Class Form113
         Dim margin As Rectangle
 
         margin = e.MarginBounds
-        ' The sheet is stretched to the margin rectangle, so its 1300x1940 proportions are kept
-        ' only if the page area has the same shape. Everything goes on one page.
+        Dim pimg As Image = PictureBox1.Image
+        Dim scale As Double = Math.Min(margin.Width / pimg.Width, margin.Height / pimg.Height)
+        margin = New Rectangle(margin.X, margin.Y, CInt(pimg.Width * scale), CInt(pimg.Height * scale))
+        ' The sheet is scaled to fit the margin rectangle, keeping its 1300x1940 proportions.
+        ' Everything goes on one page.
         e.Graphics.DrawImage(PictureBox1.Image, margin)
 
         e.HasMorePages = False
