@@ -134,11 +134,14 @@ Public Class Form114
     End Sub
 
     ''' <summary>
-    ''' The page image is stretched to fill the margin rectangle, so its proportions follow the
-    ''' paper and margins. Load always assigns PictureBox1.Image, so there is an image to draw.
+    ''' The page image is scaled to fit the margin rectangle, keeping its proportions. Load always
+    ''' assigns PictureBox1.Image, so there is an image to draw.
     ''' </summary>
     Private Sub pd_PrintPage(ByVal sender As Object, ByVal e As PrintPageEventArgs)
         Dim r As Rectangle = e.MarginBounds  'カスタムのものを使う
+        Dim pimg As Image = PictureBox1.Image
+        Dim scale As Double = Math.Min(r.Width / pimg.Width, r.Height / pimg.Height)
+        r = New Rectangle(r.X, r.Y, CInt(pimg.Width * scale), CInt(pimg.Height * scale))
 
         e.Graphics.DrawImage(PictureBox1.Image, r)
         ' Each print job is one sheet.
