@@ -140,10 +140,13 @@ Public Class Form122
     End Sub
     Private Sub pd_PrintPage(ByVal sender As Object, _
             ByVal e As System.Drawing.Printing.PrintPageEventArgs)
-        ' The sheet is stretched to fill the margin bounds and its aspect ratio is not kept.
-        ' Letter paper with 150 margins gives 550x800 (ratio 0.69), while the image is 1300x1940
-        ' (0.67).
+        ' The sheet is scaled to fit the margin bounds and its aspect ratio is kept. Letter paper
+        ' with 150 margins gives 550x800 (ratio 0.69), while the image is 1300x1940 (0.67), so the
+        ' sheet fills the height.
         Dim bmp As Rectangle = e.MarginBounds
+        Dim pimg As Image = Me.PictureBox1.Image
+        Dim scale As Double = Math.Min(bmp.Width / pimg.Width, bmp.Height / pimg.Height)
+        bmp = New Rectangle(bmp.X, bmp.Y, CInt(pimg.Width * scale), CInt(pimg.Height * scale))
         e.Graphics.DrawImage(Me.PictureBox1.Image, bmp)
 
         ' The whole sheet always prints as one page.
