@@ -123,14 +123,17 @@ Public Class Form123
         End If
     End Sub
     ''' <summary>
-    ''' The whole sheet is stretched to fill MarginBounds. Its aspect ratio follows the margin box,
-    ''' not the 1300×1940 image. HasMorePages is False, so the sheet always prints as a single page.
+    ''' The whole sheet is scaled to fit MarginBounds, keeping the 1300×1940 image's aspect ratio.
+    ''' HasMorePages is False, so the sheet always prints as a single page.
     ''' PictureBox1.Image must not be Nothing here, and Load always sets it.
     ''' </summary>
     Private Sub pd_PrintPage(sender As Object, e As System.Drawing.Printing.PrintPageEventArgs)
 
         '余白設定で設定した幅をもつ印刷領域を示す四角形(MarginRectangleやMarginBoundsを利用することは、PageSettingsプロパティも必要になります。)
         Dim r As Rectangle = e.MarginBounds
+        Dim pimg As Image = PictureBox1.Image
+        Dim scale As Double = Math.Min(r.Width / pimg.Width, r.Height / pimg.Height)
+        r = New Rectangle(r.X, r.Y, CInt(pimg.Width * scale), CInt(pimg.Height * scale))
 
         '印刷領域に合わせて一杯に印刷
         '   (MarginsプロパティでY座標-YまでX座標-Xまでを印刷する書式 )
