@@ -111,13 +111,16 @@ Public Class Form124
     End Sub
 
     ''' <summary>
-    ''' The whole sheet is stretched into MarginBounds, so its proportions follow the page margins
-    ''' rather than the 1300x1940 image. PictureBox1.Image must be set, which Form124_Load does.
+    ''' The whole sheet is scaled to fit MarginBounds, keeping the proportions of the 1300x1940
+    ''' image. PictureBox1.Image must be set, which Form124_Load does.
     ''' </summary>
     Private Sub pd_PrintPage(sender As Object, _
     e As System.Drawing.Printing.PrintPageEventArgs)
         '余白を取得する
         Dim margin As System.Drawing.Rectangle = e.MarginBounds
+        Dim pimg As Image = PictureBox1.Image
+        Dim scale As Double = Math.Min(margin.Width / pimg.Width, margin.Height / pimg.Height)
+        margin = New Rectangle(margin.X, margin.Y, CInt(pimg.Width * scale), CInt(pimg.Height * scale))
 
         '画像の印刷
         e.Graphics.DrawImage(PictureBox1.Image, margin)
