@@ -133,10 +133,12 @@ Public Class Form125
     ''' </summary>
     Private Sub pd_PrintPage(sender As Object, e As Drawing.Printing.PrintPageEventArgs)
         Dim rec As Rectangle = e.MarginBounds
-        ' DrawImage with a rectangle stretches the image to fill it and does not keep the 1300 by
-        ' 1940 proportions. Example: A4 with 1.5-inch margins leaves about 527 by 869 hundredths
-        ' of an inch. That is a width to height ratio of 0.61 against the sheet's 0.67, so the
-        ' print comes out slightly narrowed.
+        Dim pimg As Image = PictureBox1.Image
+        Dim scale As Double = Math.Min(rec.Width / pimg.Width, rec.Height / pimg.Height)
+        rec = New Rectangle(rec.X, rec.Y, CInt(pimg.Width * scale), CInt(pimg.Height * scale))
+        ' rec is cut to the 1300 by 1940 proportions before DrawImage fills it. Example: A4 with
+        ' 1.5-inch margins leaves about 527 by 869 hundredths of an inch. That is a width to height
+        ' ratio of 0.61 against the sheet's 0.67, so the print fills the width.
         e.Graphics.DrawImage(PictureBox1.Image, rec)
         ' False ends the job after this page, so anything that does not fit the margins is scaled,
         ' never split.
