@@ -131,9 +131,12 @@ Public Class Form127
     End Sub
     Private Sub pd_PrintPage(ByVal sender As Object, ByVal e As PrintPageEventArgs)
         Dim rect As System.Drawing.Rectangle = e.MarginBounds
-        ' DrawImage stretches the whole sheet into MarginBounds without keeping its proportions.
-        ' On A4 portrait (827x1169) with the default margins, the target is 527x869, a ratio of
-        ' 0.61 against the sheet's 0.68. The sheet is therefore narrowed a little.
+        Dim pimg As Image = PictureBox1.Image
+        Dim scale As Double = Math.Min(rect.Width / pimg.Width, rect.Height / pimg.Height)
+        rect = New Rectangle(rect.X, rect.Y, CInt(pimg.Width * scale), CInt(pimg.Height * scale))
+        ' DrawImage scales the whole sheet to fit MarginBounds, keeping its proportions. On A4
+        ' portrait (827x1169) with the default margins, the target is 527x869, a ratio of 0.61
+        ' against the sheet's 0.68. The sheet therefore fills the width.
         e.Graphics.DrawImage(PictureBox1.Image, rect)
 
         '次のページはない
