@@ -100,11 +100,14 @@ Public Class Form132
     End Sub
 
     ''' <summary>
-    ''' The whole sheet is stretched to the margin rectangle without keeping its aspect ratio, and
-    ''' is always printed on a single page.
+    ''' The whole sheet is scaled to fit the margin rectangle, keeping its aspect ratio, and is
+    ''' always printed on a single page.
     ''' </summary>
     Private Sub pd_PrintPage(ByVal sender As Object, ByVal e As Printing.PrintPageEventArgs)
         Dim rect As Rectangle = e.MarginBounds
+        Dim pimg As Image = PictureBox1.Image
+        Dim scale As Double = Math.Min(rect.Width / pimg.Width, rect.Height / pimg.Height)
+        rect = New Rectangle(rect.X, rect.Y, CInt(pimg.Width * scale), CInt(pimg.Height * scale))
         e.Graphics.DrawImage(PictureBox1.Image, rect)
         e.HasMorePages = False
     End Sub
