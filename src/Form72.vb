@@ -145,14 +145,16 @@ Public Class Form72
         End If
     End Sub
     ''' <summary>
-    ''' Stretches the whole sheet into MarginBounds without keeping its aspect ratio. Example:
-    ''' portrait A4 (827 x 1169 hundredths of an inch) with 150 margins gives 527 x 869. That is
-    ''' 0.61 wide per unit of height against the sheet's 0.68, so the page comes out slightly
-    ''' narrower.
+    ''' Scales the whole sheet to fit MarginBounds, keeping its aspect ratio. Example: portrait A4
+    ''' (827 x 1169 hundredths of an inch) with 150 margins gives 527 x 869. That is 0.61 wide per
+    ''' unit of height against the sheet's 0.68, so the sheet fills the width.
     ''' </summary>
     Private Sub pd_PrintPage(sender As Object, e As System.Drawing.Printing.PrintPageEventArgs)
         ' PrintPageEventArgs e.MarginBounds
         Dim bmpRect As Rectangle = e.MarginBounds
+        Dim pimg As Image = Me.PictureBox1.Image
+        Dim scale As Double = Math.Min(bmpRect.Width / pimg.Width, bmpRect.Height / pimg.Height)
+        bmpRect = New Rectangle(bmpRect.X, bmpRect.Y, CInt(pimg.Width * scale), CInt(pimg.Height * scale))
         e.Graphics.DrawImage(Me.PictureBox1.Image, bmpRect)
         ' The sheet is always printed as exactly one page.
         e.HasMorePages = False
