@@ -120,13 +120,16 @@ Public Class Form73
         End If
     End Sub
     ''' <summary>
-    ''' Prints the whole sheet, question and answer halves together, on one page. DrawImage with a
-    ''' Rectangle stretches the image to the margin bounds, so the 1310x1940 proportions hold only
-    ''' when the margins have the same shape. PictureBox1.Image must have been set by Load.
+    ''' Prints the whole sheet, question and answer halves together, on one page, scaled to fit the
+    ''' margin bounds with its 1310x1940 proportions kept. PictureBox1.Image must have been set by
+    ''' Load.
     ''' </summary>
     Private Sub pd_PrintPage(sender As Object, e As PrintPageEventArgs)
         '余白を調べて出力する範囲を決定する
         Dim rect As Rectangle = e.MarginBounds
+        Dim pimg As Image = PictureBox1.Image
+        Dim scale As Double = Math.Min(rect.Width / pimg.Width, rect.Height / pimg.Height)
+        rect = New Rectangle(rect.X, rect.Y, CInt(pimg.Width * scale), CInt(pimg.Height * scale))
         e.Graphics.DrawImage(PictureBox1.Image, rect)
         '継続するか調べる
         e.HasMorePages = False
