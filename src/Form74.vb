@@ -129,11 +129,13 @@ Public Class Form74
         pd.Print()
     End Sub
     ''' <summary>
-    ''' Prints one page only. DrawImage stretches the sheet to fill MarginBounds, so the 1310:1940
-    ''' ratio is kept only when the margin box has the same shape.
+    ''' Prints one page only. The sheet is scaled to fit MarginBounds, keeping its 1310:1940 ratio.
     ''' </summary>
     Private Sub pd_PrintPage(ByVal sender As Object, ByVal e As System.Drawing.Printing.PrintPageEventArgs)
         Dim rect As Rectangle = e.MarginBounds
+        Dim pimg As Image = PictureBox1.Image
+        Dim scale As Double = Math.Min(rect.Width / pimg.Width, rect.Height / pimg.Height)
+        rect = New Rectangle(rect.X, rect.Y, CInt(pimg.Width * scale), CInt(pimg.Height * scale))
         e.Graphics.DrawImage(PictureBox1.Image, rect)
         e.HasMorePages = False
     End Sub
