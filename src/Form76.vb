@@ -146,6 +146,9 @@ Public Class Form76
         ByVal e As System.Drawing.Printing.PrintPageEventArgs)
         '余白を表す、長方形の座標を取得 
         Dim rectangle1 As Rectangle = e.MarginBounds
+        Dim pimg As Image = Me.PictureBox1.Image
+        Dim scale As Double = Math.Min(rectangle1.Width / pimg.Width, rectangle1.Height / pimg.Height)
+        rectangle1 = New Rectangle(rectangle1.X, rectangle1.Y, CInt(pimg.Width * scale), CInt(pimg.Height * scale))
 
         '印刷する 
         e.Graphics.DrawImage(Me.PictureBox1.Image, rectangle1)
