@@ -134,7 +134,7 @@ ByVal iLength As Integer) As String
 	End Sub
 
 	''' <summary>
-	''' Scales the whole sheet into the margin rectangle, which can change its aspect ratio.
+	''' Scales the whole sheet to fit the margin rectangle, keeping its aspect ratio.
 	''' Everything goes on one page.
 	''' </summary>
 	Private Sub pd_PrintPage(ByVal sender As Object,
@@ -142,6 +142,9 @@ ByVal e As PrintPageEventArgs)
 
 		'余白を考慮した印刷可能領域を取得する
 		Dim marginArea As Rectangle = e.MarginBounds
+		Dim pimg As Image = PictureBox1.Image
+		Dim scale As Double = Math.Min(marginArea.Width / pimg.Width, marginArea.Height / pimg.Height)
+		marginArea = New Rectangle(marginArea.X, marginArea.Y, CInt(pimg.Width * scale), CInt(pimg.Height * scale))
 
 		'印刷可能領域に描画する
 		e.Graphics.DrawImage(PictureBox1.Image, marginArea)
