@@ -128,10 +128,12 @@ Public Class Form82
     Private Sub pd_PrintPage(ByVal sender As Object, _
                              ByVal e As System.Drawing.Printing.PrintPageEventArgs)
 
-        ' The whole sheet, questions and answers together, is stretched into the margin rectangle
-        ' on one page. Its 1310:1940 proportions are kept only if that rectangle has the same
-        ' ratio.
+        ' The whole sheet, questions and answers together, is scaled to fit the margin rectangle
+        ' on one page, keeping its 1310:1940 proportions.
         Dim r As Rectangle = e.MarginBounds
+        Dim pimg As Image = PictureBox1.Image
+        Dim scale As Double = Math.Min(r.Width / pimg.Width, r.Height / pimg.Height)
+        r = New Rectangle(r.X, r.Y, CInt(pimg.Width * scale), CInt(pimg.Height * scale))
 
         ' PictureBox1.Image is assigned at the end of Form82_Load.
         e.Graphics.DrawImage(PictureBox1.Image, r)
