@@ -120,9 +120,11 @@ Public Class Form83
 
         'ページ全体に画像を印刷する
         Dim pRect As Rectangle = e.MarginBounds
-        ' The image is stretched to the margin box without keeping its 1310:1940 shape. On A4
-        ' portrait (827×1169 hundredths of an inch) the box is 527×869, so the height is scaled
-        ' about 11% more than the width.
+        Dim pimg As Image = PictureBox1.Image
+        Dim scale As Double = Math.Min(pRect.Width / pimg.Width, pRect.Height / pimg.Height)
+        pRect = New Rectangle(pRect.X, pRect.Y, CInt(pimg.Width * scale), CInt(pimg.Height * scale))
+        ' The image is scaled to fit the margin box, keeping its 1310:1940 shape. On A4 portrait
+        ' (827×1169 hundredths of an inch) the box is 527×869, so the sheet fills its width.
         e.Graphics.DrawImage(PictureBox1.Image, pRect)
 
         ' 印刷終了（2ページ以上ある場合は次ページの印刷を行う）
