@@ -137,12 +137,15 @@ Public Class Form84
     End Sub
 
     ''' <summary>
-    ''' Stretches the whole 1310×1940 sheet, question and answer halves together, into the margin
-    ''' rectangle of a single page. The aspect ratio follows the margins, not the image.
+    ''' Scales the whole 1310×1940 sheet, question and answer halves together, to fit the margin
+    ''' rectangle of a single page, keeping the image's aspect ratio.
     ''' PictureBox1.Image is set at the end of Form84_Load and must be set before printing.
     ''' </summary>
     Private Sub pd_PrintPage(sender As Object, e As PrintPageEventArgs)
         Dim rect As Rectangle = e.MarginBounds
+        Dim pimg As Image = PictureBox1.Image
+        Dim scale As Double = Math.Min(rect.Width / pimg.Width, rect.Height / pimg.Height)
+        rect = New Rectangle(rect.X, rect.Y, CInt(pimg.Width * scale), CInt(pimg.Height * scale))
         e.Graphics.DrawImage(PictureBox1.Image, rect)
         e.HasMorePages = False
     End Sub
