@@ -121,9 +121,12 @@ Public Class Form86
     End Sub
     Private Sub pd_PrintPage(sender As Object, e As Printing.PrintPageEventArgs)
         Dim m As Rectangle = e.MarginBounds
+        Dim pimg As Image = Me.PictureBox1.Image
+        Dim scale As Double = Math.Min(m.Width / pimg.Width, m.Height / pimg.Height)
+        m = New Rectangle(m.X, m.Y, CInt(pimg.Width * scale), CInt(pimg.Height * scale))
 
-        ' The whole sheet, questions and answers, is stretched to the margin rectangle without
-        ' keeping its proportions. HasMorePages false ends the job after this one page.
+        ' The whole sheet, questions and answers, is scaled to fit the margin rectangle, keeping
+        ' its proportions. HasMorePages false ends the job after this one page.
         e.Graphics.DrawImage(Me.PictureBox1.Image, m)
 
         e.HasMorePages = (false)
