@@ -113,13 +113,16 @@ Public Class Form87
         End If
     End Sub
     ''' <summary>
-    ''' The whole image is stretched into the margin rectangle. Width and height are scaled
-    ''' separately, so the aspect ratio is not kept. For an 850 by 1100 page the area is 550 by 800,
-    ''' which scales the 1310 by 1940 image by about 0.42 across and 0.41 down.
+    ''' The whole image is scaled to fit the margin rectangle. Width and height are scaled by the
+    ''' same factor, so the aspect ratio is kept. For an 850 by 1100 page the area is 550 by 800,
+    ''' which scales the 1310 by 1940 image by about 0.41 both ways.
     ''' </summary>
     Private Sub pd_PrintPage(ByVal sender As Object, ByVal e As PrintPageEventArgs)
         ' 余白を含まない印刷領域の座標などを取得する
         Dim rect As Rectangle = e.MarginBounds
+        Dim pimg As Image = PictureBox1.Image
+        Dim scale As Double = Math.Min(rect.Width / pimg.Width, rect.Height / pimg.Height)
+        rect = New Rectangle(rect.X, rect.Y, CInt(pimg.Width * scale), CInt(pimg.Height * scale))
 
         e.Graphics.DrawImage(PictureBox1.Image, rect)
         ' The sheet always prints as exactly one page.
