@@ -123,9 +123,12 @@ Public Class Form92
 
     Private Sub pd_PrintPage(ByVal sender As System.Object, ByVal ev As System.Drawing.Printing.PrintPageEventArgs)
         Dim marginBounds As Rectangle = ev.MarginBounds
+        Dim pimg As Image = Me.PictureBox1.Image
+        Dim scale As Double = Math.Min(marginBounds.Width / pimg.Width, marginBounds.Height / pimg.Height)
+        marginBounds = New Rectangle(marginBounds.X, marginBounds.Y, CInt(pimg.Width * scale), CInt(pimg.Height * scale))
 
-        ' The whole bitmap, question and answer halves together, is stretched into the margin
-        ' rectangle of a single page. DrawImage with a rectangle does not keep the aspect ratio.
+        ' The whole bitmap, question and answer halves together, is scaled to fit the margin
+        ' rectangle of a single page. marginBounds is cut to the bitmap's aspect ratio above.
         ev.Graphics.DrawImage(Me.PictureBox1.Image, marginBounds)
         ' Only one page is ever printed.
         ev.HasMorePages = False
