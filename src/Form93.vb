@@ -127,12 +127,14 @@ Public Class Form93
     End Sub
 
     ''' <summary>
-    ''' Prints the whole sheet on one page, stretched to the margin rectangle. The 1310×1940
-    ''' proportions are kept only when the margin box has the same ratio. It needs
-    ''' PictureBox1.Image, which Form93_Load sets.
+    ''' Prints the whole sheet on one page, scaled to fit the margin rectangle with its 1310×1940
+    ''' proportions kept. It needs PictureBox1.Image, which Form93_Load sets.
     ''' </summary>
     Private Sub pd_PrintPage(ByVal sender As Object, ByVal e As PrintPageEventArgs)
         Dim margineBounds As Rectangle = e.MarginBounds
+        Dim pimg As Image = PictureBox1.Image
+        Dim scale As Double = Math.Min(margineBounds.Width / pimg.Width, margineBounds.Height / pimg.Height)
+        margineBounds = New Rectangle(margineBounds.X, margineBounds.Y, CInt(pimg.Width * scale), CInt(pimg.Height * scale))
         e.Graphics.DrawImage(PictureBox1.Image, margineBounds)
         e.HasMorePages = False
     End Sub
