@@ -125,9 +125,12 @@ Public Class Form94
 
     Private Sub pd_PrintPage(ByVal sender As Object, ByVal e As System.Drawing.Printing.PrintPageEventArgs)
 
-        ' The whole sheet is stretched to the margin box, with width and height scaled separately,
+        ' The whole sheet is scaled to fit the margin box, width and height by the same factor,
         ' so it always fits on this single page.
         Dim rec As Rectangle = e.MarginBounds
+        Dim pimg As Image = PictureBox1.Image
+        Dim scale As Double = Math.Min(rec.Width / pimg.Width, rec.Height / pimg.Height)
+        rec = New Rectangle(rec.X, rec.Y, CInt(pimg.Width * scale), CInt(pimg.Height * scale))
         e.Graphics.DrawImage(PictureBox1.Image, rec)
         e.HasMorePages = False '次のページはないと設定する
     End Sub
