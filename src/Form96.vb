@@ -118,9 +118,11 @@ Public Class Form96
     Private Sub pd_PrintPage(ByVal sender As Object, ByVal e As PrintPageEventArgs)
         'Rectangleを使うと多少は楽できる？
         Dim rect As Rectangle = e.MarginBounds
-        ' The sheet is scaled to fill the margin rectangle, so its proportions follow the
-        ' printable area rather than the 1310 × 1940 bitmap. The whole sheet always goes on one
-        ' page.
+        Dim pimg As Image = Me.PictureBox1.Image
+        Dim scale As Double = Math.Min(rect.Width / pimg.Width, rect.Height / pimg.Height)
+        rect = New Rectangle(rect.X, rect.Y, CInt(pimg.Width * scale), CInt(pimg.Height * scale))
+        ' The sheet is scaled to fit the margin rectangle, keeping the proportions of the
+        ' 1310 × 1940 bitmap. The whole sheet always goes on one page.
         e.Graphics.DrawImage(Me.PictureBox1.Image, rect)
         '印刷ページの終了
         e.HasMorePages = False
