@@ -140,14 +140,17 @@ Public Class Form97
     End Sub
 
     ''' <summary>
-    ''' One page: the whole sheet, questions and answers, is stretched into the margin rectangle.
-    ''' Its 1310:1940 shape is kept only when that rectangle has the same proportions.
+    ''' One page: the whole sheet, questions and answers, is scaled to fit the margin rectangle,
+    ''' keeping its 1310:1940 shape.
     ''' </summary>
     Private Sub pd_PrintPage(ByVal sender As Object, ByVal e As System.Drawing.Printing.PrintPageEventArgs)
         'ページのイメージ
         'Graphicsオブジェクトは、e.Graphicsで取得できる
         'Rectangleオブジェクトはe.MarginBoundsで取得できる
         Dim rect As Rectangle = e.MarginBounds
+        Dim pimg As Image = PictureBox1.Image
+        Dim scale As Double = Math.Min(rect.Width / pimg.Width, rect.Height / pimg.Height)
+        rect = New Rectangle(rect.X, rect.Y, CInt(pimg.Width * scale), CInt(pimg.Height * scale))
 
         e.Graphics.DrawImage(PictureBox1.Image, rect)
 
