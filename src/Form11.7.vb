@@ -430,6 +430,7 @@ Partial Public Class Form11
     End Sub
 
     Private Sub Button13_Click(sender As Object, e As EventArgs) Handles Button13.Click
+        Dim num As Integer
         ' An empty box skips its check. Each filled box must be 1 to 10, and the first bad box is
         ' cleared and focused before anything is opened.
         If TextBox3.Text <> "" Then
@@ -443,7 +444,7 @@ Partial Public Class Form11
         End If
         If TextBox4.Text <> "" Then
 
-            If Integer.Parse(TextBox4.Text) < 1 Or Integer.Parse(TextBox4.Text) > 10 Then
+            If Not Integer.TryParse(TextBox4.Text, num) OrElse num < 1 OrElse num > 10 Then
                 MessageBox.Show("1～10の数字を入力して下さい。")
                 TextBox4.Text = ""
                 TextBox4.Focus()
@@ -452,7 +453,7 @@ Partial Public Class Form11
         End If
         If TextBox5.Text <> "" Then
             'textbox5
-            If Integer.Parse(TextBox5.Text) < 1 Or Integer.Parse(TextBox5.Text) > 10 Then
+            If Not Integer.TryParse(TextBox5.Text, num) OrElse num < 1 OrElse num > 10 Then
                 MessageBox.Show("1～10の数字を入力して下さい。")
                 TextBox5.Text = ""
                 TextBox5.Focus()
@@ -460,7 +461,7 @@ Partial Public Class Form11
             End If
         End If
         If TextBox6.Text <> "" Then
-            If Integer.Parse(TextBox6.Text) < 1 Or Integer.Parse(TextBox6.Text) > 10 Then
+            If Not Integer.TryParse(TextBox6.Text, num) OrElse num < 1 OrElse num > 10 Then
                 MessageBox.Show("1～10の数字を入力して下さい。")
                 TextBox6.Text = ""
                 TextBox6.Focus()
@@ -468,7 +469,7 @@ Partial Public Class Form11
             End If
         End If
         If TextBox7.Text <> "" Then
-            If Integer.Parse(TextBox7.Text) < 1 Or Integer.Parse(TextBox7.Text) > 10 Then
+            If Not Integer.TryParse(TextBox7.Text, num) OrElse num < 1 OrElse num > 10 Then
                 MessageBox.Show("1～10の数字を入力して下さい。")
                 TextBox7.Text = ""
                 TextBox7.Focus()
@@ -476,7 +477,7 @@ Partial Public Class Form11
             End If
         End If
         If TextBox8.Text <> "" Then
-            If Integer.Parse(TextBox8.Text) < 1 Or Integer.Parse(TextBox8.Text) > 10 Then
+            If Not Integer.TryParse(TextBox8.Text, num) OrElse num < 1 OrElse num > 10 Then
                 MessageBox.Show("1～10の数字を入力して下さい。")
                 TextBox8.Text = ""
                 TextBox8.Focus()
@@ -495,18 +496,19 @@ Partial Public Class Form11
         Form16.Show()
     End Sub
     Private Sub TextBox_KeyPress(sender As Object, e As KeyPressEventArgs) Handles TextBox8.KeyPress, TextBox7.KeyPress, TextBox6.KeyPress, TextBox5.KeyPress, TextBox4.KeyPress, TextBox3.KeyPress
-        ' Allows only digits and Backspace, so each box holds digits or nothing when Integer.Parse
-        ' reads it.
+        ' Allows only digits and Backspace as typed keys. Pasted text can hold anything, which the
+        ' range checks in Button13 and Button14 refuse.
         If (e.KeyChar < "0"c OrElse "9"c < e.KeyChar) AndAlso e.KeyChar <> ControlChars.Back Then
             e.Handled = True
         End If
     End Sub
 
     Private Sub Button14_Click(sender As Object, e As EventArgs) Handles Button14.Click
+        Dim num As Integer
         ' Only TextBox3 to TextBox6 are checked here, while Button13 checks through TextBox8.
         If TextBox3.Text <> "" Then
 
-            If Integer.Parse(TextBox3.Text) < 1 Or Integer.Parse(TextBox3.Text) > 10 Then
+            If Not Integer.TryParse(TextBox3.Text, num) OrElse num < 1 OrElse num > 10 Then
                 MessageBox.Show("1～10の数字を入力して下さい。")
                 TextBox3.Text = ""
                 TextBox3.Focus()
@@ -515,7 +517,7 @@ Partial Public Class Form11
         End If
         If TextBox4.Text <> "" Then
 
-            If Integer.Parse(TextBox4.Text) < 1 Or Integer.Parse(TextBox4.Text) > 10 Then
+            If Not Integer.TryParse(TextBox4.Text, num) OrElse num < 1 OrElse num > 10 Then
                 MessageBox.Show("1～10の数字を入力して下さい。")
                 TextBox4.Text = ""
                 TextBox4.Focus()
@@ -524,7 +526,7 @@ Partial Public Class Form11
         End If
         If TextBox5.Text <> "" Then
             'textbox5
-            If Integer.Parse(TextBox5.Text) < 1 Or Integer.Parse(TextBox5.Text) > 10 Then
+            If Not Integer.TryParse(TextBox5.Text, num) OrElse num < 1 OrElse num > 10 Then
                 MessageBox.Show("1～10の数字を入力して下さい。")
                 TextBox5.Text = ""
                 TextBox5.Focus()
@@ -532,7 +534,7 @@ Partial Public Class Form11
             End If
         End If
         If TextBox6.Text <> "" Then
-            If Integer.Parse(TextBox6.Text) < 1 Or Integer.Parse(TextBox6.Text) > 10 Then
+            If Not Integer.TryParse(TextBox6.Text, num) OrElse num < 1 OrElse num > 10 Then
                 MessageBox.Show("1～10の数字を入力して下さい。")
                 TextBox6.Text = ""
                 TextBox6.Focus()
