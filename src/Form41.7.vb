@@ -115,6 +115,7 @@ Partial Public Class Form41
     ''' that fails is cleared and focused, and nothing is copied or opened.
     ''' </summary>
     Private Sub Button13_Click(sender As Object, e As EventArgs) Handles Button13.Click
+        Dim num As Integer
         Dim n3 As Integer
         If TextBox3.Text <> "" Then
             If Not Integer.TryParse(TextBox3.Text, n3) OrElse n3 < 1 OrElse n3 > 10 Then
@@ -126,7 +127,7 @@ Partial Public Class Form41
         End If
 
         If TextBox4.Text <> "" Then
-            If Integer.Parse(TextBox4.Text) < 1 Or Integer.Parse(TextBox4.Text) > 10 Then
+            If Not Integer.TryParse(TextBox4.Text, num) OrElse num < 1 OrElse num > 10 Then
                 MessageBox.Show("1～10の数字を入力して下さい。")
                 TextBox4.Text = ""
                 TextBox4.Focus()
@@ -135,7 +136,7 @@ Partial Public Class Form41
         End If
 
         If TextBox5.Text <> "" Then
-            If Integer.Parse(TextBox5.Text) < 1 Or Integer.Parse(TextBox5.Text) > 10 Then
+            If Not Integer.TryParse(TextBox5.Text, num) OrElse num < 1 OrElse num > 10 Then
                 MessageBox.Show("1～10の数字を入力して下さい。")
                 TextBox5.Text = ""
                 TextBox5.Focus()
@@ -144,7 +145,7 @@ Partial Public Class Form41
         End If
 
         If TextBox6.Text <> "" Then
-            If Integer.Parse(TextBox6.Text) < 1 Or Integer.Parse(TextBox6.Text) > 10 Then
+            If Not Integer.TryParse(TextBox6.Text, num) OrElse num < 1 OrElse num > 10 Then
                 MessageBox.Show("1～10の数字を入力して下さい。")
                 TextBox6.Text = ""
                 TextBox6.Focus()
@@ -153,7 +154,7 @@ Partial Public Class Form41
         End If
 
         If TextBox7.Text <> "" Then
-            If Integer.Parse(TextBox7.Text) < 1 Or Integer.Parse(TextBox7.Text) > 10 Then
+            If Not Integer.TryParse(TextBox7.Text, num) OrElse num < 1 OrElse num > 10 Then
                 MessageBox.Show("1～10の数字を入力して下さい。")
                 TextBox7.Text = ""
                 TextBox7.Focus()
@@ -162,7 +163,7 @@ Partial Public Class Form41
         End If
 
         If TextBox8.Text <> "" Then
-            If Integer.Parse(TextBox8.Text) < 1 Or Integer.Parse(TextBox8.Text) > 10 Then
+            If Not Integer.TryParse(TextBox8.Text, num) OrElse num < 1 OrElse num > 10 Then
                 MessageBox.Show("1～10の数字を入力して下さい。")
                 TextBox8.Text = ""
                 TextBox8.Focus()
@@ -196,8 +197,9 @@ Partial Public Class Form41
     ''' by Button13.
     ''' </summary>
     Private Sub Button14_Click(sender As Object, e As EventArgs) Handles Button14.Click
+        Dim num As Integer
         If TextBox3.Text <> "" Then
-            If Integer.Parse(TextBox3.Text) < 1 Or Integer.Parse(TextBox3.Text) > 10 Then
+            If Not Integer.TryParse(TextBox3.Text, num) OrElse num < 1 OrElse num > 10 Then
                 MessageBox.Show("1～10の数字を入力して下さい。")
                 TextBox3.Text = ""
                 TextBox3.Focus()
@@ -206,7 +208,7 @@ Partial Public Class Form41
         End If
 
         If TextBox4.Text <> "" Then
-            If Integer.Parse(TextBox4.Text) < 1 Or Integer.Parse(TextBox4.Text) > 10 Then
+            If Not Integer.TryParse(TextBox4.Text, num) OrElse num < 1 OrElse num > 10 Then
                 MessageBox.Show("1～10の数字を入力して下さい。")
                 TextBox4.Text = ""
                 TextBox4.Focus()
@@ -215,7 +217,7 @@ Partial Public Class Form41
         End If
 
         If TextBox5.Text <> "" Then
-            If Integer.Parse(TextBox5.Text) < 1 Or Integer.Parse(TextBox5.Text) > 10 Then
+            If Not Integer.TryParse(TextBox5.Text, num) OrElse num < 1 OrElse num > 10 Then
                 MessageBox.Show("1～10の数字を入力して下さい。")
                 TextBox5.Text = ""
                 TextBox5.Focus()
@@ -224,7 +226,7 @@ Partial Public Class Form41
         End If
 
         If TextBox6.Text <> "" Then
-            If Integer.Parse(TextBox6.Text) < 1 Or Integer.Parse(TextBox6.Text) > 10 Then
+            If Not Integer.TryParse(TextBox6.Text, num) OrElse num < 1 OrElse num > 10 Then
                 MessageBox.Show("1～10の数字を入力して下さい。")
                 TextBox6.Text = ""
                 TextBox6.Focus()
