@@ -606,10 +606,11 @@ MessageBoxIcon.Information)
     End Sub
 
     Private Sub Button13_Click(sender As Object, e As EventArgs) Handles Button13.Click
+        Dim num As Integer
         ' An empty box is allowed and skipped. A filled box must hold a problem number from 1 to
         ' 10. On the first bad value, the box is cleared and focused and nothing is opened.
         If TextBox3.Text <> "" Then
-            If Integer.Parse(TextBox3.Text) < 1 Or Integer.Parse(TextBox3.Text) > 10 Then
+            If Not Integer.TryParse(TextBox3.Text, num) OrElse num < 1 OrElse num > 10 Then
                 MessageBox.Show("1～10の数字を入力して下さい。")
                 TextBox3.Text = ""
                 TextBox3.Focus()
@@ -618,7 +619,7 @@ MessageBoxIcon.Information)
 
         End If
         If TextBox4.Text <> "" Then
-            If Integer.Parse(TextBox4.Text) < 1 Or Integer.Parse(TextBox4.Text) > 10 Then
+            If Not Integer.TryParse(TextBox4.Text, num) OrElse num < 1 OrElse num > 10 Then
                 MessageBox.Show("1～10の数字を入力して下さい。")
                 TextBox4.Text = ""
                 TextBox4.Focus()
@@ -626,7 +627,7 @@ MessageBoxIcon.Information)
             End If
         End If
         If TextBox5.Text <> "" Then
-            If Integer.Parse(TextBox5.Text) < 1 Or Integer.Parse(TextBox5.Text) > 10 Then
+            If Not Integer.TryParse(TextBox5.Text, num) OrElse num < 1 OrElse num > 10 Then
                 MessageBox.Show("1～10の数字を入力して下さい。")
                 TextBox5.Text = ""
                 TextBox5.Focus()
@@ -634,7 +635,7 @@ MessageBoxIcon.Information)
             End If
         End If
         If TextBox6.Text <> "" Then
-            If Integer.Parse(TextBox6.Text) < 1 Or Integer.Parse(TextBox6.Text) > 10 Then
+            If Not Integer.TryParse(TextBox6.Text, num) OrElse num < 1 OrElse num > 10 Then
                 MessageBox.Show("1～10の数字を入力して下さい。")
                 TextBox6.Text = ""
                 TextBox6.Focus()
@@ -642,7 +643,7 @@ MessageBoxIcon.Information)
             End If
         End If
         If TextBox7.Text <> "" Then
-            If Integer.Parse(TextBox7.Text) < 1 Or Integer.Parse(TextBox7.Text) > 10 Then
+            If Not Integer.TryParse(TextBox7.Text, num) OrElse num < 1 OrElse num > 10 Then
                 MessageBox.Show("1～10の数字を入力して下さい。")
                 TextBox7.Text = ""
                 TextBox7.Focus()
@@ -650,7 +651,7 @@ MessageBoxIcon.Information)
             End If
         End If
         If TextBox8.Text <> "" Then
-            If Integer.Parse(TextBox8.Text) < 1 Or Integer.Parse(TextBox8.Text) > 10 Then
+            If Not Integer.TryParse(TextBox8.Text, num) OrElse num < 1 OrElse num > 10 Then
                 MessageBox.Show("1～10の数字を入力して下さい。")
                 TextBox8.Text = ""
                 TextBox8.Focus()
@@ -682,10 +683,11 @@ MessageBoxIcon.Information)
     End Sub
 
     Private Sub Button14_Click(sender As Object, e As EventArgs) Handles Button14.Click
+        Dim num As Integer
         ' Only the first four boxes are checked here. TextBox7 and TextBox8 are not read before
         ' Form27 opens.
         If TextBox3.Text <> "" Then
-            If Integer.Parse(TextBox3.Text) < 1 Or Integer.Parse(TextBox3.Text) > 10 Then
+            If Not Integer.TryParse(TextBox3.Text, num) OrElse num < 1 OrElse num > 10 Then
                 MessageBox.Show("1～10の数字を入力して下さい。")
                 TextBox3.Text = ""
                 TextBox3.Focus()
@@ -694,7 +696,7 @@ MessageBoxIcon.Information)
 
         End If
         If TextBox4.Text <> "" Then
-            If Integer.Parse(TextBox4.Text) < 1 Or Integer.Parse(TextBox4.Text) > 10 Then
+            If Not Integer.TryParse(TextBox4.Text, num) OrElse num < 1 OrElse num > 10 Then
                 MessageBox.Show("1～10の数字を入力して下さい。")
                 TextBox4.Text = ""
                 TextBox4.Focus()
@@ -702,7 +704,7 @@ MessageBoxIcon.Information)
             End If
         End If
         If TextBox5.Text <> "" Then
-            If Integer.Parse(TextBox5.Text) < 1 Or Integer.Parse(TextBox5.Text) > 10 Then
+            If Not Integer.TryParse(TextBox5.Text, num) OrElse num < 1 OrElse num > 10 Then
                 MessageBox.Show("1～10の数字を入力して下さい。")
                 TextBox5.Text = ""
                 TextBox5.Focus()
@@ -710,7 +712,7 @@ MessageBoxIcon.Information)
             End If
         End If
         If TextBox6.Text <> "" Then
-            If Integer.Parse(TextBox6.Text) < 1 Or Integer.Parse(TextBox6.Text) > 10 Then
+            If Not Integer.TryParse(TextBox6.Text, num) OrElse num < 1 OrElse num > 10 Then
                 MessageBox.Show("1～10の数字を入力して下さい。")
                 TextBox6.Text = ""
                 TextBox6.Focus()
