@@ -335,13 +335,14 @@ Partial Public Class Form51
     End Sub
 
     Private Sub Button13_Click(sender As Object, e As EventArgs) Handles Button13.Click
+        Dim num As Integer
 
         If TextBox3.Text <> "" Then
 
 
             ' An empty box is allowed. A value outside 1-10 is cleared and focused, and that stops
             ' the click before the data is copied.
-            If Integer.Parse(TextBox3.Text) < 1 Or Integer.Parse(TextBox3.Text) > 10 Then
+            If Not Integer.TryParse(TextBox3.Text, num) OrElse num < 1 OrElse num > 10 Then
                 MessageBox.Show("1～10の数字を入力して下さい。")
                 TextBox3.Text = ""
                 TextBox3.Focus()
@@ -352,7 +353,7 @@ Partial Public Class Form51
         If TextBox4.Text <> "" Then
 
 
-            If Integer.Parse(TextBox4.Text) < 1 Or Integer.Parse(TextBox4.Text) > 10 Then
+            If Not Integer.TryParse(TextBox4.Text, num) OrElse num < 1 OrElse num > 10 Then
                 MessageBox.Show("1～10の数字を入力して下さい。")
                 TextBox4.Text = ""
                 TextBox4.Focus()
@@ -363,7 +364,7 @@ Partial Public Class Form51
         If TextBox5.Text <> "" Then
 
 
-            If Integer.Parse(TextBox5.Text) < 1 Or Integer.Parse(TextBox5.Text) > 10 Then
+            If Not Integer.TryParse(TextBox5.Text, num) OrElse num < 1 OrElse num > 10 Then
                 MessageBox.Show("1～10の数字を入力して下さい。")
                 TextBox5.Text = ""
                 TextBox5.Focus()
@@ -374,7 +375,7 @@ Partial Public Class Form51
         If TextBox6.Text <> "" Then
 
 
-            If Integer.Parse(TextBox6.Text) < 1 Or Integer.Parse(TextBox6.Text) > 10 Then
+            If Not Integer.TryParse(TextBox6.Text, num) OrElse num < 1 OrElse num > 10 Then
                 MessageBox.Show("1～10の数字を入力して下さい。")
                 TextBox6.Text = ""
                 TextBox6.Focus()
@@ -385,7 +386,7 @@ Partial Public Class Form51
         If TextBox7.Text <> "" Then
 
 
-            If Integer.Parse(TextBox7.Text) < 1 Or Integer.Parse(TextBox7.Text) > 10 Then
+            If Not Integer.TryParse(TextBox7.Text, num) OrElse num < 1 OrElse num > 10 Then
                 MessageBox.Show("1～10の数字を入力して下さい。")
                 TextBox7.Text = ""
                 TextBox7.Focus()
@@ -396,7 +397,7 @@ Partial Public Class Form51
         If TextBox8.Text <> "" Then
 
 
-            If Integer.Parse(TextBox8.Text) < 1 Or Integer.Parse(TextBox8.Text) > 10 Then
+            If Not Integer.TryParse(TextBox8.Text, num) OrElse num < 1 OrElse num > 10 Then
                 MessageBox.Show("1～10の数字を入力して下さい。")
                 TextBox8.Text = ""
                 TextBox8.Focus()
@@ -433,10 +434,11 @@ Partial Public Class Form51
     ''' This button checks only TextBox3 to TextBox6. TextBox7 and TextBox8 are not checked here.
     ''' </summary>
     Private Sub Button14_Click(sender As Object, e As EventArgs) Handles Button14.Click
+        Dim num As Integer
         If TextBox3.Text <> "" Then
 
 
-            If Integer.Parse(TextBox3.Text) < 1 Or Integer.Parse(TextBox3.Text) > 10 Then
+            If Not Integer.TryParse(TextBox3.Text, num) OrElse num < 1 OrElse num > 10 Then
                 MessageBox.Show("1～10の数字を入力して下さい。")
                 TextBox3.Text = ""
                 TextBox3.Focus()
@@ -447,7 +449,7 @@ Partial Public Class Form51
         If TextBox4.Text <> "" Then
 
 
-            If Integer.Parse(TextBox4.Text) < 1 Or Integer.Parse(TextBox4.Text) > 10 Then
+            If Not Integer.TryParse(TextBox4.Text, num) OrElse num < 1 OrElse num > 10 Then
                 MessageBox.Show("1～10の数字を入力して下さい。")
                 TextBox4.Text = ""
                 TextBox4.Focus()
@@ -458,7 +460,7 @@ Partial Public Class Form51
         If TextBox5.Text <> "" Then
 
 
-            If Integer.Parse(TextBox5.Text) < 1 Or Integer.Parse(TextBox5.Text) > 10 Then
+            If Not Integer.TryParse(TextBox5.Text, num) OrElse num < 1 OrElse num > 10 Then
                 MessageBox.Show("1～10の数字を入力して下さい。")
                 TextBox5.Text = ""
                 TextBox5.Focus()
@@ -469,7 +471,7 @@ Partial Public Class Form51
         If TextBox6.Text <> "" Then
 
 
-            If Integer.Parse(TextBox6.Text) < 1 Or Integer.Parse(TextBox6.Text) > 10 Then
+            If Not Integer.TryParse(TextBox6.Text, num) OrElse num < 1 OrElse num > 10 Then
                 MessageBox.Show("1～10の数字を入力して下さい。")
                 TextBox6.Text = ""
                 TextBox6.Focus()
