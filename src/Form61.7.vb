@@ -59,13 +59,14 @@ Partial Public Class Form61
     End Sub
 
     Private Sub Button13_Click(sender As Object, e As EventArgs) Handles Button13.Click
+        Dim num As Integer
 
 
         If TextBox3.Text <> "" Then
             ' Every filled box must hold 1 to 10, and empty boxes are skipped. The first box out
             ' of range is cleared and focused, and the handler stops before any data is copied or
             ' Form66 opens.
-            If Integer.Parse(TextBox3.Text) < 1 Or Integer.Parse(TextBox3.Text) > 10 Then
+            If Not Integer.TryParse(TextBox3.Text, num) OrElse num < 1 OrElse num > 10 Then
                 MessageBox.Show("1～10の数字を入力して下さい。")
                 TextBox3.Text = ""
                 TextBox3.Focus()
@@ -73,7 +74,7 @@ Partial Public Class Form61
             End If
         End If
         If TextBox4.Text <> "" Then
-            If Integer.Parse(TextBox4.Text) < 1 Or Integer.Parse(TextBox4.Text) > 10 Then
+            If Not Integer.TryParse(TextBox4.Text, num) OrElse num < 1 OrElse num > 10 Then
                 MessageBox.Show("1～10の数字を入力して下さい。")
                 TextBox4.Text = ""
                 TextBox4.Focus()
@@ -81,7 +82,7 @@ Partial Public Class Form61
             End If
         End If
         If TextBox5.Text <> "" Then
-            If Integer.Parse(TextBox5.Text) < 1 Or Integer.Parse(TextBox5.Text) > 10 Then
+            If Not Integer.TryParse(TextBox5.Text, num) OrElse num < 1 OrElse num > 10 Then
                 MessageBox.Show("1～10の数字を入力して下さい。")
                 TextBox5.Text = ""
                 TextBox5.Focus()
@@ -89,7 +90,7 @@ Partial Public Class Form61
             End If
         End If
         If TextBox6.Text <> "" Then
-            If Integer.Parse(TextBox6.Text) < 1 Or Integer.Parse(TextBox6.Text) > 10 Then
+            If Not Integer.TryParse(TextBox6.Text, num) OrElse num < 1 OrElse num > 10 Then
                 MessageBox.Show("1～10の数字を入力して下さい。")
                 TextBox6.Text = ""
                 TextBox6.Focus()
@@ -97,7 +98,7 @@ Partial Public Class Form61
             End If
         End If
         If TextBox7.Text <> "" Then
-            If Integer.Parse(TextBox7.Text) < 1 Or Integer.Parse(TextBox7.Text) > 10 Then
+            If Not Integer.TryParse(TextBox7.Text, num) OrElse num < 1 OrElse num > 10 Then
                 MessageBox.Show("1～10の数字を入力して下さい。")
                 TextBox7.Text = ""
                 TextBox7.Focus()
@@ -105,7 +106,7 @@ Partial Public Class Form61
             End If
         End If
         If TextBox8.Text <> "" Then
-            If Integer.Parse(TextBox8.Text) < 1 Or Integer.Parse(TextBox8.Text) > 10 Then
+            If Not Integer.TryParse(TextBox8.Text, num) OrElse num < 1 OrElse num > 10 Then
                 MessageBox.Show("1～10の数字を入力して下さい。")
                 TextBox8.Text = ""
                 TextBox8.Focus()
@@ -134,7 +135,7 @@ Partial Public Class Form61
 
     ''' <summary>
     ''' All six boxes share this handler. Only digits and backspace get through, so typed text
-    ''' always reaches Integer.Parse as digits.
+    ''' always reaches the range check as digits.
     ''' </summary>
     Private Sub TextBox_KeyPress(sender As Object, e As KeyPressEventArgs) Handles TextBox8.KeyPress, TextBox7.KeyPress, TextBox6.KeyPress, TextBox5.KeyPress, TextBox4.KeyPress, TextBox3.KeyPress
         '0～9と、バックスペースキー以外の時は、イベントをキャンセルする
@@ -148,8 +149,9 @@ Partial Public Class Form61
     ''' the same data and opening Form67.
     ''' </summary>
     Private Sub Button14_Click(sender As Object, e As EventArgs) Handles Button14.Click
+        Dim num As Integer
         If TextBox3.Text <> "" Then
-            If Integer.Parse(TextBox3.Text) < 1 Or Integer.Parse(TextBox3.Text) > 10 Then
+            If Not Integer.TryParse(TextBox3.Text, num) OrElse num < 1 OrElse num > 10 Then
                 MessageBox.Show("1～10の数字を入力して下さい。")
                 TextBox3.Text = ""
                 TextBox3.Focus()
@@ -157,7 +159,7 @@ Partial Public Class Form61
             End If
         End If
         If TextBox4.Text <> "" Then
-            If Integer.Parse(TextBox4.Text) < 1 Or Integer.Parse(TextBox4.Text) > 10 Then
+            If Not Integer.TryParse(TextBox4.Text, num) OrElse num < 1 OrElse num > 10 Then
                 MessageBox.Show("1～10の数字を入力して下さい。")
                 TextBox4.Text = ""
                 TextBox4.Focus()
@@ -165,7 +167,7 @@ Partial Public Class Form61
             End If
         End If
         If TextBox5.Text <> "" Then
-            If Integer.Parse(TextBox5.Text) < 1 Or Integer.Parse(TextBox5.Text) > 10 Then
+            If Not Integer.TryParse(TextBox5.Text, num) OrElse num < 1 OrElse num > 10 Then
                 MessageBox.Show("1～10の数字を入力して下さい。")
                 TextBox5.Text = ""
                 TextBox5.Focus()
@@ -173,7 +175,7 @@ Partial Public Class Form61
             End If
         End If
         If TextBox6.Text <> "" Then
-            If Integer.Parse(TextBox6.Text) < 1 Or Integer.Parse(TextBox6.Text) > 10 Then
+            If Not Integer.TryParse(TextBox6.Text, num) OrElse num < 1 OrElse num > 10 Then
                 MessageBox.Show("1～10の数字を入力して下さい。")
                 TextBox6.Text = ""
                 TextBox6.Focus()
