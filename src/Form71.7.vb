@@ -6,8 +6,9 @@ Partial Public Class Form71
     ''' bad box is cleared and focused, and the handler exits before any data is copied.
     ''' </summary>
     Private Sub Button13_Click(sender As Object, e As EventArgs) Handles Button13.Click
+        Dim num As Integer
         If TextBox3.Text <> "" Then
-            If Integer.Parse(TextBox3.Text) < 1 Or Integer.Parse(TextBox3.Text) > 10 Then
+            If Not Integer.TryParse(TextBox3.Text, num) OrElse num < 1 OrElse num > 10 Then
                 MessageBox.Show("1～10の数字を入力して下さい。")
                 TextBox3.Text = ""
                 TextBox3.Focus()
@@ -15,7 +16,7 @@ Partial Public Class Form71
             End If
         End If
         If TextBox4.Text <> "" Then
-            If Integer.Parse(TextBox4.Text) < 1 Or Integer.Parse(TextBox4.Text) > 10 Then
+            If Not Integer.TryParse(TextBox4.Text, num) OrElse num < 1 OrElse num > 10 Then
                 MessageBox.Show("1～10の数字を入力して下さい。")
                 TextBox4.Text = ""
                 TextBox4.Focus()
@@ -23,7 +24,7 @@ Partial Public Class Form71
             End If
         End If
         If TextBox5.Text <> "" Then
-            If Integer.Parse(TextBox5.Text) < 1 Or Integer.Parse(TextBox5.Text) > 10 Then
+            If Not Integer.TryParse(TextBox5.Text, num) OrElse num < 1 OrElse num > 10 Then
                 MessageBox.Show("1～10の数字を入力して下さい。")
                 TextBox5.Text = ""
                 TextBox5.Focus()
@@ -31,7 +32,7 @@ Partial Public Class Form71
             End If
         End If
         If TextBox6.Text <> "" Then
-            If Integer.Parse(TextBox6.Text) < 1 Or Integer.Parse(TextBox6.Text) > 10 Then
+            If Not Integer.TryParse(TextBox6.Text, num) OrElse num < 1 OrElse num > 10 Then
                 MessageBox.Show("1～10の数字を入力して下さい。")
                 TextBox6.Text = ""
                 TextBox6.Focus()
@@ -39,7 +40,7 @@ Partial Public Class Form71
             End If
         End If
         If TextBox7.Text <> "" Then
-            If Integer.Parse(TextBox7.Text) < 1 Or Integer.Parse(TextBox7.Text) > 10 Then
+            If Not Integer.TryParse(TextBox7.Text, num) OrElse num < 1 OrElse num > 10 Then
                 MessageBox.Show("1～10の数字を入力して下さい。")
                 TextBox7.Text = ""
                 TextBox7.Focus()
@@ -47,7 +48,7 @@ Partial Public Class Form71
             End If
         End If
         If TextBox8.Text <> "" Then
-            If Integer.Parse(TextBox8.Text) < 1 Or Integer.Parse(TextBox8.Text) > 10 Then
+            If Not Integer.TryParse(TextBox8.Text, num) OrElse num < 1 OrElse num > 10 Then
                 MessageBox.Show("1～10の数字を入力して下さい。")
                 TextBox8.Text = ""
                 TextBox8.Focus()
@@ -75,7 +76,7 @@ Partial Public Class Form71
                     TextBox3.KeyPress, TextBox4.KeyPress, TextBox5.KeyPress, _
                     TextBox6.KeyPress, TextBox7.KeyPress, TextBox8.KeyPress
         ' Only digits and Backspace get through, so text typed into these boxes reaches
-        ' Integer.Parse as digits only.
+        ' the range check as digits only.
         If (e.KeyChar < "0"c OrElse "9"c < e.KeyChar) AndAlso Not e.KeyChar = ControlChars.Back Then
             e.Handled = True
         End If
@@ -85,8 +86,9 @@ Partial Public Class Form71
     ''' opens.
     ''' </summary>
     Private Sub Button14_Click(sender As Object, e As EventArgs) Handles Button14.Click
+        Dim num As Integer
         If TextBox3.Text <> "" Then
-            If Integer.Parse(TextBox3.Text) < 1 Or Integer.Parse(TextBox3.Text) > 10 Then
+            If Not Integer.TryParse(TextBox3.Text, num) OrElse num < 1 OrElse num > 10 Then
                 MessageBox.Show("1～10の数字を入力して下さい。")
                 TextBox3.Text = ""
                 TextBox3.Focus()
@@ -94,7 +96,7 @@ Partial Public Class Form71
             End If
         End If
         If TextBox4.Text <> "" Then
-            If Integer.Parse(TextBox4.Text) < 1 Or Integer.Parse(TextBox4.Text) > 10 Then
+            If Not Integer.TryParse(TextBox4.Text, num) OrElse num < 1 OrElse num > 10 Then
                 MessageBox.Show("1～10の数字を入力して下さい。")
                 TextBox4.Text = ""
                 TextBox4.Focus()
@@ -102,7 +104,7 @@ Partial Public Class Form71
             End If
         End If
         If TextBox5.Text <> "" Then
-            If Integer.Parse(TextBox5.Text) < 1 Or Integer.Parse(TextBox5.Text) > 10 Then
+            If Not Integer.TryParse(TextBox5.Text, num) OrElse num < 1 OrElse num > 10 Then
                 MessageBox.Show("1～10の数字を入力して下さい。")
                 TextBox5.Text = ""
                 TextBox5.Focus()
@@ -110,7 +112,7 @@ Partial Public Class Form71
             End If
         End If
         If TextBox6.Text <> "" Then
-            If Integer.Parse(TextBox6.Text) < 1 Or Integer.Parse(TextBox6.Text) > 10 Then
+            If Not Integer.TryParse(TextBox6.Text, num) OrElse num < 1 OrElse num > 10 Then
                 MessageBox.Show("1～10の数字を入力して下さい。")
                 TextBox6.Text = ""
                 TextBox6.Focus()
