@@ -814,10 +814,11 @@ Partial Public Class Form91
     End Sub
 
     Private Sub Button13_Click(sender As Object, e As EventArgs) Handles Button13.Click
+        Dim num As Integer
         ' An empty box is allowed and skipped. A filled box must hold a value from 1 to 10, and
         ' the first failing box stops the handler before anything is copied or opened.
         If TextBox3.Text <> "" Then
-            If Int32.Parse(TextBox3.Text) < 1 Or Int32.Parse(TextBox3.Text) > 10 Then
+            If Not Int32.TryParse(TextBox3.Text, num) OrElse num < 1 OrElse num > 10 Then
                 MessageBox.Show("1～10の数字を入力して下さい。")
                 TextBox3.Text = ""
                 TextBox3.Focus()
@@ -825,7 +826,7 @@ Partial Public Class Form91
             End If
         End If
         If TextBox4.Text <> "" Then
-            If Int32.Parse(TextBox4.Text) < 1 Or Int32.Parse(TextBox4.Text) > 10 Then
+            If Not Int32.TryParse(TextBox4.Text, num) OrElse num < 1 OrElse num > 10 Then
                 MessageBox.Show("1～10の数字を入力して下さい。")
                 TextBox4.Text = ""
                 TextBox4.Focus()
@@ -833,7 +834,7 @@ Partial Public Class Form91
             End If
         End If
         If TextBox5.Text <> "" Then
-            If Int32.Parse(TextBox5.Text) < 1 Or Int32.Parse(TextBox5.Text) > 10 Then
+            If Not Int32.TryParse(TextBox5.Text, num) OrElse num < 1 OrElse num > 10 Then
                 MessageBox.Show("1～10の数字を入力して下さい。")
                 TextBox5.Text = ""
                 TextBox5.Focus()
@@ -841,7 +842,7 @@ Partial Public Class Form91
             End If
         End If
         If TextBox6.Text <> "" Then
-            If Int32.Parse(TextBox6.Text) < 1 Or Int32.Parse(TextBox6.Text) > 10 Then
+            If Not Int32.TryParse(TextBox6.Text, num) OrElse num < 1 OrElse num > 10 Then
                 MessageBox.Show("1～10の数字を入力して下さい。")
                 TextBox6.Text = ""
                 TextBox6.Focus()
@@ -849,7 +850,7 @@ Partial Public Class Form91
             End If
         End If
         If TextBox7.Text <> "" Then
-            If Int32.Parse(TextBox7.Text) < 1 Or Int32.Parse(TextBox7.Text) > 10 Then
+            If Not Int32.TryParse(TextBox7.Text, num) OrElse num < 1 OrElse num > 10 Then
                 MessageBox.Show("1～10の数字を入力して下さい。")
                 TextBox7.Text = ""
                 TextBox7.Focus()
@@ -857,7 +858,7 @@ Partial Public Class Form91
             End If
         End If
         If TextBox8.Text <> "" Then
-            If Int32.Parse(TextBox8.Text) < 1 Or Int32.Parse(TextBox8.Text) > 10 Then
+            If Not Int32.TryParse(TextBox8.Text, num) OrElse num < 1 OrElse num > 10 Then
                 MessageBox.Show("1～10の数字を入力して下さい。")
                 TextBox8.Text = ""
                 TextBox8.Focus()
