@@ -192,9 +192,10 @@ Partial Public Class Form131
         Else
             ab3 = "-"
         End If
-        ' The slope is written as "#num/den#x", for example "y=-#3/2#x". Only ±1 over 1 becomes
-        ' plain "y=x" or "y=-x"; a slope of 3 stays "#3/1#x".
+        ' The slope is written as "#num/den#x", for example "y=-#3/2#x". A whole slope is written
+        ' without a denominator, "y=3x", and ±1 over 1 as plain "y=x" or "y=-x".
         monkotas(1) = "y=" & ab3 & "#" & Math.Abs(hi).ToString & "/" & kousuu.ToString & "#x"
+        If kousuu = 1 Then monkotas(1) = "y=" & hi.ToString & "x"
         If kousuu = 1 And hi = 1 Then
             monkotas(1) = "y=x"
         End If
@@ -304,6 +305,7 @@ Partial Public Class Form131
             ab3 = "-"
         End If
         monkotas(2) = "y=" & ab3 & "#" & Math.Abs(hi).ToString & "/" & kousuu.ToString & "#x"
+        If kousuu = 1 Then monkotas(2) = "y=" & hi.ToString & "x"
         If kousuu = 1 And hi = 1 Then
             monkotas(2) = "y=x"
         End If
