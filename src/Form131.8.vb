@@ -70,6 +70,7 @@ Partial Public Class Form131
                 gyc = "-"
             End If
             monkotas(1) = "y=" & gyc & "#" & Math.Abs(xxa).ToString & "/" & yya.ToString & "#x"
+            If yya = 1 Then monkotas(1) = "y=" & xxa.ToString & "x"
             If (yya = 1) And (xxa = 1) Then monkotas(1) = "y=x"
             If (yya = 1) And (xxa = -1) Then monkotas(1) = "y=-x"
             If yyb < 0 Then
@@ -256,6 +257,7 @@ Partial Public Class Form131
                 gyc = "-"
             End If
             monkotas(3) = "y=" & gyc & "#" & Math.Abs(xxa).ToString & "/" & yya.ToString & "#x"
+            If yya = 1 Then monkotas(3) = "y=" & xxa.ToString & "x"
             If (yya = 1) And (xxa = 1) Then monkotas(3) = "y=x"
             If (yya = 1) And (xxa = -1) Then monkotas(3) = "y=-x"
             If yyb < 0 Then
