@@ -282,6 +282,7 @@ Partial Public Class Form131
 
         ' Assigned last, so the box shows img after both problems are composed on it.
         PictureBox1.Image = img
+        penge.Dispose()
     End Sub
 
     ''' <summary>
@@ -611,6 +612,7 @@ Partial Public Class Form131
         Gyou2(20, 290, s, 20)
 
         PictureBox1.Image = img
+        penge.Dispose()
 
     End Sub
 
