@@ -284,6 +284,7 @@ Partial Public Class Form131
             Gyou2(30, 40, "式 " & monkotas(1) & "と" & monkotas(2) & " " & monkotas(5), 20)
         End If
         PictureBox1.Image = img
+        penK.Dispose()
     End Sub
 
     Private Sub Button10_Click(sender As Object, e As EventArgs) Handles Button10.Click
