@@ -96,4 +96,32 @@ Public Class Chapter1Tests
             Assert.True(RootOverlineInk(s, 1000, 960) > 0, s.Name)
         Next
     End Sub
+
+    ''' <summary>同類項4 (A)-(B): a term +y in B becomes -y, not -1y, once the bracket is removed.</summary>
+    <Fact>
+    Public Sub SubtractedUnitTermLosesItsOne()
+        Dim f = Shown(), seen = False
+        For n = 1 To 200
+            Click(f, "Button4")
+            For i = 1 To 10
+                Assert.DoesNotMatch("\D1[a-z]", CStr(f.stkota(i)) & " " & CStr(f.stkota(i + 10)))
+                If Text.RegularExpressions.Regex.IsMatch(f.monst(i), "\+[a-z]\)$") Then seen = True
+            Next
+            If seen Then Exit For
+        Next
+        Assert.True(seen)
+    End Sub
+
+    ''' <summary>A number box holding 11 digits or pasted text gets the 1～10 message and is emptied (Integer.Parse crashed).</summary>
+    <Fact>
+    Public Sub NumberBoxesRefuseNonNumbersWithTheRangeMessage()
+        Dim f = Shown()
+        For Each t In {({"Button13", "TextBox3", "99999999999"}), ({"Button13", "TextBox8", "x"}), ({"Button14", "TextBox6", "1.5"})}
+            Dim box = Ctl(f, t(1)), kept = box.Text
+            box.Text = t(2)
+            Assert.Equal("1～10の数字を入力して下さい。", CatchMessage(Sub() Click(f, t(0))))
+            Assert.Equal("", box.Text)
+            box.Text = kept
+        Next
+    End Sub
 End Class

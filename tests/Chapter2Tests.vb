@@ -39,4 +39,40 @@ Public Class Chapter2Tests
             Assert.True(Chapter1Tests.RootOverlineInk(s, 1000, 960) > 0, s.Name)
         Next
     End Sub
+
+    ''' <summary>Fraction sums write each sign once: no "×+" in the product step (type 3), no term glued to the one before it
+    ''' in the split step and no leading "+" when the x terms cancel (type 2).</summary>
+    <Fact>
+    Public Sub FractionStepsAndAnswersWriteEachSignOnce()
+        Dim f = Shown(), cancelled = False
+        For n = 1 To 3
+            Click(f, "Button3")
+            For i = 1 To 10
+                Assert.DoesNotContain("×+", CStr(f.stkota(i)))
+            Next
+        Next
+        For n = 1 To 300
+            Click(f, "Button2")
+            For i = 1 To 10
+                Assert.DoesNotMatch("[a-z]#", CStr(f.stkota(i)))
+                Assert.False(CStr(f.mkota(i)).StartsWith("+"), f.monst(i) & "=" & f.mkota(i))
+                If CStr(f.monst(i)).Contains("y") AndAlso Not CStr(f.mkota(i)).Contains("x") Then cancelled = True
+            Next
+            If cancelled Then Exit For
+        Next
+        Assert.True(cancelled)
+    End Sub
+
+    ''' <summary>A number box holding 11 digits or pasted text gets the 1～10 message and is emptied (Integer.Parse crashed).</summary>
+    <Fact>
+    Public Sub NumberBoxesRefuseNonNumbersWithTheRangeMessage()
+        Dim f = Shown()
+        For Each t In {({"Button13", "TextBox3", "99999999999"}), ({"Button13", "TextBox8", "x"}), ({"Button14", "TextBox6", "1.5"})}
+            Dim box = Ctl(f, t(1)), kept = box.Text
+            box.Text = t(2)
+            Assert.Equal("1～10の数字を入力して下さい。", CatchMessage(Sub() Click(f, t(0))))
+            Assert.Equal("", box.Text)
+            box.Text = kept
+        Next
+    End Sub
 End Class

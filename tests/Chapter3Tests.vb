@@ -84,4 +84,17 @@ Public Class Chapter3Tests
     Public Sub SheetsPrintInProportionAndDrawFractionsAsTheyShould()
         AssertSheetsPrintAndDrawFractions(OpenSheets())
     End Sub
+
+    ''' <summary>A number box holding 11 digits or pasted text gets the 1～10 message and is emptied (Integer.Parse crashed).</summary>
+    <Fact>
+    Public Sub NumberBoxesRefuseNonNumbersWithTheRangeMessage()
+        Dim f = Shown()
+        For Each t In {({"Button13", "TextBox3", "99999999999"}), ({"Button13", "TextBox8", "x"}), ({"Button14", "TextBox6", "1.5"})}
+            Dim box = Ctl(f, t(1)), kept = box.Text
+            box.Text = t(2)
+            Assert.Equal("1～10の数字を入力して下さい。", CatchMessage(Sub() Click(f, t(0))))
+            Assert.Equal("", box.Text)
+            box.Text = kept
+        Next
+    End Sub
 End Class

@@ -29,4 +29,42 @@ Public Class Chapter4Tests
             Function() _2年小テスト.My.MyProject.Forms.Form44, Function() _2年小テスト.My.MyProject.Forms.Form46,
             Function() _2年小テスト.My.MyProject.Forms.Form47))
     End Sub
+
+    ''' <summary>
+    ''' Working with a coefficient ±1: types 1 and 2 expand x^y (xy^) as x×x×y (x×y×y), three letters; type 12 drops the
+    ''' factor (-1)², as it drops 1.
+    ''' </summary>
+    <Fact>
+    Public Sub UnitCoefficientsLeaveNoStrayFactorInTheWorking()
+        Dim f = Shown()
+        For Each t In {({"Button1", "^-?[a-z]\^[a-z]÷"}), ({"Button2", "^-?[a-z]{2}\^÷"}), ({"Button16", "\(-[a-z]\)\^"})}
+            Dim seen = False
+            For n = 1 To 300
+                Click(f, t(0))
+                For i = 1 To 10
+                    If t(0) = "Button16" Then
+                        Assert.DoesNotMatch("^1×", CStr(f.stkota(i)))
+                    Else
+                        Assert.Equal(3, Text.RegularExpressions.Regex.Match(f.stkota(i + 10), "#(.*)/").Groups(1).Value.Count(Function(ch) Char.IsLetter(ch)))
+                    End If
+                    If Text.RegularExpressions.Regex.IsMatch(f.monst(i), t(1)) Then seen = True
+                Next
+                If seen Then Exit For
+            Next
+            Assert.True(seen, t(0))
+        Next
+    End Sub
+
+    ''' <summary>A number box holding 11 digits or pasted text gets the 1～10 message and is emptied (Integer.Parse crashed).</summary>
+    <Fact>
+    Public Sub NumberBoxesRefuseNonNumbersWithTheRangeMessage()
+        Dim f = Shown()
+        For Each t In {({"Button13", "TextBox3", "99999999999"}), ({"Button13", "TextBox8", "x"}), ({"Button14", "TextBox6", "1.5"})}
+            Dim box = Ctl(f, t(1)), kept = box.Text
+            box.Text = t(2)
+            Assert.Equal("1～10の数字を入力して下さい。", CatchMessage(Sub() Click(f, t(0))))
+            Assert.Equal("", box.Text)
+            box.Text = kept
+        Next
+    End Sub
 End Class

@@ -189,4 +189,21 @@ Public Class Form131Tests
         Assert.True(Dark(bmp, 790, 421, 808, 422) > 15, "no overline over √3+1")
         Assert.Equal(0, Dark(bmp, 815, 421, 845, 422))
     End Sub
+
+    ''' <summary>Slopes and values are in lowest terms, and a whole slope has no denominator: "y=3x", not "y=#3/1#x".</summary>
+    <Fact>
+    Public Sub SlopesAreReducedAndWholeSlopesHaveNoDenominator()
+        Dim f = Shown()
+        For Each name In {"Button1", "Button2", "Button3", "Button6"}
+            For n = 1 To 10
+                Click(f, name)
+                For i = 1 To 3
+                    For Each m As Text.RegularExpressions.Match In Text.RegularExpressions.Regex.Matches(f.monkotas(i), "#(\d+)/(\d+)#")
+                        Dim a = CInt(m.Groups(1).Value), b = CInt(m.Groups(2).Value)
+                        Assert.True(b > 1 AndAlso Numerics.BigInteger.GreatestCommonDivisor(a, b).IsOne, name & ": " & f.monkotas(i))
+                    Next
+                Next
+            Next
+        Next
+    End Sub
 End Class
