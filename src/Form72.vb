@@ -170,6 +170,8 @@ Public Class Form72
         g1.FillRectangle(Brushes.White, 0, 0, 30, 60)
         g1.DrawString("{", fntc, Brushes.Black, 0, 0)
         g3.DrawImage(img1, xx - 10, yy - 13, 30, bai)
+        g1.Dispose()
+        img1.Dispose()
     End Sub
     ''' <summary>
     ''' Same as kakko, but it draws on g, the sheet bitmap.
@@ -180,6 +182,8 @@ Public Class Form72
         g1.FillRectangle(Brushes.White, 0, 0, 30, 60)
         g1.DrawString("{", fntc, Brushes.Black, 0, 0)
         g.DrawImage(img1, xx - 10, yy - 13, 30, bai)
+        g1.Dispose()
+        img1.Dispose()
     End Sub
     ''' <summary>
     ''' Draws st onto the sheet bitmap img through g. The text starts at x xx and y yy + 12. Marker
@@ -539,9 +543,9 @@ Public Class Form72
                                                                                                             End If
                                                                                                         End If
                                                                                                     Next
-                                                                                                    ' This overbar is drawn only when "√" is not the
-                                                                                                    ' numerator's first character.
-                                                                                                    If gruby1.IndexOf("√") > 0 Then
+                                                                                                    ' This overbar is drawn whenever the numerator
+                                                                                                    ' holds a "√", even as its first character.
+                                                                                                    If gruby1.IndexOf("√") >= 0 Then
                                                                                                         g.DrawLine(pen1b, dd + hokan, yy - 11, dd + hokan + 15 * rootsu - 7, yy - 11)
                                                                                                     End If
                                                                                                     ' Denominator characters step a fixed 15 px apart
@@ -575,7 +579,6 @@ Public Class Form72
                                                                                                                             g.DrawLine(pen1b, xx + itikyori + 15 + 15 * (ii + 1), 25 + yy - 9, xx + itikyori + 15 + 15 * (ii + 1) + 25, 25 + yy - 9)
                                                                                                                         Else
                                                                                                                             If rootflag = False Then
-                                                                                                                                g.DrawString(gruby2.Substring(ii, 1), fonttype1, Brushes.Black, xx + itikyori + 5 + 15 * ii, 23 + yy - 12)
                                                                                                                                 g.DrawString(gruby2.Substring(ii, 1), fonttype1, Brushes.Black, xx + itikyori + 5 + 15 * ii, 23 + yy - 12)
                                                                                                                             Else
                                                                                                                                 g.DrawString(gruby2.Substring(ii, 1), fonttype1, Brushes.Black, xx + itikyori + 5 + 15 * ii, 23 + yy - 8)
@@ -772,6 +775,8 @@ Public Class Form72
             End If
             st = st.Remove(0, 1)
         Next
+        g1.Dispose()
+        img1.Dispose()
     End Sub
     ''' <summary>
     ''' Counterpart of gyou2 with the same markup, advances and wrap rule; most branches draw
@@ -780,6 +785,8 @@ Public Class Form72
     ''' letters use fntcc, and the other radicand characters use fnt.
     ''' </summary>
     Public Sub gyou23(xx As Integer, yy As Integer, st As String, su As Integer)
+        Dim dd As Integer
+        Dim rootsu As Integer
         Dim daia As Integer
         Dim cc As Integer
         Dim mji As Integer
@@ -820,17 +827,17 @@ Public Class Form72
                         gruby2 = gruby2 + " "
                     Next
                     st = st.Remove(0, ruby1) + gruby2
-                    g.DrawString(gruby1, fnti, Brushes.Black, xx + itikyori + 3, yy)
+                    g3.DrawString(gruby1, fnti, Brushes.Black, xx + itikyori + 3, yy)
                     itikyori = itikyori + gruby1.Length * 32
                     mji2 = mji2 + gruby1.Length
                 Else
                     If Microsoft.VisualBasic.Left(st, 1) = "Ò" Then
-                        g.DrawString("2", fonttype2, Brushes.Black, xx + itikyori + 3, yy - 12)
+                        g3.DrawString("2", fonttype2, Brushes.Black, xx + itikyori + 3, yy - 12)
                         itikyori = itikyori + 12
                         mji2 = mji2 + 1
                     Else
                         If Microsoft.VisualBasic.Left(st, 1) = "Ó" Then
-                            g.DrawString("3", fonttype2, Brushes.Black, xx + itikyori + 3, yy - 12)
+                            g3.DrawString("3", fonttype2, Brushes.Black, xx + itikyori + 3, yy - 12)
                             itikyori = itikyori + 12
                             mji2 = mji2 + 1
                         Else
@@ -998,11 +1005,13 @@ Public Class Form72
                                                                                                 ruby2 = 0
                                                                                                 For ii As Integer = 0 To gruby1.Length - 1
                                                                                                     If gruby1.Substring(ii, 1) = "√" Then
-                                                                                                        g3.DrawString("√", fonttype1, Brushes.Black, hokan1, yy - 12)
+                                                                                                        g3.DrawString("√", fonttype1, Brushes.Black, hokan1 + hokan, yy - 12)
                                                                                                         ruby2 = hokan1 + 15 + 5
                                                                                                         hokan1 = hokan1 + 15 + 2
                                                                                                         ruby1 = 6
                                                                                                         hokan3 = 2
+                                                                                                        dd = hokan1
+                                                                                                        rootsu = gruby1.Length - gruby1.IndexOf("√")
                                                                                                     Else
                                                                                                         If gruby1.Substring(ii, 1) = "Æ" Then
                                                                                                             g3.DrawString("+", fonttype1, Brushes.Black, hokan1 + hokan, yy - 14)
@@ -1030,6 +1039,9 @@ Public Class Form72
                                                                                                         End If
                                                                                                     End If
                                                                                                 Next
+                                                                                                If gruby1.IndexOf("√") >= 0 Then
+                                                                                                    g3.DrawLine(pen1b, dd + hokan, yy - 11, dd + hokan + 15 * rootsu - 7, yy - 11)
+                                                                                                End If
 
                                                                                                 ' Denominator characters here are all drawn on one
                                                                                                 ' row, 15 px apart, with no root or power handling.
@@ -1155,6 +1167,8 @@ Public Class Form72
             End If
             st = st.Remove(0, 1)
         Next
+        g1.Dispose()
+        img1.Dispose()
 
     End Sub
     ''' <summary>
@@ -1205,10 +1219,12 @@ Public Class Form72
                     End If
                     mji2 = mji2 + 1
                 Else
-                    ' The "=" itself adds no width here. Only the pen position reached before it
-                    ' is recorded, and a later "=" replaces the result.
+                    ' The pen position reached before the "=" is recorded, and the "=" then
+                    ' advances 14 px as in gyou2. A later "=" replaces the result.
                     If Microsoft.VisualBasic.Left(st, 1) = "=" Then
                         GyouIti = itikyori
+                        itikyori = itikyori + 14
+                        mji2 = mji2 + 1
                     Else
                         If Microsoft.VisualBasic.Left(st, 1) = "$" Then
                             st = st.Remove(0, 1) + "   "
@@ -1550,6 +1566,8 @@ Public Class Form72
             End If
             st = st.Remove(0, 1)
         Next
+        g1.Dispose()
+        img1.Dispose()
 
     End Function
 
