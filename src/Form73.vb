@@ -145,6 +145,8 @@ Public Class Form73
         g4.FillRectangle(Brushes.White, 0, 0, 30, 60)
         g4.DrawString("{", fntc, Brushes.Black, 0, 0)
         g3.DrawImage(img4, xx - 10, yy - 13, 30, bai)
+        g4.Dispose()
+        img4.Dispose()
     End Sub
     ''' <summary>
     ''' Same as kakko, but drawn onto g, the main sheet.
@@ -155,6 +157,8 @@ Public Class Form73
         g4.FillRectangle(Brushes.White, 0, 0, 30, 60)
         g4.DrawString("{", fntc, Brushes.Black, 0, 0)
         g.DrawImage(img4, xx - 10, yy - 13, 30, bai)
+        g4.Dispose()
+        img4.Dispose()
     End Sub
     Public Sub gyou2(xx As Integer, yy As Integer, st As String, su As Integer)
         Dim zenix, gix, gbix, nix, nex, piy As Integer
@@ -429,7 +433,7 @@ Public Class Form73
                                 End If
                             End If
                         Next
-                        If qt3.IndexOf("√") > 0 Then
+                        If qt3.IndexOf("√") >= 0 Then
                             ' nex counts the √ and everything after it. For 2√3, nex = 2 and the
                             ' overline from gix is 15 * 2 - 7 = 23 px long.
                             g.DrawLine(pen1b, gix + sen1x, yy - 11, gix + sen1x + 15 * nex - 7, yy - 11)
@@ -451,7 +455,6 @@ Public Class Form73
                                 g.DrawLine(pen1b, xx + zenix + 15 + 15 * (ix + 1), 25 + yy - 9, xx + zenix + 15 + 15 * (ix + 1) + 25, 25 + yy - 9)
                             Else
                                 If tuichk = False Then
-                                    g.DrawString(qt4.Substring(ix, 1), fonttype1, Brushes.Black, xx + zenix + 5 + 15 * ix, 23 + yy - 12)
                                     g.DrawString(qt4.Substring(ix, 1), fonttype1, Brushes.Black, xx + zenix + 5 + 15 * ix, 23 + yy - 12)
                                 Else
                                     g.DrawString(qt4.Substring(ix, 1), fonttype1, Brushes.Black, xx + zenix + 5 + 15 * ix, 23 + yy - 8)
@@ -587,6 +590,8 @@ Public Class Form73
             End If
             st = st.Remove(0, 1)
         Next
+        g4.Dispose()
+        img4.Dispose()
     End Sub
 
     ''' <summary>
@@ -595,6 +600,8 @@ Public Class Form73
     ''' everything else as plain text in fonttype1.
     ''' </summary>
     Public Sub gyou23(xx As Integer, yy As Integer, st As String, su As Integer)
+        Dim gix As Integer
+        Dim nex As Integer
         Dim zenix, gbix, nix, piy As Integer
         Dim ix, iy, iz, k21, sqbix, sqeny, sqtaig, sxxsq As Integer
         Dim sq31bix, sq313bix, sen1x As Integer
@@ -608,7 +615,7 @@ Public Class Form73
         gbix = 0
         iz = st.Length
         For iy = 1 To iz
-            If Strings.Left(st, 1) >= "a" And Strings.Left(st, iy) <= "z" Then
+            If Strings.Left(st, 1) >= "a" And Strings.Left(st, 1) <= "z" Then
                 g3.DrawString(Strings.Left(st, 1), fonttype3, Brushes.Black, xx + zenix, yy - 6 + 2)
                 If Strings.Left(st, 1) = "m" Or Strings.Left(st, 1) = "w" Then
                     zenix = zenix + 22
@@ -625,15 +632,15 @@ Public Class Form73
                     qt4 = qt4 & " "
                 Next
                 st = st.Remove(0, nix) & qt4
-                g.DrawString(qt3, fnti, Brushes.Black, xx + zenix + 3, yy)
+                g3.DrawString(qt3, fnti, Brushes.Black, xx + zenix + 3, yy)
                 zenix = zenix + qt3.Length * 32
                 gbix = gbix + qt3.Length
             ElseIf Strings.Left(st, 1) = "Ò" Then
-                g.DrawString("2", fonttype2, Brushes.Black, xx + zenix + 3, yy - 12)
+                g3.DrawString("2", fonttype2, Brushes.Black, xx + zenix + 3, yy - 12)
                 zenix = zenix + 12
                 gbix = gbix + 1
             ElseIf Strings.Left(st, 1) = "Ó" Then
-                g.DrawString("3", fonttype2, Brushes.Black, xx + zenix + 3, yy - 12)
+                g3.DrawString("3", fonttype2, Brushes.Black, xx + zenix + 3, yy - 12)
                 zenix = zenix + 12
                 gbix = gbix + 1
             ElseIf Strings.Left(st, 1) = "~" Then
@@ -789,11 +796,13 @@ Public Class Form73
                         sq31bix = 0
                         For ix = 0 To qt3.Length - 1
                             If qt3.Substring(ix, 1) = "√" Then
-                                g3.DrawString("√", fonttype1, Brushes.Black, sqbix, yy - 12)
+                                g3.DrawString("√", fonttype1, Brushes.Black, sqbix + sen1x, yy - 12)
                                 sqtaig = (sqbix + 15 + 5)
                                 sqbix = (sqbix + 15 + 2)
                                 sqeny = 6
                                 sxxsq = 2
+                                gix = sqbix
+                                nex = qt3.Length - qt3.IndexOf("√")
                             ElseIf qt3.Substring(ix, 1) = "Æ" Then '+
                                 g3.DrawString("+", fonttype1, Brushes.Black, sqbix + sen1x, yy - 14)
                                 g3.DrawString("-", fonttype1, Brushes.Black, sqbix + sen1x, yy - 4)
@@ -814,6 +823,9 @@ Public Class Form73
                                 End If
                             End If
                         Next
+                        If qt3.IndexOf("√") >= 0 Then
+                            g3.DrawLine(pen1b, gix + sen1x, yy - 11, gix + sen1x + 15 * nex - 7, yy - 11)
+                        End If
 
                         For ix = 0 To qt4.Length - 1
                             If qt4.Substring(ix, 1) >= "a" And qt4.Substring(ix, 1) <= "z" Then
@@ -909,6 +921,8 @@ Public Class Form73
             End If
             st = st.Remove(0, 1)
         Next
+        g4.Dispose()
+        img4.Dispose()
     End Sub
 
     ''' <summary>
@@ -945,6 +959,8 @@ Public Class Form73
                 gbix = gbix + 1
             ElseIf Strings.Left(st, 1) = "=" Then
                 GyouIti = zenix
+                zenix = zenix + 14
+                gbix = gbix + 1
             ElseIf Strings.Left(st, 1) = "$" Then
                 st = st.Remove(0, 1) & "   "
                 nix = st.IndexOf("$")
@@ -1192,6 +1208,8 @@ Public Class Form73
             End If
             st = st.Remove(0, 1)
         Next
+        g4.Dispose()
+        img4.Dispose()
     End Function
 
 
