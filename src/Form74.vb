@@ -150,6 +150,8 @@ Public Class Form74
         g7.FillRectangle(Brushes.White, 0, 0, 30, 60)
         g7.DrawString("{", fntc, Brushes.Black, 0, 0)
         g3.DrawImage(img7, xx - 10, yy - 13, 30, bai)
+        g7.Dispose()
+        img7.Dispose()
     End Sub
     ''' <summary>
     ''' Same as kakko, drawn onto the sheet g.
@@ -160,6 +162,8 @@ Public Class Form74
         g7.FillRectangle(Brushes.White, 0, 0, 30, 60)
         g7.DrawString("{", fntc, Brushes.Black, 0, 0)
         g.DrawImage(img7, xx - 10, yy - 13, 30, bai)
+        g7.Dispose()
+        img7.Dispose()
     End Sub
     ''' <summary>
     ''' Lays out one marked-up string onto the sheet g from (xx, yy), wrapping by su. baia is the
@@ -470,7 +474,7 @@ Public Class Form74
                             End If
                         Next
 
-                        If baisu.IndexOf("√") > 0 Then
+                        If baisu.IndexOf("√") >= 0 Then
                             g.DrawLine(pen1b, hikix + baib, yy - 11, hikix + baib + 15 * hikisuu - 7, yy - 11)
                         End If
                         For i As Integer = 0 To bunbo.Length - 1
@@ -495,7 +499,6 @@ Public Class Form74
                                 g.DrawLine(pen1b, xx + baia + 15 + 15 * (i + 1), 25 + yy - 9, xx + baia + 15 + 15 * (i + 1) + 25, 25 + yy - 9)
                             Else
                                 If hur = False Then
-                                    g.DrawString(bunbo.Substring(i, 1), fonttype1, Brushes.Black, xx + baia + 5 + 15 * (i), 23 + yy - 12)
                                     g.DrawString(bunbo.Substring(i, 1), fonttype1, Brushes.Black, xx + baia + 5 + 15 * (i), 23 + yy - 12)
 
                                 Else
@@ -648,6 +651,8 @@ Public Class Form74
             st = st.Remove(0, 1)
 
         Next
+        g6.Dispose()
+        img6.Dispose()
     End Sub
     ''' <summary>
     ''' Same markup and spacing rules as gyou2, drawing mainly onto g3 (img3, 300×600). It has no
@@ -655,6 +660,8 @@ Public Class Form74
     ''' character.
     ''' </summary>
     Sub gyou23(xx As Integer, yy As Integer, st As String, su As Integer)
+        Dim hikix As Integer
+        Dim hikisuu As Integer
         Dim b As Integer
         Dim daia As Integer
         Dim daib As Integer
@@ -684,7 +691,7 @@ Public Class Form74
         b = 0
         For cnt As Integer = 1 To st.Length
 
-            If (Strings.Left(st, 1) >= "a") And (Strings.Left(st, cnt) <= "z") Then
+            If (Strings.Left(st, 1) >= "a") And (Strings.Left(st, 1) <= "z") Then
 
                 g3.DrawString(Strings.Left(st, 1), fonttype3, Brushes.Black, xx + baia, yy - 6 + 2)
                 If Strings.Left(st, 1) = "m" Or Strings.Left(st, 1) = "w" Then
@@ -703,19 +710,19 @@ Public Class Form74
                     dainum = dainum + " "
                 Next
                 st = st.Remove(0, hikisize) + dainum
-                g.DrawString(hensu, fnti, Brushes.Black, xx + baia + 3, yy)
+                g3.DrawString(hensu, fnti, Brushes.Black, xx + baia + 3, yy)
                 baia = baia + hensu.Length * 32
                 b = b + hensu.Length
 
             ElseIf Strings.Left(st, 1) = "Ò" Then
 
-                g.DrawString("2", fonttype2, Brushes.Black, xx + baia + 3, yy - 12)
+                g3.DrawString("2", fonttype2, Brushes.Black, xx + baia + 3, yy - 12)
 
                 baia = baia + 12
                 b = b + 1
             ElseIf Strings.Left(st, 1) = "Ó" Then
 
-                g.DrawString("3", fonttype2, Brushes.Black, xx + baia + 3, yy - 12)
+                g3.DrawString("3", fonttype2, Brushes.Black, xx + baia + 3, yy - 12)
                 baia = baia + 12
                 b = b + 1
             ElseIf Strings.Left(st, 1) = "~" Then
@@ -876,13 +883,15 @@ Public Class Form74
                         sizex = 0
                         For i As Integer = 0 To baisu.Length - 1
                             If baisu.Substring(i, 1) = "√" Then
-                                g3.DrawString("√", fonttype1, Brushes.Black, baid, yy - 12)
+                                g3.DrawString("√", fonttype1, Brushes.Black, baid + baib, yy - 12)
 
                                 hikiy = baid + 15 + 5
 
                                 baid = baid + 15 + 2
                                 daib = 6
                                 sizen = 2
+                                hikix = baid
+                                hikisuu = baisu.Length - baisu.IndexOf("√")
                             ElseIf baisu.Substring(i, 1) = "Æ" Then
                                 g3.DrawString("+", fonttype1, Brushes.Black, baid + baib, yy - 14)
                                 g3.DrawString("-", fonttype1, Brushes.Black, baid + baib, yy - 4)
@@ -905,6 +914,9 @@ Public Class Form74
                                 End If
                             End If
                         Next
+                        If baisu.IndexOf("√") >= 0 Then
+                            g3.DrawLine(pen1b, hikix + baib, yy - 11, hikix + baib + 15 * hikisuu - 7, yy - 11)
+                        End If
 
                         For i As Integer = 0 To bunbo.Length - 1
                             If bunbo.Substring(i, 1) >= "a" And bunbo.Substring(i, 1) <= "z" Then
@@ -1010,6 +1022,8 @@ Public Class Form74
             st = st.Remove(0, 1)
 
         Next
+        g6.Dispose()
+        img6.Dispose()
     End Sub
     ''' <summary>
     ''' Repeats gyou2's advances and wrapping without drawing on the sheet. Returns the pen offset
@@ -1063,9 +1077,11 @@ Public Class Form74
                 End If
                 b = b + 1
             ElseIf Strings.Left(st, 1) = "=" Then
-                ' The = gets no advance here. Only its left edge is returned, and everything
-                ' before it advances exactly as in gyou2.
+                ' Its left edge is returned, and the = then advances 14 px, exactly as in
+                ' gyou2.
                 yyi = baia
+                baia = baia + 14
+                b = b + 1
             ElseIf Strings.Left(st, 1) = "$" Then
                 st = st.Remove(0, 1) + "   "
                 hikisize = st.IndexOf("$")
@@ -1363,6 +1379,8 @@ Public Class Form74
             st = st.Remove(0, 1)
 
         Next
+        g6.Dispose()
+        img6.Dispose()
         Return yyi
     End Function
     ''' <summary>
