@@ -166,6 +166,8 @@ Public Class Form76
         g3.FillRectangle(Brushes.White, 0, 0, 30, 60)
         g3.DrawString("{", fntc, Brushes.Black, 0, 0)
         Me.g3.DrawImage(img3, xx - 10, yy - 13, 30, bai)
+        g3.Dispose()
+        img3.Dispose()
     End Sub
     ''' <summary>
     ''' Same glyph as kakko, but drawn onto the sheet bitmap img.
@@ -176,6 +178,8 @@ Public Class Form76
         g3.FillRectangle(Brushes.White, 0, 0, 30, 60)
         g3.DrawString("{", fntc, Brushes.Black, 0, 0)
         g.DrawImage(img3, xx - 10, yy - 13, 30, bai)
+        g3.Dispose()
+        img3.Dispose()
     End Sub
     ''' <summary>
     ''' Draws st onto the sheet from (xx, yy), one character per pass. Marker characters stand for a
@@ -447,7 +451,7 @@ Public Class Form76
                             End If
                         End If
                     Next
-                    If stk1.IndexOf("√") > 0 Then
+                    If stk1.IndexOf("√") >= 0 Then
                         g.DrawLine(pen1b, xx2 + f, yy - 11, xx2 + f + 15 * yy2 - 7, yy - 11)
 
                     End If
@@ -469,7 +473,6 @@ Public Class Form76
                             zbl = True
                             g.DrawLine(pen1b, xx + a + 15 + 15 * (cn + 1), 25 + yy - 12 + 3, xx + a + 15 + 15 * (cn + 1) + 25, 25 + yy - 12 + 3)
                         ElseIf zbl = False Then
-                            g.DrawString(stk2.Substring(cn, 1), fonttype1, Brushes.Black, xx + a + 5 + 15 * cn, 23 + yy - 12)
                             g.DrawString(stk2.Substring(cn, 1), fonttype1, Brushes.Black, xx + a + 5 + 15 * cn, 23 + yy - 12)
                         Else
                             g.DrawString(stk2.Substring(cn, 1), fonttype1, Brushes.Black, xx + a + 5 + 15 * cn, 23 + yy - 12 + 4)
@@ -608,6 +611,8 @@ Public Class Form76
             End If
             st = st.Remove(0, 1)
         Next
+        g3.Dispose()
+        img3.Dispose()
     End Sub
     ''' <summary>
     ''' Same markup rules as gyou2, but most parts are drawn onto the 300 x 600 bitmap through g3,
@@ -626,7 +631,7 @@ Public Class Form76
         a = 0
         b = 0
         For col2 = 1 To st.Length
-            If Microsoft.VisualBasic.Left(st, 1) >= "a" And Microsoft.VisualBasic.Left(st, col2) <= "z" Then
+            If Microsoft.VisualBasic.Left(st, 1) >= "a" And Microsoft.VisualBasic.Left(st, 1) <= "z" Then
                 g3.DrawString(Microsoft.VisualBasic.Left(st, 1), fonttype3, Brushes.Black, xx + a, yy - 6 + 2)
                 If Microsoft.VisualBasic.Left(st, 1) = "m" Or Microsoft.VisualBasic.Left(st, 1) = "w" Then
                     a = a + 22
@@ -643,15 +648,15 @@ Public Class Form76
                     stk2 = stk2 + " "
                 Next
                 st = st.Remove(0, e) + stk2
-                g.DrawString(stk1, fnti, Brushes.Black, xx + a + 3, yy)
+                g3.DrawString(stk1, fnti, Brushes.Black, xx + a + 3, yy)
                 a = a + stk1.Length * 32
                 b = b + stk1.Length
             ElseIf Microsoft.VisualBasic.Left(st, 1) = "Ò" Then
-                g.DrawString("2", fonttype2, Brushes.Black, xx + a + 3, yy - 12)
+                g3.DrawString("2", fonttype2, Brushes.Black, xx + a + 3, yy - 12)
                 a = a + 12
                 b = b + 1
             ElseIf Microsoft.VisualBasic.Left(st, 1) = "Ó" Then
-                g.DrawString("3", fonttype2, Brushes.Black, xx + a + 3, yy - 12)
+                g3.DrawString("3", fonttype2, Brushes.Black, xx + a + 3, yy - 12)
                 a = a + 12
                 b = b + 1
             ElseIf Microsoft.VisualBasic.Left(st, 1) = "~" Then
@@ -805,11 +810,13 @@ Public Class Form76
                     m = 0
                     For cn = 0 To stk1.Length - 1
                         If stk1.Substring(cn, 1) = "√" Then
-                            g3.DrawString("√", fonttype1, Brushes.Black, i, yy - 12)
+                            g3.DrawString("√", fonttype1, Brushes.Black, i + f, yy - 12)
                             k = i + 15 + 5
                             i = i + 15 + 2
                             j = 6
                             n = 2
+                            xx2 = i
+                            yy2 = (stk1.Length - stk1.IndexOf("√"))
                         ElseIf stk1.Substring(cn, 1) = "Æ" Then
                             g3.DrawString("+", fonttype1, Brushes.Black, i + f, yy - 14)
                             g3.DrawString("-", fonttype1, Brushes.Black, i + f, yy - 4)
@@ -832,6 +839,9 @@ Public Class Form76
                             End If
                         End If
                     Next
+                    If stk1.IndexOf("√") >= 0 Then
+                        g3.DrawLine(pen1b, xx2 + f, yy - 11, xx2 + f + 15 * yy2 - 7, yy - 11)
+                    End If
 
 
                     For cn = 0 To stk2.Length - 1
@@ -935,6 +945,8 @@ Public Class Form76
             End If
             st = st.Remove(0, 1)
         Next
+        g4.Dispose()
+        img4.Dispose()
     End Sub
 
     ''' <summary>
@@ -970,9 +982,11 @@ Public Class Form76
                 End If
                 b = b + 1
             ElseIf Microsoft.VisualBasic.Left(st, 1) = "=" Then
-                ' Records the offset in front of "=". The "=" itself adds no width in this
-                ' measurement.
+                ' Records the offset in front of "=". The "=" then advances 14 px, as in
+                ' gyou2.
                 g1 = a
+                a = a + 14
+                b = b + 1
 
             ElseIf Microsoft.VisualBasic.Left(st, 1) = "$" Then
                 st = st.Remove(0, 1) + "   "
@@ -1244,6 +1258,8 @@ Public Class Form76
             End If
             st = st.Remove(0, 1)
         Next
+        g3.Dispose()
+        img3.Dispose()
         ' The "=" offset on the line where it was last seen, or 0 when st has none.
         Return g1
     End Function
