@@ -165,6 +165,8 @@ ByVal e As PrintPageEventArgs)
 		g2.FillRectangle(Brushes.White, 0, 0, 30, 60)
 		g2.DrawString("{", fntc, Brushes.Black, 0, 0)
 		g3.DrawImage(img2, xx - 10, yy - 13, 30, bai)
+		g2.Dispose()
+		img2.Dispose()
 
 	End Sub
 	''' <summary>
@@ -177,6 +179,8 @@ ByVal e As PrintPageEventArgs)
 		g2.FillRectangle(Brushes.White, 0, 0, 30, 60)
 		g2.DrawString("{", fntc, Brushes.Black, 0, 0)
 		g.DrawImage(img2, xx - 10, yy - 13, 30, bai)
+		g2.Dispose()
+		img2.Dispose()
 
 	End Sub
 
@@ -475,7 +479,7 @@ ByVal e As PrintPageEventArgs)
 								End If
 							End If
 						Next
-						If st1.IndexOf("√") > 0 Then
+						If st1.IndexOf("√") >= 0 Then
 							g.DrawLine(pen1b, kugiri2 + hoseimax, yy - 11, kugiri2 + hoseimax + 15 * slash2 - 7, yy - 11)
 						End If
 						For i0 As Integer = 0 To st2.Length - 1
@@ -495,7 +499,6 @@ ByVal e As PrintPageEventArgs)
 								g.DrawLine(pen1b, xx + haba + 15 + 15 * (i0 + 1), 25 + yy - 9, xx + haba + 15 + 15 * (i0 + 1) + 25, 25 + yy - 9)
 							Else
 								If rootflug = False Then
-									g.DrawString(Mid(st2, i0 + 1, 1), fonttype1, Brushes.Black, xx + haba + 5 + 15 * i0, 23 + yy - 12)
 									g.DrawString(Mid(st2, i0 + 1, 1), fonttype1, Brushes.Black, xx + haba + 5 + 15 * i0, 23 + yy - 12)
 								Else
 									g.DrawString(Mid(st2, i0 + 1, 1), fonttype1, Brushes.Black, xx + haba + 5 + 15 * i0, 23 + yy - 8)
@@ -631,6 +634,8 @@ ByVal e As PrintPageEventArgs)
 			End If
 			st = st.Remove(0, 1)
 		Next
+		g2.Dispose()
+		img2.Dispose()
 
 
 	End Sub
@@ -657,7 +662,7 @@ ByVal e As PrintPageEventArgs)
 		tyousuu = 0
 		Dim oldhaba, oldyou As Integer
 		For i As Integer = 1 To st.Length
-			If Strings.Left(st, 1) >= "a" And Strings.Left(st, i) <= "z" Then '英字なら
+			If Strings.Left(st, 1) >= "a" And Strings.Left(st, 1) <= "z" Then '英字なら
 				g3.DrawString(Strings.Left(st, 1), fonttype3, Brushes.Black, xx + haba, yy - 6 + 2)
 				If Strings.Left(st, 1) = "m" Or Strings.Left(st, 1) = "w" Then
 					haba = haba + 22
@@ -677,17 +682,17 @@ ByVal e As PrintPageEventArgs)
 					st2 = st2 & " "
 				Next
 				st = st.Remove(0, kugiri) + st2
-				g.DrawString(st1, fnti, Brushes.Black, xx + haba + 3, yy)
+				g3.DrawString(st1, fnti, Brushes.Black, xx + haba + 3, yy)
 				haba = haba + st1.Length * 32
 				tyousuu = tyousuu + st1.Length
 
 			ElseIf Strings.Left(st, 1) = "Ò" Then
-				g.DrawString("2", fonttype2, Brushes.Black, xx + haba + 3, yy - 12)
+				g3.DrawString("2", fonttype2, Brushes.Black, xx + haba + 3, yy - 12)
 				haba = haba + 12
 				tyousuu = tyousuu + 1
 
 			ElseIf Strings.Left(st, 1) = "Ó" Then
-				g.DrawString("3", fonttype2, Brushes.Black, xx + haba + 3, yy - 12)
+				g3.DrawString("3", fonttype2, Brushes.Black, xx + haba + 3, yy - 12)
 				haba = haba + 12
 				tyousuu = tyousuu + 1
 
@@ -852,11 +857,13 @@ ByVal e As PrintPageEventArgs)
 						oldhaba = 0
 						For i0 As Integer = 0 To st1.Length - 1
 							If Mid(st1, i0 + 1, 1) = "√" Then
-								g3.DrawString("√", fonttype1, Brushes.Black, hosu, yy - 12)
+								g3.DrawString("√", fonttype1, Brushes.Black, hosu + hoseimax, yy - 12)
 								slash = hosu + 15 + 5
 								hosu = hosu + 15 + 2
 								kugiri = 6
 								oldyou = 2
+								kugiri2 = hosu
+								slash2 = st1.Length - st1.IndexOf("√")
 							ElseIf Mid(st1, i0 + 1, 1) = "Æ" Then
 								g3.DrawString("+", fonttype1, Brushes.Black, hosu + hoseimax, yy - 14)
 								g3.DrawString("-", fonttype1, Brushes.Black, hosu + hoseimax, yy - 4)
@@ -880,6 +887,9 @@ ByVal e As PrintPageEventArgs)
 								End If
 							End If
 						Next
+						If st1.IndexOf("√") >= 0 Then
+							g3.DrawLine(pen1b, kugiri2 + hoseimax, yy - 11, kugiri2 + hoseimax + 15 * slash2 - 7, yy - 11)
+						End If
 						For i0 As Integer = 0 To st2.Length - 1
 							If Mid(st2, i0 + 1, 1) >= "a" And Mid(st2, i0 + 1, 1) <= "z" Then
 								g3.DrawString(Mid(st2, i0 + 1, 1), fonttype3, Brushes.Black, xx + haba + 5 + 15 * i0, 23 + yy - 12 - 5 + 2)
@@ -982,6 +992,8 @@ ByVal e As PrintPageEventArgs)
 			End If
 			st = st.Remove(0, 1)
 		Next
+		g2.Dispose()
+		img2.Dispose()
 
 
 	End Sub
@@ -1026,9 +1038,10 @@ ByVal e As PrintPageEventArgs)
 				tyousuu = tyousuu + 1
 
 			ElseIf Strings.Left(st, 1) = "=" Then
-				' "=" records its offset but adds no width here, while gyou2 draws it 14 px wide.
-				' Offsets before the first "=" are still the same in both.
+				' "=" records its offset and then advances 14 px, as gyou2 draws it 14 px wide.
 				Itimojix = haba
+				haba = haba + 14
+				tyousuu = tyousuu + 1
 			ElseIf Strings.Left(st, 1) = "$" Then
 				st = st.Remove(0, 1) + "   "
 				kugiri = st.IndexOf("$")
@@ -1316,6 +1329,8 @@ ByVal e As PrintPageEventArgs)
 			End If
 			st = st.Remove(0, 1)
 		Next
+		g2.Dispose()
+		img2.Dispose()
 		' This is an offset within the line, since haba restarts at 0 after a wrap.
 		Return Itimojix
 
@@ -1498,7 +1513,7 @@ ByVal e As PrintPageEventArgs)
 		ii = 1040
 		jj = 0
 		If moniti(1) = 4 Then
-			gyou2(0, 90, mondai(0), 20)
+			gyou2(0, 90 + ii, mondai(0), 20)
 
 			For i As Integer = 1 To 4
 				Dim s1 As String = ""
