@@ -152,6 +152,8 @@ Public Class Form82
         g4.FillRectangle(Brushes.White, 0, 0, 30, 60)
         g4.DrawString("{", fntc, Brushes.Black, 0, 0)
         g3.DrawImage(img4, xx - 10, yy - 13, 30, bai)
+        g4.Dispose()
+        img4.Dispose()
 
     End Sub
     ''' <summary>
@@ -164,6 +166,8 @@ Public Class Form82
         g4.FillRectangle(Brushes.White, 0, 0, 30, 60)
         g4.DrawString("{", fntc, Brushes.Black, 0, 0)
         g.DrawImage(img4, xx - 10, yy - 13, 30, bai)
+        g4.Dispose()
+        img4.Dispose()
 
     End Sub
 
@@ -520,10 +524,10 @@ Public Class Form82
                                 End If
                             End If
                         Next
-                        ' In this branch the overbar is drawn only when √ is not the first
-                        ' character, and it runs 15 * tito - 7 pixels. Example: "2√3" gives tito =
+                        ' In this branch the overbar is drawn whenever the numerator holds a √,
+                        ' and it runs 15 * tito - 7 pixels. Example: "2√3" gives tito =
                         ' 2 and a 23-pixel bar.
-                        If bunbosu.IndexOf("√") > 0 Then
+                        If bunbosu.IndexOf("√") >= 0 Then
 
                             g.DrawLine(pen1b, max + oo, yy - 11, max + oo + 15 * tito - 7, yy - 11)
 
@@ -556,8 +560,6 @@ Public Class Form82
                             Else
                                 If renten = False Then
                                     g.DrawString(bunsisu.Substring(i, 1), fonttype1, Brushes.Black, xx + aa + 5 + 15 * i, 23 + yy - 12)
-                                    g.DrawString(bunsisu.Substring(i, 1), fonttype1,
-                                         Brushes.Black, xx + aa + 5 + 15 * i, 23 + yy - 12)
                                 Else
                                     g.DrawString(bunsisu.Substring(i, 1), fonttype1,
                                       Brushes.Black, xx + aa + 5 + 15 * i, 23 + yy - 8)
@@ -727,6 +729,8 @@ Public Class Form82
 
             st = st.Remove(0, 1)
         Next
+        g5.Dispose()
+        img5.Dispose()
     End Sub
     ''' <summary>
     ''' Same layout rules as gyou2, but the text goes mostly onto g3 (300×600). The renten markers
@@ -734,6 +738,8 @@ Public Class Form82
     ''' and fnt, so the bold option does not reach it.
     ''' </summary>
     Public Sub gyou23(ByVal xx As Integer, ByVal yy As Integer, ByVal st As String, ByVal su As Integer)
+        Dim max As Integer
+        Dim tito As Integer
         Dim bunbosu, bunsisu As String
         Dim i, ii, jj, k, j3, oo, aa, kk, kk2, jj2, titokaigyou As Integer
         Dim bunsuu2, bunsisu3 As Integer
@@ -751,7 +757,7 @@ Public Class Form82
 
         For jj = 1 To st.Length
 
-            If Microsoft.VisualBasic.Left(st, 1) >= "a" And Microsoft.VisualBasic.Left(st, jj) <= "z" Then
+            If Microsoft.VisualBasic.Left(st, 1) >= "a" And Microsoft.VisualBasic.Left(st, 1) <= "z" Then
 
                 g3.DrawString(Microsoft.VisualBasic.Left(st, 1), fonttype3,
                              Brushes.Black, xx + aa, yy - 6 + 2)
@@ -777,16 +783,16 @@ Public Class Form82
 
                 st = st.Remove(0, i) & around1
 
-                g.DrawString(around, fnti, Brushes.Black, xx + aa + 3, yy)
+                g3.DrawString(around, fnti, Brushes.Black, xx + aa + 3, yy)
                 aa = aa + around.Length * 32
                 k = k + around.Length
             ElseIf Microsoft.VisualBasic.Left(st, 1) = "Ò" Then 'highのにannning
-                g.DrawString("2", fonttype2,
+                g3.DrawString("2", fonttype2,
              Brushes.Black, xx + aa + 3, yy - 12)
                 aa = aa + 12
                 k = k + 1
             ElseIf Microsoft.VisualBasic.Left(st, 1) = "Ó" Then 'highのにannning
-                g.DrawString("3", fonttype2,
+                g3.DrawString("3", fonttype2,
              Brushes.Black, xx + aa + 3, yy - 12)
                 aa = aa + 12
                 k = k + 1
@@ -980,7 +986,7 @@ Public Class Form82
                         For i = 0 To bunbosu.Length - 1
                             If bunbosu.Substring(i, 1) = "√" Then
                                 g3.DrawString("√", fonttype1,
-                                 Brushes.Black, ii, yy - 12)
+                                 Brushes.Black, ii + oo, yy - 12)
 
                                 kk = ii + 15 + 5
                                 ii = ii + 15 + 2
@@ -988,6 +994,8 @@ Public Class Form82
                                 j3 = 6
                                 titokaigyou = 2
 
+                                max = ii
+                                tito = bunbosu.Length - bunbosu.IndexOf("√")
                             ElseIf bunbosu.Substring(i, 1) = "Æ" Then
                                 g3.DrawString("+", fonttype1,
                                  Brushes.Black, ii + oo, yy - 14)
@@ -1016,6 +1024,9 @@ Public Class Form82
                                 End If
                             End If
                         Next
+                        If bunbosu.IndexOf("√") >= 0 Then
+                            g3.DrawLine(pen1b, max + oo, yy - 11, max + oo + 15 * tito - 7, yy - 11)
+                        End If
 
                         For i = 0 To bunsisu.Length - 1
                             If bunsisu.Substring(i, 1) >= "a" And bunsisu.Substring(i, 1) <= "z" Then
@@ -1142,6 +1153,8 @@ Public Class Form82
 
             st = st.Remove(0, 1)
         Next
+        g5.Dispose()
+        img5.Dispose()
     End Sub
 
     ''' <summary>
@@ -1183,8 +1196,10 @@ Public Class Form82
                 End If
                 k = k + 1
             ElseIf Microsoft.VisualBasic.Left(st, 1) = "=" Then
-                ' The "=" adds no width here. The value returned is where gyou2 draws it.
+                ' The value returned is where gyou2 draws the "=", which then advances 14 px.
                 GyouIti = aa
+                aa = aa + 14
+                k = k + 1
 
             ElseIf Microsoft.VisualBasic.Left(st, 1) = "$" Then
 
@@ -1549,6 +1564,8 @@ Public Class Form82
 
             st = st.Remove(0, 1)
         Next
+        g5.Dispose()
+        img5.Dispose()
 
     End Function
     ''' <summary>
@@ -2176,16 +2193,16 @@ Public Class Form82
 
                     gyou2(86 + tayo2 + 650 + 400, 75 * i + kaisuu + 110, nazo1 & "," & nazo2, 20)
                     gyou2(86 + tayo2 + 650 + 220, 75 * i + kaisuu, nazo3, 20)
-                    ' GyouIti measures with su 35 while the lines are drawn with su 20. The
-                    ' offsets agree only while each line fits without wrapping at width 20.
-                    gyousuu1 = GyouIti(86 + tayo2 + 650 + 220, 75 * i + kaisuu, nazo3, 35)
+                    ' GyouIti measures with su 20, as the lines are drawn, so the offsets agree
+                    ' even when a line wraps.
+                    gyousuu1 = GyouIti(86 + tayo2 + 650 + 220, 75 * i + kaisuu, nazo3, 20)
 
-                    gyousuu3 = GyouIti(86 + tayo2 + 650 + 220, 75 * i + kaisuu, nazo4, 35)
+                    gyousuu3 = GyouIti(86 + tayo2 + 650 + 220, 75 * i + kaisuu, nazo4, 20)
 
                     gyou2(86 + tayo2 + 650 + 220 + gyousuu1 - gyousuu3, 75 * i + kaisuu + 30, nazo4, 20)
 
 
-                    gyousuu3 = GyouIti(86 + tayo2 + 650 + 220, 75 * i + kaisuu + 60, ninmei, 35)
+                    gyousuu3 = GyouIti(86 + tayo2 + 650 + 220, 75 * i + kaisuu + 60, ninmei, 20)
 
                     gyou2(86 + tayo2 + 650 + 220 + gyousuu1 - gyousuu3, 75 * i + kaisuu + 60, ninmei, 20)
 
@@ -2200,14 +2217,14 @@ Public Class Form82
 
                     gyou2(86 + tayo2 + 400, 75 * i + 75 + kaisuu + 110, nazo1 & "," & nazo2, 20)
                     gyou2(86 + tayo2 + 220, 75 * i + 75 + kaisuu, nazo3, 20)
-                    gyousuu1 = GyouIti(86 + tayo2 + 220, 75 * i + kaisuu, nazo3, 35)
+                    gyousuu1 = GyouIti(86 + tayo2 + 220, 75 * i + kaisuu, nazo3, 20)
 
-                    gyousuu2 = GyouIti(86 + tayo2 + 220, 75 * i + kaisuu + 75 + 30, nazo4, 35)
+                    gyousuu2 = GyouIti(86 + tayo2 + 220, 75 * i + kaisuu + 75 + 30, nazo4, 20)
 
                     gyou2(86 + tayo2 + 220 + gyousuu1 - gyousuu2, 75 * i + 75 + kaisuu + 30, nazo4, 20)
 
 
-                    gyousuu2 = GyouIti(86 + tayo2 + 220, 75 * i + kaisuu + 75 + 60, ninmei, 35)
+                    gyousuu2 = GyouIti(86 + tayo2 + 220, 75 * i + kaisuu + 75 + 60, ninmei, 20)
 
 
                     gyou2(86 + tayo2 + 220 + gyousuu1 - gyousuu2, 75 * i + 75 + kaisuu + 60, ninmei, 20)
