@@ -137,6 +137,8 @@ Public Class Form83
         gk.FillRectangle(Brushes.White, 0, 0, 30, 60)
         gk.DrawString("{", fntc, Brushes.Black, 0, 0)
         g3.DrawImage(kakko, xx - 10, yy - 13, 30, bai)
+        gk.Dispose()
+        kakko.Dispose()
     End Sub
 
     ''' <summary>
@@ -151,6 +153,8 @@ Public Class Form83
         gk.FillRectangle(Brushes.White, 0, 0, 30, 60)
         gk.DrawString("{", fntc, Brushes.Black, 0, 0)
         g.DrawImage(kakko, xx - 10, yy - 13, 30, bai)
+        gk.Dispose()
+        kakko.Dispose()
     End Sub
 
     ''' <summary>
@@ -464,9 +468,9 @@ Public Class Form83
                         End If
                     Next
                     ' In this branch the overline length comes from w2, the number of characters
-                    ' from √ to the end of the numerator: 15 px each, minus 7. It is drawn only
-                    ' when √ is not the first character.
-                    If sta.IndexOf("√") > 0 Then
+                    ' from √ to the end of the numerator: 15 px each, minus 7. It is drawn
+                    ' whenever the numerator holds a √.
+                    If sta.IndexOf("√") >= 0 Then
                         g.DrawLine(pen1b, w1 + hada, gyouy - 11, w1 + hada + 15 * w2 - 7, gyouy - 11)
                     End If
                     For j As Integer = 0 To stb.Length - 1
@@ -490,8 +494,6 @@ Public Class Form83
                             g.DrawLine(pen1b, xx + suuxx + 15 + 15 * (j + 1), 25 + gyouy - 9, xx + suuxx + 15 + 15 * (j + 1) + 25, 25 + gyouy - 9)
                         Else
                             If torimatu = False Then
-                                g.DrawString(stb.Substring(j, 1), fonttype1, Brushes.Black, xx + suuxx + 5 + 15 * j, 23 + gyouy - 12)
-
                                 g.DrawString(stb.Substring(j, 1), fonttype1, Brushes.Black, xx + suuxx + 5 + 15 * j, 23 + gyouy - 12)
                             Else
                                 g.DrawString(stb.Substring(j, 1), fonttype1, Brushes.Black, xx + suuxx + 5 + 15 * j, 23 + gyouy - 8)
@@ -631,11 +633,15 @@ Public Class Form83
             End If
             st = st.Remove(0, 1)
         Next
+        gk.Dispose()
+        kigou.Dispose()
 
 
     End Sub
 
     Sub gyou23(ByVal xx As Integer, ByVal yy As Integer, ByVal st As String, ByVal su As Integer)
+        Dim w1 As Integer
+        Dim w2 As Integer
         Dim kigou As New Bitmap(50, 100)
         Dim gk As Graphics = Graphics.FromImage(kigou)
 
@@ -677,7 +683,7 @@ Public Class Form83
 
 
         For kaisuu = 1 To st.Length
-            If Strings.Left(st, 1) >= "a" And Strings.Left(st, kaisuu) <= "z" Then        'ｉｗｍｔｏ
+            If Strings.Left(st, 1) >= "a" And Strings.Left(st, 1) <= "z" Then        'ｉｗｍｔｏ
                 g3.DrawString(Strings.Left(st, 1), fonttype3, Brushes.Black, xx + suuxx, gyouy - 6 + 2)
 
                 If Strings.Left(st, 1) = "m" Or Strings.Left(st, 1) = "w" Then
@@ -696,15 +702,15 @@ Public Class Form83
                     stb = stb + " "
                 Next
                 st = st.Remove(0, bunretu) + stb
-                g.DrawString(sta, fnti, Brushes.Black, xx + suuxx + 3, gyouy)
+                g3.DrawString(sta, fnti, Brushes.Black, xx + suuxx + 3, gyouy)
                 suuxx = suuxx + sta.Length * 32
                 bnsu = bnsu + sta.Length
             ElseIf Strings.Left(st, 1) = "Ò" Then
-                g.DrawString("2", fonttype2, Brushes.Black, xx + suuxx + 3, gyouy - 12)
+                g3.DrawString("2", fonttype2, Brushes.Black, xx + suuxx + 3, gyouy - 12)
                 suuxx = suuxx + 12
                 bnsu = bnsu + 1
             ElseIf Strings.Left(st, 1) = "Ó" Then
-                g.DrawString("3", fonttype2, Brushes.Black, xx + suuxx + 3, gyouy - 12)
+                g3.DrawString("3", fonttype2, Brushes.Black, xx + suuxx + 3, gyouy - 12)
                 suuxx = suuxx + 12
                 bnsu = bnsu + 1
             ElseIf Strings.Left(st, 1) = "~" Then
@@ -855,11 +861,13 @@ Public Class Form83
 
                     For ij As Integer = 0 To sta.Length - 1
                         If sta.Substring(ij, 1) = "√" Then
-                            g3.DrawString("√", fonttype1, Brushes.Black, hadaw, gyouy - 12)
+                            g3.DrawString("√", fonttype1, Brushes.Black, hadaw + hada, gyouy - 12)
                             flghxx = hadaw + 15 + 5
                             hadaw = hadaw + 15 + 2
                             flg = 6
                             flghaface = 2
+                            w1 = hadaw
+                            w2 = sta.Length - sta.IndexOf("√")
                         ElseIf sta.Substring(ij, 1) = "Æ" Then
                             g3.DrawString("+", fonttype1, Brushes.Black, hadaw + hada, gyouy - 14)
                             g3.DrawString("-", fonttype1, Brushes.Black, hadaw + hada, gyouy - 4)
@@ -880,6 +888,9 @@ Public Class Form83
                             End If
                         End If
                     Next
+                    If sta.IndexOf("√") >= 0 Then
+                        g3.DrawLine(pen1b, w1 + hada, gyouy - 11, w1 + hada + 15 * w2 - 7, gyouy - 11)
+                    End If
 
                     For j As Integer = 0 To stb.Length - 1
                         If stb.Substring(j, 1) >= "a" And stb.Substring(j, 1) <= "z" Then
@@ -981,6 +992,8 @@ Public Class Form83
             End If
             st = st.Remove(0, 1)
         Next
+        gk.Dispose()
+        kigou.Dispose()
 
     End Sub
 
@@ -1051,8 +1064,10 @@ Public Class Form83
 
             ElseIf Strings.Left(st, 1) = "=" Then
                 ' Records the cursor before the = is counted, which is the spot where gyou2 draws
-                ' it. The = itself adds no width here.
+                ' it. The = then advances 14 px, as in gyou2.
                 syuiti = suuxx
+                suuxx = suuxx + 14
+                bnsu = bnsu + 1
             ElseIf Strings.Left(st, 1) = "$" Then
                 st = st.Remove(0, 1) + "   "
                 bunretu = st.IndexOf("$")
@@ -1317,6 +1332,8 @@ Public Class Form83
             End If
             st = st.Remove(0, 1)
         Next
+        gk.Dispose()
+        kigou.Dispose()
         Return syuiti
     End Function
 
@@ -1754,10 +1771,10 @@ Public Class Form83
                     gyou2(86 + yi + 620 + 30 + 220, 125 * i + xi - 100, stc, 20)
                     ' GyouIti's position arguments do not affect its result, so only the text
                     ' decides the alignment. Its su matters only if a line would wrap.
-                    bunkai = GyouIti(86 + yi + 620 + 30 + 220, 125 * i + xi - 100, stc, 35)
-                    bunkai2 = GyouIti(86 + yi + 620 + 30 + 220, 125 * i + xi - 100, sirase4, 35)
+                    bunkai = GyouIti(86 + yi + 620 + 30 + 220, 125 * i + xi - 100, stc, 20)
+                    bunkai2 = GyouIti(86 + yi + 620 + 30 + 220, 125 * i + xi - 100, sirase4, 20)
                     gyou2(86 + yi + 620 + 30 + 220 + bunkai - bunkai2, 125 * i + xi - 100 + 30, sirase4, 20)
-                    bunkai2 = GyouIti(86 + yi + 620 + 30 + 220, 125 * i + xi - 100 + 60, sirase2, 35)
+                    bunkai2 = GyouIti(86 + yi + 620 + 30 + 220, 125 * i + xi - 100 + 60, sirase2, 20)
                     gyou2(86 + yi + 620 + 30 + 220 + bunkai - bunkai2, 125 * i + xi - 100 + 60, sirase2, 20)
                     gyou2(86 + yi + 620 + 30 + 220, 125 * i + xi - 100 + 90, monstkota(i + 10), 20)
                 Else
@@ -1767,10 +1784,10 @@ Public Class Form83
                     gyou2(86 + yi, 125 * i + 125 + xi - 100 + 55, stb, 20)
                     gyou2(86 + yi + 400, 125 * i + 125 + xi - 100 + 130, sta1 + "," + sta2, 20)
                     gyou2(86 + yi + 220, 125 * i + 125 + xi - 100, stc, 20)
-                    bunkai = GyouIti(86 + yi + 220, 125 * i + xi - 100, stc, 35)
-                    bunkai2 = GyouIti(86 + yi + 220, 125 * i + xi - 100 + 125 + 30, sirase4, 35)
+                    bunkai = GyouIti(86 + yi + 220, 125 * i + xi - 100, stc, 20)
+                    bunkai2 = GyouIti(86 + yi + 220, 125 * i + xi - 100 + 125 + 30, sirase4, 20)
                     gyou2(86 + yi + 220 + bunkai - bunkai2, 125 * i + 125 + xi - 100 + 30, sirase4, 20)
-                    bunkai2 = GyouIti(86 + yi + 220, 125 * i + xi - 100 + 125 + 60, sirase2, 35)
+                    bunkai2 = GyouIti(86 + yi + 220, 125 * i + xi - 100 + 125 + 60, sirase2, 20)
                     gyou2(86 + yi + 220 + bunkai - bunkai2, 125 * i + 125 + xi - 100 + 60, sirase2, 20)
                     gyou2(86 + yi + 220, 125 * i + 125 + xi - 100 + 90, monstkota(i + 10), 20)
                 End If
