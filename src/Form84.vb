@@ -160,6 +160,8 @@ Public Class Form84
         g22.FillRectangle(Brushes.White, 0, 0, 30, 60)
         g22.DrawString("{", fntc, Brushes.Black, 0, 0)
         g3.DrawImage(img22, xx - 10, yy - 13, 30, bai)
+        g22.Dispose()
+        img22.Dispose()
     End Sub
     ''' <summary>
     ''' Same brace as kakko, but drawn onto the main sheet through g.
@@ -170,6 +172,8 @@ Public Class Form84
         g22.FillRectangle(Brushes.White, 0, 0, 30, 60)
         g22.DrawString("{", fntc, Brushes.Black, 0, 0)
         g.DrawImage(img22, xx - 10, yy - 13, 30, bai)
+        g22.Dispose()
+        img22.Dispose()
     End Sub
 
     ''' <summary>
@@ -463,9 +467,9 @@ Public Class Form84
                             Next
 
                             ' In this branch the overline covers ki characters, from the √ to the
-                            ' end of the numerator, at 15 px each less 7. It is drawn only when √
-                            ' is not the first character.
-                            If seisuuno1.IndexOf(ROOT) > 0 Then
+                            ' end of the numerator, at 15 px each less 7. It is drawn whenever
+                            ' the numerator holds a √.
+                            If seisuuno1.IndexOf(ROOT) >= 0 Then
                                 g.DrawLine(pen1b, sakix + del, yy - 12 + 1, sakix + del + 15 * ki - 7, yy - 12 + 1)
                             End If
                             For i = 0 To seisuuno2.Length - 1
@@ -485,7 +489,6 @@ Public Class Form84
                                     g.DrawLine(pen1b, xx + ai + 15 + 15 * (i + 1), 25 + yy - 12 + 3, xx + ai + 15 + 15 * (i + 1) + 25, 25 + yy - 12 + 3)
                                 Else
                                     If ruEiSuu = False Then
-                                        g.DrawString(seisuuno2.Substring(i, 1), fonttype1, Brushes.Black, xx + ai + 5 + 15 * i, 23 + yy - 12)
                                         g.DrawString(seisuuno2.Substring(i, 1), fonttype1, Brushes.Black, xx + ai + 5 + 15 * i, 23 + yy - 12)
                                     Else
                                         g.DrawString(seisuuno2.Substring(i, 1), fonttype1, Brushes.Black, xx + ai + 5 + 15 * i, 23 + yy - 12 + 4)
@@ -621,15 +624,19 @@ Public Class Form84
 
             st = st.Remove(0, 1)
         Next
+        g22.Dispose()
+        img22.Dispose()
     End Sub
 
 
 
     ''' <summary>
-    ''' Variant of gyou2 for the same markup. Most branches draw through g3 onto img3; the $, Ò and
-    ''' Ó branches draw through g. It has no Þ/Ý flag, and its denominators take no √ markers.
+    ''' Variant of gyou2 for the same markup. Its branches draw through g3 onto img3. It has no Þ/Ý
+    ''' flag, and its denominators take no √ markers.
     ''' </summary>
     Sub gyou23(xx As Integer, yy As Integer, st As String, su As Integer)
+        Dim sakix As Integer
+        Dim ki As Integer
         Dim ai, jj, aa, i, sa, del, oam, gam, syaa, sa5, sa3n, sn, sz, iti, isu, isu2, haba As Integer     'ai:文字の幅 ,jj:文字の高さ
         Dim seisuuno1 As String
         Dim seisuuno2 As String
@@ -647,7 +654,7 @@ Public Class Form84
         aa = 0
         For isu = 1 To st.Length
             ' Same wrap and advance rules as gyou2.
-            If Strings.Left(st, 1) >= "a" And Strings.Left(st, isu) <= "z" Then
+            If Strings.Left(st, 1) >= "a" And Strings.Left(st, 1) <= "z" Then
                 g3.DrawString(Strings.Left(st, 1), fonttype3, Brushes.Black, xx + ai, yy - 6 + 2)
                 If Strings.Left(st, 1) = "m" Or Strings.Left(st, 1) = "w" Then
                     ai = ai + 22
@@ -665,15 +672,15 @@ Public Class Form84
                     seisuuno = seisuuno + " "
                 Next
                 st = st.Remove(0, sz) + seisuuno
-                g.DrawString(seisuuno22, fnti, Brushes.Black, xx + ai + 3, yy)
+                g3.DrawString(seisuuno22, fnti, Brushes.Black, xx + ai + 3, yy)
                 ai = ai + seisuuno22.Length * 32
                 aa = aa + seisuuno22.Length
             ElseIf Strings.Left(st, 1) = "Ò" Then
-                g.DrawString("2", fonttype2, Brushes.Black, xx + ai + 3, yy - 12)
+                g3.DrawString("2", fonttype2, Brushes.Black, xx + ai + 3, yy - 12)
                 ai = ai + 12
                 aa = aa + 1
             ElseIf Strings.Left(st, 1) = "Ó" Then
-                g.DrawString("3", fonttype2, Brushes.Black, xx + ai + 3, yy - 12)
+                g3.DrawString("3", fonttype2, Brushes.Black, xx + ai + 3, yy - 12)
                 ai = ai + 12
                 aa = aa + 1
             ElseIf Strings.Left(st, 1) = "~" Then
@@ -840,11 +847,13 @@ Public Class Form84
 
                             For i = 0 To seisuuno1.Length - 1
                                 If seisuuno1.Substring(i, 1) = ROOT Then
-                                    g3.DrawString(ROOT, fonttype1, Brushes.Black, gam, yy - 12)
+                                    g3.DrawString(ROOT, fonttype1, Brushes.Black, gam + del, yy - 12)
                                     sa5 = gam + 15 + 5
                                     gam = gam + 15 + 2
                                     sa3n = 6
                                     syaa = 2
+                                    sakix = gam
+                                    ki = seisuuno1.Length - seisuuno1.IndexOf(ROOT)
                                 Else
                                     If seisuuno1.Substring(i, 1) = "Æ" Then
                                         g3.DrawString("+", fonttype1, Brushes.Black, gam + del, yy - 12 - 2)
@@ -870,6 +879,9 @@ Public Class Form84
                                     End If
                                 End If
                             Next
+                            If seisuuno1.IndexOf(ROOT) >= 0 Then
+                                g3.DrawLine(pen1b, sakix + del, yy - 12 + 1, sakix + del + 15 * ki - 7, yy - 12 + 1)
+                            End If
 
                             For i = 0 To seisuuno2.Length - 1
                                 If seisuuno2.Substring(i, 1) >= "a" And seisuuno2.Substring(i, 1) <= "z" Then
@@ -976,6 +988,8 @@ Public Class Form84
             End If
             st = st.Remove(0, 1)
         Next
+        g22.Dispose()
+        img22.Dispose()
     End Sub
 
     ''' <summary>
@@ -1018,8 +1032,10 @@ Public Class Form84
                 End If
                 aa = aa + 1
             ElseIf Strings.Left(st, 1) = "=" Then
-                ' "=" records the offset here but advances nothing.
+                ' "=" records the offset here, then advances 14 px as in gyou2.
                 kotae = ai
+                ai = ai + 14
+                aa = aa + 1
             ElseIf Strings.Left(st, 1) = "$" Then
                 st = st.Remove(0, 1) + "   "
                 sz = st.IndexOf("$")
@@ -1307,6 +1323,8 @@ Public Class Form84
 
             st = st.Remove(0, 1)
         Next
+        g22.Dispose()
+        img22.Dispose()
         Return kotae
     End Function
 
@@ -1779,11 +1797,11 @@ Public Class Form84
                     gyou2(86 + gaa + 650 + 350 + 50, 190 * ss + ya - 200 + 130, seisuuK4 + "," + seisuuK5, 20)
                     gyou2(86 + gaa + 650 + 220, 190 * ss + ya - 200, seiss, 20) 'ア=3/5 
 
-                    ggaa = GyouIti(86 + gaa + 650 + 220, 190 * ss + ya - 200, seiss, 35)
-                    ggaa2 = GyouIti(86 + gaa + 650 + 220, 190 * ss + ya - 200, seiskk, 35)
+                    ggaa = GyouIti(86 + gaa + 650 + 220, 190 * ss + ya - 200, seiss, 20)
+                    ggaa2 = GyouIti(86 + gaa + 650 + 220, 190 * ss + ya - 200, seiskk, 20)
 
                     gyou2(86 + gaa + 650 + 220 + ggaa - ggaa2, 190 * ss + ya - 200 + 30, seiskk, 20)
-                    ggaa2 = GyouIti(86 + gaa + 650 + 220, 190 * ss + ya - 200 + 60, seisuuno23, 35)
+                    ggaa2 = GyouIti(86 + gaa + 650 + 220, 190 * ss + ya - 200 + 60, seisuuno23, 20)
 
                     gyou2(86 + gaa + 650 + 220 + ggaa - ggaa2, 190 * ss + ya - 200 + 60, seisuuno23, 20)
                     gyou2(86 + gaa + 650 + 220, 190 * ss + ya - 200 + 90, monstkota(ss + 10 + 6), 20)
@@ -1797,13 +1815,13 @@ Public Class Form84
 
                     gyou2(86 + gaa + 220, 190 * ss + 190 + ya - 200, seiss, 20) 'ア=3/5 
 
-                    ggaa = GyouIti(86 + gaa + 220, 190 * ss + ya - 200, seiss, 35)
+                    ggaa = GyouIti(86 + gaa + 220, 190 * ss + ya - 200, seiss, 20)
                     ' The yy passed to GyouIti does not change its result; only the x arguments
                     ' matter here.
-                    ggaa2 = GyouIti(86 + gaa + 220, 190 * ss + ya - 200 + 190 + 30, seiskk, 35)
+                    ggaa2 = GyouIti(86 + gaa + 220, 190 * ss + ya - 200 + 190 + 30, seiskk, 20)
 
                     gyou2(86 + gaa + 220 + ggaa - ggaa2, 190 * ss + 190 + ya - 200 + 30, seiskk, 20)
-                    ggaa2 = GyouIti(86 + gaa + 220, 190 * ss + ya - 200 + 190 + 60, seisuuno23, 35)
+                    ggaa2 = GyouIti(86 + gaa + 220, 190 * ss + ya - 200 + 190 + 60, seisuuno23, 20)
 
                     gyou2(86 + gaa + 220 + ggaa - ggaa2, 190 * ss + 190 + ya - 200 + 60, seisuuno23, 20)
                     gyou2(86 + gaa + 220, 190 * ss + 190 + ya - 200 + 90, monstkota(ss + 10 + 6), 20)
