@@ -141,6 +141,8 @@ Public Class Form86
         g1.FillRectangle(Brushes.White, 0, 0, 30, 60)
         g1.DrawString("{", fntc, Brushes.Black, 0, 0)
         g3.DrawImage(img1, xx-10, yy-13, 30, bai)
+        g1.Dispose()
+        img1.Dispose()
     End Sub
     ''' <summary>
     ''' Same as kakko but onto the page through g. Modes 5 to 7 pass 150 so the brace spans both
@@ -152,6 +154,8 @@ Public Class Form86
         g1.FillRectangle(Brushes.White, 0, 0, 30, 60)
         g1.DrawString("{", fntc, Brushes.Black, 0, 0)
         g.DrawImage(img1, xx - 10, yy - 13, 30, bai)
+        g1.Dispose()
+        img1.Dispose()
     End Sub
     ''' <summary>
     ''' Lays out one markup string on the page through g, left to right from (xx, yy + 12), wrapping
@@ -427,10 +431,10 @@ Public Class Form86
                             End If
                         End If
                     Next q
-                    ' This overbar is drawn only when "√" is not the first numerator character.
+                    ' This overbar is drawn whenever the numerator holds a "√".
                     ' Its length is 15 px per character from the root on, less 7. For "2√3", h = 2
                     ' and the bar is 23 px.
-                    If sn.IndexOf("√") > 0 Then
+                    If sn.IndexOf("√") >= 0 Then
                         g.DrawLine(pen1b, p + rs, yy - 11, p + rs + 15 * h - 7, yy - 11)
                     End If
                     For w As Integer = 0 To ns.Length - 1
@@ -450,7 +454,6 @@ Public Class Form86
                             g.DrawLine(pen1b, xx + i2 + 15 + 15 * (w + 1), 25 + yy - 9, xx + i2 + 15 + 15 * (w + 1) + 25, 25 + yy - 9)
                         Else
                             If fla = False Then
-                                g.DrawString(ns.Substring(w, 1), fonttype1, Brushes.Black, xx + i2 + 5 + 15 * w, 23 + yy - 12)
                                 g.DrawString(ns.Substring(w, 1), fonttype1, Brushes.Black, xx + i2 + 5 + 15 * w, 23 + yy - 12)
                             Else
                                 g.DrawString(ns.Substring(w, 1), fonttype1, Brushes.Black, xx + i2 + 5 + 15 * w, 23 + yy - 8)
@@ -593,6 +596,8 @@ Public Class Form86
             End If
             st = st.Remove(0, 1)
         Next i
+        g1.Dispose()
+        img1.Dispose()
     End Sub
     ''' <summary>
     ''' Same layout rules as gyou2, but most tokens are drawn onto g3 (the 300×600 image). It has no
@@ -610,7 +615,7 @@ Public Class Form86
         su2 = 0
         For i As Integer = 1 To st.Length
 
-            If Strings.Left(st, 1) >= "a" And Strings.Left(st, i) <= "z" Then
+            If Strings.Left(st, 1) >= "a" And Strings.Left(st, 1) <= "z" Then
                 g3.DrawString(Strings.Left(st, 1), fonttype3, Brushes.Black, xx + i2, yy - 6 + 2)
                 If Strings.Left(st, 1) = "m" Or Strings.Left(st, 1) = "w" Then
                     i2 = i2 + 22
@@ -627,15 +632,15 @@ Public Class Form86
                     sn2 = sn2 + " "
                 Next s
                 st = st.Remove(0, wuo) + sn2
-                g.DrawString(sn, fnti, Brushes.Black, xx + i2 + 3, yy)
+                g3.DrawString(sn, fnti, Brushes.Black, xx + i2 + 3, yy)
                 i2 = i2 + sn.Length * 32
                 su2 = su2 + sn.Length
             ElseIf Strings.Left(st, 1) = "Ò" Then
-                g.DrawString("2", fonttype2, Brushes.Black, xx + i2 + 3, yy - 12)
+                g3.DrawString("2", fonttype2, Brushes.Black, xx + i2 + 3, yy - 12)
                 i2 = i2 + 12
                 su2 = su2 + 1
             ElseIf Strings.Left(st, 1) = "Ó" Then
-                g.DrawString("3", fonttype2, Brushes.Black, xx + i2 + 3, yy - 12)
+                g3.DrawString("3", fonttype2, Brushes.Black, xx + i2 + 3, yy - 12)
                 i2 = i2 + 12
                 su2 = su2 + 1
             ElseIf Strings.Left(st, 1) = "~" Then
@@ -784,11 +789,13 @@ Public Class Form86
                     tn = 0
                     For q As Integer = 0 To sn.Length - 1
                         If sn.Substring(q, 1) = "√" Then
-                            g3.DrawString("√", fonttype1, Brushes.Black, bun, yy - 12)
+                            g3.DrawString("√", fonttype1, Brushes.Black, bun + rs, yy - 12)
                             d = bun + 15 + 5
                             bun = bun + 15 + 2
                             uc = 6
                             ue = 2
+                            p = bun
+                            h = sn.Length - sn.IndexOf("√")
                         ElseIf sn.Substring(q, 1) = "Æ" Then
                             g3.DrawString("+", fonttype1, Brushes.Black, bun + rs, yy - 14)
                             g3.DrawString("-", fonttype1, Brushes.Black, bun + rs, yy - 4)
@@ -812,6 +819,9 @@ Public Class Form86
                             End If
                         End If
                     Next q
+                    If sn.IndexOf("√") >= 0 Then
+                        g3.DrawLine(pen1b, p + rs, yy - 11, p + rs + 15 * h - 7, yy - 11)
+                    End If
                     For w As Integer = 0 To ns.Length - 1
                         If ns.Substring(w, 1) >= "a" And ns.Substring(w, 1) <= "z" Then
                             g3.DrawString(ns.Substring(w, 1), fonttype3, Brushes.Black, xx + i2 + 5 + 15 * w, 23 + yy - 12 - 5 + 2)
@@ -913,6 +923,8 @@ Public Class Form86
             End If
             st = st.Remove(0, 1)
         Next i
+        g1.Dispose()
+        img1.Dispose()
     End Sub
     ''' <summary>
     ''' Applies gyou2's width rules without drawing and returns the x offset, relative to the start
@@ -946,9 +958,11 @@ Public Class Form86
                 End If
                 su2 = su2 + 1
             ElseIf Strings.Left(st, 1) = "=" Then
-                ' "=" here only records the position; it does not advance i2 by the 14 px that
-                ' gyou2 gives it.
+                ' "=" here records the position, then advances i2 by the 14 px that gyou2
+                ' gives it.
                 namae = i2
+                i2 = i2 + 14
+                su2 = su2 + 1
             ElseIf Strings.Left(st, 1) = "$" Then
                 st = st.Remove(0, 1) + "   "
                 wuo = st.IndexOf("$")
@@ -1232,6 +1246,8 @@ Public Class Form86
             End If
             st = st.Remove(0, 1)
         Next i
+        g1.Dispose()
+        img1.Dispose()
         Return (namae)
     End Function
     Private Sub Form86_Load(sender As Object, e As EventArgs) Handles MyBase.Load
@@ -1689,12 +1705,12 @@ Public Class Form86
                     gyou2(86 + yy1 + 650 + 220, i * 125 + a1 - 100, sn12, 20)
                     ' Rows sn13 and sn16 are moved by i2 − i4 so that their "=" lines up with
                     ' sn12's.
-                    i2 = GyouIti(86 + yy1 + 650 + 220, i * 125 + a1 - 100, sn12, 35)
+                    i2 = GyouIti(86 + yy1 + 650 + 220, i * 125 + a1 - 100, sn12, 20)
 
-                    i4 = GyouIti(86 + yy1 + 650 + 220, i * 125 + a1 - 100, sn13, 35)
+                    i4 = GyouIti(86 + yy1 + 650 + 220, i * 125 + a1 - 100, sn13, 20)
 
                     gyou2(86 + yy1 + 650 + 220 + i2 - i4, i * 125 + a1 - 100 + 30, sn13, 20)
-                    i4 = GyouIti(86 + yy1 + 650 + 220, i * 125 + a1 - 100 + 60, sn16, 35)
+                    i4 = GyouIti(86 + yy1 + 650 + 220, i * 125 + a1 - 100 + 60, sn16, 20)
                     gyou2(86 + yy1 + 650 + 220 + i2 - i4, i * 125 + a1 - 100 + 60, sn16, 20)
                     gyou2(86 + yy1 + 650 + 220, i * 125 + a1 - 100 + 90, monstkota(moninum(i) + 10), 20)
                 Else
@@ -1704,10 +1720,10 @@ Public Class Form86
                     gyou2(86 + yy1, i * 125 + 125 + a1 - 100 + 55, sn3, 20)
                     gyou2(86 + yy1 + 400, i * 125 + 125 + a1 - 100 + 130, sn10 + "," + sn11, 20)
                     gyou2(86 + yy1 + 220, i * 125 + 125 + a1 - 100, sn12, 20)
-                    i2 = GyouIti(86 + yy1 + 220, i * 125 + a1 - 100, sn12, 35)
-                    i4 = GyouIti(86 + yy1 + 220, i * 125 + a1 - 100 + 125 + 30, sn13, 35)
+                    i2 = GyouIti(86 + yy1 + 220, i * 125 + a1 - 100, sn12, 20)
+                    i4 = GyouIti(86 + yy1 + 220, i * 125 + a1 - 100 + 125 + 30, sn13, 20)
                     gyou2(86 + yy1 + 220 + i2 - i4, i * 125 + 125 + a1 - 100 + 30, sn13, 20)
-                    i4 = GyouIti(86 + yy1 + 220, i * 125 + a1 - 100 + 125 + 60, sn16, 35)
+                    i4 = GyouIti(86 + yy1 + 220, i * 125 + a1 - 100 + 125 + 60, sn16, 20)
 
                     gyou2(86 + yy1 + 220 + i2 - i4, i * 125 + 125 + a1 - 100 + 60, sn16, 20)
                     gyou2(86 + yy1 + 220, i * 125 + 125 + a1 - 100 + 90, monstkota(moninum(i) + 10), 20)
