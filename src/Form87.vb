@@ -135,6 +135,8 @@ Public Class Form87
         g4.DrawString("{", fntc, Brushes.Black, 0, 0)
 
         g3.DrawImage(img4, xx - 10, yy - 13, 30, bai)
+        g4.Dispose()
+        img4.Dispose()
     End Sub
     ''' <summary>
     ''' Draws a "{" in fntc into a 30 by 60 white bitmap and stretches it to 30 by bai on g at (xx -
@@ -148,6 +150,8 @@ Public Class Form87
         g4.DrawString("{", fntc, Brushes.Black, 0, 0)
 
         g.DrawImage(img4, xx - 10, yy - 13, 30, bai)
+        g4.Dispose()
+        img4.Dispose()
     End Sub
     ''' <summary>
     ''' Draws a marked-up string onto g starting at (xx, yy) and wraps it as described at the wrap
@@ -518,7 +522,7 @@ Public Class Form87
 
                                                                                                         Next
 
-                                                                                                        If sssss.IndexOf("√") > 0 Then
+                                                                                                        If sssss.IndexOf("√") >= 0 Then
                                                                                                             g.DrawLine(pen1b, ssz + haba, yy - 12 + 1, ssz + haba + 15 * zzs - 7, yy - 12 + 1)
                                                                                                         End If
 
@@ -553,7 +557,6 @@ Public Class Form87
                                                                                                                                 g.DrawLine(pen1b, xx + a + 15 + 15 * (i4 + 1), 25 + yy - 12 + 3, xx + a + 15 + 15 * (i4 + 1) + 25, 25 + yy - 12 + 3)
                                                                                                                             Else
                                                                                                                                 If matubar = False Then
-                                                                                                                                    g.DrawString(sssss2.Substring(i4, 1), fonttype1, Brushes.Black, xx + a + 5 + 15 * i4, 23 + yy - 12)
                                                                                                                                     g.DrawString(sssss2.Substring(i4, 1), fonttype1, Brushes.Black, xx + a + 5 + 15 * i4, 23 + yy - 12)
 
                                                                                                                                 Else
@@ -765,9 +768,13 @@ Public Class Form87
             End If
             st = st.Remove(0, 1)
         Next
+        g3.Dispose()
+        img3.Dispose()
     End Sub
 
     Public Sub gyou23(xx As Integer, yy As Integer, ByVal st As String, su As Integer)
+        Dim ssz As Integer
+        Dim zzs As Integer
         Dim img4 As New Bitmap(50, 100)
         Dim g4 As Graphics = Graphics.FromImage(img4)
 
@@ -787,7 +794,7 @@ Public Class Form87
         Dim KK As Integer
         KK = 0
         For i As Integer = 1 To st.Length
-            If Strings.Left(st, 1) >= "a" And Strings.Left(st, i) <= "z" Then
+            If Strings.Left(st, 1) >= "a" And Strings.Left(st, 1) <= "z" Then
                 g3.DrawString(Strings.Left(st, 1), fonttype3, Brushes.Black, xx + a, yy - 6 + 2)
                 If Strings.Left(st, 1) = "m" Or Strings.Left(st, 1) = "w" Then
                     a = a + 22
@@ -807,18 +814,18 @@ Public Class Form87
                     Next
 
                     st = st.Remove(0, nisi) + sssss3
-                    g.DrawString(sssss, fnti, Brushes.Black, xx + a + 3, yy)
+                    g3.DrawString(sssss, fnti, Brushes.Black, xx + a + 3, yy)
 
                     a = a + sssss.Length * 32
                     KK += sssss.Length
                 Else
                     If Strings.Left(st, 1) = "Ò" Then
-                        g.DrawString("2", fonttype2, Brushes.Black, xx + a + 3, yy - 12)
+                        g3.DrawString("2", fonttype2, Brushes.Black, xx + a + 3, yy - 12)
                         a = a + 12
                         KK += 1
                     Else
                         If Strings.Left(st, 1) = "Ó" Then
-                            g.DrawString("3", fonttype2, Brushes.Black, xx + a + 3, yy - 12)
+                            g3.DrawString("3", fonttype2, Brushes.Black, xx + a + 3, yy - 12)
                             a = a + 12
                             KK += 1
                         Else
@@ -998,11 +1005,13 @@ Public Class Form87
 
                                                                                                 For i5 As Integer = 0 To sssss.Length - 1
                                                                                                     If sssss.Substring(i5, 1) = "√" Then
-                                                                                                        g3.DrawString("√", fonttype1, Brushes.Black, xxx, yy - 12)
+                                                                                                        g3.DrawString("√", fonttype1, Brushes.Black, xxx + haba, yy - 12)
                                                                                                         Lxxx2 = xxx + 15 + 5
                                                                                                         xxx = xxx + 15 + 2
                                                                                                         yyy = 1 * 6
                                                                                                         nnn = 1 * 2
+                                                                                                        ssz = xxx
+                                                                                                        zzs = sssss.Length - sssss.IndexOf("√")
                                                                                                     Else
                                                                                                         If sssss.Substring(i5, 1) = "Æ" Then
                                                                                                             g3.DrawString("+", fonttype1, Brushes.Black, xxx + haba, yy - 14)
@@ -1032,6 +1041,9 @@ Public Class Form87
                                                                                                     End If
 
                                                                                                 Next
+                                                                                                If sssss.IndexOf("√") >= 0 Then
+                                                                                                    g3.DrawLine(pen1b, ssz + haba, yy - 12 + 1, ssz + haba + 15 * zzs - 7, yy - 12 + 1)
+                                                                                                End If
 
                                                                                                 For i4 As Integer = 0 To sssss2.Length - 1
 
@@ -1169,6 +1181,8 @@ Public Class Form87
             End If
             st = st.Remove(0, 1)
         Next
+        g4.Dispose()
+        img4.Dispose()
     End Sub
 
 
@@ -1222,10 +1236,12 @@ Public Class Form87
                         KK += 1
                     Else
 
-                        ' Only the pen position at the "=" is recorded. Later characters still
-                        ' advance, so a later "=" overwrites the result.
+                        ' The pen position at the "=" is recorded, and the "=" advances 14 px as in
+                        ' gyou2, so a later "=" overwrites the result.
                         If Strings.Left(st, 1) = "=" Then
                             GyouIti = a
+                            a = a + 14
+                            KK += 1
                         Else
                             If Strings.Left(st, 1) = "$" Then
                                 st = st.Remove(0, 1) + "   "
@@ -1567,6 +1583,8 @@ Public Class Form87
             End If
             st = st.Remove(0, 1)
         Next
+        g3.Dispose()
+        img3.Dispose()
     End Function
 
     ''' <summary>
@@ -1768,7 +1786,7 @@ Public Class Form87
         sss = 1040
         ssss = 0
         If moniti(1) = 4 Then
-            gyou2(0, 90, mondai(0), 20)
+            gyou2(0, 90 + sss, mondai(0), 20)
             For a As Integer = 1 To 4
 
                 pper = ""
@@ -2099,12 +2117,12 @@ Public Class Form87
                     gyou2(86 + ssss + 650 + 220, a * 190 + sss - 200, gomi3, 20)
                     ' Hutoi is the "=" offset in gomi3 and tenn the offset in the step being
                     ' placed. Shifting that step by Hutoi - tenn puts its "=" under gomi3's.
-                    Hutoi = GyouIti(86 + ssss + 650 + 220, a * 190 + sss - 200, gomi3, 35)
-                    tenn = GyouIti(86 + ssss + 650 + 220, a * 190 + sss - 200, gomi4, 35)
+                    Hutoi = GyouIti(86 + ssss + 650 + 220, a * 190 + sss - 200, gomi3, 20)
+                    tenn = GyouIti(86 + ssss + 650 + 220, a * 190 + sss - 200, gomi4, 20)
 
                     gyou2(86 + ssss + 650 + 220 + Hutoi - tenn, a * 190 + sss - 200 + 30, gomi4, 20)
 
-                    tenn = GyouIti(86 + ssss + 650 + 220, a * 190 + sss - 200 + 60, gomi5, 35)
+                    tenn = GyouIti(86 + ssss + 650 + 220, a * 190 + sss - 200 + 60, gomi5, 20)
                     gyou2(86 + ssss + 650 + 220 + Hutoi - tenn, a * 190 + sss - 200 + 60, gomi5, 20)
                     gyou2(86 + ssss + 650 + 220, a * 190 + sss - 200 + 90, monstkota(moniz(a) + 10), 20)
                 Else
@@ -2118,11 +2136,11 @@ Public Class Form87
                     gyou2(86 + ssss + 400, 190 * a + 190 + sss - 200 + 130, gomi + "," + gomi2, 20)
 
                     gyou2(86 + ssss + 220, 190 * a + 190 + sss - 200, gomi3, 20)
-                    Hutoi = GyouIti(86 + ssss + 220, a * 190 + sss - 200, gomi3, 35)
-                    tenn = GyouIti(86 + ssss + 220, 190 * a + sss - 200 + 190 + 30, gomi4, 35)
+                    Hutoi = GyouIti(86 + ssss + 220, a * 190 + sss - 200, gomi3, 20)
+                    tenn = GyouIti(86 + ssss + 220, 190 * a + sss - 200 + 190 + 30, gomi4, 20)
 
                     gyou2(86 + ssss + 220 + Hutoi - tenn, 190 * a + 190 + sss - 200 + 30, gomi4, 20)
-                    tenn = GyouIti(86 + ssss + 220, 190 * a + sss - 200 + 190 + 30 + 30, gomi5, 35)
+                    tenn = GyouIti(86 + ssss + 220, 190 * a + sss - 200 + 190 + 30 + 30, gomi5, 20)
 
                     gyou2(86 + ssss + 220 + Hutoi - tenn, 190 * a + 190 + sss - 200 + 60, gomi5, 20)
                     gyou2(86 + ssss + 220, 190 * a + 190 + sss - 200 + 90, monstkota(moniz(a) + 10), 20)
