@@ -149,6 +149,8 @@ Public Class Form92
         ' The local img3 and g3 shadow the fields of the same names. Me.g3 is the field drawing on
         ' the 300 x 600 img3.
         Me.g3.DrawImage(img3, xx - 10, yy - 13, 30, bai)
+        g3.Dispose()
+        img3.Dispose()
     End Sub
 
 
@@ -163,6 +165,8 @@ Public Class Form92
 
         g3.DrawString("{", fntc, Brushes.Black, 0, 0)
         Me.g.DrawImage(img3, xx - 10, yy - 13, 30, bai)
+        g3.Dispose()
+        img3.Dispose()
     End Sub
 
     ''' <summary>
@@ -444,7 +448,7 @@ Public Class Form92
                             End If
                         End If
                     Next
-                    If s1.IndexOf("√") > 0 Then
+                    If s1.IndexOf("√") >= 0 Then
                         ' The bar covers the characters from the root sign to the end of the
                         ' numerator at 15 px each, less 7. Two such characters give a 23 px bar.
                         g.DrawLine(Me.pen1b, t3 + kankaku, yy - 11, t3 + kankaku + 15 * tt1 - 7, yy - 11)
@@ -468,7 +472,6 @@ Public Class Form92
                             g.DrawLine(Me.pen1b, xx + t + 15 + 15 * (k + 1), 25 + yy - 9, xx + t + 15 + 15 * (k + 1) + 25, 25 + yy - 9)
                         Else
                             If rubi = False Then
-                                g.DrawString(s2.Substring(k, 1), Me.fonttype1, Brushes.Black, xx + t + 5 + 15 * k, 23 + yy - 12)
                                 g.DrawString(s2.Substring(k, 1), Me.fonttype1, Brushes.Black, xx + t + 5 + 15 * k, 23 + yy - 12)
                             Else
                                 g.DrawString(s2.Substring(k, 1), Me.fonttype1, Brushes.Black, xx + t + 5 + 15 * k, 23 + yy - 8)
@@ -607,13 +610,15 @@ Public Class Form92
             End If
             st = st.Remove(0, 1)
         Next
+        subg4.Dispose()
+        subimg4.Dispose()
     End Sub
     ''' <summary>
-    ''' This takes the same markup as gyou2 and draws on g3 (img3, 300 x 600) in most branches; the
-    ''' $, Ò and Ó branches draw on g. It has no Þ/Ý handling, and its fractions ignore ß and á.
+    ''' This takes the same markup as gyou2 and draws on g3 (img3, 300 x 600). It has no Þ/Ý
+    ''' handling, and its fractions ignore ß and á.
     ''' </summary>
     Public Sub gyou23(ByVal xx As Integer, ByVal yy As Integer, ByVal st As String, ByVal su As Integer)
-        Dim t, tt, tt1, tt2, i, j, j2, k, t1, kankaku, kanakazu, kanakazu2, totttt, t2, tttt As Integer
+        Dim t, tt, tt1, tt2, i, j, j2, k, t1, kankaku, kanakazu, kanakazu2, totttt, t2, t3, tttt As Integer
         Dim s1, s2, s3 As String
         Dim subimg4 As New Bitmap(50, 100)
         Dim subg4 As Graphics = Graphics.FromImage(subimg4)
@@ -622,7 +627,7 @@ Public Class Form92
         t = 0
         j = 0
         For i = 1 To st.Length
-            If Strings.Left(st, 1) >= "a" And Strings.Left(st, i) <= "z" Then
+            If Strings.Left(st, 1) >= "a" And Strings.Left(st, 1) <= "z" Then
                 g3.DrawString(Strings.Left(st, 1), Me.fonttype3, Brushes.Black, xx + t, yy - 6 + 2)
 
                 If Strings.Left(st, 1) = "m" Or Strings.Left(st, 1) = "w" Then
@@ -640,15 +645,15 @@ Public Class Form92
                     s2 = s2 + " "
                 Next
                 st = st.Remove(0, t1) + s2
-                g.DrawString(s1, Me.fnti, Brushes.Black, xx + t + 3, yy)
+                g3.DrawString(s1, Me.fnti, Brushes.Black, xx + t + 3, yy)
                 t = t + s1.Length * 32
                 j = j + s1.Length
             ElseIf Strings.Left(st, 1) = "Ò" Then ' 2乗
-                g.DrawString("2", Me.fonttype2, Brushes.Black, xx + t + 3, yy - 12)
+                g3.DrawString("2", Me.fonttype2, Brushes.Black, xx + t + 3, yy - 12)
                 t = t + 12
                 j = j + 1
             ElseIf Strings.Left(st, 1) = "Ó" Then ' 3乗
-                g.DrawString("3", Me.fonttype2, Brushes.Black, xx + t + 3, yy - 12)
+                g3.DrawString("3", Me.fonttype2, Brushes.Black, xx + t + 3, yy - 12)
                 t = t + 12
                 j = j + 1
             ElseIf Strings.Left(st, 1) = "~" Then ' 3乗の×
@@ -804,11 +809,13 @@ Public Class Form92
                     totttt = 0
                     For k = 0 To s1.Length - 1
                         If s1.Substring(k, 1) = "√" Then
-                            g3.DrawString("√", Me.fonttype1, Brushes.Black, tt2, yy - 12)
+                            g3.DrawString("√", Me.fonttype1, Brushes.Black, tt2 + kankaku, yy - 12)
                             kanakazu = tt2 + 15 + 5
                             tt2 = tt2 + 15 + 2
                             j2 = 6
                             kanakazu2 = 2
+                            t3 = tt2
+                            tt1 = s1.Length - s1.IndexOf("√")
                         ElseIf s1.Substring(k, 1) = "Æ" Then
                             g3.DrawString("+", Me.fonttype1, Brushes.Black, tt2 + kankaku, yy - 14)
                             g3.DrawString("-", Me.fonttype1, Brushes.Black, tt2 + kankaku, yy - 4)
@@ -829,6 +836,9 @@ Public Class Form92
                             End If
                         End If
                     Next
+                    If s1.IndexOf("√") >= 0 Then
+                        g3.DrawLine(Me.pen1b, t3 + kankaku, yy - 11, t3 + kankaku + 15 * tt1 - 7, yy - 11)
+                    End If
                     For k = 0 To s2.Length - 1
                         If s2.Substring(k, 1) >= "a" And s2.Substring(k, 1) <= "z" Then
                             g3.DrawString(s2.Substring(k, 1), Me.fonttype3, Brushes.Black, xx + t + 5 + 15 * k, 23 + yy - 12 - 5 + 2)
@@ -928,6 +938,8 @@ Public Class Form92
 
             st = st.Remove(0, 1)
         Next
+        subg4.Dispose()
+        subimg4.Dispose()
     End Sub
     ''' <summary>
     ''' This pass does no drawing. It repeats gyou2's advances and returns the x offset, relative to
@@ -959,9 +971,11 @@ Public Class Form92
                 End If
                 j = j + 1
             ElseIf Strings.Left(st, 1) = "=" Then
-                ' The "=" itself adds no advance here. The value is the offset just before it, and
-                ' any later "=" overwrites it.
+                ' The value is the offset just before the "=", which then advances 14 px as in
+                ' gyou2. Any later "=" overwrites it.
                 GyouIti = t
+                t = t + 14
+                j = j + 1
             ElseIf Strings.Left(st, 1) = "$" Then
                 st = st.Remove(0, 1) + "   "
                 t1 = st.IndexOf("$")
@@ -1252,6 +1266,8 @@ Public Class Form92
 
             st = st.Remove(0, 1)
         Next
+        subg4.Dispose()
+        subimg4.Dispose()
     End Function
 
     ''' <summary>
@@ -1834,13 +1850,12 @@ Public Class Form92
                     gyou2(86 + b + 650, 75 * i + moji + 55, d, 20)
                     gyou2(86 + b + 650 + 400, 75 * i + moji + 110, c1 + "," + c2, 20)
                     gyou2(86 + b + 650 + 220, 75 * i + moji, a1, 20)
-                    ' The offsets are measured with su 35 while the lines are drawn with su 20.
-                    ' They only agree when no line wraps.
-                    t = GyouIti(86 + b + 650 + 220, 75 * i + moji, a1, 35)
-                    t1 = GyouIti(86 + b + 650 + 220, 75 * i + moji, a2, 35)
+                    ' The offsets are measured with su 20, as the lines are drawn.
+                    t = GyouIti(86 + b + 650 + 220, 75 * i + moji, a1, 20)
+                    t1 = GyouIti(86 + b + 650 + 220, 75 * i + moji, a2, 20)
 
                     gyou2(86 + b + 650 + 220 + t - t1, 75 * i + moji + 30, a2, 20)
-                    t1 = GyouIti(86 + b + 650 + 220, 75 * i + moji + 60, b2, 35)
+                    t1 = GyouIti(86 + b + 650 + 220, 75 * i + moji + 60, b2, 20)
 
                     gyou2(86 + b + 650 + 220 + t - t1, 75 * i + moji + 60, b2, 20)
 
@@ -1853,11 +1868,11 @@ Public Class Form92
                     gyou2(86 + b, 75 * i + 75 + moji + 55, d, 20)
                     gyou2(86 + b + 400, 75 * i + 75 + moji + 110, c1 + "," + c2, 20)
                     gyou2(86 + b + 220, 75 * i + 75 + moji, a1, 20)
-                    t = GyouIti(86 + b + 220, 75 * i + moji, a1, 35)
-                    t1 = GyouIti(86 + b + 220, 75 * i + 75 + moji + 30, a2, 35)
+                    t = GyouIti(86 + b + 220, 75 * i + moji, a1, 20)
+                    t1 = GyouIti(86 + b + 220, 75 * i + 75 + moji + 30, a2, 20)
 
                     gyou2(86 + b + 220 + t - t1, 75 * i + 75 + moji + 30, a2, 20)
-                    t1 = GyouIti(86 + b + 220, 75 * i + 75 + moji + 60, b2, 35)
+                    t1 = GyouIti(86 + b + 220, 75 * i + 75 + moji + 60, b2, 20)
 
                     gyou2(86 + b + 220 + t - t1, 75 * i + 75 + moji + 60, b2, 20)
                     gyou2(86 + b + 220, 75 * i + 75 + moji + 90, monstkota(i + 10), 20)
@@ -2114,7 +2129,7 @@ Public Class Form92
                     gyou2(86 + b + 650, 75 * i + moji, c, 20)
                     gyou2(86 + b + 650, 75 * i + moji + 55, d, 20)
                     gyou2(86 + b + 650 + 160, 75 * i + moji, a1, 20)
-                    t = GyouIti(86 + b + 650 + 160, 75 * i + moji, a1, 35)
+                    t = GyouIti(86 + b + 650 + 160, 75 * i + moji, a1, 20)
                     t1 = GyouIti(86 + b + 650 + 160, 75 * i + moji + 50, a2, 35)
 
                     ' a2 goes 50 px under a1, shifted so that its "=" lines up with a1's.
@@ -2129,7 +2144,7 @@ Public Class Form92
                     gyou2(86 + b, 75 * i + 75 + moji, c, 20)
                     gyou2(86 + b, 75 * i + 75 + moji + 55, d, 20)
                     gyou2(86 + b + 160, 75 * i + 75 + moji, a1, 20)
-                    t = GyouIti(86 + b + 160, 75 * i + 75 + moji, a1, 35)
+                    t = GyouIti(86 + b + 160, 75 * i + 75 + moji, a1, 20)
                     t1 = GyouIti(86 + b + 160, 75 * i + 75 + moji + 50, a2, 35)
                     gyou2(86 + b + t - t1 + 160, 75 * i + 75 + moji + 50, a2, 35)
                     t1 = GyouIti(86 + b + 160, 75 * i + 75 + moji + 100, b3, 35)
