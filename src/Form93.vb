@@ -149,6 +149,8 @@ Public Class Form93
         g4.FillRectangle(Brushes.White, 0, 0, 30, 60)
         g4.DrawString("{", fntc, Brushes.Black, 0, 0)
         g3.DrawImage(img3, xx - 10, yy - 13, 30, bai)
+        g4.Dispose()
+        img3.Dispose()
     End Sub
     ''' <summary>
     ''' Same brace as kakko, but drawn onto the page through g. Example: bai = 150 stretches the 60
@@ -160,6 +162,8 @@ Public Class Form93
         g3.FillRectangle(Brushes.White, 0, 0, 30, 60)
         g3.DrawString("{", fntc, Brushes.Black, 0, 0)
         g.DrawImage(img3, xx - 10, yy - 13, 30, bai)
+        g3.Dispose()
+        img3.Dispose()
     End Sub
     ''' <summary>
     ''' Draws marked-up text onto the page bitmap through g, starting at (xx, yy) and wrapping at su
@@ -447,10 +451,10 @@ Public Class Form93
                                 End If
                             End If
                         Next
-                        ' The overbar is drawn only when the root is not the numerator's first
+                        ' The overbar is drawn whenever the numerator holds a root, even as its first
                         ' character. It is 15 px per character from the root on, minus 7, and sits
                         ' at yy - 11.
-                        If s1.IndexOf("√") > 0 Then
+                        If s1.IndexOf("√") >= 0 Then
                             g.DrawLine(pen1b, ruto1 + ana, yy - 11, ruto1 + ana + 15 * ruto2 - 7, yy - 11)
                         End If
                         ' The denominator sits 23 px below the numerator, one character every 15
@@ -473,7 +477,6 @@ Public Class Form93
                                 g.DrawLine(pen1b, xx + d + 15 + 15 * (k + 1), 25 + yy - 9, xx + d + 15 + 15 * (k + 1) + 25, 25 + yy - 9)
                             Else
                                 If aru = False Then
-                                    g.DrawString(s2.Substring(k, 1), fonttype1, Brushes.Black, xx + d + 5 + 15 * k, 23 + yy - 12)
                                     g.DrawString(s2.Substring(k, 1), fonttype1, Brushes.Black, xx + d + 5 + 15 * k, 23 + yy - 12)
                                 Else
                                     g.DrawString(s2.Substring(k, 1), fonttype1, Brushes.Black, xx + d + 5 + 15 * k, 23 + yy - 8)
@@ -615,13 +618,17 @@ Public Class Form93
             ' which the branch left in front.
             st = st.Remove(0, 1)
         Next
+        g3.Dispose()
+        img3.Dispose()
     End Sub
     ''' <summary>
-    ''' Same markup walk as gyou2, but most branches draw onto the form's g3 (the 300×600 img3). The
-    ''' '$', 'Ò' and 'Ó' branches draw onto the page g instead. In fractions, the denominator
-    ''' handles only letters and plain characters. Bracket glyphs are built in the local img4.
+    ''' Same markup walk as gyou2, but the branches draw onto the form's g3 (the 300×600 img3). In
+    ''' fractions, the denominator handles only letters and plain characters. Bracket glyphs are
+    ''' built in the local img4.
     ''' </summary>
     Sub gyou23(xx As Integer, yy As Integer, st As String, su As Integer)
+        Dim ruto1 As Integer
+        Dim ruto2 As Integer
         Dim i, k, d, x, y, z, s, w, tako, ana, tate, naga, naga2, naga3 As Integer
         Dim s1, s2, s3, s4, s5, s6, s7 As String
         Dim img4 As New Bitmap(50, 100) '表示用
@@ -631,7 +638,7 @@ Public Class Form93
         d = 0
         i = 0
         For nn As Integer = 1 To st.Length
-            If Strings.Left(st, 1) >= "a" And Strings.Left(st, nn) <= "z" Then
+            If Strings.Left(st, 1) >= "a" And Strings.Left(st, 1) <= "z" Then
                 g3.DrawString(Strings.Left(st, 1), fonttype3, Brushes.Black, xx + d, yy - 6 + 2)
                 If Strings.Left(st, 1) = "m" Or Strings.Left(st, 1) = "w" Then
                     d += 22
@@ -648,15 +655,15 @@ Public Class Form93
                     s2 += " "
                 Next
                 st = st.Remove(0, s) + s2
-                g.DrawString(s1, fnti, Brushes.Black, xx + d + 3, yy)
+                g3.DrawString(s1, fnti, Brushes.Black, xx + d + 3, yy)
                 d += s1.Length * 32
                 i += s1.Length
             ElseIf Strings.Left(st, 1) = "Ò" Then
-                g.DrawString("2", fonttype2, Brushes.Black, xx + d + 3, yy - 12)
+                g3.DrawString("2", fonttype2, Brushes.Black, xx + d + 3, yy - 12)
                 d += 12
                 i += 1
             ElseIf Strings.Left(st, 1) = "Ó" Then
-                g.DrawString("3", fonttype2, Brushes.Black, xx + d + 3, yy - 12)
+                g3.DrawString("3", fonttype2, Brushes.Black, xx + d + 3, yy - 12)
                 d += 12
                 i += 1
             ElseIf Strings.Left(st, 1) = "~" Then
@@ -804,11 +811,13 @@ Public Class Form93
                         w = 0
                         For l As Integer = 0 To s1.Length - 1
                             If s1.Substring(l, 1) = "√" Then
-                                g3.DrawString("√", fonttype1, Brushes.Black, tako, yy - 12)
+                                g3.DrawString("√", fonttype1, Brushes.Black, tako + ana, yy - 12)
                                 naga2 = tako + 15 + 5
                                 tako += 15 + 2
                                 naga = 6
                                 x = 2
+                                ruto1 = tako
+                                ruto2 = s1.Length - s1.IndexOf("√")
                             ElseIf s1.Substring(l, 1) = "Æ" Then
                                 g3.DrawString("+", fonttype1, Brushes.Black, tako + ana, yy - 2 - 12)
                                 g3.DrawString("-", fonttype1, Brushes.Black, tako + ana, yy - 4)
@@ -829,6 +838,9 @@ Public Class Form93
                                 End If
                             End If
                         Next
+                        If s1.IndexOf("√") >= 0 Then
+                            g3.DrawLine(pen1b, ruto1 + ana, yy - 11, ruto1 + ana + 15 * ruto2 - 7, yy - 11)
+                        End If
                         For k = 0 To s2.Length - 1
                             If s2.Substring(k, 1) >= "a" And s2.Substring(k, 1) <= "z" Then
                                 g3.DrawString(s2.Substring(k, 1), fonttype3, Brushes.Black, xx + d + 5 + 15 * k, 23 + yy - 12 - 5 + 2)
@@ -923,6 +935,8 @@ Public Class Form93
             End If
             st = st.Remove(0, 1)
         Next
+        g4.Dispose()
+        img4.Dispose()
     End Sub
     ''' <summary>
     ''' Dry run of gyou2's layout: it walks the same markup and wrapping but draws nothing, and
@@ -955,6 +969,8 @@ Public Class Form93
                 i += 1
             ElseIf Strings.Left(st, 1) = "=" Then
                 ika = d
+                d += 14
+                i += 1
             ElseIf Strings.Left(st, 1) = "$" Then
                 st = st.Remove(0, 1) + "   "
                 s = st.IndexOf("$")
@@ -1227,6 +1243,8 @@ Public Class Form93
             End If
             st = st.Remove(0, 1)
         Next
+        g3.Dispose()
+        img3.Dispose()
         ' The offset is measured within the line the '=' ended up on, since d restarts on each
         ' wrap.
         Return ika
@@ -1632,13 +1650,12 @@ Public Class Form93
                     gyou2(86 + b + 650 + 220, 125 * c + a - 100, s7, 20)
                     ' Layout 6 uses three fields of monstkota(c): s7, s2 and s8. s2 and s8 are
                     ' shifted by y - x so their '=' lines up with the one in s7. GyouIti measures
-                    ' with a limit of 35 while gyou2 draws with 20, so the two agree only when no
-                    ' wrap comes before the '='.
-                    y = GyouIti(86 + b + 650 + 220, 125 * c + a - 100, s7, 35)
-                    x = GyouIti(86 + b + 650 + 220, 125 * c + a - 100, s2, 35)
+                    ' with the limit of 20 that gyou2 draws with.
+                    y = GyouIti(86 + b + 650 + 220, 125 * c + a - 100, s7, 20)
+                    x = GyouIti(86 + b + 650 + 220, 125 * c + a - 100, s2, 20)
                     gyou2(86 + b + 650 + 220 + y - x, 125 * c + a - 100 + 30, s2, 20)
 
-                    x = GyouIti(86 + b + 650 + 220, 125 * c + a - 100 + 60, s8, 35)
+                    x = GyouIti(86 + b + 650 + 220, 125 * c + a - 100 + 60, s8, 20)
 
                     gyou2(86 + b + 650 + 220 + y - x, 125 * c + a - 100 + 60, s8, 20)
 
@@ -1650,11 +1667,11 @@ Public Class Form93
                     gyou2(86 + b, 125 * c + 125 + a - 100 + 55, s3, 20)
                     gyou2(86 + b + 400, 125 * c + 125 + a - 100 + 130, s5 & "," & s6, 20)
                     gyou2(86 + b + 220, 125 * c + 125 + a - 100, s7, 20)
-                    y = GyouIti(86 + b + 220, 125 * c + a - 100, s7, 35)
-                    x = GyouIti(86 + b + 220, 125 * c + a - 100 + 125 + 30, s2, 35)
+                    y = GyouIti(86 + b + 220, 125 * c + a - 100, s7, 20)
+                    x = GyouIti(86 + b + 220, 125 * c + a - 100 + 125 + 30, s2, 20)
                     gyou2(86 + b + 220 + y - x, 125 * c + 125 + a - 100 + 30, s2, 20)
 
-                    x = GyouIti(86 + b + 220, 125 * c + a - 100 + 125 + 60, s8, 35)
+                    x = GyouIti(86 + b + 220, 125 * c + a - 100 + 125 + 60, s8, 20)
 
                     gyou2(86 + b + 220 + y - x, 125 * c + 125 + a - 100 + 60, s8, 20)
 
@@ -1984,7 +2001,7 @@ Public Class Form93
                     gyou2(86 + b + 650 + 160, 125 * c + a - 100, s7, 20)
                     ' ana is the offset of '=' in s7. s8 and s9 are shifted by ana - naka to line
                     ' up with it.
-                    ana = GyouIti(86 + b + 650 + 160, 125 * c + a - 100, s7, 35)
+                    ana = GyouIti(86 + b + 650 + 160, 125 * c + a - 100, s7, 20)
                     naka = GyouIti(86 + b + 650 + 160, 125 * c + a - 100 + 50, s8, 35)
 
                     gyou2(86 + b + 650 + ana - naka + 160, 125 * c + a - 100 + 50, s8, 35)
@@ -2005,7 +2022,7 @@ Public Class Form93
                     gyou2(86 + b, 125 * c + 125 + a - 100 + 55, s3, 20)
 
                     gyou2(86 + b + 160, 125 * c + 125 + a - 100, s7, 20)
-                    ana = GyouIti(86 + b + 160, 125 * c + 125 + a - 100, s7, 35)
+                    ana = GyouIti(86 + b + 160, 125 * c + 125 + a - 100, s7, 20)
                     naka = GyouIti(86 + b + 160, 125 * c + 125 + a - 100 + 50, s8, 35)
 
                     gyou2(86 + b + ana - naka + 160, 125 * c + 125 + a - 100 + 50, s8, 35)
