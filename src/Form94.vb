@@ -145,6 +145,8 @@ Public Class Form94
         g.FillRectangle(Brushes.White, 0, 0, 30, 60)
         g.DrawString("{", fntc, Brushes.Black, 0, 0)
         g3.DrawImage(img, xx - 10, yy - 13, 30, bai)
+        g.Dispose()
+        img.Dispose()
     End Sub
     ''' <summary>
     ''' Same as kakko, but draws onto the sheet bitmap img.
@@ -156,6 +158,8 @@ Public Class Form94
         g.DrawString("{", fntc, Brushes.Black, 0, 0)
         ' Me.g is the sheet's Graphics; a plain g here would name the local scratch Graphics.
         Me.g.DrawImage(img, xx - 10, yy - 13, 30, bai)
+        g.Dispose()
+        img.Dispose()
     End Sub
     ''' <summary>
     ''' Lays out one markup string on the sheet bitmap through g, starting at (xx, yy + 12). sL is
@@ -433,7 +437,7 @@ Public Class Form94
                             End If
 
                         Next
-                        If sST.IndexOf("√") > 0 Then
+                        If sST.IndexOf("√") >= 0 Then
                             ' The overbar is 15 px per counted character, less 7. For "2√3", ShSU
                             ' is 2, so the bar is 23 px long.
                             g.DrawLine(pen1b, ShL + sd, yy - 11, ShL + sd + 15 * ShSU - 7, yy - 11)
@@ -460,7 +464,6 @@ Public Class Form94
                                 g.DrawLine(pen1b, xx + sL + 15 + 15 * (sp + 1), 25 + yy - 9, xx + sL + 15 + 15 * (sp + 1) + 25, 25 + yy - 9)
                             Else
                                 If sss = False Then
-                                    g.DrawString(sS64.Substring(sp, 1), fonttype1, Brushes.Black, xx + sL + 5 + 15 * sp, 23 + yy - 12)
                                     g.DrawString(sS64.Substring(sp, 1), fonttype1, Brushes.Black, xx + sL + 5 + 15 * sp, 23 + yy - 12)
                                 Else
                                     g.DrawString(sS64.Substring(sp, 1), fonttype1, Brushes.Black, xx + sL + 5 + 15 * sp, 23 + yy - 8)
@@ -596,6 +599,8 @@ Public Class Form94
 
             st = st.Remove(0, 1)
         Next
+        g1.Dispose()
+        img1.Dispose()
     End Sub
     ''' <summary>
     ''' Uses the same layout rules as gyou2 without the Þ and Ý toggles, drawing through g3 onto
@@ -603,6 +608,8 @@ Public Class Form94
     ''' </summary>
     Sub gyou23(xx As Integer, yy As Integer, st As String, su As Integer)
 
+        Dim ShL As Integer
+        Dim ShSU As Integer
         Dim sL, sSU, sS, sc, sd, sE, sf, SH, sI, sj, sk, sm, sn, sg, sp As Integer
         Dim sST, sS64, shoku, hu_ka, hokan_i As String
         Dim hokan_j As Integer
@@ -614,7 +621,7 @@ Public Class Form94
         yy = 12 + yy : sL = 0 : sSU = 0
 
         For sI = 1 To st.Length
-            If Strings.Left(st, 1) >= "a" And Strings.Left(st, sI) <= "z" Then
+            If Strings.Left(st, 1) >= "a" And Strings.Left(st, 1) <= "z" Then
                 g3.DrawString(Strings.Left(st, 1), fonttype3, Brushes.Black, xx + sL, yy - 6 + 2)
                 If Strings.Left(st, 1) = "m" Or Strings.Left(st, 1) = "w" Then
                     sL = sL + 22
@@ -633,17 +640,17 @@ Public Class Form94
                 Next
                 st = st.Remove(0, sE)
                 st = st + hu_ka
-                g.DrawString(shoku, fnti, Brushes.Black, xx + sL + 3, yy)
+                g3.DrawString(shoku, fnti, Brushes.Black, xx + sL + 3, yy)
                 sL = sL + shoku.Length * 32
                 sSU = sSU + shoku.Length
             ElseIf Strings.Left(st, 1) = "Ò" Then  '2乗
 
-                g.DrawString("2", fonttype2, Brushes.Black, xx + sL + 3, yy - 12)
+                g3.DrawString("2", fonttype2, Brushes.Black, xx + sL + 3, yy - 12)
                 sL = sL + 12
                 sSU = sSU + 1
             ElseIf Strings.Left(st, 1) = "Ó" Then  '3乗
 
-                g.DrawString("3", fonttype2, Brushes.Black, xx + sL + 3, yy - 12)
+                g3.DrawString("3", fonttype2, Brushes.Black, xx + sL + 3, yy - 12)
                 sL = sL + 12
                 sSU = sSU + 1
             ElseIf Strings.Left(st, 1) = "~" Then  '3乗
@@ -801,11 +808,13 @@ Public Class Form94
                     sn = 0 : sc = 0 : sk = 0 : sm = 0 : sg = 0
                     For sp = 0 To sST.Length - 1  '帰着の事前処理
                         If sST.Substring(sp, 1) = "√" Then
-                            g3.DrawString("√", fonttype1, Brushes.Black, sf, yy - 12)
+                            g3.DrawString("√", fonttype1, Brushes.Black, sf + sd, yy - 12)
                             sc = sf + 15 + 5
                             sf = sf + 15 + 2
                             sn = 6
                             sm = 2
+                            ShL = sf
+                            ShSU = sST.Length - sST.IndexOf("√")
                         ElseIf sST.Substring(sp, 1) = "Æ" Then '+-
                             g3.DrawString("+", fonttype1, Brushes.Black, sf + sd, yy - 14)
                             g3.DrawString("-", fonttype1, Brushes.Black, sf + sd, yy - 4)
@@ -828,6 +837,9 @@ Public Class Form94
                         End If
 
                     Next
+                    If sST.IndexOf("√") >= 0 Then
+                        g3.DrawLine(pen1b, ShL + sd, yy - 11, ShL + sd + 15 * ShSU - 7, yy - 11)
+                    End If
                     For sp = 0 To sS64.Length - 1  '帰着の事前処理
                         If sS64.Substring(sp, 1) >= "a" And sS64.Substring(sp, 1) <= "z" Then
                             g3.DrawString(sS64.Substring(sp, 1), fonttype3, Brushes.Black, xx + sL + 5 + 15 * sp, 23 + yy - 12 - 5 + 2)
@@ -921,6 +933,8 @@ Public Class Form94
 
             st = st.Remove(0, 1)
         Next
+        g1.Dispose()
+        img1.Dispose()
     End Sub
     ''' <summary>
     ''' Measures st the way gyou2 lays it out, without drawing anything that reaches the sheet.
@@ -953,6 +967,8 @@ Public Class Form94
                     sSU = sSU + 1
                 ElseIf Strings.Left(st, 1) = "=" Then
                     GyouIti = sL
+                    sL = sL + 14
+                    sSU = sSU + 1
                 ElseIf Strings.Left(st, 1) = "$" Then '斜体
                     st = st.Remove(0, 1)
                     st = st + "   "
@@ -1221,6 +1237,8 @@ Public Class Form94
             End If
             st = st.Remove(0, 1)
         Next
+        g1.Dispose()
+        img1.Dispose()
     End Function
 
     ''' <summary>
@@ -1385,7 +1403,7 @@ Public Class Form94
 
         If moniti(1) = 4 Then '分数の種類
 
-            gyou2(0, 90, mondai(0), 20)
+            gyou2(0, 90 + ShiosuuL, mondai(0), 20)
             For I = 1 To 4
                 somon1 = ""
                 somon2 = ""
@@ -1588,10 +1606,10 @@ Public Class Form94
                     gyou2(86 + EHioso + 650, 190 * I + ShiosuuL - 200 + 55, somon2, 20)
                     gyou2(86 + EHioso + 650 + 400, 190 * I + ShiosuuL - 200 + 130, somon3 + "," + somon4, 20)
                     gyou2(86 + EHioso + 650 + 220, 190 * I + ShiosuuL - 200, somon5, 20)
-                    sI = GyouIti(86 + EHioso + 650 + 220, 190 * I + ShiosuuL - 200, somon5, 35)
-                    shk = GyouIti(86 + EHioso + 650 + 220, 190 * I + ShiosuuL - 200, somon6, 35)
+                    sI = GyouIti(86 + EHioso + 650 + 220, 190 * I + ShiosuuL - 200, somon5, 20)
+                    shk = GyouIti(86 + EHioso + 650 + 220, 190 * I + ShiosuuL - 200, somon6, 20)
                     gyou2(86 + EHioso + 650 + 220 + sI - shk, 190 * I + ShiosuuL - 200 + 30, somon6, 20)
-                    shk = GyouIti(86 + EHioso + 650 + 220, 190 * I + ShiosuuL - 200 + 60, somon8, 35)
+                    shk = GyouIti(86 + EHioso + 650 + 220, 190 * I + ShiosuuL - 200 + 60, somon8, 20)
                     gyou2(86 + EHioso + 650 + 220 + sI - shk, 190 * I + ShiosuuL - 200 + 60, somon8, 20)
                     gyou2(86 + EHioso + 650 + 220, 190 * I + ShiosuuL - 200 + 90, monstkota(I + 10 + 6), 20)
                 Else
@@ -1601,12 +1619,12 @@ Public Class Form94
                     gyou2(86 + EHioso, 190 * I + 190 + ShiosuuL - 200 + 55, somon2, 20)
                     gyou2(86 + EHioso + 400, 190 * I + 190 + ShiosuuL - 200 + 130, somon3 + "," + somon4, 20)
                     gyou2(86 + EHioso + 220, 190 * I + 190 + ShiosuuL - 200, somon5, 20)
-                    sI = GyouIti(86 + EHioso + 220, 190 * I + ShiosuuL - 200, somon5, 35)
+                    sI = GyouIti(86 + EHioso + 220, 190 * I + ShiosuuL - 200, somon5, 20)
                     ' GyouIti ignores xx and yy, so the different y passed here does not change
                     ' the offset.
-                    shk = GyouIti(86 + EHioso + 220, 190 * I + ShiosuuL - 200 + 190 + 30, somon6, 35)
+                    shk = GyouIti(86 + EHioso + 220, 190 * I + ShiosuuL - 200 + 190 + 30, somon6, 20)
                     gyou2(86 + EHioso + 220 + sI - shk, 190 * I + 190 + ShiosuuL - 200 + 30, somon6, 20)
-                    shk = GyouIti(86 + EHioso + 220, 190 * I + ShiosuuL - 200 + 190 + 60, somon8, 35)
+                    shk = GyouIti(86 + EHioso + 220, 190 * I + ShiosuuL - 200 + 190 + 60, somon8, 20)
                     gyou2(86 + EHioso + 220 + sI - shk, 190 * I + 190 + ShiosuuL - 200 + 60, somon8, 20)
                     gyou2(86 + EHioso + 220, 190 * I + 190 + ShiosuuL - 200 + 90, monstkota(I + 10 + 6), 20)
                 End If
@@ -1827,7 +1845,7 @@ Public Class Form94
                     gyou2(86 + EHioso + 650, 190 * I + ShiosuuL - 200, somon1, 20)
                     gyou2(86 + EHioso + 650, 190 * I + ShiosuuL - 200 + 55, somon2, 20)
                     gyou2(86 + EHioso + 650 + 180, 190 * I + ShiosuuL - 200, somonA, 20)
-                    sI = GyouIti(86 + EHioso + 650 + 180, 190 * I + ShiosuuL - 200, somonA, 35)
+                    sI = GyouIti(86 + EHioso + 650 + 180, 190 * I + ShiosuuL - 200, somonA, 20)
                     shk = GyouIti(86 + EHioso + 650 + 180, 190 * I + ShiosuuL - 200 + 50, somonB, 35)
                     gyou2(86 + EHioso + 650 + sI - shk + 180, 190 * I + ShiosuuL - 200 + 50, somonB, 35)
                     shk = GyouIti(86 + EHioso + 650 + 180, 190 * I + ShiosuuL - 200 + 100, somonE, 35)
@@ -1841,7 +1859,7 @@ Public Class Form94
                     gyou2(86 + EHioso, 190 * I + 190 + ShiosuuL - 200, somon1, 20)
                     gyou2(86 + EHioso, 190 * I + 190 + ShiosuuL - 200 + 55, somon2, 20)
                     gyou2(86 + EHioso + 180, 190 * I + 190 + ShiosuuL - 200, somonA, 20)
-                    sI = GyouIti(86 + EHioso + 180, 190 * I + 190 + ShiosuuL - 200, somonA, 35)
+                    sI = GyouIti(86 + EHioso + 180, 190 * I + 190 + ShiosuuL - 200, somonA, 20)
                     shk = GyouIti(86 + EHioso + 180, 190 * I + 190 + ShiosuuL - 200 + 50, somonB, 35)
                     gyou2(86 + EHioso + sI - shk + 180, 190 * I + 190 + ShiosuuL - 200 + 50, somonB, 35)
                     shk = GyouIti(86 + EHioso + 180, 190 * I + 190 + ShiosuuL - 200 + 100, somonE, 35)
