@@ -140,6 +140,8 @@ Public Class Form96
         g22.FillRectangle(Brushes.White, 0, 0, 30, 60)
         g22.DrawString("{", fntc, Brushes.Black, 0, 0)
         g3.DrawImage(img22, xx - 10, yy - 13, 30, bai)
+        g22.Dispose()
+        img22.Dispose()
     End Sub
 
     ''' <summary>
@@ -151,6 +153,8 @@ Public Class Form96
         g22.FillRectangle(Brushes.White, 0, 0, 30, 60)
         g22.DrawString("{", fntc, Brushes.Black, 0, 0)
         g.DrawImage(img22, xx - 10, yy - 13, 30, bai)
+        g22.Dispose()
+        img22.Dispose()
     End Sub
 
 
@@ -448,7 +452,7 @@ Public Class Form96
                             End If
                         Next
 
-                        If m2.IndexOf("√") > 0 Then
+                        If m2.IndexOf("√") >= 0 Then
                             g.DrawLine(pen1b, x2 + a3, yy - 11, x2 + a3 + 15 * sosu - 7, yy - 11)
                         End If
                         '以下上段
@@ -471,7 +475,6 @@ Public Class Form96
                                 g.DrawLine(pen1b, xx + x + 15 + 15 * (i + 1), 25 + yy - 9, xx + x + 15 + 15 * (i + 1) + 25, 25 + yy - 9)
                             ElseIf do2 = False Then
                                 g.DrawString(m3.Substring(i, 1), fonttype1, Brushes.Black, xx + x + 5 + 15 * i, 23 + yy - 12) '上段
-                                g.DrawString(m3.Substring(i, 1), fonttype1, Brushes.Black, xx + x + 5 + 15 * i, 23 + yy - 12) '下段
                             Else
                                 g.DrawString(m3.Substring(i, 1), fonttype1, Brushes.Black, xx + x + 5 + 15 * i, 23 + yy - 8) '上段
                             End If
@@ -612,6 +615,8 @@ Public Class Form96
             End If
             st = st.Remove(0, 1)
         Next
+        gnokosu.Dispose()
+        imgnokosu.Dispose()
     End Sub
 
     ''' <summary>
@@ -636,6 +641,7 @@ Public Class Form96
         Dim i3 As Integer
         Dim i4 As Integer
         Dim sosu As Integer
+        Dim x2 As Integer
         Dim m1 As String
         Dim m2 As String
         Dim m3 As String
@@ -650,7 +656,7 @@ Public Class Form96
         cnt = 0
 
         For ii = 1 To st.Length
-            If Microsoft.VisualBasic.Left(st, 1) >= "a" And Microsoft.VisualBasic.Left(st, ii) <= "z" Then
+            If Microsoft.VisualBasic.Left(st, 1) >= "a" And Microsoft.VisualBasic.Left(st, 1) <= "z" Then
                 g3.DrawString(Microsoft.VisualBasic.Left(st, 1), fonttype3, Brushes.Black, xx + x, yy - 6 + 2)
                 If Microsoft.VisualBasic.Left(st, 1) = "m" Or Microsoft.VisualBasic.Left(st, 1) = "w" Then
                     x = x + 22
@@ -668,15 +674,15 @@ Public Class Form96
                     m3 += " "
                 Next
                 st = st.Remove(0, cnt2) + m3
-                g.DrawString(m2, fnti, Brushes.Black, xx + x + 3, yy)
+                g3.DrawString(m2, fnti, Brushes.Black, xx + x + 3, yy)
                 x = x + m2.Length * 32
                 cnt = cnt + m2.Length
             ElseIf Microsoft.VisualBasic.Left(st, 1) = "Ò" Then
-                g.DrawString("2", fonttype2, Brushes.Black, xx + x + 3, yy - 12)
+                g3.DrawString("2", fonttype2, Brushes.Black, xx + x + 3, yy - 12)
                 x = x + 12
                 cnt = cnt + 1
             ElseIf Microsoft.VisualBasic.Left(st, 1) = "Ó" Then
-                g.DrawString("3", fonttype2, Brushes.Black, xx + x + 3, yy - 12)
+                g3.DrawString("3", fonttype2, Brushes.Black, xx + x + 3, yy - 12)
                 x = x + 12
                 cnt = cnt + 1
             ElseIf Microsoft.VisualBasic.Left(st, 1) = "~" Then
@@ -826,11 +832,13 @@ Public Class Form96
                         a = 0
                         For i2 = 0 To m2.Length - 1
                             If m2.Substring(i2, 1) = "√" Then
-                                g3.DrawString("√", fonttype1, Brushes.Black, a1, yy - 12)
+                                g3.DrawString("√", fonttype1, Brushes.Black, a1 + a3, yy - 12)
                                 a2 = a1 + 15 + 5
                                 a1 = a1 + 15 + 2
                                 a = 6
                                 aa = 2
+                                x2 = a1
+                                sosu = m2.Length - m2.IndexOf("√")
                             ElseIf m2.Substring(i2, 1) = "Æ" Then
                                 g3.DrawString("+", fonttype1, Brushes.Black, a1 + a3, yy - 14)
                                 g3.DrawString("-", fonttype1, Brushes.Black, a1 + a3, yy - 4)
@@ -852,6 +860,9 @@ Public Class Form96
                                 End If
                             End If
                         Next
+                        If m2.IndexOf("√") >= 0 Then
+                            g3.DrawLine(pen1b, x2 + a3, yy - 11, x2 + a3 + 15 * sosu - 7, yy - 11)
+                        End If
 
                         For i = 0 To m3.Length - 1
                             If m3.Substring(i, 1) >= "a" And m3.Substring(i, 1) <= "z" Then
@@ -949,6 +960,8 @@ Public Class Form96
             End If
             st = st.Remove(0, 1)
         Next
+        gnokosu.Dispose()
+        imgnokosu.Dispose()
     End Sub
 
 
@@ -1008,9 +1021,11 @@ Public Class Form96
                 cnt = cnt + 1
             ElseIf Microsoft.VisualBasic.Left(st, 1) = "=" Then
 
-                ' The "=" itself adds no width here, and the last one in the string wins. A string
-                ' with no "=" returns 0.
+                ' The "=" then advances 14 px as in gyou2, and the last one in the string wins. A
+                ' string with no "=" returns 0.
                 i3Iketa = x
+                x = x + 14
+                cnt = cnt + 1
             ElseIf Microsoft.VisualBasic.Left(st, 1) = "$" Then
                 st = st.Remove(0, 1) + "   "
                 cnt2 = st.IndexOf("$")
@@ -1306,6 +1321,8 @@ Public Class Form96
             End If
             st = st.Remove(0, 1)
         Next
+        gnokosu.Dispose()
+        imgnokosu.Dispose()
         Return i3Iketa
     End Function
 
@@ -1763,10 +1780,10 @@ Public Class Form96
                     gyou2(86 + y + 650 + 220, 125 * i + x - 100, m3, 20)
                     ' cnt and cnt2 are reused here as "=" offsets from GyouIti, so m5 and m44 are
                     ' shifted to put their "=" under the one in m3.
-                    cnt = GyouIti(86 + y + 650 + 220, 125 * i + x - 100, m3, 35)
-                    cnt2 = GyouIti(86 + y + 650 + 220, 125 * i + x - 100, m5, 35)
+                    cnt = GyouIti(86 + y + 650 + 220, 125 * i + x - 100, m3, 20)
+                    cnt2 = GyouIti(86 + y + 650 + 220, 125 * i + x - 100, m5, 20)
                     gyou2(86 + y + 650 + 220 + cnt - cnt2, 125 * i + x - 100 + 30, m5, 20)
-                    cnt2 = GyouIti(86 + y + 650 + 220, 125 * i + x - 100 + 60, m44, 35)
+                    cnt2 = GyouIti(86 + y + 650 + 220, 125 * i + x - 100 + 60, m44, 20)
                     gyou2(86 + y + 650 + 220 + cnt - cnt2, 125 * i + x - 100 + 60, m44, 20)
                     gyou2(86 + y + 650 + 220, 125 * i + x - 100 + 90, monstkota(moniita(i) + 10), 20)
                 Else
@@ -1776,10 +1793,10 @@ Public Class Form96
                     gyou2(86 + y, 125 * i + 125 + x - 100 + 55, m4, 20)
                     gyou2(86 + y + 0 + 400, 125 * i + 125 + x - 100 + 130, m6 + "," + m7, 20)
                     gyou2(86 + y + 220, 125 * i + 125 + x - 100, m3, 20)
-                    cnt = GyouIti(86 + y + 220, 125 * i + x - 100, m3, 35)
-                    cnt2 = GyouIti(86 + y + 220, 125 * i + x - 100 + 125 + 30, m5, 35)
+                    cnt = GyouIti(86 + y + 220, 125 * i + x - 100, m3, 20)
+                    cnt2 = GyouIti(86 + y + 220, 125 * i + x - 100 + 125 + 30, m5, 20)
                     gyou2(86 + y + 220 + cnt - cnt2, 125 * i + 125 + x - 100 + 30, m5, 20)
-                    cnt2 = GyouIti(86 + y + 220, 125 * i + x - 100 + 125 + 60, m44, 35)
+                    cnt2 = GyouIti(86 + y + 220, 125 * i + x - 100 + 125 + 60, m44, 20)
                     gyou2(86 + y + 220 + cnt - cnt2, 125 * i + 125 + x - 100 + 60, m44, 20)
                     gyou2(86 + y + 220, 125 * i + 125 + x - 100 + 90, monstkota(moniita(i) + 10), 20)
                 End If
@@ -2082,7 +2099,7 @@ Public Class Form96
                     gyou2(86 + y + 650, 125 * i + x - 100 + 55, m4, 20)
 
                     gyou2(86 + y + 650 + 160, 125 * i + x - 100, m3, 20)
-                    cnt = GyouIti(86 + y + 650 + 160, 125 * i + x - 100, m3, 35)
+                    cnt = GyouIti(86 + y + 650 + 160, 125 * i + x - 100, m3, 20)
                     cnt2 = GyouIti(86 + y + 650 + 160, 125 * i + x - 100 + 50, m5, 35)
                     gyou2(86 + y + 650 + cnt - cnt2 + 160, 125 * i + x - 100 + 50, m5, 35)
                     cnt2 = GyouIti(86 + y + 650 + 160, 125 * i + x - 100 + 100, m52, 35)
@@ -2100,7 +2117,7 @@ Public Class Form96
                     gyou2(86 + y, 125 * i + 125 + x - 100 + 55, m4, 20)
 
                     gyou2(86 + y + 160, 125 * i + 125 + x - 100, m3, 20)
-                    cnt = GyouIti(86 + y + 160, 125 * i + 125 + x - 100, m3, 35)
+                    cnt = GyouIti(86 + y + 160, 125 * i + 125 + x - 100, m3, 20)
                     cnt2 = GyouIti(86 + y + 160, 125 * i + 125 + x - 100 + 50, m5, 35)
                     gyou2(86 + y + cnt - cnt2 + 160, 125 * i + 125 + x - 100 + 50, m5, 35)
                     cnt2 = GyouIti(86 + y + 160, 125 * i + 125 + x - 100 + 100, m52, 35)
