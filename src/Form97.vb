@@ -172,6 +172,8 @@ Public Class Form97
         g.DrawString("{", fntc, Brushes.Black, 0, 0)
 
         g3.DrawImage(img, xx - 10, yy - 13, 30, bai)
+        g.Dispose()
+        img.Dispose()
 
 
     End Sub
@@ -188,6 +190,8 @@ Public Class Form97
         g.DrawString("{", fntc, Brushes.Black, 0, 0)
 
         Me.g.DrawImage(img, xx - 10, yy - 13, 30, bai)
+        g.Dispose()
+        img.Dispose()
 
 
     End Sub
@@ -563,7 +567,7 @@ Public Class Form97
 
 
                     Next y
-                    If st2.IndexOf("√") > 0 Then
+                    If st2.IndexOf("√") >= 0 Then
 
                         Me.g.DrawLine(pen1b, ox5 + idx1, yy - 11, ox5 + idx1 + 15 * ox4 - 7, yy - 11)
 
@@ -600,7 +604,6 @@ Public Class Form97
 
                         Else
                             If Testopen = False Then
-                                Me.g.DrawString(st3.Substring(y, 1), fonttype1, Brushes.Black, xx + ox + 5 + 15 * y, 23 + yy - 12)
                                 Me.g.DrawString(st3.Substring(y, 1), fonttype1, Brushes.Black, xx + ox + 5 + 15 * y, 23 + yy - 12)
                             Else
                                 Me.g.DrawString(st3.Substring(y, 1), fonttype1, Brushes.Black, xx + ox + 5 + 15 * y, 23 + yy - 8)
@@ -791,6 +794,8 @@ Public Class Form97
             st = st.Remove(0, 1)
 
         Next x
+        g1.Dispose()
+        img1.Dispose()
 
     End Sub
 
@@ -800,6 +805,8 @@ Public Class Form97
     ''' </summary>
     Sub gyou23(xx As Integer, yy As Integer, st As String, su As Integer)
 
+        Dim ox5 As Integer
+        Dim ox4 As Integer
         Dim img1 As New Bitmap(50, 100)
         Dim g1 As Graphics = Graphics.FromImage(img1)
 
@@ -816,7 +823,7 @@ Public Class Form97
         Dim nn As Integer, nn1 As Integer, nn2 As Integer
 
         For x = 1 To st.Length
-            If Mid(st, 1, 1) >= "a" And Mid(st, 1, x) <= "z" Then
+            If Mid(st, 1, 1) >= "a" And Mid(st, 1, 1) <= "z" Then
 
 
                 g3.DrawString(Mid(st, 1, 1), fonttype3, Brushes.Black, xx + ox, yy - 6 + 2)
@@ -839,18 +846,18 @@ Public Class Form97
                     st3 = st3 & " "
                 Next
                 st = st.Remove(0, n) & st3
-                Me.g.DrawString(st2, fnti, Brushes.Black, xx + ox + 3, yy)
+                Me.g3.DrawString(st2, fnti, Brushes.Black, xx + ox + 3, yy)
                 ox = ox + st2.Length * 32
                 kx = kx + st2.Length
 
             ElseIf Mid(st, 1, 1) = "Ò" Then
-                Me.g.DrawString("2", fonttype2, Brushes.Black, xx + ox + 3, yy - 12)
+                Me.g3.DrawString("2", fonttype2, Brushes.Black, xx + ox + 3, yy - 12)
                 ox = ox + 12
                 kx = kx + 1
 
             ElseIf Mid(st, 1, 1) = "Ó" Then
 
-                Me.g.DrawString("3", fonttype2, Brushes.Black, xx + ox + 3, yy - 12)
+                Me.g3.DrawString("3", fonttype2, Brushes.Black, xx + ox + 3, yy - 12)
                 ox = ox + 12
                 kx = kx + 1
 
@@ -1075,12 +1082,14 @@ Public Class Form97
                     For y = 0 To st2.Length - 1
 
                         If st2.Substring(y, 1) = "√" Then
-                            g3.DrawString("√", fonttype1, Brushes.Black, kx2, yy - 12)
+                            g3.DrawString("√", fonttype1, Brushes.Black, kx2 + idx1, yy - 12)
                             kx3 = kx2 + 15 + 5
                             kx2 = kx2 + 15 + 2
                             n3 = 6
                             nn = 2
 
+                            ox5 = kx2
+                            ox4 = st2.Length - st2.IndexOf("√")
                         ElseIf st2.Substring(y, 1) = "Æ" Then
 
 
@@ -1115,6 +1124,9 @@ Public Class Form97
                         End If
 
                     Next y
+                    If st2.IndexOf("√") >= 0 Then
+                        Me.g3.DrawLine(pen1b, ox5 + idx1, yy - 11, ox5 + idx1 + 15 * ox4 - 7, yy - 11)
+                    End If
 
                     For y = 0 To st3.Length - 1
 
@@ -1264,6 +1276,8 @@ Public Class Form97
             End If
             st = st.Remove(0, 1)
         Next x
+        g1.Dispose()
+        img1.Dispose()
 
     End Sub
 
@@ -1313,10 +1327,11 @@ Public Class Form97
                 End If
                 kx = kx + 1
             ElseIf Mid(st, 1, 1) = "=" Then
-                ' Records the offset but adds no width, while gyou2 advances 14 px for "=". For a
-                ' string with one "=" the value is exactly where gyou2 draws it. Each earlier "="
-                ' would leave later offsets 14 px short of gyou2's.
+                ' Records the offset, then advances 14 px as gyou2 does for "=", so the value is
+                ' exactly where gyou2 draws it.
                 GyouIti = ox
+                ox = ox + 14
+                kx = kx + 1
 
             ElseIf Mid(st, 1, 1) = "$" Then
 
@@ -1713,6 +1728,8 @@ Public Class Form97
             End If
             st = st.Remove(0, 1)
         Next x
+        g1.Dispose()
+        img1.Dispose()
 
     End Function
 
@@ -1929,7 +1946,7 @@ Public Class Form97
         If moniti(1) = 4 Then
 
 
-            gyou2(0, 90, mondai(0), 20)
+            gyou2(0, 90 + iy, mondai(0), 20)
 
 
             For i = 1 To 4
@@ -2273,13 +2290,13 @@ Public Class Form97
                     ' Aligns word6 and word8 under word5 by their "=" signs, as in layout 3.
                     ' Example: word5 "=" at 90 and word6 "=" at 30, so word6 starts 60 px right of
                     ' word5.
-                    idx1 = GyouIti(86 + ixx + 650 + 220, 190 * i + iy - 200, word5, 35)
-                    kum = GyouIti(86 + ixx + 650 + 220, 190 * i + iy - 200, word6, 35)
+                    idx1 = GyouIti(86 + ixx + 650 + 220, 190 * i + iy - 200, word5, 20)
+                    kum = GyouIti(86 + ixx + 650 + 220, 190 * i + iy - 200, word6, 20)
 
 
                     gyou2(86 + ixx + 650 + 220 + idx1 - kum, 190 * i + iy - 200 + 30, word6, 20)
 
-                    kum = GyouIti(86 + ixx + 650 + 220, 190 * i + iy - 200 + 60, word8, 35)
+                    kum = GyouIti(86 + ixx + 650 + 220, 190 * i + iy - 200 + 60, word8, 20)
 
                     gyou2(86 + ixx + 650 + 220 + idx1 - kum, 190 * i + iy - 200 + 60, word8, 20)
 
@@ -2295,14 +2312,14 @@ Public Class Form97
                     gyou2(86 + ixx + 400, 190 * i + 190 + iy - 200 + 130, word2 + "," + word3, 20)
                     gyou2(86 + ixx + 220, 190 * i + 190 + iy - 200, word5, 20)
 
-                    idx1 = GyouIti(86 + ixx + 220, 190 * i + iy - 200, word5, 35)
+                    idx1 = GyouIti(86 + ixx + 220, 190 * i + iy - 200, word5, 20)
 
                     ' GyouIti ignores its y argument, so the different y values here do not change
                     ' kum.
-                    kum = GyouIti(86 + ixx + 220, 190 * i + iy - 200 + 190 + 30, word6, 35)
+                    kum = GyouIti(86 + ixx + 220, 190 * i + iy - 200 + 190 + 30, word6, 20)
                     gyou2(86 + ixx + 220 + idx1 - kum, 190 * i + 190 + iy - 200 + 30, word6, 20)
 
-                    kum = GyouIti(86 + ixx + 220, 190 * i + iy - 200 + 190 + 60, word8, 35)
+                    kum = GyouIti(86 + ixx + 220, 190 * i + iy - 200 + 190 + 60, word8, 20)
                     gyou2(86 + ixx + 220 + idx1 - kum, 190 * i + 190 + iy - 200 + 60, word8, 20)
 
                     gyou2(86 + ixx + 220, 190 * i + 190 + iy - 200 + 90, monstkota(bearrs(i) + 10), 20)
@@ -2688,7 +2705,7 @@ Public Class Form97
 
                     ' Layout 9 aligns word6 and word7 under word5 by "=", drawn 50 and 100 px
                     ' lower in the larger wrap width 35.
-                    idx1 = GyouIti(86 + ixx + 650 + 180, 190 * i + iy - 200, word5, 35)
+                    idx1 = GyouIti(86 + ixx + 650 + 180, 190 * i + iy - 200, word5, 20)
                     kum = GyouIti(86 + ixx + 650 + 180, 190 * i + iy - 200 + 50, word6, 35)
 
 
@@ -2713,7 +2730,7 @@ Public Class Form97
                     gyou2(86 + ixx, 190 * i + 190 + iy - 200 + 55, word4, 20)
 
                     gyou2(86 + ixx + 180, 190 * i + 190 + iy - 200, word5, 20)
-                    idx1 = GyouIti(86 + ixx + 180, 190 * i + 190 + iy - 200, word5, 35)
+                    idx1 = GyouIti(86 + ixx + 180, 190 * i + 190 + iy - 200, word5, 20)
                     kum = GyouIti(86 + ixx + 180, 190 * i + 190 + iy - 200 + 50, word6, 35)
                     gyou2(86 + ixx + idx1 - kum + 180, 190 * i + 190 + iy - 200 + 50, word6, 35)
 
