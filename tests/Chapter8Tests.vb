@@ -59,4 +59,19 @@ Public Class Chapter8Tests
             box.Text = kept
         Next
     End Sub
+
+    <Fact>
+    Public Sub SheetsPrintInProportion()
+        Chapter7Tests.AssertSheetsPrintInProportion(Shown(), Function() _2年小テスト.My.MyProject.Forms.Form82, Function() _2年小テスト.My.MyProject.Forms.Form83,
+                                                    Function() _2年小テスト.My.MyProject.Forms.Form84, Function() _2年小テスト.My.MyProject.Forms.Form86,
+                                                    Function() _2年小テスト.My.MyProject.Forms.Form87)
+    End Sub
+
+    ''' <summary>A root at the start of a shorter numerator gets its overline on every sheet.</summary>
+    <Fact>
+    Public Sub SheetsDrawTheOverlineOfARootStartingANumerator()
+        Chapter7Tests.AssertSheetsDrawTheOverlineOfARootStartingANumerator(Shown(), Function() _2年小テスト.My.MyProject.Forms.Form82, Function() _2年小テスト.My.MyProject.Forms.Form83,
+                                                                           Function() _2年小テスト.My.MyProject.Forms.Form84, Function() _2年小テスト.My.MyProject.Forms.Form86,
+                                                                           Function() _2年小テスト.My.MyProject.Forms.Form87)
+    End Sub
 End Class

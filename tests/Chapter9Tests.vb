@@ -37,4 +37,19 @@ Public Class Chapter9Tests
             box.Text = kept
         Next
     End Sub
+
+    <Fact>
+    Public Sub SheetsPrintInProportion()
+        Chapter7Tests.AssertSheetsPrintInProportion(Shown(), Function() _2年小テスト.My.MyProject.Forms.Form92, Function() _2年小テスト.My.MyProject.Forms.Form93,
+                                                    Function() _2年小テスト.My.MyProject.Forms.Form94, Function() _2年小テスト.My.MyProject.Forms.Form96,
+                                                    Function() _2年小テスト.My.MyProject.Forms.Form97)
+    End Sub
+
+    ''' <summary>A root at the start of a shorter numerator gets its overline on every sheet.</summary>
+    <Fact>
+    Public Sub SheetsDrawTheOverlineOfARootStartingANumerator()
+        Chapter7Tests.AssertSheetsDrawTheOverlineOfARootStartingANumerator(Shown(), Function() _2年小テスト.My.MyProject.Forms.Form92, Function() _2年小テスト.My.MyProject.Forms.Form93,
+                                                                           Function() _2年小テスト.My.MyProject.Forms.Form94, Function() _2年小テスト.My.MyProject.Forms.Form96,
+                                                                           Function() _2年小テスト.My.MyProject.Forms.Form97)
+    End Sub
 End Class
