@@ -130,6 +130,8 @@ Public Class Form31
         g5.FillRectangle(Brushes.White, 0, 0, 30, 60)
         g5.DrawString("{", fntc, Brushes.Black, 0, 0)
         g3.DrawImage(img5, xx - 10, yy - 13, 30, bai)
+        g5.Dispose()
+        img5.Dispose()
     End Sub
 
     ''' <summary>
@@ -142,6 +144,8 @@ Public Class Form31
         g5.FillRectangle(Brushes.White, 0, 0, 30, 60)
         g5.DrawString("{", fntc, Brushes.Black, 0, 0)
         g.DrawImage(img5, xx - 10, yy - 13, 30, bai)
+        g5.Dispose()
+        img5.Dispose()
     End Sub
 
     ''' <summary>
@@ -500,11 +504,11 @@ Public Class Form31
                                                                                                                 End If
                                                                                                             End If
                                                                                                         Next
-                                                                                                        ' The overline is drawn only when the √ follows at
-                                                                                                        ' least one character. It is 15 pixels per character
+                                                                                                        ' The overline is drawn whenever the numerator holds
+                                                                                                        ' a √. It is 15 pixels per character
                                                                                                         ' from the √ onward, less 7, drawn at yy - 11 just
                                                                                                         ' above the numerator digits.
-                                                                                                        If f.IndexOf("√") > 0 Then
+                                                                                                        If f.IndexOf("√") >= 0 Then
                                                                                                             g.DrawLine(pen1b, xxx + bb, yy - 11, xxx + bb + 15 * ssu - 7, yy - 11)   '20210411追加しました
                                                                                                         End If
 
@@ -535,7 +539,6 @@ Public Class Form31
                                                                                                                         Else
                                                                                                                             If gp = False Then
                                                                                                                                 g.DrawString(q.Substring(w, 1), fnt, Brushes.Black, xx + a + 5 + 15 * w, 23 + yy - 12) '20200822追加
-                                                                                                                                g.DrawString(q.Substring(w, 1), fnt, Brushes.Black, xx + a + 5 + 15 * w, 23 + yy - 12) '20200802追加
                                                                                                                             Else
                                                                                                                                 g.DrawString(q.Substring(w, 1), fnt, Brushes.Black, xx + a + 5 + 15 * w, 23 + yy - 8)
                                                                                                                             End If
@@ -1009,7 +1012,6 @@ Public Class Form31
                                                                                                                         Else
                                                                                                                             If gp = False Then
                                                                                                                                 g3.DrawString(q.Substring(w, 1), fnt, Brushes.Black, xx + a + 5 + 15 * w, 23 + yy - 12) '20200822追加
-                                                                                                                                g3.DrawString(q.Substring(w, 1), fnt, Brushes.Black, xx + a + 5 + 15 * w, 23 + yy - 12)
                                                                                                                             Else
                                                                                                                                 g3.DrawString(q.Substring(w, 1), fnt, Brushes.Black, xx + a + 5 + 15 * w, 23 + yy - 8)
                                                                                                                             End If
@@ -1167,19 +1169,19 @@ Public Class Form31
             End If
             st = st.Remove(0, 1)
         Next
-
+        g5.Dispose()
+        img5.Dispose()
     End Sub
     ''' <summary>
     ''' Returns the least common multiple as aa * bb / cc, where cc is the largest common divisor
-    ''' found up to 200. Example: 4 and 6 give cc = 2 and return 2 * 3 * 2 = 12. cc is at least 1,
+    ''' found. Example: 4 and 6 give cc = 2 and return 2 * 3 * 2 = 12. cc is at least 1,
     ''' because s = 1 always divides, so the division never meets zero. If either argument is 0 the
     ''' result is 0.
     ''' </summary>
     Function Smallbai(aa As Integer, bb As Integer) As Integer
         Dim cc, ss, s0 As Integer
-        For s = 1 To 200
-            ' The last s that divides both is kept, so cc is the greatest common divisor whenever
-            ' that divisor is 200 or less.
+        For s = 1 To Math.Max(200, Math.Min(Math.Abs(aa), Math.Abs(bb)))
+            ' The last s that divides both is kept, so cc is the greatest common divisor.
             If aa Mod s = 0 And bb Mod s = 0 Then
                 cc = s
             End If
