@@ -38,8 +38,8 @@ Partial Public Class Form21
 
                 x3 = x3 + 1
             ElseIf Strings.Left(st, 1) = "$" Then
-                ' The text between two $ signs is drawn in one call in the fnti font, on g rather
-                ' than g3. It advances 32 pixels per character.
+                ' The text between two $ signs is drawn in one call in the fnti font. It advances 32
+                ' pixels per character.
                 st = st.Remove(0, 1) & "   "
                 i = st.IndexOf("$")
                 kari = Strings.Left(st, i)
@@ -50,15 +50,15 @@ Partial Public Class Form21
                 ' Removing i characters and adding i + 2 spaces leaves the closing $ in front,
                 ' where the end-of-pass Remove drops it.
                 st = st.Remove(0, i) & karia
-                g.DrawString(kari, fnti, Brushes.Black, xx + x + 3, yy)
+                g3.DrawString(kari, fnti, Brushes.Black, xx + x + 3, yy)
                 x = x + kari.Length * 32
                 x3 = x3 + kari.Length
             ElseIf Strings.Left(st, 1) = "Ò" Then
-                g.DrawString("2", fntt, Brushes.Black, xx + x + 3, yy - 12)
+                g3.DrawString("2", fntt, Brushes.Black, xx + x + 3, yy - 12)
                 x = x + 12
                 x3 = x3 + 1
             ElseIf Strings.Left(st, 1) = "Ó" Then
-                g.DrawString("3", fntt, Brushes.Black, xx + x + 3, yy - 12)
+                g3.DrawString("3", fntt, Brushes.Black, xx + x + 3, yy - 12)
                 x = x + 12
                 x3 = x3 + 1
             ElseIf Strings.Left(st, 1) = "~" Then
@@ -212,10 +212,10 @@ Partial Public Class Form21
                     pm = 0 : l = 0 : m = 0 : um = 0 : n = 0
                     For i = 0 To bunsi.Length - 1
                         If bunsi.Substring(i, 1) = "√" Then
-                            g3.DrawString("√", fnt, Brushes.Black, j, yy - 12)
+                            g3.DrawString("√", fnt, Brushes.Black, j + k, yy - 12)
                             ' m is where the root overline starts. um = 6 widens the fraction bar,
                             ' and n = 2 shifts the denominator right to match.
-                            m = j + 15 + 5
+                            m = j + k + 15 + 5
                             j = j + 15 + 2
                             um = 6 : n = 2
 
@@ -269,7 +269,6 @@ Partial Public Class Form21
                             g3.DrawLine(pen1b, xx + x + 15 + 15 * (i + 1), 25 + yy - 9, xx + x + 15 + 15 * (i + 1) + 25, 25 + yy - 9)
                         Else
                             If flgg = False Then
-                                g3.DrawString(bunbo.Substring(i, 1), fnt, Brushes.Black, xx + x + 5 + 15 * i, 23 + yy - 12)
                                 g3.DrawString(bunbo.Substring(i, 1), fnt, Brushes.Black, xx + x + 5 + 15 * i, 23 + yy - 12)
                             Else
                                 g3.DrawString(bunbo.Substring(i, 1), fnt, Brushes.Black, xx + x + 5 + 15 * i, 23 + yy - 12 + 4)
