@@ -5,6 +5,8 @@ Partial Public Class Form41
     ''' Each sheet generator calls this first to reset the button state before drawing.
     ''' </summary>
     Public Sub syoki()
+        ' Whitens the whole of img, including any part past the 600-pixel view.
+        g.FillRectangle(Brushes.White, 0, 0, img.Width, img.Height)
 
         ' Button12 is hidden first and shown again only when RadioButton6 is checked, so a new
         ' sheet never leaves it visible from an earlier setting.
