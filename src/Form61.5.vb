@@ -5,6 +5,8 @@ Partial Public Class Form61
     ''' Button12 is visible only while RadioButton6 is checked; every Mon sub calls this first.
     ''' </summary>
     Public Sub syoki()
+        ' Whitens the whole of img, including any part past the 600-pixel view.
+        g.FillRectangle(Brushes.White, 0, 0, img.Width, img.Height)
         Button12.Hide()
         If RadioButton6.Checked = True Then Button12.Show()
 
