@@ -6,6 +6,8 @@ Partial Public Class Form71
     ''' Every Mon method calls this first. Button12 is shown only when RadioButton6 is checked.
     ''' </summary>
     Public Sub syoki()
+        ' Whitens the whole of img, including any part past the 600-pixel view.
+        g.FillRectangle(Brushes.White, 0, 0, img.Width, img.Height)
         Call Button12.Hide()
         If RadioButton6.Checked = True Then
             Call Button12.Show()
