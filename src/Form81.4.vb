@@ -3,6 +3,8 @@ Partial Public Class Form81
     Inherits System.Windows.Forms.Form
 
     Sub syoki()
+        ' Whitens the whole of img, including any part past the 600-pixel view.
+        g.FillRectangle(Brushes.White, 0, 0, img.Width, img.Height)
         Button12.Hide()
         If RadioButton6.Checked Then Button12.Show()
         ' Each problem keeps its working in stkota at i1, i1+10 and i1+20, so clearing 1 to 100
