@@ -2,6 +2,8 @@ Partial Public Class Form91
     Inherits System.Windows.Forms.Form
 
     Public Sub syoki()
+        ' Whitens the whole of img, including any part past the 600-pixel view.
+        g.FillRectangle(Brushes.White, 0, 0, img.Width, img.Height)
         Button12.Hide()
         If RadioButton6.Checked = True Then
             Button12.Show()
