@@ -435,7 +435,6 @@ Partial Public Class Form21
 
                                                                                                                     If vatu = False Then
                                                                                                                         g.DrawString(kk2.Substring(u, 1), fnt, Brushes.Black, xx + point + 5 + 15 * u, 23 + (yy - 12))
-                                                                                                                        g.DrawString(kk2.Substring(u, 1), fnt, Brushes.Black, xx + point + 5 + 15 * u, 23 + (yy - 12))
 
                                                                                                                     Else
                                                                                                                         g.DrawString(kk2.Substring(u, 1), fnt, Brushes.Black, xx + point + 5 + 15 * u, 23 + (yy - 8))
