@@ -222,7 +222,6 @@ Partial Public Class Form41
                             g.DrawLine(pen1b, xx + t + 15 + 15 * (za + 1), 25 + yy - 9, xx + t + 15 + 15 * (za + 1) + 25, 25 + yy - 9)
                         ElseIf jou = False Then
                             g.DrawString(fb.Substring(za, 1), fnt, Brushes.Black, xx + t + 5 + 15 * za, 23 + yy - 12)
-                            g.DrawString(fb.Substring(za, 1), fnt, Brushes.Black, xx + t + 5 + 15 * za, 23 + yy - 12)
                         Else
                             g.DrawString(fb.Substring(za, 1), fnt, Brushes.Black, xx + t + 5 + 15 * za, 23 + yy - 8)
                         End If
