@@ -20,7 +20,7 @@ Partial Public Class Form51
         Dim bmp8 As New Bitmap(50, 100)
         Dim g8 As Graphics = Graphics.FromImage(bmp8)
         ' Empty text draws nothing.
-        If st = "" Then Exit Sub
+        If st = "" Then g8.Dispose() : bmp8.Dispose() : Exit Sub
         Dim fra As Boolean = False
         ' ss is the line pitch in pixels, used for each wrap.
         ss = 40
@@ -274,7 +274,7 @@ Partial Public Class Form51
                             End If
                         End If
                     Next
-                    If a1.IndexOf("√") > 0 Then
+                    If a1.IndexOf("√") >= 0 Then
                         g.DrawLine(pen1b, x + kk, yy - 11, x + kk + 15 * juu - 7, yy - 11)
                     End If
                     For j = 0 To a2.Length - 1
@@ -297,7 +297,6 @@ Partial Public Class Form51
                             g.DrawLine(pen1b, xx + v + 15 + 15 * (j + 1), 25 + yy - 9, xx + v + 15 + 15 * (j + 1) + 25, 25 + yy - 9)
                         Else
                             If fra = False Then
-                                g.DrawString(a2.Substring(j, 1), fnt, Brushes.Black, xx + v + 5 + 15 * j, 23 + yy - 12)
                                 g.DrawString(a2.Substring(j, 1), fnt, Brushes.Black, xx + v + 5 + 15 * j, 23 + yy - 12)
                             Else
                                 g.DrawString(a2.Substring(j, 1), fnt, Brushes.Black, xx + v + 5 + 15 * j, 23 + yy - 8)
@@ -422,5 +421,7 @@ Partial Public Class Form51
             End If
             st = st.Remove(0, 1)
         Next
+        g8.Dispose()
+        bmp8.Dispose()
     End Sub
 End Class
