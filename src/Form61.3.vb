@@ -21,7 +21,7 @@ Partial Public Class Form61
         Dim temp, temps As String
 
 
-        If st = "" Then Exit Sub
+        If st = "" Then g1.Dispose() : bit.Dispose() : Exit Sub
         '2行にするか？
         sinnyou = False
 
@@ -294,7 +294,7 @@ Partial Public Class Form61
                                 If 計算式.Substring(i, 1) = "+" Or 計算式.Substring(i, 1) = "-" Then xx5 = (xx2 + 5 - 14)
                             End If
                         Next
-                        If 計算式.IndexOf("√") > 0 Then
+                        If 計算式.IndexOf("√") >= 0 Then
                             g.DrawLine(pen1b, xos + j, yy - 11, xos + j + 15 * yos - 7, yy - 11)
                         End If
                         For i = 0 To 計算結果.Length - 1
@@ -318,7 +318,6 @@ Partial Public Class Form61
                                 g.DrawLine(pen1b, xx + a + 15 + 15 * (i + 1), yy + 25 - 9, xx + a + 15 + 15 * (i + 1) + 25, yy + 25 - 9)
 
                             ElseIf sinnyou = False Then
-                                g.DrawString(計算結果.Substring(i, 1), fnt, Brushes.Black, xx + a + 5 + 15 * i, yy + 23 - 12)
                                 g.DrawString(計算結果.Substring(i, 1), fnt, Brushes.Black, xx + a + 5 + 15 * i, yy + 23 - 12)
                             Else
                                 g.DrawString(計算結果.Substring(i, 1), fnt, Brushes.Black, xx + a + 5 + 15 * i, yy + 23 - 8)
@@ -453,5 +452,7 @@ Partial Public Class Form61
             End If
             st = st.Remove(0, 1)
         Next
+        g1.Dispose()
+        bit.Dispose()
     End Sub
 End Class
