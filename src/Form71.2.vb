@@ -46,6 +46,8 @@ Partial Public Class Form71
 
         ' An empty line returns before anything is drawn.
         If st = "" Then
+            c_g.Dispose()
+            c_bmp.Dispose()
             Exit Sub
         End If
 
@@ -389,7 +391,7 @@ Partial Public Class Form71
                                                                                                         ' the √ to the numerator's end, less 7, and starts
                                                                                                         ' at k1 + f. Example: p = "2√3" gives k2 = 2 and a
                                                                                                         ' 23 px line.
-                                                                                                        If p.IndexOf("√") > 0 Then
+                                                                                                        If p.IndexOf("√") >= 0 Then
                                                                                                             g.DrawLine(pen1b, k1 + f, yy - 11,
                                                                                                                                              k1 + f + 15 * k2 - 7, yy - 11)
                                                                                                         End If
@@ -466,13 +468,6 @@ Partial Public Class Form71
                                                                                                                                 ' characters are drawn at yy + 15 instead of yy +
                                                                                                                                 ' 11.
                                                                                                                                 If jj1 = False Then
-                                                                                                                                    g.DrawString(q.Substring(j7, 1),
-                                                                                                                                                 fnt,
-                                                                                                                                                 Brushes.Black,
-                                                                                                                                                 xx + i + 5 +
-                                                                                                                                                 15 * j7,
-                                                                                                                                                 23 + yy - 12
-                                                                                                                                                 )
                                                                                                                                     g.DrawString(q.Substring(j7, 1),
                                                                                                                                                  fnt,
                                                                                                                                                  Brushes.Black,
@@ -733,6 +728,7 @@ Partial Public Class Form71
             ' check reads the next one with Mid(st, 2, 1).
             st = st.Remove(0, 1)
         Next
-
+        c_g.Dispose()
+        c_bmp.Dispose()
     End Sub
 End Class
