@@ -20,6 +20,8 @@ Partial Public Class Form81
         g2.FillRectangle(Brushes.White, 0, 0, 30, 60)
         g2.DrawString("{", fntc, Brushes.Black, 0, 0)
         g.DrawImage(bmp, xx - 10, yy - 13, 30, bai)
+        g2.Dispose()
+        bmp.Dispose()
 
     End Sub
 
@@ -52,7 +54,7 @@ Partial Public Class Form81
         Dim bp As New Bitmap(50, 100)
         Dim gp As Graphics = Graphics.FromImage(bp)
 
-        If st = "" Then Exit Sub
+        If st = "" Then gp.Dispose() : bp.Dispose() : Exit Sub
         Dim fugo As Boolean = False
         Dim p = 40
         ' Moves the baseline down 12 px. The raised superscripts and numerators are placed
@@ -301,7 +303,7 @@ Partial Public Class Form81
                                     End If
                                 End If
                             Next x4
-                            If kp.IndexOf("√") > 0 Then
+                            If kp.IndexOf("√") >= 0 Then
                                 g.DrawLine(pen1b, x3 + kona, yy - 11, x3 + kona + 15 * rlen - 7, yy - 11)
                             End If
                             For x1 = 0 To ks.Length - 1
@@ -322,7 +324,6 @@ Partial Public Class Form81
                                 Else
 
                                     If fugo = False Then
-                                        g.DrawString(ks.Substring(x1, 1), fnt, Brushes.Black, xx + i + 5 + 15 * x1, 23 + yy - 12)
                                         g.DrawString(ks.Substring(x1, 1), fnt, Brushes.Black, xx + i + 5 + 15 * x1, 23 + yy - 12)
                                     Else
                                         g.DrawString(ks.Substring(x1, 1), fnt, Brushes.Black, xx + i + 5 + 15 * x1, 23 + yy - 8)
@@ -462,6 +463,8 @@ Partial Public Class Form81
 
             st = st.Remove(0, 1)
         Next
+        gp.Dispose()
+        bp.Dispose()
     End Sub
 
 End Class
