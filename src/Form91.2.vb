@@ -20,6 +20,8 @@ Partial Public Class Form91
         g2.FillRectangle(Brushes.White, 0, 0, 30, 60)
         g2.DrawString("{", fntc, Brushes.Black, 0, 0)
         g.DrawImage(bmp, xx - 10, yy - 13, 30, bai)
+        g2.Dispose()
+        bmp.Dispose()
 
     End Sub
 
@@ -37,7 +39,7 @@ Partial Public Class Form91
         Dim g2 As Graphics = System.Drawing.Graphics.FromImage(bmp)
         Dim ring As Boolean
 
-        If st = "" Then Exit Sub
+        If st = "" Then g2.Dispose() : bmp.Dispose() : Exit Sub
         ring = False
         yc = 40
         ' Shifts the line down 12 px so numerators and exponents drawn at yy - 12 stay below the
@@ -291,7 +293,7 @@ Partial Public Class Form91
                                 End If
                             End If
                         Next
-                        If s1.IndexOf("√") > 0 Then
+                        If s1.IndexOf("√") >= 0 Then
 
                             g.DrawLine(pen1b, xos + fuka, yy - 11, xos + fuka + 15 * l4 - 7, yy - 11)
                         End If
@@ -311,7 +313,6 @@ Partial Public Class Form91
                                 ring = True
                                 g.DrawLine(pen1b, xx + x1 + 15 + 15 * (i2 + 1), 25 + yy - 9, xx + x1 + 15 + 15 * (i2 + 1) + 25, 25 + yy - 9)
                             ElseIf ring = False Then
-                                g.DrawString(f1.Substring(i2, 1), fnt, Brushes.Black, xx + x1 + 5 + 15 * i2, 23 + yy - 12)
                                 g.DrawString(f1.Substring(i2, 1), fnt, Brushes.Black, xx + x1 + 5 + 15 * i2, 23 + yy - 12)
                             Else
                                 g.DrawString(f1.Substring(i2, 1), fnt, Brushes.Black, xx + x1 + 5 + 15 * i2, 23 + yy - 8)
@@ -447,6 +448,8 @@ Partial Public Class Form91
             End If
             st = st.Remove(0, 1)
         Next
+        g2.Dispose()
+        bmp.Dispose()
     End Sub
 
 
