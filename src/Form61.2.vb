@@ -52,6 +52,8 @@ Partial Public Class Form61
         g2.FillRectangle(Brushes.White, 0, 0, 30, 60)
         g2.DrawString("{", fntc, Brushes.Black, 0, 0)
         g3.DrawImage(bmp, xx - 10, yy - 13, 30, bai)
+        g2.Dispose()
+        bmp.Dispose()
     End Sub
     ''' <summary>
     ''' Same drawing as Kakko, but on g, which must be set first.
@@ -65,6 +67,8 @@ Partial Public Class Form61
         g2.FillRectangle(Brushes.White, 0, 0, 30, 60)
         g2.DrawString("{", fntc, Brushes.Black, 0, 0)
         g.DrawImage(bmp, xx - 10, yy - 13, 30, bai)
+        g2.Dispose()
+        bmp.Dispose()
 
     End Sub
 End Class
