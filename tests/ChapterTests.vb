@@ -240,4 +240,23 @@ Public MustInherit Class ChapterTests
         Dim det = v("a", 0) * v("b", 1) - v("b", 0) * v("a", 1)
         Return "x=" & Frac(v("c", 0) * v("b", 1) - v("b", 0) * v("c", 1), det) & "\y=" & Frac(v("a", 0) * v("c", 1) - v("c", 0) * v("a", 1), det)
     End Function
+
+    ''' <summary>
+    ''' Gyou2 draws a fraction's denominator once, as dark as when the numerator is the longer part,
+    ''' and draws the overline of a root that opens a numerator shorter than its denominator.
+    ''' </summary>
+    <Fact>
+    Public Sub Gyou2DrawsDenominatorsOnceAndRootsWithOverlines()
+        Dim f = Shown()
+        Click(f, "Button1")
+        Dim img = Picture(f)
+        Using gr = Graphics.FromImage(img)
+            gr.Clear(Color.White)
+        End Using
+        f.Gyou2(0, 0, "#1/22#", 25)
+        f.Gyou2(0, 100, "#333/22#", 25)
+        f.Gyou2(0, 200, "#√3/123#", 25)
+        Assert.Equal(Ink(img, New Rectangle(0, 127, 100, 20)), Ink(img, New Rectangle(0, 27, 100, 20)))
+        Assert.True(Ink(img, New Rectangle(44, 199, 8, 3)) > 0, "overline")
+    End Sub
 End Class
