@@ -40,8 +40,8 @@ Partial Public Class Form11
                 End If
                 b = b + 1
             ElseIf Strings.Left(st, 1) = "$" Then
-                ' Text between $ marks is drawn on g in fnti at 32 px per character, while most
-                ' tokens go to g3.
+                ' Text between $ marks is drawn on g3 in fnti at 32 px per character, like the other
+                ' tokens.
                 st = st.Remove(0, 1) & "   "
                 d = st.IndexOf("$")
                 Dim aa As String = Strings.Left(st, d)
@@ -50,17 +50,17 @@ Partial Public Class Form11
                     bb = bb & " "
                 Next
                 st = st.Remove(0, d) & bb
-                g.DrawString(aa, fnti, Brushes.Black, xx + a + 3, yy)
+                g3.DrawString(aa, fnti, Brushes.Black, xx + a + 3, yy)
                 a = a + (aa.Length * 32)
                 b = b + aa.Length
             ElseIf Strings.Left(st, 1) = "Ò" Then
                 ' Ò and Ó draw 2 and 3 in fntt raised 12 px. ~ and ¡ use the same font on the line
                 ' itself.
-                g.DrawString("2", fntt, Brushes.Black, xx + a + 3, yy - 12)
+                g3.DrawString("2", fntt, Brushes.Black, xx + a + 3, yy - 12)
                 a = a + 12
                 b = b + 1
             ElseIf Strings.Left(st, 1) = "Ó" Then
-                g.DrawString("3", fntt, Brushes.Black, xx + a + 3, yy - 12)
+                g3.DrawString("3", fntt, Brushes.Black, xx + a + 3, yy - 12)
                 a = a + 12
                 b = b + 1
             ElseIf Strings.Left(st, 1) = "~" Then
@@ -224,8 +224,8 @@ Partial Public Class Form11
                     m9 = 0
                     For j1 = 0 To (aa.Length - 1)
                         If aa.Substring(j1, 1) = "√" Then
-                            g3.DrawString("√", fnt, Brushes.Black, k1, yy - 12)
-                            k7 = k1 + 15 + 5
+                            g3.DrawString("√", fnt, Brushes.Black, k1 + m5, yy - 12)
+                            k7 = k1 + m5 + 15 + 5
                             k1 = k1 + 15 + 2
                             k262 = 6
                             n5 = 2
@@ -249,6 +249,14 @@ Partial Public Class Form11
                             End If
                         End If
                     Next
+                    If k262 = 6 Then
+                        l9 = k1 + m5 + 5
+                        If l9 > m9 + m5 And m9 > 0 Then
+                            g3.DrawLine(pen1b, k7, yy - 12 + 1, m9 + m5, yy - 12 + 1)
+                        Else
+                            g3.DrawLine(pen1b, k7, yy - 12 + 1, l9, yy - 12 + 1)
+                        End If
+                    End If
 
                     For j1 = 0 To (bb.Length - 1)
                         If bb.Substring(j1, 1) >= "a" And bb.Substring(j1, 1) <= "z" Then   'アルファベット 2018.6.23
@@ -265,7 +273,6 @@ Partial Public Class Form11
                             g3.DrawLine(pen1b, xx + a + 15 + 15 * (j1 + 1), 25 + yy - 9, xx + a + 15 + 15 * (j1 + 1) + 25, 25 + yy - 9)
                         Else
                             If ck1 = False Then
-                                g3.DrawString(bb.Substring(j1, 1), fnt, Brushes.Black, xx + a + 5 + 15 * j1, 23 + yy - 12)
                                 g3.DrawString(bb.Substring(j1, 1), fnt, Brushes.Black, xx + a + 5 + 15 * j1, 23 + yy - 12)
                             Else
                                 g3.DrawString(bb.Substring(j1, 1), fnt, Brushes.Black, xx + a + 5 + 15 * j1, 23 + yy - 8)
@@ -408,10 +415,9 @@ Partial Public Class Form11
 
         Dim j3 As Integer
 
-        ' j3 ends as the largest j up to 200 dividing both. j = 1 always divides, so j3 is never 0
-        ' and the divisions below are exact. The result is least only when the two numbers share
-        ' no divisor above 200.
-        For j = 1 To 200
+        ' j3 ends as the largest j dividing both. j = 1 always divides, so j3 is never 0 and the
+        ' divisions below are exact.
+        For j = 1 To Math.Max(200, Math.Min(Math.Abs(aa), Math.Abs(bb)))
             If aa Mod j = 0 And bb Mod j = 0 Then
                 j3 = j
             End If
