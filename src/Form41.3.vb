@@ -48,15 +48,15 @@ Partial Public Class Form41
                     st4 = st4 & " "
                 Next
                 st = st.Remove(0, i4) & st4
-                g.DrawString(st3, fnti, Brushes.Black, xx + i + 3, yy)
+                g3.DrawString(st3, fnti, Brushes.Black, xx + i + 3, yy)
                 i = i + st3.Length * 32
                 i1 = i1 + st3.Length
             ElseIf Strings.Left(st, 1) = "Ò" Then '2乗
-                g.DrawString("2", fntt, Brushes.Black, xx + i + 3, yy - 12)
+                g3.DrawString("2", fntt, Brushes.Black, xx + i + 3, yy - 12)
                 i = i + 12
                 i1 = i1 + 1
             ElseIf Strings.Left(st, 1) = "Ó" Then '3乗   
-                g.DrawString("3", fntt, Brushes.Black, xx + i + 3, yy - 12)
+                g3.DrawString("3", fntt, Brushes.Black, xx + i + 3, yy - 12)
                 i = i + 12
                 i1 = i1 + 1
             ElseIf Strings.Left(st, 1) = "~" Then '3乗
@@ -215,8 +215,8 @@ Partial Public Class Form41
                     o4 = 0
                     For j2 = 0 To st2.Length - 1
                         If st2.Substring(j2, 1) = "√" Then
-                            g3.DrawString("√", fnt, Brushes.Black, i4, yy - 12)
-                            o2 = i4 + 15 + 5
+                            g3.DrawString("√", fnt, Brushes.Black, i4 + j1, yy - 12)
+                            o2 = i4 + j1 + 15 + 5
                             i4 = i4 + 15 + 2
                             ' o1 widens the fraction bar by 6 px and o3 shifts the denominator
                             ' right by 2 px, to make room for the root sign.
@@ -244,6 +244,14 @@ Partial Public Class Form41
                             End If
                         End If
                     Next
+                    If o1 = 6 Then
+                        i5 = i4 + j1 + 5
+                        If i5 > o4 + j1 And o4 > 0 Then
+                            g3.DrawLine(pen1b, o2, yy - 11, o4 + j1, yy - 11)
+                        Else
+                            g3.DrawLine(pen1b, o2, yy - 11, i5, yy - 11)
+                        End If
+                    End If
 
                     For j2 = 0 To st3.Length - 1
                         If st3.Substring(j2, 1) >= "a" And st3.Substring(j2, 1) <= "z" Then     'a,b
@@ -262,7 +270,6 @@ Partial Public Class Form41
                             g3.DrawLine(pen1b, xx + i + 15 + 15 * (j2 + 1), 25 + yy - 9, xx + i + 15 + 15 * (j2 + 1) + 25, 25 + yy - 9)
                         Else
                             If over_bar = False Then
-                                g3.DrawString(st3.Substring(j2, 1), fnt, Brushes.Black, xx + i + 5 + 15 * j2, 23 + yy - 12)
                                 g3.DrawString(st3.Substring(j2, 1), fnt, Brushes.Black, xx + i + 5 + 15 * j2, 23 + yy - 12)
                             Else
                                 g3.DrawString(st3.Substring(j2, 1), fnt, Brushes.Black, xx + i + 5 + 15 * j2, 23 + yy - 8)
@@ -397,9 +404,8 @@ Partial Public Class Form41
     ''' </summary>
     Function Smallbai(ByVal aa As Integer, ByVal bb As Integer) As Integer  '最小公倍数を求める関数
         Dim i, j As Integer
-        ' j ends as the largest common divisor from 1 to 200, and only common divisors up to 200
-        ' are tried.
-        For i = 1 To 200
+        ' j ends as the largest common divisor.
+        For i = 1 To Math.Max(200, Math.Min(Math.Abs(aa), Math.Abs(bb)))
             If aa Mod i = 0 And bb Mod i = 0 Then
                 j = i
             End If
