@@ -45,7 +45,7 @@ Partial Public Class Form51
 
                 bY1 = bY1 + 1
             ElseIf Microsoft.VisualBasic.Left(st, 1) = "$" Then ''英文計算
-                ' Text between the $ markers is drawn in fnti on g at 32 px per character. The
+                ' Text between the $ markers is drawn in fnti on g3 at 32 px per character. The
                 ' padding makes up for the characters consumed here.
                 st = st.Remove(0, 1) + "   "
                 ｃ = st.IndexOf("$")
@@ -55,17 +55,17 @@ Partial Public Class Form51
                     sThaa2 += " "
                 Next
                 st = st.Remove(0, ｃ) + sThaa2
-                g.DrawString(sThaa1, fnti, Brushes.Black, bX + xx + 3, yy)
+                g3.DrawString(sThaa1, fnti, Brushes.Black, bX + xx + 3, yy)
                 bX = bX + sThaa1.Length * 32
                 bY1 = bY1 + sThaa1.Length
             ElseIf Microsoft.VisualBasic.Left(st, 1) = "Ò" Then
-                ' Ò and Ó draw 2 and 3 raised 12 px on g. ~ and ¡ draw 3 and 4 at the baseline on
+                ' Ò and Ó draw 2 and 3 raised 12 px on g3. ~ and ¡ draw 3 and 4 at the baseline on
                 ' g3.
-                g.DrawString("2", fntt, Brushes.Black, bX + xx + 3, -12 + yy)
+                g3.DrawString("2", fntt, Brushes.Black, bX + xx + 3, -12 + yy)
                 bX = bX + 12
                 bY1 = bY1 + 1
             ElseIf Microsoft.VisualBasic.Left(st, 1) = "Ó" Then
-                g.DrawString("3", fntt, Brushes.Black, bX + xx + 3, -12 + yy)
+                g3.DrawString("3", fntt, Brushes.Black, bX + xx + 3, -12 + yy)
                 bX = bX + 12
                 bY1 = bY1 + 1
             ElseIf Microsoft.VisualBasic.Left(st, 1) = "~" Then
@@ -230,8 +230,8 @@ Partial Public Class Form51
                             ls = 0
                             For ｘｘｘ = 0 To sThaa1.Length - 1
                                 If sThaa1.Substring(ｘｘｘ, 1) = "√" Then
-                                    g3.DrawString("√", fnt, Brushes.Black, cx, -12 + yy)
-                                    cy = cx + 15 + 5
+                                    g3.DrawString("√", fnt, Brushes.Black, cx + ｃ, -12 + yy)
+                                    cy = cx + ｃ + 15 + 5
                                     cx = cx + 15 + 2
                                     ty = 6
                                     HS = 2
@@ -257,6 +257,13 @@ Partial Public Class Form51
                                     End If
                                 End If
                             Next
+                            If ty = 6 Then
+                                If cx + ｃ + 5 > HS1 + ｃ And HS1 > 0 Then
+                                    g3.DrawLine(pen1b, cy, yy - 11, HS1 + ｃ, -11 + yy)
+                                Else
+                                    g3.DrawLine(pen1b, cy, yy - 11, cx + ｃ + 5, -11 + yy)
+                                End If
+                            End If
 
                             For ｘｘｘ = 0 To sThaa2.Length - 1
                                 If sThaa2.Substring(ｘｘｘ, 1) >= "a" And sThaa2.Substring(ｘｘｘ, 1) <= "z" Then
@@ -275,7 +282,6 @@ Partial Public Class Form51
                                     g3.DrawLine(pen1b, xx + bX + 15 + 15 * (ｘｘｘ + 1), 23 + yy - 10 + 2 + 1, xx + bX + 15 + 15 * (ｘｘｘ + 1) + 10 + 15, 23 + yy - 10 + 2 + 1)
                                 Else
                                     If betu = False Then
-                                        g3.DrawString(sThaa2.Substring(ｘｘｘ, 1), fnt, Brushes.Black, xx + bX + 5 + 15 * ｘｘｘ, -12 + 23 + yy)
                                         g3.DrawString(sThaa2.Substring(ｘｘｘ, 1), fnt, Brushes.Black, xx + bX + 5 + 15 * ｘｘｘ, -12 + 23 + yy)
                                     Else
                                         g3.DrawString(sThaa2.Substring(ｘｘｘ, 1), fnt, Brushes.Black, xx + bX + 5 + 15 * ｘｘｘ, -12 + 23 + yy + 4)
@@ -413,21 +419,21 @@ ok:
             ' closing marker at the front of st so that this removal discards it.
             st = st.Remove(0, 1)
         Next
+        g2.Dispose()
+        myBitmap.Dispose()
     End Sub
 
 
     '2en
     Function Smallbai(ByVal aa As Integer, ByVal bb As Integer) As Integer
-        ' This gives the least common multiple through the greatest common divisor, which is
-        ' searched only up to 200. For 12 and 18, small = 6 and the result is 2 * 3 * 6 = 36.
+        ' This gives the least common multiple through the greatest common divisor. For 12 and
+        ' 18, small = 6 and the result is 2 * 3 * 6 = 36.
         Dim small As Integer
         Dim ccc As Integer
         ccc = 1
         Dim maxy As Integer
-        For maxy = 1 To 200 'まずaとbのどちらかが200を超えないようにする。
-            ' If the greatest common divisor is over 200, small is the largest common divisor not
-            ' over 200, so the result is a common multiple but not the least. If both inputs are
-            ' zero, small ends at 200 and the result is 0.
+        For maxy = 1 To Math.Max(200, Math.Min(Math.Abs(aa), Math.Abs(bb))) 'まずaとbのどちらかが200を超えないようにする。
+            ' If both inputs are zero, small ends at 200 and the result is 0.
             If aa Mod ccc = 0 And bb Mod ccc = 0 Then '余り０どちらもになったとき
                 small = ccc '小さい数を書き込む
             End If
