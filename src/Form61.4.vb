@@ -57,18 +57,18 @@ Partial Public Class Form61
                             g2a = g2a + " "
                         Next
                         st = st.Remove(0, e) + g2a
-                        ' This group is drawn with fnti on g rather than g3, at 32 px per
+                        ' This group is drawn with fnti on g3, at 32 px per
                         ' character.
-                        g.DrawString(g1a, fnti, Brushes.Black, xx + ax + 3, yy) : ax = ax + g1a.Length * 32 : bx = bx + g1a.Length
+                        g3.DrawString(g1a, fnti, Brushes.Black, xx + ax + 3, yy) : ax = ax + g1a.Length * 32 : bx = bx + g1a.Length
                     Else
                         If Microsoft.VisualBasic.Left(st, 1) = "Ò" Then
-                            ' Ò and Ó draw a raised 2 or 3, 12 px above the baseline, on g. The
+                            ' Ò and Ó draw a raised 2 or 3, 12 px above the baseline, on g3. The
                             ' later Ò and Ó branches on g3 are never reached, because these tests
                             ' come first.
-                            g.DrawString("2", fntt, Brushes.Black, xx + ax + 3, yy - 12) : ax = ax + 12 : bx = bx + 1
+                            g3.DrawString("2", fntt, Brushes.Black, xx + ax + 3, yy - 12) : ax = ax + 12 : bx = bx + 1
                         Else
                             If Microsoft.VisualBasic.Left(st, 1) = "Ó" Then
-                                g.DrawString("3", fntt, Brushes.Black, xx + ax + 3, yy - 12) : ax = ax + 12 : bx = bx + 1
+                                g3.DrawString("3", fntt, Brushes.Black, xx + ax + 3, yy - 12) : ax = ax + 12 : bx = bx + 1
                             Else
                                 If Microsoft.VisualBasic.Left(st, 1) = "~" Then
                                     ' "~" and "¡" draw a small 3 or 4 on the baseline rather than
@@ -235,7 +235,7 @@ Partial Public Class Form61
                                                                                                             ' j widens the fraction bar and the advance, and m
                                                                                                             ' nudges the denominator right. k is where the
                                                                                                             ' root's overline starts, just after the √ glyph.
-                                                                                                            g3.DrawString("√", fnt, Brushes.Black, i, yy - 12) : k = i + 15 + 5 : i = i + 15 + 2
+                                                                                                            g3.DrawString("√", fnt, Brushes.Black, i + n, yy - 12) : k = i + n + 15 + 5 : i = i + 15 + 2
                                                                                                             j = 6 : m = 2
                                                                                                         Else
 
@@ -257,6 +257,14 @@ Partial Public Class Form61
                                                                                                             If g1a.Substring(d, 1) = "+" Or g1a.Substring(d, 1) = "-" Then p = i + 5 - 14
                                                                                                         End If
                                                                                                     Next d
+                                                                                                    If j = 6 Then
+                                                                                                        l = i + n + 5
+                                                                                                        If l > p + n And p > 0 Then
+                                                                                                            g3.DrawLine(pen1b, k, yy - 11, p + n, yy - 11)
+                                                                                                        Else
+                                                                                                            g3.DrawLine(pen1b, k, yy - 11, l, yy - 11)
+                                                                                                        End If
+                                                                                                    End If
                                                                                                     For h = 0 To g2a.Length - 1
                                                                                                         If g2a.Substring(h, 1) >= "a" And g2a.Substring(h, 1) <= "z" Then
                                                                                                             ' Denominators sit 23 px below the numerator row, at
@@ -281,7 +289,6 @@ Partial Public Class Form61
                                                                                                                         dousi = True : g3.DrawLine(pen1b, xx + ax + 15 + (15 * (h + 1)), 25 + yy - 9, xx + ax + 15 + (15 * (h + 1)) + 25, 25 + yy - 9)
                                                                                                                     Else
                                                                                                                         If dousi = False Then
-                                                                                                                            g3.DrawString(g2a.Substring(h, 1), fnt, Brushes.Black, xx + ax + 5 + (15 * h), 23 + yy - 12)
                                                                                                                             g3.DrawString(g2a.Substring(h, 1), fnt, Brushes.Black, xx + ax + 5 + (15 * h), 23 + yy - 12)
                                                                                                                         Else
                                                                                                                             g3.DrawString(g2a.Substring(h, 1), fnt, Brushes.Black, xx + ax + 5 + (15 * h), 23 + yy - 8)
@@ -436,6 +443,8 @@ Partial Public Class Form61
             End If
             st = st.Remove(0, 1)
         Next n1
+        g4.Dispose()
+        bmp.Dispose()
     End Sub
 
 
@@ -445,9 +454,8 @@ Partial Public Class Form61
     ''' </summary>
     Function Smallbai(ByVal aa As Integer, ByVal bb As Integer) As Integer   ' 最小公倍数
         Dim cc As Integer, s As Integer
-        ' Only divisors up to 200 are tried, so cc is the largest common divisor not above 200. cc
-        ' is never 0, because 1 divides everything.
-        For i = 1 To 200
+        ' cc is the largest common divisor. cc is never 0, because 1 divides everything.
+        For i = 1 To Math.Max(200, Math.Min(Math.Abs(aa), Math.Abs(bb)))
             If aa Mod i = 0 And bb Mod i = 0 Then cc = i
         Next
         ' cc divides both inputs, so the division is exact before the value goes back into the
