@@ -2,7 +2,7 @@ Partial Public Class Form71
     Inherits Form
 
     ''' <summary>
-    ''' Draws st starting at (xx, yy), mostly on g3 and on g for some markers. q1 is the pen offset
+    ''' Draws st starting at (xx, yy) on g3. q1 is the pen offset
     ''' from xx and w1 the width count for wrapping. g, g3, fnt, fnti, fntcc, fntt and pen1b must be
     ''' assigned before the call. yy is passed ByVal, so wrapping does not change the caller's
     ''' value.
@@ -88,9 +88,9 @@ Partial Public Class Form71
                             st = st.Remove(0, e1)
                             st = st + ca
 
-                            ' This text is drawn on g, not g3, in fnti, and advances 32 px per
-                            ' character. Ò and Ó also draw on g.
-                            g.DrawString(bb, fnti, Brushes.Black, xx + q1 + 3, yy)
+                            ' This text is drawn on g3 in fnti, and advances 32 px per
+                            ' character. Ò and Ó also draw on g3.
+                            g3.DrawString(bb, fnti, Brushes.Black, xx + q1 + 3, yy)
 
                             q1 = q1 + bb.Length * 32
 
@@ -100,7 +100,7 @@ Partial Public Class Form71
 
                             If Strings.Left(st, 1) = "Ò" Then ' 上付き文字２
 
-                                g.DrawString("2", fntt, Brushes.Black, xx + q1 + 3, yy - 12)
+                                g3.DrawString("2", fntt, Brushes.Black, xx + q1 + 3, yy - 12)
                                 q1 = q1 + 12
                                 w1 = w1 + 1
 
@@ -108,7 +108,7 @@ Partial Public Class Form71
 
                                 If Strings.Left(st, 1) = "Ó" Then ' 上付き文字３
 
-                                    g.DrawString("3", fntt, Brushes.Black, xx + q1 + 3, yy - 12)
+                                    g3.DrawString("3", fntt, Brushes.Black, xx + q1 + 3, yy - 12)
                                     q1 = q1 + 12
                                     w1 = w1 + 1
 
@@ -424,8 +424,8 @@ Partial Public Class Form71
 
                                                                                                         For i = 0 To bbb.Length - 1
                                                                                                             If bbb.Substring(i, 1) = "√" Then
-                                                                                                                g3.DrawString("√", fnt, Brushes.Black, e1, yy - 12)
-                                                                                                                jj = e1 + 15 + 5
+                                                                                                                g3.DrawString("√", fnt, Brushes.Black, e1 + w2, yy - 12)
+                                                                                                                jj = e1 + w2 + 15 + 5
                                                                                                                 e1 = e1 + 15 + 2
                                                                                                                 u = 6
                                                                                                                 kk4 = 2
@@ -465,6 +465,14 @@ Partial Public Class Form71
                                                                                                             End If
 
                                                                                                         Next i
+                                                                                                        If u = 6 Then
+                                                                                                            kk2 = e1 + w2 + 5
+                                                                                                            If kk2 > kk22 + w2 And kk22 > 0 Then
+                                                                                                                g3.DrawLine(pen1b, jj, yy - 11, kk22 + w2, yy - 11)
+                                                                                                            Else
+                                                                                                                g3.DrawLine(pen1b, jj, yy - 11, kk2, yy - 11)
+                                                                                                            End If
+                                                                                                        End If
 
                                                                                                         For i = 0 To bbb2.Length - 1
 
@@ -506,7 +514,6 @@ Partial Public Class Form71
                                                                                                                         Else
 
                                                                                                                             If flg3 = False Then
-                                                                                                                                g3.DrawString(bbb2.Substring(i, 1), fnt, Brushes.Black, xx + q1 + 5 + 15 * i, 23 + yy - 12)
                                                                                                                                 g3.DrawString(bbb2.Substring(i, 1), fnt, Brushes.Black, xx + q1 + 5 + 15 * i, 23 + yy - 12)
                                                                                                                             Else
                                                                                                                                 g3.DrawString(bbb2.Substring(i, 1), fnt, Brushes.Black, xx + q1 + 5 + 15 * i, 23 + yy - 8)
@@ -755,22 +762,21 @@ Partial Public Class Form71
             st = st.Remove(0, 1) '一文字消
 
         Next
-
-
+        g31.Dispose()
+        bit1.Dispose()
     End Sub
 
 
     ''' <summary>
     ''' Computes the least common multiple through the greatest common divisor, found by trying
-    ''' every i from 1 to 200. For 12 and 18: aaa = 6, aa = 2, bb = 3, and the result is 2 × 3 × 6 =
-    ''' 36. Because only divisors up to 200 are tried, the result is the least common multiple only
-    ''' when the greatest common divisor is at most 200. A zero argument is divisible by every i, so
-    ''' aaa becomes the largest divisor of the other value up to 200.
+    ''' every i from 1 to the smaller value (at least 200). For 12 and 18: aaa = 6, aa = 2, bb = 3,
+    ''' and the result is 2 × 3 × 6 = 36. A zero argument is divisible by every i, so aaa becomes
+    ''' the largest divisor of the other value up to 200.
     ''' </summary>
     Function Smallbai(ByVal aa As Integer, ByVal bb As Integer) As Integer
 
         Dim aaa As Integer
-        For i = 1 To 200
+        For i = 1 To Math.Max(200, Math.Min(Math.Abs(aa), Math.Abs(bb)))
             If aa Mod i = 0 And bb Mod i = 0 Then
                 aaa = i
             End If
