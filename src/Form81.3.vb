@@ -7,7 +7,7 @@ Partial Public Class Form81
     ' ペン 
 
     ''' <summary>
-    ''' Draws st at (xx, yy) on g3, and for some markers on g. It reads st as markup: marker
+    ''' Draws st at (xx, yy) on g3. It reads st as markup: marker
     ''' characters start fractions, roots, powers, brackets and runs, and everything else is drawn
     ''' as text. su is the line width in full-width characters.
     ''' </summary>
@@ -68,7 +68,7 @@ Partial Public Class Form81
                 ' the loop consumes it. The appended spaces make up for the removed run plus its
                 ' two markers.
                 st = st.Remove(0, ryoul) + forR
-                g.DrawString(forL, fnti, Brushes.Black, xx + xxx + 3, yy)
+                g3.DrawString(forL, fnti, Brushes.Black, xx + xxx + 3, yy)
                 ' A run between "$" markers is drawn in fnti at 32 px per character, while "@" and
                 ' "¢" runs use fnt at 16 px per character.
                 xxx = xxx + forL.Length * 32
@@ -76,11 +76,11 @@ Partial Public Class Form81
             ElseIf Strings.Left(st, 1) = "Ò" Then
                 ' The small digit is raised 12 px as an exponent. "~" and "¡" draw 3 and 4 on the
                 ' baseline instead.
-                g.DrawString("2", fntt, Brushes.Black, xx + xxx + 3, yy - 12)
+                g3.DrawString("2", fntt, Brushes.Black, xx + xxx + 3, yy - 12)
                 xxx = xxx + 12
                 xxs = xxs + 1
             ElseIf Strings.Left(st, 1) = "Ó" Then
-                g.DrawString("3", fntt, Brushes.Black, xx + xxx + 3, yy - 12)
+                g3.DrawString("3", fntt, Brushes.Black, xx + xxx + 3, yy - 12)
                 xxx = xxx + 12
                 xxs = xxs + 1
             ElseIf Strings.Left(st, 1) = "~" Then
@@ -253,8 +253,8 @@ Partial Public Class Form81
                         ryour = 0
                         For tt = 0 To cvf.Length - 1
                             If cvf.Substring(tt, 1) = "√" Then
-                                g3.DrawString("√", fnt, Brushes.Black, mojiL, yy - 12)
-                                mojiR = mojiL + 15 + 5
+                                g3.DrawString("√", fnt, Brushes.Black, mojiL + mojic, yy - 12)
+                                mojiR = mojiL + mojic + 15 + 5
                                 mojiL = mojiL + 15 + 2
                                 ' syori widens the fraction bar by 6 px, and ans shifts the
                                 ' denominator 2 px right, to make room for the √.
@@ -282,6 +282,14 @@ Partial Public Class Form81
                                 End If
                             End If
                         Next
+                        If syori = 6 Then
+                            uryour = mojiL + mojic + 5
+                            If uryour > ryour + mojic And ryour > 0 Then
+                                g3.DrawLine(pen1b, mojiR, yy - 11, ryour + mojic, yy - 11)
+                            Else
+                                g3.DrawLine(pen1b, mojiR, yy - 11, uryour, yy - 11)
+                            End If
+                        End If
                         For tt = 0 To cv.Length - 1
                             If cv.Substring(tt, 1) >= "a" And cv.Substring(tt, 1) <= "z" Then
                                 ' The denominator is drawn 23 px below the numerator, and the bar
@@ -302,7 +310,6 @@ Partial Public Class Form81
                                 g3.DrawLine(pen1b, xx + xxx + 15 + 15 * (tt + 1), 25 + yy - 9, xx + xxx + 15 + 15 * (tt + 1) + 25, 25 + yy - 9)
                             Else
                                 If swi = False Then
-                                    g3.DrawString(cv.Substring(tt, 1), fnt, Brushes.Black, xx + xxx + 5 + 15 * tt, 23 + yy - 12)
                                     g3.DrawString(cv.Substring(tt, 1), fnt, Brushes.Black, xx + xxx + 5 + 15 * tt, 23 + yy - 12)
                                 Else
                                     g3.DrawString(cv.Substring(tt, 1), fnt, Brushes.Black, xx + xxx + 5 + 15 * tt, 23 + yy - 8)
@@ -423,17 +430,18 @@ Partial Public Class Form81
             End If
             st = st.Remove(0, 1)
         Next moji
+        g33.Dispose()
+        b3.Dispose()
     End Sub
 
     ''' <summary>
-    ''' Returns the least common multiple of aa and bb. ans ends as the largest common divisor from
-    ''' 1 to 200, so the result is the least common multiple whenever the greatest common divisor is
-    ''' at most 200. For 4 and 6, ans = 2 and the result is 2 * 3 * 2 = 12.
+    ''' Returns the least common multiple of aa and bb. ans ends as the largest common divisor. For
+    ''' 4 and 6, ans = 2 and the result is 2 * 3 * 2 = 12.
     ''' </summary>
     Function Smallbai(aa As Integer, bb As Integer) As Integer
         Dim su10 As Integer
         Dim ans As Integer
-        For su10 = 1 To 200
+        For su10 = 1 To Math.Max(200, Math.Min(Math.Abs(aa), Math.Abs(bb)))
             If aa Mod su10 = 0 And bb Mod su10 = 0 Then
                 ans = su10
             End If
