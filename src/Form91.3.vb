@@ -55,18 +55,18 @@ Partial Public Class Form91
                 Next
                 st = st.Remove(0, base) & t1
 
-                g.DrawString(t2, fnti, Brushes.Black, xx + k + 3, yy)
+                g3.DrawString(t2, fnti, Brushes.Black, xx + k + 3, yy)
                 k = k + t2.Length * 32
                 j = j + t2.Length
 
             ElseIf stt = "Ò" Then
                 ' Ò and Ó draw a small 2 or 3 raised 12 pixels, while ~ and ¡ draw a small 3 or 4
                 ' on the baseline.
-                g.DrawString("2", fntt, Brushes.Black, xx + k + 3, yy - 12)
+                g3.DrawString("2", fntt, Brushes.Black, xx + k + 3, yy - 12)
                 k = k + 12
                 j = j + 1
             ElseIf stt = "Ó" Then
-                g.DrawString("3", fntt, Brushes.Black, xx + k + 3, yy - 12)
+                g3.DrawString("3", fntt, Brushes.Black, xx + k + 3, yy - 12)
                 k = k + 12
                 j = j + 1
             ElseIf stt = "~" Then
@@ -238,8 +238,8 @@ Partial Public Class Form91
 
                     For ty = 0 To q.Length - 1
                         If q.Substring(ty, 1) = "√" Then
-                            g3.DrawString("√", fnt, Brushes.Black, oya, yy - 12)
-                            sl = oya + 15 + 5
+                            g3.DrawString("√", fnt, Brushes.Black, oya + ksl, yy - 12)
+                            sl = oya + ksl + 15 + 5
                             oya = oya + 15 + 2
                             ' A root in the numerator widens the fraction by shita and shifts the
                             ' denominator right by tatesu2.
@@ -266,6 +266,14 @@ Partial Public Class Form91
                         End If
 
                     Next
+                    If shita = 6 Then
+                        tt = oya + ksl + 5
+                        If tt > tatesu + ksl And tatesu > 0 Then
+                            g3.DrawLine(pen1b, sl, yy - 11, tatesu + ksl, yy - 11)
+                        Else
+                            g3.DrawLine(pen1b, sl, yy - 11, tt, yy - 11)
+                        End If
+                    End If
                     For j1 = 0 To w.Length - 1
                         If w.Substring(j1, 1) >= "a" And w.Substring(j1, 1) <= "z" Then
                             g3.DrawString(w.Substring(j1, 1), fntcc, Brushes.Black, xx + k + 5 + 15 * j1, 23 + yy - 12 - 5 + 2)
@@ -283,7 +291,6 @@ Partial Public Class Form91
                             ccc = True
                             g3.DrawLine(pen1b, xx + k + 15 + 15 * (j1 + 1), 25 + yy - 9, xx + k + 15 + 15 * (j1 + 1) + 25, 25 + yy - 9)
                         ElseIf ccc = False Then
-                            g3.DrawString(w.Substring(j1, 1), fnt, Brushes.Black, xx + k + 5 + 15 * j1, 23 + yy - 12)
                             g3.DrawString(w.Substring(j1, 1), fnt, Brushes.Black, xx + k + 5 + 15 * j1, 23 + yy - 12)
                         Else
                             g3.DrawString(w.Substring(j1, 1), fnt, Brushes.Black, xx + k + 5 + 15 * j1, 23 + yy - 8)
@@ -417,17 +424,18 @@ Partial Public Class Form91
             End If
             st = st.Remove(0, 1)
         Next
+        g5.Dispose()
+        bit.Dispose()
     End Sub
 
     ''' <summary>
-    ''' This finds the least common multiple through the greatest common divisor, searched only up
-    ''' to 400. For 12 and 18, s1 = 6, so the result is 2 * 3 * 6 = 36. The result is the least
-    ''' common multiple only while the greatest common divisor is at most 400.
+    ''' This finds the least common multiple through the greatest common divisor. For 12 and 18,
+    ''' s1 = 6, so the result is 2 * 3 * 6 = 36.
     ''' </summary>
     Function Smallbai(aa As Integer, bb As Integer) As Integer
         Dim s1, s2 As Integer
 
-        For i = 1 To 400
+        For i = 1 To Math.Max(400, Math.Min(Math.Abs(aa), Math.Abs(bb)))
             If aa Mod i = 0 And bb Mod i = 0 Then
                 ' i = 1 always divides, so s1 is at least 1 and the divisions below never divide
                 ' by zero. A zero argument gives 0.
