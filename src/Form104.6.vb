@@ -744,9 +744,6 @@ Partial Public Class Form104
             g1 = d
             i = Math.Abs(f)
         End If
-        ' t and u take the numerator and |f| before the reduction loop below.
-        t = g1
-        u = i
         j = 1
         For ii = 1 To 20
             If g1 Mod ii = 0 And i Mod ii = 0 Then
@@ -755,6 +752,9 @@ Partial Public Class Form104
         Next
         g1 = g1 / j
         i = i / j
+        ' t and u keep the d term after reduction.
+        t = g1
+        u = i
         If i = 1 Then
             Select Case g1
                 Case Is < -1
