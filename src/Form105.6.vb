@@ -936,11 +936,6 @@ Partial Public Class Form105
             h = d
             j = Math.Abs(f)
         End If
-        ' q and r are taken before the reduction below, so they hold the signed d and |f| as
-        ' drawn, while memo21 uses the reduced values.
-        q = h
-        r = j
-
         k = 1
 
 
@@ -954,6 +949,10 @@ Partial Public Class Form105
 
         h = h / k
         j = j / k
+
+        ' q and r keep the reduced signed d and |f|, as memo21 shows them.
+        q = h
+        r = j
 
         If j = 1 Then
             Select Case h
