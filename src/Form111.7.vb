@@ -834,11 +834,6 @@ Partial Public Class Form111
             j = Math.Abs(f)
         End If
 
-        ' p and q keep the second x coefficient before cancelling, while r and s below keep the y
-        ' coefficient after cancelling. Both give the same value over l.
-        p = h
-        q = j
-
         k = 1
         For cnt As Integer = 1 To 20
             If (h Mod cnt = 0) And (j Mod cnt = 0) Then
@@ -848,6 +843,11 @@ Partial Public Class Form111
 
         h = h / k
         j = j / k
+
+        ' p and q keep the second x coefficient after cancelling, as r and s below keep the y
+        ' coefficient.
+        p = h
+        q = j
 
         If j = 1 Then
             Select Case h
