@@ -877,9 +877,9 @@ Partial Public Class Form101
                     s11 = "Í-#" & (ky2).ToString & "/" & sitei & "#Ì"
                 End If
             Else
-                s11 = "Í#" & (ky2).ToString & "/" & Math.Abs(kx2).ToString & sitei & "#Ì"
+                s11 = "#" & (ky2).ToString & "/" & Math.Abs(kx2).ToString & sitei & "#"
                 If Math.Abs(kx2) = 1 Then
-                    s11 = "Í#" & (ky2).ToString & "/" & sitei & "#Ì"
+                    s11 = "#" & (ky2).ToString & "/" & sitei & "#"
                 End If
             End If
         End If
