@@ -955,7 +955,7 @@ Partial Public Class Form104
             End If
         End If
 
-        ' Unlike Siki66, a positive fractional reciprocal here is also wrapped in Í…Ì.
+        ' As in Siki66, only a negative reciprocal is wrapped in Í…Ì.
         If bsy = 1 Then
             Select Case bsx
                 Case Is < -1
@@ -974,9 +974,9 @@ Partial Public Class Form104
                     kdm1 = "Í-#" & bsy.ToString & "/" & sdm1 & "#Ì"
                 End If
             Else
-                kdm1 = "Í#" & bsy.ToString & "/" & Math.Abs(bsx).ToString & sdm1 & "#Ì"
+                kdm1 = "#" & bsy.ToString & "/" & Math.Abs(bsx).ToString & sdm1 & "#"
                 If Math.Abs(bsx) = 1 Then
-                    kdm1 = "Í#" & bsy.ToString & "/" & sdm1 & "#Ì"
+                    kdm1 = "#" & bsy.ToString & "/" & sdm1 & "#"
                 End If
             End If
         End If
