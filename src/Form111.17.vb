@@ -834,8 +834,8 @@ Partial Public Class Form111
                 bunsi1 = "#" + Math.Abs(bns).ToString + "/" + fns.ToString + "#" + x
             End If
         End If
-        ' The reciprocal of (b/f)x becomes f over b·x, with the numeral dropped when |b| = 1. Here
-        ' a positive reciprocal is also wrapped in Í and Ì.
+        ' The reciprocal of (b/f)x becomes f over b·x, with the numeral dropped when |b| = 1. Only
+        ' a negative reciprocal is wrapped in Í and Ì.
         If fns = 1 Then
             Select Case bns
                 Case Is < -1
@@ -854,9 +854,9 @@ Partial Public Class Form111
                     bunsi4 = "Í-#" + fns.ToString + "/" + x + "#Ì"
                 End If
             Else
-                bunsi4 = "Í#" + fns.ToString + "/" + Math.Abs(bns).ToString + x + "#Ì"
+                bunsi4 = "#" + fns.ToString + "/" + Math.Abs(bns).ToString + x + "#"
                 If Math.Abs(bns) = 1 Then
-                    bunsi4 = "Í#" + fns.ToString + "/" + x + "#Ì"
+                    bunsi4 = "#" + fns.ToString + "/" + x + "#"
                 End If
             End If
         End If
