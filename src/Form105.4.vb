@@ -749,7 +749,7 @@ Partial Public Class Form105
                 ckota3 = "+" + ckota2
             Case 1
                 tkota5 = "+" + ckota2
-                ckota3 = "-" + Math.Abs(a4).ToString + ckota2
+                ckota3 = "-" + ckota2
             Case 2 To 9
                 tkota5 = "+" + a4.ToString + ckota2
                 ckota3 = "-" + Math.Abs(a4).ToString + ckota2
