@@ -195,7 +195,7 @@ Partial Public Class Form101
             Dk = -1 * Dk
         End If
         Dl = 1
-        For De = 1 To 1000
+        For De = 1 To Dk
             If Dj Mod De = 0 And Dk Mod De = 0 Then Dl = De
         Next
         Dout = Dj / Dl
@@ -402,7 +402,7 @@ Partial Public Class Form101
             Dk = -1 * Dk
         End If
         Dl = 1
-        For De = 1 To 1000
+        For De = 1 To Dk
             If Dj Mod De = 0 And Dk Mod De = 0 Then Dl = De
         Next
         Dout = Dj / Dl
