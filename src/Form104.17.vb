@@ -225,7 +225,7 @@ Partial Public Class Form104
             dz = -1 * dz
         End If
         gcd = 1
-        For n As Integer = 1 To 1000
+        For n As Integer = 1 To dz
             If dx Mod n = 0 And dz Mod n = 0 Then gcd = n
         Next
         dx = dx / gcd
@@ -458,7 +458,7 @@ Partial Public Class Form104
             dz = -1 * dz
         End If
         gcd = 1
-        For n As Integer = 1 To 1000
+        For n As Integer = 1 To dz
             If dx Mod n = 0 And dz Mod n = 0 Then gcd = n
         Next
         dx = dx / gcd
