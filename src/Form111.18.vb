@@ -196,7 +196,7 @@ Partial Public Class Form111
         ' Example: 2/3·x^y ÷ (−2x)^ × 3y gives X0 = 2·3·1 = 6 and Y0 = 3·1·4 = 12, which reduce to
         ' 1/2, so the answer is #1/2#y^.
         Z0 = 1
-        For i = 1 To 1000
+        For i = 1 To Y0
             If X0 Mod i = 0 And Y0 Mod i = 0 Then Z0 = i
         Next
         bunsi = X0 / Z0
@@ -398,7 +398,7 @@ Partial Public Class Form111
             Y0 *= -1
         End If
         Z0 = 1
-        For i = 1 To 1000
+        For i = 1 To Y0
             If X0 Mod i = 0 And Y0 Mod i = 0 Then Z0 = i
         Next
         bunsi = X0 / Z0
