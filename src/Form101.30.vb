@@ -246,7 +246,7 @@ Partial Public Class Form101
         m = 1
 
         For g As Integer = 1 To 10
-            If r Mod g = 0 And t Mod g = 0 And q Mod g = 0 Then
+            If r Mod g = 0 And t Mod g = 0 And q Mod g = 0 And Math.Abs(t) <> g Then
                 m = g
             End If
         Next
