@@ -167,7 +167,7 @@ Partial Public Class Form104
         q = f
         m = 1
         For i = 1 To 10
-            If r Mod i = 0 And t Mod i = 0 And q Mod i = 0 Then
+            If r Mod i = 0 And t Mod i = 0 And q Mod i = 0 And Math.Abs(t) <> i Then
                 m = i
             End If
         Next
