@@ -174,7 +174,7 @@ Partial Public Class Form111
         etmp2 = f
         sum = 1
         For h = 1 To 10
-            If etmp1 Mod h = 0 And etmp3 Mod h = 0 And etmp2 Mod h = 0 Then
+            If etmp1 Mod h = 0 And etmp3 Mod h = 0 And etmp2 Mod h = 0 And Math.Abs(etmp3) <> h Then
                 sum = h
             End If
         Next
