@@ -177,4 +177,25 @@ Public Class Form104Tests
     Public Sub EquationWorkingShowsEachSolvedValueOnceAndWellFormed()
         Form101Tests.CheckEquationWorking(Shown())
     End Sub
+
+    ' Siki36 to Siki38, a monomial ÷ a monomial: the written-out numerator of the working holds the
+    ' dividend's letters as often as the dividend has them, also when its coefficient is 1 or -1
+    ' (x× x× y was written for xy).
+    <Fact>
+    Public Sub Siki36To38WorkingWritesOutTheDividend()
+        For Each f In Form105Tests.FrontEnds()
+            f.Show()
+            For Each n In {36, 37, 38}
+                For run = 1 To 1000
+                    f.SikiAtai(n)
+                    Dim want As New List(Of String)
+                    For Each c In System.Text.RegularExpressions.Regex.Replace(CStr(f.monst0).Split("÷"c)(0), "[-0-9]", "")
+                        want.Add(If(c = "^"c, want.Last(), c.ToString()))
+                    Next
+                    Dim written = System.Text.RegularExpressions.Regex.Match(f.stkota1, "^-?#(?:\d+× )?(.*?)/").Groups(1).Value
+                    Assert.True(String.Join("× ", want) = written, CType(f, Form).Name & ": " & f.monst0 & " -> " & f.stkota1)
+                Next
+            Next
+        Next
+    End Sub
 End Class

@@ -146,4 +146,72 @@ Public Class Form105Tests
         f.Show()
         Form101Tests.CheckEquationWorking(f)
     End Sub
+
+    ''' <summary>The four front ends that make every calculation type through SikiAtai.</summary>
+    Shared Function FrontEnds() As Object()
+        Return {_2年小テスト.My.MyProject.Forms.Form101, _2年小テスト.My.MyProject.Forms.Form104, _2年小テスト.My.MyProject.Forms.Form105, _2年小テスト.My.MyProject.Forms.Form111}
+    End Function
+
+    ' Siki14, (ax+by)/p ± (cx+dy)/q with a fraction coefficient per letter: an answer whose x
+    ' part cancels starts with no "+", every term of the first step after the first carries its
+    ' sign, and the second step brings each letter's two terms over the least common denominator
+    ' of the reduced fractions of the first step, so the numerators and it share no factor.
+    <Fact>
+    Public Sub Siki14AnswerAndWorkingAreWellFormed()
+        Dim term As New System.Text.RegularExpressions.Regex("[+-]?#(\d+)/(\d+)#(?:x\^|[a-z])")
+        For Each f In FrontEnds()
+            f.Show()
+            For run = 1 To 3000
+                f.SikiAtai(14)
+                Dim what = CType(f, Form).Name & ": " & f.monst0 & " -> " & f.stkota0 & " -> " & f.stkota1 & " -> " & f.mkota0
+                Assert.False(CStr(f.mkota0).StartsWith("+"), what)
+                Assert.DoesNotMatch("[a-z^]#", CStr(f.stkota0))
+                Dim t = term.Matches(f.stkota1)
+                Assert.Equal(4, t.Count)
+                For i = 0 To 2 Step 2
+                    Dim g = Numerics.BigInteger.GreatestCommonDivisor(CLng(t(i).Groups(1).Value), CLng(t(i + 1).Groups(1).Value))
+                    Assert.True(Numerics.BigInteger.GreatestCommonDivisor(g, CLng(t(i).Groups(2).Value)).IsOne, what)
+                Next
+            Next
+        Next
+    End Sub
+
+    ' Siki70 and Siki71 divide by a squared fraction: the products reach 9·9·81, so with all three
+    ' fractions 8/9 the answer was 6/6 while the divisor search stopped at 1000 (about once in
+    ' 5000 problems).
+    <Fact>
+    Public Sub Siki70And71AnswersAreInLowestTerms()
+        Dim fraction As New System.Text.RegularExpressions.Regex("#(\d+)/(\d+)#")
+        For Each f In FrontEnds()
+            f.Show()
+            For Each n In {70, 71}
+                For run = 1 To 20000
+                    f.SikiAtai(n)
+                    Dim m = fraction.Match(f.mkota0)
+                    If m.Success AndAlso Not Numerics.BigInteger.GreatestCommonDivisor(CLng(m.Groups(1).Value), CLng(m.Groups(2).Value)).IsOne Then
+                        Assert.Fail(CType(f, Form).Name & " " & n & ": " & f.monst0 & " -> " & f.mkota0)
+                    End If
+                Next
+            Next
+        Next
+    End Sub
+
+    ' Working lines: Siki4's flipped term of coefficient 1 reads "-y", not "-1y"; in Siki15 a
+    ' positive second fraction follows "×" with no "+"; in Siki69 only a negative reciprocal is
+    ' put in the brackets Í…Ì.
+    <Fact>
+    Public Sub WorkingLinesHaveNoStraySignsOrBrackets()
+        For Each f In FrontEnds()
+            f.Show()
+            Dim name = CType(f, Form).Name
+            For run = 1 To 300
+                f.SikiAtai(4)
+                Assert.DoesNotMatch("[+-]1[a-z]", name & " " & f.stkota0 & " " & f.stkota1)
+                f.SikiAtai(15)
+                Assert.DoesNotContain("×+", name & " " & f.stkota0)
+                f.SikiAtai(69)
+                Assert.DoesNotContain("Í#", name & " " & f.stkota0)
+            Next
+        Next
+    End Sub
 End Class
