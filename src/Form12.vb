@@ -633,7 +633,6 @@ Public Class Form12
                                                                                                                             ' rest of the call.
                                                                                                                             If ue = False Then
                                                                                                                                 g.DrawString(st2.Substring(i2, 1), fonttype1, Brushes.Black, xx + a + 5 + 15 * i2, 23 + yy - 12)
-                                                                                                                                g.DrawString(st2.Substring(i2, 1), fonttype1, Brushes.Black, xx + a + 5 + 15 * i2, 23 + yy - 12)
                                                                                                                             Else
                                                                                                                                 g.DrawString(st2.Substring(i2, 1), fonttype1, Brushes.Black, xx + a + 5 + 15 * i2, 23 + yy - 8)
                                                                                                                             End If
