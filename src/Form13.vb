@@ -433,7 +433,6 @@ Public Class Form13
                                 g.DrawLine(pen1b, xx + ox + 15 + 15 * (j + 1), 25 + yy - 9, xx + ox + 15 + 15 * (j + 1) + 25, 25 + yy - 9)
                             ElseIf Not root Then
                                 g.DrawString(mons2.Substring(j, 1), fonttype1, Brushes.Black, xx + ox + 5 + 15 * j, 23 + yy - 12)
-                                g.DrawString(mons2.Substring(j, 1), fonttype1, Brushes.Black, xx + ox + 5 + 15 * j, 23 + yy - 12)
                             Else
                                 g.DrawString(mons2.Substring(j, 1), fonttype1, Brushes.Black, xx + ox + 5 + 15 * j, 23 + yy - 8)
                             End If
