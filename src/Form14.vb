@@ -565,7 +565,6 @@ Public Class Form14
                                     Else
                                         If sei = False Then
                                             Me.g.DrawString(stsisi.Substring(jj, 1), fonttype1, Brushes.Black, xx + x + 5 + 15 * jj, 23 + yy - 12)
-                                            Me.g.DrawString(stsisi.Substring(jj, 1), fonttype1, Brushes.Black, xx + x + 5 + 15 * jj, 23 + yy - 12)
                                         Else
                                             Me.g.DrawString(stsisi.Substring(jj, 1), fonttype1, Brushes.Black, xx + x + 5 + 15 * jj, 23 + yy - 8)
                                         End If
