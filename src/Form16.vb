@@ -548,7 +548,6 @@ Public Class Form16
                                                                                                                             If ruiji = False Then
 
                                                                                                                                 g.DrawString(moji2.Substring(k, 1), fonttype1, Brushes.Black, xx + kazu + 5 + 15 * k, 23 + yy - 12)
-                                                                                                                                g.DrawString(moji2.Substring(k, 1), fonttype1, Brushes.Black, xx + kazu + 5 + 15 * k, 23 + yy - 12)
                                                                                                                             Else
                                                                                                                                 g.DrawString(moji2.Substring(k, 1), fonttype1, Brushes.Black, xx + kazu + 5 + 15 * k, 23 + yy - 8)
                                                                                                                             End If
