@@ -428,7 +428,6 @@ Public Class Form17
                             Else
                                 If rut = False Then
                                     g.DrawString(e.Substring(s, 1), fonttype1, Brushes.Black, xx + i + 5 + 15 * s, 23 + yy - 12)
-                                    g.DrawString(e.Substring(s, 1), fonttype1, Brushes.Black, xx + i + 5 + 15 * s, 23 + yy - 12)
                                 Else
                                     g.DrawString(e.Substring(s, 1), fonttype1, Brushes.Black, xx + i + 5 + 15 * s, 23 + yy - 8)
                                 End If
