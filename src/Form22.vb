@@ -460,7 +460,6 @@ Public Class Form22
                             Else
                                 If flag = False Then
                                     g.DrawString(bunbo.Substring(hairetu, 1), fonttype1, Brushes.Black, xx + subtop2 + 5 + 15 * hairetu, 23 + yy - 12)
-                                    g.DrawString(bunbo.Substring(hairetu, 1), fonttype1, Brushes.Black, xx + subtop2 + 5 + 15 * hairetu, 23 + yy - 12)
                                 Else
                                     g.DrawString(bunbo.Substring(hairetu, 1), fonttype1, Brushes.Black, xx + subtop2 + 5 + 15 * hairetu, 23 + yy - 8)
                                 End If
