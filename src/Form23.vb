@@ -445,7 +445,6 @@ Public Class Form23
                                     ' fractions, unless a "Ý" clears it.
                                     If hanno = False Then
                                         g.DrawString(bun2.Substring(i, 1), fonttype1, Brushes.Black, xx + x + 5 + 15 * i, 23 + yy - 12)
-                                        g.DrawString(bun2.Substring(i, 1), fonttype1, Brushes.Black, xx + x + 5 + 15 * i, 23 + yy - 12)
                                     Else
                                         g.DrawString(bun2.Substring(i, 1), fonttype1, Brushes.Black, xx + x + 5 + 15 * i, 23 + yy - 8)
                                     End If
