@@ -631,7 +631,6 @@ Public Class Form24
                                                                                                                 Else
                                                                                                                     If sute = False Then
                                                                                                                         g.DrawString(nufkot2.Substring(azx, 1), fonttype1, Brushes.Black, xx + dx + 5 + 15 * azx, 23 + yy - 12)
-                                                                                                                        g.DrawString(nufkot2.Substring(azx, 1), fonttype1, Brushes.Black, xx + dx + 5 + 15 * azx, 23 + yy - 12)
                                                                                                                     Else
                                                                                                                         g.DrawString(nufkot2.Substring(azx, 1), fonttype1, Brushes.Black, xx + dx + 5 + 15 * azx, 23 + yy - 8)
                                                                                                                     End If
