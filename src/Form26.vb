@@ -597,7 +597,6 @@ Public Class Form26
                                                                                                                         Else
                                                                                                                             If root = False Then
                                                                                                                                 g.DrawString(temp2.Substring(i2, 1), fonttype1, Brushes.Black, xx + m + 5 + 15 * i2, 23 + yy - 12)
-                                                                                                                                g.DrawString(temp2.Substring(i2, 1), fonttype1, Brushes.Black, xx + m + 5 + 15 * i2, 23 + yy - 12)
                                                                                                                             Else
                                                                                                                                 g.DrawString(temp2.Substring(i2, 1), fonttype1, Brushes.Black, xx + m + 5 + 15 * i2, 23 + yy - 8)
                                                                                                                             End If
