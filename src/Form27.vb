@@ -461,7 +461,6 @@ Public Class Form27
                         Else
                             If zen = False Then
                                 g.DrawString(bu.Substring(i, 1), fonttype1, Brushes.Black, xx + kisuu + 5 + 15 * i, 23 + yy - 12)
-                                g.DrawString(bu.Substring(i, 1), fonttype1, Brushes.Black, xx + kisuu + 5 + 15 * i, 23 + yy - 12)
                             Else
                                 g.DrawString(bu.Substring(i, 1), fonttype1, Brushes.Black, xx + kisuu + 5 + 15 * i, 23 + yy - 8)
                             End If
