@@ -19,26 +19,6 @@ Public Class Chapter2Tests
             Assert.Equal(Poly((a * Coef(g("c").Captures(0).Value), g("v").Captures(0).Value), (a * Coef(g("c").Captures(1).Value), g("v").Captures(1).Value), (a * CInt(g("d").Value), "")), p.Answer)
         Next
     End Sub
-    <Fact>
-    Public Sub SheetsPrintInProportion()
-        Chapter1Tests.AssertSheetsPrintInProportion(Shown(), {Function() _2年小テスト.My.MyProject.Forms.Form22, Function() _2年小テスト.My.MyProject.Forms.Form23,
-                                                              Function() _2年小テスト.My.MyProject.Forms.Form24, Function() _2年小テスト.My.MyProject.Forms.Form26,
-                                                              Function() _2年小テスト.My.MyProject.Forms.Form27})
-    End Sub
-
-    ''' <summary>A root at the start of a shorter numerator gets its overline on every sheet.</summary>
-    <Fact>
-    Public Sub SheetsDrawTheOverlineOfARootStartingANumerator()
-        Dim f = Shown()
-        Click(f, "Button1")
-        For Each b In Chapter1Tests.SheetButtons
-            Click(f, b)
-        Next
-        For Each s As Form In {_2年小テスト.My.MyProject.Forms.Form22, _2年小テスト.My.MyProject.Forms.Form23, _2年小テスト.My.MyProject.Forms.Form24,
-                               _2年小テスト.My.MyProject.Forms.Form26, _2年小テスト.My.MyProject.Forms.Form27}
-            Assert.True(Chapter1Tests.RootOverlineInk(s, 1000, 960) > 0, s.Name)
-        Next
-    End Sub
 
     ''' <summary>Fraction sums write each sign once: no "×+" in the product step (type 3), no term glued to the one before it
     ''' in the split step and no leading "+" when the x terms cancel (type 2).</summary>
@@ -61,18 +41,5 @@ Public Class Chapter2Tests
             If cancelled Then Exit For
         Next
         Assert.True(cancelled)
-    End Sub
-
-    ''' <summary>A number box holding 11 digits or pasted text gets the 1～10 message and is emptied (Integer.Parse crashed).</summary>
-    <Fact>
-    Public Sub NumberBoxesRefuseNonNumbersWithTheRangeMessage()
-        Dim f = Shown()
-        For Each t In {({"Button13", "TextBox3", "99999999999"}), ({"Button13", "TextBox8", "x"}), ({"Button14", "TextBox6", "1.5"})}
-            Dim box = Ctl(f, t(1)), kept = box.Text
-            box.Text = t(2)
-            Assert.Equal("1～10の数字を入力して下さい。", CatchMessage(Sub() Click(f, t(0))))
-            Assert.Equal("", box.Text)
-            box.Text = kept
-        Next
     End Sub
 End Class

@@ -21,15 +21,6 @@ Public Class Chapter4Tests
         Next
     End Sub
 
-    ''' <summary>Chapter 4's sheets, as Chapter3Tests.AssertSheetsPrintAndDrawFractions says.</summary>
-    <Fact>
-    Public Sub SheetsPrintInProportionAndDrawFractionsAsTheyShould()
-        Chapter3Tests.AssertSheetsPrintAndDrawFractions(Chapter3Tests.Sheets(Shown(),
-            Function() _2年小テスト.My.MyProject.Forms.Form42, Function() _2年小テスト.My.MyProject.Forms.Form43,
-            Function() _2年小テスト.My.MyProject.Forms.Form44, Function() _2年小テスト.My.MyProject.Forms.Form46,
-            Function() _2年小テスト.My.MyProject.Forms.Form47))
-    End Sub
-
     ''' <summary>
     ''' Working with a coefficient ±1: types 1 and 2 expand x^y (xy^) as x×x×y (x×y×y), three letters; type 12 drops the
     ''' factor (-1)², as it drops 1.
@@ -52,19 +43,6 @@ Public Class Chapter4Tests
                 If seen Then Exit For
             Next
             Assert.True(seen, t(0))
-        Next
-    End Sub
-
-    ''' <summary>A number box holding 11 digits or pasted text gets the 1～10 message and is emptied (Integer.Parse crashed).</summary>
-    <Fact>
-    Public Sub NumberBoxesRefuseNonNumbersWithTheRangeMessage()
-        Dim f = Shown()
-        For Each t In {({"Button13", "TextBox3", "99999999999"}), ({"Button13", "TextBox8", "x"}), ({"Button14", "TextBox6", "1.5"})}
-            Dim box = Ctl(f, t(1)), kept = box.Text
-            box.Text = t(2)
-            Assert.Equal("1～10の数字を入力して下さい。", CatchMessage(Sub() Click(f, t(0))))
-            Assert.Equal("", box.Text)
-            box.Text = kept
         Next
     End Sub
 End Class

@@ -46,32 +46,4 @@ Public Class Chapter8Tests
     Public Sub SecondHalfSheetShowsProblemsSevenToTen()
         AssertSecondHalfSheetShowsProblemsSevenToTen("Button1", "Button6", "Button11", "Button16")
     End Sub
-
-    ''' <summary>A number box holding 11 digits or pasted text gets the 1～10 message and is emptied (Integer.Parse crashed).</summary>
-    <Fact>
-    Public Sub NumberBoxesRefuseNonNumbersWithTheRangeMessage()
-        Dim f = Shown()
-        For Each t In {({"Button13", "TextBox3", "99999999999"}), ({"Button13", "TextBox8", "x"}), ({"Button14", "TextBox6", "1.5"})}
-            Dim box = Ctl(f, t(1)), kept = box.Text
-            box.Text = t(2)
-            Assert.Equal("1～10の数字を入力して下さい。", CatchMessage(Sub() Click(f, t(0))))
-            Assert.Equal("", box.Text)
-            box.Text = kept
-        Next
-    End Sub
-
-    <Fact>
-    Public Sub SheetsPrintInProportion()
-        Chapter7Tests.AssertSheetsPrintInProportion(Shown(), Function() _2年小テスト.My.MyProject.Forms.Form82, Function() _2年小テスト.My.MyProject.Forms.Form83,
-                                                    Function() _2年小テスト.My.MyProject.Forms.Form84, Function() _2年小テスト.My.MyProject.Forms.Form86,
-                                                    Function() _2年小テスト.My.MyProject.Forms.Form87)
-    End Sub
-
-    ''' <summary>A root at the start of a shorter numerator gets its overline on every sheet.</summary>
-    <Fact>
-    Public Sub SheetsDrawTheOverlineOfARootStartingANumerator()
-        Chapter7Tests.AssertSheetsDrawTheOverlineOfARootStartingANumerator(Shown(), Function() _2年小テスト.My.MyProject.Forms.Form82, Function() _2年小テスト.My.MyProject.Forms.Form83,
-                                                                           Function() _2年小テスト.My.MyProject.Forms.Form84, Function() _2年小テスト.My.MyProject.Forms.Form86,
-                                                                           Function() _2年小テスト.My.MyProject.Forms.Form87)
-    End Sub
 End Class

@@ -259,4 +259,70 @@ Public MustInherit Class ChapterTests
         Assert.Equal(Ink(img, New Rectangle(0, 127, 100, 20)), Ink(img, New Rectangle(0, 27, 100, 20)))
         Assert.True(Ink(img, New Rectangle(44, 199, 8, 3)) > 0, "overline")
     End Sub
+
+    ''' <summary>A number box holding 11 digits or pasted text gets the 1～10 message and is emptied (Integer.Parse crashed).</summary>
+    <Fact>
+    Public Sub NumberBoxesRefuseNonNumbersWithTheRangeMessage()
+        Dim f = Shown()
+        For Each t In {({"Button13", "TextBox3", "99999999999"}), ({"Button13", "TextBox8", "x"}), ({"Button14", "TextBox6", "1.5"})}
+            Dim box = Ctl(f, t(1)), kept = box.Text
+            box.Text = t(2)
+            Assert.Equal("1～10の数字を入力して下さい。", CatchMessage(Sub() Click(f, t(0))))
+            Assert.Equal("", box.Text)
+            box.Text = kept
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' The part of an A4 page (827 × 1169 hundredths of an inch, the sheets' preset margins of 150)
+    ''' that a sheet's own PrintPage handler paints.
+    ''' </summary>
+    Friend Shared Function PrintedArea(sheet As Form) As Rectangle
+        Using page As New Bitmap(827, 1169), pg = Graphics.FromImage(page)
+            Dim e As New Printing.PrintPageEventArgs(pg, New Rectangle(150, 150, 527, 869), New Rectangle(0, 0, 827, 1169), Nothing)
+            sheet.GetType().GetMethod("pd_PrintPage", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(sheet, {sheet, e})
+            Dim data = page.LockBits(New Rectangle(0, 0, 827, 1169), Imaging.ImageLockMode.ReadOnly, Imaging.PixelFormat.Format32bppArgb)
+            Dim px(827 * 1169 - 1) As Integer
+            Runtime.InteropServices.Marshal.Copy(data.Scan0, px, 0, px.Length)
+            page.UnlockBits(data)
+            Dim painted = Enumerable.Range(0, px.Length).Where(Function(i) (px(i) >> 24 And 255) > 0).ToArray()
+            Return Rectangle.FromLTRB(painted.Min(Function(i) i Mod 827), painted.Min(Function(i) i \ 827), painted.Max(Function(i) i Mod 827) + 1, painted.Max(Function(i) i \ 827) + 1)
+        End Using
+    End Function
+
+    ''' <summary>The sheet is printed inside the margins at its picture's own shape, not stretched to the narrower A4 margin box.</summary>
+    Friend Shared Sub AssertPrintsInProportion(sheet As Form)
+        Dim img = Picture(sheet), area = PrintedArea(sheet)
+        Assert.True(New Rectangle(150, 150, 527, 869).Contains(area) AndAlso Math.Abs(area.Width / area.Height - img.Width / img.Height) < 0.01,
+                    sheet.Name & ": printed " & area.ToString() & " for a " & img.Width & "x" & img.Height & " sheet")
+    End Sub
+
+    ''' <summary>A fraction drawn by a sheet's gyou2 on a whitened part of the sheet at (1000, 960): the ink in a part of it.</summary>
+    Shared Function FractionInk(sheet As Object, fraction As String, part As Rectangle) As Integer
+        Using gr = Graphics.FromImage(Picture(sheet))
+            gr.FillRectangle(Brushes.White, 1000, 960, 150, 80)
+        End Using
+        sheet.gyou2(1000, 960, fraction, 30)
+        part.Offset(1000, 960)
+        Return Ink(Picture(sheet), part)
+    End Function
+
+    ''' <summary>
+    ''' Each print sheet prints in proportion; its gyou2 draws the overline of a root that starts a
+    ''' shorter numerator ("#√3/123#", over the "3", past the top of the √ sign itself), and draws a
+    ''' denominator under a shorter numerator once, as dark as under a numerator of its own length.
+    ''' </summary>
+    <Fact>
+    Public Sub SheetsPrintInProportionAndDrawFractionsAsTheyShould()
+        Dim f = Shown()
+        Click(f, "Button1")
+        Dim denominator As New Rectangle(0, 28, 60, 25)
+        For k = 0 To 4
+            Click(f, PrintButtons(k))
+            Dim s = sheets(k)()
+            AssertPrintsInProportion(s)
+            Assert.True(FractionInk(s, "#√3/123#", New Rectangle(44, 0, 10, 2)) > 0, s.Name & ": overline")
+            Assert.True(FractionInk(s, "#45/23#", denominator) = FractionInk(s, "#1/23#", denominator), s.Name & ": denominator")
+        Next
+    End Sub
 End Class
