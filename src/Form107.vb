@@ -414,7 +414,8 @@ Public Class Form107
 
                     If ss1.IndexOf("√") >= 0 Then
                         ' The overline runs from just after the radical over kk characters at 15
-                        ' px each. kk counts the numerator characters from the "√" to the end.
+                        ' px each, or to x3 when a sign follows the root. kk counts the numerator
+                        ' characters from the "√" to the end.
                         g.DrawLine(pen1b, sqrtX + kaikomi, yy - 11, If(x3 > 0, x3 + kaikomi, sqrtX + kaikomi + 15 * kk - 7), yy - 11)
                     End If
 

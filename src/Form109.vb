@@ -395,7 +395,7 @@ Public Class Form109
                                 For i = 0 To memory1.Length - 1
                                     ' The numerator's root overline starts at ruutodouiW. It
                                     ' covers ruutodouiX cells, the characters from the √ to the
-                                    ' end, at 15 px each less 7.
+                                    ' end, at 15 px each less 7, or ends at kugiri after a sign.
                                     If memory1.Substring(i, 1) = "√" Then
                                         g.DrawString("√", fonttype1, Brushes.Black, mariL + warimod, yy - 12)
                                         kk = mariL + 15 + 5

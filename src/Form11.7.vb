@@ -434,8 +434,8 @@ Partial Public Class Form11
         ' An empty box skips its check. Each filled box must be 1 to 10, and the first bad box is
         ' cleared and focused before anything is opened.
         If TextBox3.Text <> "" Then
-            Dim v3 As Integer
-            If Not Integer.TryParse(TextBox3.Text, v3) OrElse v3 < 1 OrElse v3 > 10 Then
+
+            If Not Integer.TryParse(TextBox3.Text, num) OrElse num < 1 OrElse num > 10 Then
                 MessageBox.Show("1～10の数字を入力して下さい。")
                 TextBox3.Text = ""
                 TextBox3.Focus()

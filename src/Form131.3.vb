@@ -274,7 +274,7 @@ Partial Public Class Form131
                                     ft = n
                                     ' fsta counts the characters from √ to the end of the
                                     ' numerator. The radical bar below is 15 px per such
-                                    ' character, less 7.
+                                    ' character, less 7, unless a sign after the root (o) ends it.
                                     fsta = moji.Length - moji.IndexOf("√")
                                 ElseIf moji.Substring(t, 1) = "Æ" Then '記号「±」（通常）
                                     g.DrawString("+", fnt, Brushes.Black, n + m, yy - 14)

@@ -1171,6 +1171,7 @@ Public Class Form31
         Next
         g5.Dispose()
         img5.Dispose()
+
     End Sub
     ''' <summary>
     ''' Returns the least common multiple as aa * bb / cc, where cc is the largest common divisor

@@ -116,9 +116,8 @@ Partial Public Class Form41
     ''' </summary>
     Private Sub Button13_Click(sender As Object, e As EventArgs) Handles Button13.Click
         Dim num As Integer
-        Dim n3 As Integer
         If TextBox3.Text <> "" Then
-            If Not Integer.TryParse(TextBox3.Text, n3) OrElse n3 < 1 OrElse n3 > 10 Then
+            If Not Integer.TryParse(TextBox3.Text, num) OrElse num < 1 OrElse num > 10 Then
                 MessageBox.Show("1～10の数字を入力して下さい。")
                 TextBox3.Text = ""
                 TextBox3.Focus()

@@ -432,7 +432,7 @@ ok:
         Dim ccc As Integer
         ccc = 1
         Dim maxy As Integer
-        For maxy = 1 To Math.Max(200, Math.Min(Math.Abs(aa), Math.Abs(bb))) 'まずaとbのどちらかが200を超えないようにする。
+        For maxy = 1 To Math.Max(200, Math.Min(Math.Abs(aa), Math.Abs(bb)))
             ' If both inputs are zero, small ends at 200 and the result is 0.
             If aa Mod ccc = 0 And bb Mod ccc = 0 Then '余り０どちらもになったとき
                 small = ccc '小さい数を書き込む

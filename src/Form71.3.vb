@@ -3,7 +3,7 @@ Partial Public Class Form71
 
     ''' <summary>
     ''' Draws st starting at (xx, yy) on g3. q1 is the pen offset
-    ''' from xx and w1 the width count for wrapping. g, g3, fnt, fnti, fntcc, fntt and pen1b must be
+    ''' from xx and w1 the width count for wrapping. g3, fnt, fnti, fntcc, fntt and pen1b must be
     ''' assigned before the call. yy is passed ByVal, so wrapping does not change the caller's
     ''' value.
     ''' </summary>

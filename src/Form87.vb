@@ -1236,8 +1236,8 @@ Public Class Form87
                         KK += 1
                     Else
 
-                        ' The pen position at the "=" is recorded, and the "=" advances 14 px as in
-                        ' gyou2, so a later "=" overwrites the result.
+                        ' The pen position at the "=" is recorded, and the "=" then advances 14 px as
+                        ' in gyou2. A later "=" overwrites the result.
                         If Strings.Left(st, 1) = "=" Then
                             GyouIti = a
                             a = a + 14

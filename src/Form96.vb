@@ -1021,8 +1021,8 @@ Public Class Form96
                 cnt = cnt + 1
             ElseIf Microsoft.VisualBasic.Left(st, 1) = "=" Then
 
-                ' The "=" then advances 14 px as in gyou2, and the last one in the string wins. A
-                ' string with no "=" returns 0.
+                ' The offset before the "=" is kept, and the "=" then advances 14 px as in gyou2.
+                ' The last "=" in the string wins; a string with no "=" returns 0.
                 i3Iketa = x
                 x = x + 14
                 cnt = cnt + 1
