@@ -158,6 +158,8 @@ Public Class Form102
         g8.FillRectangle(Brushes.White, 0, 0, 30, 60)
         g8.DrawString("{", fntc, Brushes.Black, 0, 0)
         g3.DrawImage(img3, xx - 10, yy - 13, 30, bai)
+        g8.Dispose()
+        img3.Dispose()
     End Sub
     ''' <summary>
     ''' Same as kakko but draws onto g, the sheet.
@@ -168,6 +170,8 @@ Public Class Form102
         g8.FillRectangle(Brushes.White, 0, 0, 30, 60)
         g8.DrawString("{", fntc, Brushes.Black, 0, 0)
         g.DrawImage(img3, xx - 10, yy - 13, 30, bai)
+        g8.Dispose()
+        img3.Dispose()
     End Sub
     ''' <summary>
     ''' Draws marked-up text onto g, the sheet bitmap, at xx,yy, wrapping at su. Mark characters
@@ -602,6 +606,8 @@ Public Class Form102
             End If
             st = st.Remove(0, 1)
         Next
+        g8.Dispose()
+        img3.Dispose()
     End Sub
     ''' <summary>
     ''' Same markup as gyou2, but aimed at g3. The local img3 is the 50x100 scratch bitmap; g3 still
@@ -929,6 +935,8 @@ Public Class Form102
             st = st.Remove(0, 1)
         Next
 
+        g8.Dispose()
+        img3.Dispose()
     End Sub
     ''' <summary>
     ''' This is the measuring twin of gyou2. It walks the same markup with the same advances and
@@ -1255,6 +1263,8 @@ Public Class Form102
             End If
             st = st.Remove(0, 1)
         Next
+        g8.Dispose()
+        img3.Dispose()
         Return y2
     End Function
     Private Sub Form102_Load(sender As Object, e As EventArgs) Handles Me.Load
