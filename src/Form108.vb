@@ -144,6 +144,8 @@ Public Class Form108
         g.FillRectangle(Brushes.White, 0, 0, 30, 60)
         g.DrawString("{", fntc, Brushes.Black, 0, 0)
         g3.DrawImage(img, xx - 10, yy - 13, 30, bai)
+        g.Dispose()
+        img.Dispose()
     End Sub
     ''' <summary>
     ''' Same as kakko but draws on g (img), the image shown in PictureBox1.
@@ -154,6 +156,8 @@ Public Class Form108
         gb.FillRectangle(Brushes.White, 0, 0, 30, 60)
         gb.DrawString("{", fntc, Brushes.Black, 0, 0)
         g.DrawImage(img, xx - 10, yy - 13, 30, bai)
+        gb.Dispose()
+        img.Dispose()
     End Sub
 
     ''' <summary>
@@ -617,6 +621,8 @@ Public Class Form108
             st = st.Remove(0, 1)
         Next
 
+        gt.Dispose()
+        img.Dispose()
     End Sub
 
     ''' <summary>
@@ -958,6 +964,8 @@ Public Class Form108
             st = st.Remove(0, 1)
         Next
 
+        gt.Dispose()
+        img.Dispose()
     End Sub
     ''' <summary>
     ''' Repeats gyou2's width and wrap arithmetic without drawing on g. It returns the at of the
@@ -1291,6 +1299,8 @@ Public Class Form108
         Next
         GyouItiEnd = kugiten
 
+        gt.Dispose()
+        img.Dispose()
     End Function
     ''' <summary>
     ''' Reads the font choice and question data from Form104 once, at load. Later changes on Form104
