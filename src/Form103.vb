@@ -1169,6 +1169,8 @@ lab:
 
         Next
 
+        g4.Dispose()
+        img4.Dispose()
     End Sub
 
 
