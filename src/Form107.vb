@@ -916,6 +916,8 @@ Public Class Form107
             st = st.Remove(0, 1)
         Next
 
+        gsita2.Dispose()
+        imgsita2.Dispose()
     End Sub
 
     ''' <summary>
