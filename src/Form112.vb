@@ -907,6 +907,8 @@ Public Class Form112
             End If
             st = st.Remove(0, 1)
         Next y
+        g4.Dispose()
+        img4.Dispose()
     End Sub
     ''' <summary>
     ''' Runs the same width and wrap rules as gyou2 without drawing anything. It returns the width
