@@ -1095,6 +1095,8 @@ Public Class Form113
             End If
             st = st.Remove(0, 1)
         Next
+        Gr.Dispose()
+        Img.Dispose()
     End Sub
 
     ''' <summary>
