@@ -1072,6 +1072,8 @@ Public Class Form114
         Next
 
 
+        g1.Dispose()
+        img1.Dispose()
     End Sub
     ''' <summary>
     ''' Applies gyou2's width rules without drawing on the page. Returns the offset in px from xx at
