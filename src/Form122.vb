@@ -1133,6 +1133,8 @@ Public Class Form122
             End If
             st = st.Remove(0, 1)
         Next
+        tmp_g.Dispose()
+        tmp_img.Dispose()
     End Sub
 
 
