@@ -1067,6 +1067,8 @@ Public Class Form127
             st = st.Remove(0, 1)
         Next
 
+        gg.Dispose()
+        p.Dispose()
     End Sub
     ''' <summary>
     ''' This applies the same width rules as gyou2 but draws nothing visible, and returns the pen
