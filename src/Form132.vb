@@ -873,6 +873,8 @@ Public Class Form132
             End If
             st = st.Remove(0, 1)
         Next
+        g6.Dispose()
+        img6.Dispose()
     End Sub
 
     ''' <summary>
@@ -1172,6 +1174,8 @@ Public Class Form132
             End If
             st = st.Remove(0, 1)
         Next
+        g6.Dispose()
+        img6.Dispose()
     End Function
 
     ''' <summary>
