@@ -133,6 +133,8 @@ Public Class Form107
         gsita.FillRectangle(Brushes.White, 0, 0, 30, 60)
         gsita.DrawString("{", fntc, Brushes.Black, 0, 0)
         g3.DrawImage(imgsita, xx - 10, yy - 13, 30, bai)
+        gsita.Dispose()
+        imgsita.Dispose()
     End Sub
 
     ''' <summary>
