@@ -169,6 +169,8 @@ Public Class Form112
         g6.FillRectangle(Brushes.White, 0, 0, 30, 60)
         g6.DrawString("{", fntc, Brushes.Black, 0, 0)
         g.DrawImage(img6, xx - 10, yy - 13, 30, bai)
+        g6.Dispose()
+        img6.Dispose()
     End Sub
     ''' <summary>
     ''' Draws st onto g, the answer-sheet image, from (xx, yy), wrapping after about su full-width
@@ -1244,6 +1246,8 @@ Public Class Form112
         Next y
         ' q is 0 when no comma was reached. A wrap resets a, and aw keeps the widths of the
         ' finished lines, so q covers them too.
+        g4.Dispose()
+        img4.Dispose()
         Return q
     End Function
     ''' <summary>
