@@ -161,6 +161,8 @@ Public Class Form113
         Gr.FillRectangle(System.Drawing.Brushes.White, 0, 0, 30, 60)
         Gr.DrawString("{", fntc, Brushes.Black, 0, 0)
         g3.DrawImage(Img, xx - 10, yy - 13, 30, bai)
+        Gr.Dispose()
+        Img.Dispose()
     End Sub
 
     ''' <summary>
@@ -1426,6 +1428,8 @@ Public Class Form113
             st = st.Remove(0, 1)
         Next
 
+        Gr.Dispose()
+        Img.Dispose()
     End Function
     Private Sub Form113_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         Dim a2$, a$, st$
