@@ -159,6 +159,8 @@ Public Class Form114
         g.FillRectangle(Brushes.White, 0, 0, 30, 60)
         g.DrawString("{", fntc, Brushes.Black, 0, 0)
         g3.DrawImage(img, xx - 10, yy - 13, 30, bai)
+        g.Dispose()
+        img.Dispose()
     End Sub
 
     ''' <summary>
@@ -1448,6 +1450,8 @@ Public Class Form114
             st = st.Remove(0, 1)
 
         Next
+        g1.Dispose()
+        img1.Dispose()
         Return ls11
     End Function
 
