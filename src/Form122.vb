@@ -166,6 +166,8 @@ Public Class Form122
 
         tmp_g.DrawString("{", fntc, Brushes.Black, 0, 0)
         g3.DrawImage(tmp_img, xx - 10, yy - 13, 30, bai)
+        tmp_g.Dispose()
+        tmp_img.Dispose()
     End Sub
     ''' <summary>
     ''' Same brace as kakko, drawn on the sheet image through g instead of g3.
@@ -178,6 +180,8 @@ Public Class Form122
 
         tmp_g.DrawString("{", fntc, Brushes.Black, 0, 0)
         g.DrawImage(tmp_img, xx - 10, yy - 13, 30, bai)
+        tmp_g.Dispose()
+        tmp_img.Dispose()
     End Sub
     ''' <summary>
     ''' Draws st on img with its top-left at (xx, yy), wrapping after su * 2 half-width units or 27
