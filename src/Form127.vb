@@ -1416,6 +1416,8 @@ Public Class Form127
             End If
             st = st.Remove(0, 1)
         Next
+        gg.Dispose()
+        p.Dispose()
         ' Callers place a line at x + (first line's result) - (this line's result), so every "="
         ' falls in the same column. For "2x+3=7", "2", "x", "+" and "3" give 14 + 15 + 14 + 14 =
         ' 57. For "2x=4" the result is 14 + 15 = 29, so the second line is shifted 28 px right.
