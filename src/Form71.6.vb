@@ -654,7 +654,7 @@ Partial Public Class Form71
                 ' str33.
                 stkota(i + 10) = str22 & "=" & "#-" & str33 & str222 & "/" & h.ToString & "#"
             End If
-            If stkota(i + 10) = mkota(i) Then
+            If h = 1 Or stkota(i + 10) = mkota(i) Then
                 stkota(i + 20) = ""
             Else
                 stkota(i + 20) = mkota(i)
