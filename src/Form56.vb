@@ -1160,6 +1160,8 @@ Public Class Form56
         A = 1040
         If moniti(1) = 4 Then
 
+            gyou2(0, 90 + A, mondai(0), 20)
+
             For i = 1 To 6
 
                 moji1 = ""
