@@ -1257,6 +1257,7 @@ Public Class Form53
         '解答
         '<-大問4
         If moniti(1) = 4 Then
+            gyou2(0, 90 + hen1, mondai(0), 20)
 
 
             For x1 = 1 To 6
