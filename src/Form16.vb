@@ -1345,6 +1345,7 @@ Public Class Form16
         ' The answer copy of the fraction problems; den shifts the block sideways and is 0 here.
         basey = 1040
         If moniti(1) = 4 Then  '与式 
+            gyou2(0, 90 + basey, mondai(0), 20)
             For i = 1 To 6
                 Dim bun1, bun2, bun4 As String
                 bun1 = ""
