@@ -1414,6 +1414,7 @@ Public Class Form26
         m = 0
         k2 = 1040
         If moniti(1) = 4 Then
+            gyou2(0, 90 + k2, mondai(0), 20)
             For i As Integer = 1 To 6
                 ss = ""
                 ss2 = ""
