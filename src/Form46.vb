@@ -1056,6 +1056,7 @@ Public Class Form46
         ' 60 px below the top row.
         a = 1040
         If moniti(1) = 4 Then
+            gyou2(0, 90 + a, mondai(0), 20)
             For s As Integer = 1 To 6
                 Dim m1 As String = ""
                 Dim m2 As String = ""
