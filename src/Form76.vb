@@ -1445,6 +1445,7 @@ Public Class Form76
         gy2 = 0
         gy = 1040
         If moniti(1) = 4 Then
+            gyou2(0, 90 + gy, mondai(0), 20)
             For i = 1 To 6
                 Dim ttt As String = ""
                 Dim pp1 As String = ""
