@@ -1437,6 +1437,8 @@ Public Class Form86
         a1 = 1040
         If moniti(1) = 4 Then
 
+            gyou2(0, 90 + a1, mondai(0), 20)
+
             For i As Integer = 1 To 6
                 sn1 = ""
                 sn2 = ""
