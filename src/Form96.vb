@@ -1514,6 +1514,7 @@ Public Class Form96
         y = 0
         x = 1040
         If moniti(1) = 4 Then
+            gyou2(0, 90 + x, mondai(0), 20)
 
             For i = 1 To 6
                 m2 = "" : m4 = "" : m5 = ""
