@@ -1008,6 +1008,7 @@ Dou3:
         b = 0
         a = 1040
         If moniti(1) = 4 Then
+            gyou2(0, 90 + a, mondai(0), 20)
             For j = 1 To 6
                 c = ""
                 f = ""
