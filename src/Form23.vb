@@ -1014,6 +1014,7 @@ yyy:
         '========================================================
 
         If moniti(1) = 4 Then
+            gyou2(0, 90 + x, mondai(0), 20)
             For i = 1 To 6
                 Dim ttt As String = ""
                 Dim ttt2 As String = ""
