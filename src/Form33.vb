@@ -1447,6 +1447,7 @@ rrr:
         w2 = 0
         fnc = 1040
         If moniti(1) = 4 Then
+            gyou2(0, 90 + fnc, mondai(0), 20)
 
             For ia = 1 To 6
                 fentu1 = ""
