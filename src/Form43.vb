@@ -1159,6 +1159,7 @@ Public Class Form43
         tx = 1040
 
         If moniti(1) = 4 Then
+            gyou2(0, 90 + tx, mondai(0), 20)
             For i = 1 To 6
                 stk = ""
                 stc = ""
