@@ -1092,6 +1092,7 @@ Public Class Form63
         x0 = 0
         y0 = 1040
         If moniti(1) = 4 Then
+            gyou2(0, y0 + 90, mondai(0), 20)
             For x2 = 1 To 6
                 s1 = ""
                 s2 = ""
