@@ -1372,6 +1372,7 @@ Public Class Form73
         sytai = 0
         sxtai = 1040
         If moniti(1) = 4 Then
+            gyou2(0, 90 + sxtai, mondai(0), 20)  '小問の種類
             For iy = 1 To 6
                 tfstko1 = ""
                 tfstko2 = ""
