@@ -1509,6 +1509,7 @@ Public Class Form83
         xi = 1000 + 40
 
         If moniti(1) = 4 Then
+            gyou2(0, 60 + 30 + xi, mondai(0), 20)
             For i = 1 To 6
                 sta = ""
                 stb = ""
