@@ -1411,6 +1411,7 @@ Public Class Form93
         b = 0
         a = 1040
         If moniti(1) = 4 Then
+            gyou2(0, 90 + a, mondai(0), 20)
             For c = 1 To 6
                 s1 = ""
                 s2 = ""
