@@ -114,6 +114,8 @@ Public Class Form106
         g.FillRectangle(Brushes.White, 0, 0, 30, 60)
         g.DrawString("{", fntc, Brushes.Black, 0, 0)
         g3.DrawImage(img, xx - 10, yy - 13, 30, bai)
+        g.Dispose()
+        img.Dispose()
 
 
     End Sub
