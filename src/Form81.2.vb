@@ -404,6 +404,8 @@ Partial Public Class Form81
                                     g.DrawString(ks.Substring(x1, 1), fntcc, Brushes.Black, xx + i + 5 + kona + kino + 15 * x1, 23 + yy - 12 - 5 + 2)
                                 ElseIf ks.Substring(x1, 1) = "^" Then
                                     g.DrawString("2", fntt, Brushes.Black, xx + i + 5 + kona + kino + 15 * x1, 23 + yy - 12 + 2)
+                                ElseIf ks.Substring(x1, 1) = "~" Then
+                                    g.DrawString("3", fntt, Brushes.Black, xx + i + 5 + kona + kino + 15 * x1, 23 + yy - 12 + 2)
                                 ElseIf ks.Substring(x1, 1) = "ß" Then
                                     g.DrawString("√", fnt, Brushes.Black, xx + i + 5 + kona + kino + 15 * x1, 23 + yy - 8)
                                     fugo = True
