@@ -1580,6 +1580,7 @@ Public Class Form86
 
             Next i
             a1 = 1040
+            gyou2(0, 90 + a1, mondai(0), 25)
             For i As Integer = 1 To 6
                 sn = mondai(moninum(i))
                 wuo = sn.IndexOf("\")
@@ -1625,7 +1626,7 @@ Public Class Form86
                         gyou2(86 + yy1 + 650 + 250 + 70, i * 125 + a1 - 100 + 90, sn16, 20)
                     End If
                     gyou2(86 + yy1 + 650 + 250, i * 125 + a1 - 100 + 120, monstkota(moninum(i) + 10), 20)
-                    gyou2(86 + yy1 + 650 + 250 + 70, i * 125 + a1 - 100 + 150, monstkota(i + 20), 20)
+                    gyou2(86 + yy1 + 650 + 250 + 70, i * 125 + a1 - 100 + 150, monstkota(moninum(i) + 20), 20)
                     g.DrawLine(pen1b, 86 + yy1 + 650 + 200, i * 125 + a1 - 100 + 70, 86 + yy1 + 650 + 400, i * 125 + a1 - 100 + 70)
                 Else
                     gyou2(0, i * 125 + 125 + a1 - 100, "(" + StrConv(i.ToString, vbWide) + ")", 35)
@@ -1641,7 +1642,7 @@ Public Class Form86
                         gyou2(86 + yy1 + 250 + 70, i * 125 + 125 + a1 - 100 + 90, sn16, 20)
                     End If
                     gyou2(86 + yy1 + 250, i * 125 + 125 + a1 - 100 + 120, monstkota(moninum(i) + 10), 20)
-                    gyou2(86 + yy1 + 250 + 70, i * 125 + 125 + a1 - 100 + 150, monstkota(i + 20), 20)
+                    gyou2(86 + yy1 + 250 + 70, i * 125 + 125 + a1 - 100 + 150, monstkota(moninum(i) + 20), 20)
                     g.DrawLine(pen1b, 86 + yy1 + 200, i * 125 + 125 + a1 - 100 + 70, 86 + yy1 + 400, i * 125 + 125 + a1 - 100 + 70)
                 End If
 
@@ -1675,6 +1676,7 @@ Public Class Form86
 
             Next i
             a1 = 1040
+            gyou2(0, 90 + a1, mondai(0), 25)
             For i As Integer = 1 To 6
                 sn = mondai(moninum(i))
                 wuo = sn.IndexOf("\")
