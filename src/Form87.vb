@@ -1628,7 +1628,7 @@ Public Class Form87
         ' The four question numbers come from TextBox3 to TextBox6. CInt throws
         ' InvalidCastException on an empty or non-numeric box, and Load stops there with nothing
         ' shown. Each number n indexes mondai, monstkota and monkotas directly. The answer layouts
-        ' also read monstkota(n + 10) and, in layouts 1 and 3, monstkota(n + 20), so n above 80
+        ' also read monstkota(n + 10) and, in layouts 1, 3 and 5, monstkota(n + 20), so n above 80
         ' throws IndexOutOfRangeException there.
         moniz(1) = CInt(Form81.TextBox3.Text)
         moniz(2) = CInt(Form81.TextBox4.Text)
@@ -1957,6 +1957,7 @@ Public Class Form87
 
             Next
             sss = 1040
+            gyou2(0, 90 + sss, mondai(0), 25)
             For a As Integer = 1 To 4
 
                 moji = mondai(moniz(a))
@@ -2016,7 +2017,7 @@ Public Class Form87
                         gyou2(86 + ssss + 650 + 250 + 70, a * 190 + sss - 200 + 90, gomi7, 20)
                     End If
                     gyou2(86 + ssss + 650 + 250, a * 190 + sss - 200 + 120, monstkota(moniz(a) + 10), 20)
-                    gyou2(86 + ssss + 650 + 250 + 70, a * 190 + sss - 200 + 150, monstkota(a + 20), 20)
+                    gyou2(86 + ssss + 650 + 250 + 70, a * 190 + sss - 200 + 150, monstkota(moniz(a) + 20), 20)
                     g.DrawLine(pen1b, 86 + ssss + 650 + 200, a * 190 + sss - 200 + 70, 86 + ssss + 650 + 400, a * 190 + sss - 200 + 70)
                 Else
                     gyou2(0, 190 * a + 190 + sss - 200, "(" + StrConv(a.ToString(), VbStrConv.Wide) + ")", 35)
@@ -2036,7 +2037,7 @@ Public Class Form87
                         gyou2(86 + ssss + 250 + 70, 190 * a + 190 + sss - 200 + 90, gomi7, 20)
                     End If
                     gyou2(86 + ssss + 250, 190 * a + 190 + sss - 200 + 120, monstkota(moniz(a) + 10), 20)
-                    gyou2(86 + ssss + 250 + 70, 190 * a + 190 + sss - 200 + 150, monstkota(a + 20), 20)
+                    gyou2(86 + ssss + 250 + 70, 190 * a + 190 + sss - 200 + 150, monstkota(moniz(a) + 20), 20)
                     g.DrawLine(pen1b, 86 + ssss + 200, 190 * a + 190 + sss - 200 + 70, 86 + ssss + 400, 190 * a + 190 + sss - 200 + 70)
                 End If
 
@@ -2080,6 +2081,7 @@ Public Class Form87
             ' The layout-6 answer splits monstkota(n) into three parts. monkotas(n) is drawn 130
             ' px down.
             sss = 1040
+            gyou2(0, 90 + sss, mondai(0), 25)
             For a As Integer = 1 To 4
 
                 moji = mondai(moniz(a))
