@@ -1646,7 +1646,8 @@ Public Class Form92
                         t1 = GyouIti(b + 650, 75 * i + moji, monstkota(i), 35)
                     End If
                     If monstkota(i + 10) = "" = False Then
-                        gyou2(b + 650, 750 + moji, monstkota(10), 35)
+                        j = GyouIti(b + 650, 75 * i + moji, monstkota(i + 10), 35)
+                        gyou2(b + 650 + t1 - j, 75 * i + moji + 50, monstkota(i + 10), 35)
                     End If
                     If monstkota(i + 20) = "" = False Then
                         j = GyouIti(b + 650, 75 * i + moji, monstkota(i + 20), 35)
@@ -2135,6 +2136,7 @@ Public Class Form92
                     ' a2 goes 50 px under a1, shifted so that its "=" lines up with a1's.
                     gyou2(86 + b + 650 + t - t1 + 160, 75 * i + moji + 50, a2, 35)
                     t1 = GyouIti(86 + b + 650 + 160, 75 * i + moji + 100, b3, 35)
+                    gyou2(86 + b + 650 + t - t1 + 160, 75 * i + moji + 100, b3, 35)
 
                     gyou2(86 + b + 650 + 350, 75 * i + moji + 50, b1, 35)
                     gyou2(86 + b + 650 + 350, 75 * i + moji + 100, c1 + "," + c2, 35)
@@ -2148,6 +2150,7 @@ Public Class Form92
                     t1 = GyouIti(86 + b + 160, 75 * i + 75 + moji + 50, a2, 35)
                     gyou2(86 + b + t - t1 + 160, 75 * i + 75 + moji + 50, a2, 35)
                     t1 = GyouIti(86 + b + 160, 75 * i + 75 + moji + 100, b3, 35)
+                    gyou2(86 + b + t - t1 + 160, 75 * i + 75 + moji + 100, b3, 35)
 
                     gyou2(86 + b + 350, 75 * i + 75 + moji + 50, b1, 35)
                     gyou2(86 + b + 350, 75 * i + 75 + moji + 100, c1 + "," + c2, 35)

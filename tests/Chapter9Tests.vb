@@ -24,4 +24,21 @@ Public Class Chapter9Tests
     Public Sub SecondHalfSheetShowsProblemsSevenToTen()
         AssertSecondHalfSheetShowsProblemsSevenToTen("Button1", "Button15")
     End Sub
+
+    ''' <summary>
+    ''' 連立 by substitution (type 9) on the ten-problem sheet Form92: each answer shows its third
+    ''' working line (e.g. "12x=-24" or "x=-2") under the second, left of the y step's column, at
+    ''' y = 75i + 100 on the answer half (odd items 75 lower). It was measured but never drawn.
+    ''' </summary>
+    <Fact>
+    Public Sub TenProblemSheetDrawsTheThirdWorkingLineOfSubstitution()
+        Dim f = Shown()
+        Click(f, "Button15")
+        Click(f, "Button10")
+        Dim img = Picture(_2年小テスト.My.MyProject.Forms.Form92)
+        For i = 1 To 10
+            Dim x = If(i Mod 2 = 0, 650, 0), y = 75 * i + If(i Mod 2 = 0, 0, 75) + 1040 + 100
+            Assert.True(Ink(img, New Rectangle(x + 186, y + 8, 230, 14)) > 0, "(" & i & ") " & f.stkota(i))
+        Next
+    End Sub
 End Class
