@@ -1697,7 +1697,7 @@ Public Class Form96
                     End If
 
                     gyou2(86 + y + 650 + 250, 125 * i + x - 100 + 120, monstkota(moniita(i) + 10), 20)
-                    gyou2(86 + y + 650 + 250 + 70, 125 * i + x - 100 + 150, monstkota(i + 20), 20)
+                    gyou2(86 + y + 650 + 250 + 70, 125 * i + x - 100 + 150, monstkota(moniita(i) + 20), 20)
                     g.DrawLine(pen1b, 86 + y + 650 + 200, 125 * i + x - 100 + 70, 86 + y + 650 + 400, 125 * i + x - 100 + 70)
 
                 Else
@@ -1716,7 +1716,7 @@ Public Class Form96
                     End If
 
                     gyou2(86 + y + 250, 125 * i + 125 + x - 100 + 120, monstkota(moniita(i) + 10), 20)
-                    gyou2(86 + y + 250 + 70, 125 * i + 125 + x - 100 + 150, monstkota(i + 20), 20)
+                    gyou2(86 + y + 250 + 70, 125 * i + 125 + x - 100 + 150, monstkota(moniita(i) + 20), 20)
                     g.DrawLine(pen1b, 86 + y + 200, 125 * i + 125 + x - 100 + 70, 86 + y + 400, 125 * i + 125 + x - 100 + 70)
                 End If
             Next
@@ -1871,8 +1871,8 @@ Public Class Form96
                 m12 = m1.Substring(cnt + 1)
                 ' The optional third entry has two parts. When it is empty, mc and mc2 are blank
                 ' instead of being split.
-                If monstkota(i + 20) <> "" Then
-                    m1 = monstkota(i + 20)
+                If monstkota(moniita(i) + 20) <> "" Then
+                    m1 = monstkota(moniita(i) + 20)
                     cnt = m1.IndexOf("\")
                     mc = m1.Substring(0, cnt)
                     mc2 = m1.Substring(cnt + 1)
@@ -1995,7 +1995,7 @@ Public Class Form96
                 m82 = m1.Substring(0, cnt)
                 m12 = m1.Substring(cnt + 1)
                 If monstkota(moniita(i) + 20) <> "" Then
-                    m1 = monstkota(i + 20)
+                    m1 = monstkota(moniita(i) + 20)
                     cnt = m1.IndexOf("\")
                     mc = m1.Substring(0, cnt)
                     mc2 = m1.Substring(cnt + 1)

@@ -41,4 +41,40 @@ Public Class Chapter9Tests
             Assert.True(Ink(img, New Rectangle(x + 186, y + 8, 230, 14)) > 0, "(" & i & ") " & f.stkota(i))
         Next
     End Sub
+
+    ''' <summary>
+    ''' The chosen-problems sheet Form96 (TextBox3–8 pick the problems) draws the chosen problem's
+    ''' third working row in layouts 7 and 8 (Button2, Button8): the sheet for the picks 1, 2, 5, 6,
+    ''' 9, 10 is the one for the picks 1–6 after problems 5, 6, 9, 10 are moved to 3–6.
+    ''' </summary>
+    <Fact>
+    Public Sub ChosenProblemsSheetDrawsTheChosenProblemsThirdWorkingRow()
+        Dim f = Shown()
+        Dim boxes = {"TextBox3", "TextBox4", "TextBox5", "TextBox6", "TextBox7", "TextBox8"}
+        Dim kept = boxes.Select(Function(b) Ctl(f, b).Text).ToArray()
+        Dim picks = {1, 2, 5, 6, 9, 10}
+        Try
+            For Each b In {"Button2", "Button8"}
+                Click(f, b)
+                For k = 0 To 5
+                    Ctl(f, boxes(k)).Text = picks(k).ToString
+                Next
+                Click(f, "Button13")
+                Dim drawn = Pixels(Picture(_2年小テスト.My.MyProject.Forms.Form96))
+                For k = 0 To 5
+                    f.monst(k + 1) = f.monst(picks(k)) : f.mkota(k + 1) = f.mkota(picks(k))
+                    For r = 0 To 20 Step 10
+                        f.stkota(k + 1 + r) = f.stkota(picks(k) + r)
+                    Next
+                    Ctl(f, boxes(k)).Text = (k + 1).ToString
+                Next
+                Click(f, "Button13")
+                Assert.True(drawn.SequenceEqual(Pixels(Picture(_2年小テスト.My.MyProject.Forms.Form96))), b)
+            Next
+        Finally
+            For k = 0 To 5
+                Ctl(f, boxes(k)).Text = kept(k)
+            Next
+        End Try
+    End Sub
 End Class
