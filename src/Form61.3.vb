@@ -389,6 +389,8 @@ Partial Public Class Form61
                                 g.DrawString(計算結果.Substring(i, 1), fntcc, Brushes.Black, xx + a + 5 + j + xx6 + 15 * i, yy + 23 - 12 - 5 + 2)
                             ElseIf 計算結果.Substring(i, 1) = "^" Then 'ue2
                                 g.DrawString("2", fntt, Brushes.Black, xx + a + 5 + j + xx6 + 15 * i, yy + 23 - 12 + 2)
+                            ElseIf 計算結果.Substring(i, 1) = "~" Then 'ue3
+                                g.DrawString("3", fntt, Brushes.Black, xx + a + 5 + j + xx6 + 15 * i, yy + 23 - 12 + 2)
                             ElseIf 計算結果.Substring(i, 1) = "ß" Then 'ルート
                                 g.DrawString("√", fnt, Brushes.Black, xx + a + 5 + j + xx6 + 15 * i, yy + 23 - 8)
                                 sinnyou = True
