@@ -387,6 +387,8 @@ Partial Public Class Form91
                                 g.DrawString(f1.Substring(i2, 1), fntcc, Brushes.Black, xx + x1 + 5 + fuka + x4 + 15 * i2, 23 + yy - 12 - 5 + 2)
                             ElseIf f1.Substring(i2, 1) = "^" Then
                                 g.DrawString("2", fntt, Brushes.Black, xx + x1 + 5 + fuka + x4 + 15 * i2, 23 + yy - 12 + 2)
+                            ElseIf f1.Substring(i2, 1) = "~" Then
+                                g.DrawString("3", fntt, Brushes.Black, xx + x1 + 5 + fuka + x4 + 15 * i2, 23 + yy - 12 + 2)
                             ElseIf f1.Substring(i2, 1) = "ß" Then
                                 g.DrawString("√", fnt, Brushes.Black, xx + x1 + 5 + fuka + x4 + 15 * i2, 23 + yy - 8)
                                 ring = True
