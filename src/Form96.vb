@@ -1648,6 +1648,7 @@ Public Class Form96
             Next
 
             x = 1040
+            gyou2(0, 90 + x, mondai(0), 25)
             For i = 1 To 6
                 m1 = mondai(moniita(i))
                 cnt = m1.IndexOf("\")
@@ -1748,6 +1749,7 @@ Public Class Form96
             Next
 
             x = 1040
+            gyou2(0, 90 + x, mondai(0), 25)
             For i = 1 To 6
                 m1 = mondai(moniita(i))
                 cnt = m1.IndexOf("\")
@@ -1830,6 +1832,7 @@ Public Class Form96
             Next
 
             x = 1040
+            gyou2(0, 90 + x, mondai(0), 25)
             For i = 1 To 6
                 m1 = mondai(moniita(i))
                 cnt = m1.IndexOf("\")
@@ -1956,6 +1959,7 @@ Public Class Form96
             Next
 
             x = 1040
+            gyou2(0, 90 + x, mondai(0), 25)
             For i = 1 To 6
                 m1 = mondai(moniita(i))
                 cnt = m1.IndexOf("\")
