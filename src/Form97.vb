@@ -2125,6 +2125,7 @@ Public Class Form97
 
             Next i
             iy = 1040
+            gyou2(0, 90 + iy, mondai(0), 25)
 
             For i = 1 To 4
 
@@ -2251,6 +2252,7 @@ Public Class Form97
             Next i
 
             iy = 1040
+            gyou2(0, 90 + iy, mondai(0), 25)
             For i = 1 To 4
 
 
@@ -2365,6 +2367,7 @@ Public Class Form97
             Next i
 
             iy = 1040
+            gyou2(0, 90 + iy, mondai(0), 25)
             For i = 1 To 4
 
 
@@ -2521,6 +2524,7 @@ Public Class Form97
             Next i
 
             iy = 1040
+            gyou2(0, 90 + iy, mondai(0), 25)
             For i = 1 To 4
 
 
