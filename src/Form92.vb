@@ -1719,6 +1719,7 @@ Public Class Form92
                 End If
             Next
             moji = 1040
+            gyou2(0, 90 + moji, mondai(0), 25)
             For i = 1 To 10
                 s = mondai(i)
                 t1 = s.IndexOf("\")
@@ -1821,6 +1822,7 @@ Public Class Form92
                 End If
             Next
             moji = 1040
+            gyou2(0, 90 + moji, mondai(0), 25)
             For i = 1 To 10
                 s = mondai(i)
                 t1 = s.IndexOf("\")
@@ -1907,6 +1909,7 @@ Public Class Form92
                 End If
             Next
             moji = 1040
+            gyou2(0, 90 + moji, mondai(0), 25)
             For i = 1 To 10
                 s = mondai(i)
                 t1 = s.IndexOf("\")
@@ -2002,6 +2005,7 @@ Public Class Form92
                 End If
             Next
             moji = 1040
+            gyou2(0, 90 + moji, mondai(0), 25)
             For i = 1 To 10
                 s = mondai(i)
                 t1 = s.IndexOf("\")
