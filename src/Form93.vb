@@ -1527,6 +1527,7 @@ Public Class Form93
                 End If
             Next
             a = 1040
+            gyou2(0, 90 + a, mondai(0), 25)
             For c = 1 To 6
                 s4 = mondai(c)
                 l = s4.IndexOf("\")
@@ -1622,6 +1623,7 @@ Public Class Form93
                 End If
             Next
             a = 1040
+            gyou2(0, 90 + a, mondai(0), 25)
             For c = 1 To 6
                 s4 = mondai(c)
                 l = s4.IndexOf("\")
@@ -1705,6 +1707,7 @@ Public Class Form93
                 End If
             Next
             a = 1040
+            gyou2(0, 90 + a, mondai(0), 25)
             For c = 1 To 6
                 s4 = mondai(c)
                 l = s4.IndexOf("\")
@@ -1840,6 +1843,7 @@ Public Class Form93
                 End If
             Next
             a = 1040
+            gyou2(0, 90 + a, mondai(0), 25)
             For c = 1 To 6
                 s4 = mondai(c)
                 l = s4.IndexOf("\")
