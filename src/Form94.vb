@@ -1514,6 +1514,7 @@ Public Class Form94
                 End If
             Next
             ShiosuuL = 1040
+            gyou2(0, 90 + ShiosuuL, mondai(0), 25)
 
             For I = 1 To 4
                 stmonji = mondai(I + 6) : sKazu = stmonji.IndexOf("\") : somon1 = stmonji.Substring(0, sKazu) : somon2 = stmonji.Substring(sKazu + 1)
@@ -1588,6 +1589,7 @@ Public Class Form94
                 End If
             Next
             ShiosuuL = 1040
+            gyou2(0, 90 + ShiosuuL, mondai(0), 25)
             For I = 1 To 4
                 stmonji = mondai(I + 6) : sKazu = stmonji.IndexOf("\") : somon1 = stmonji.Substring(0, sKazu) : somon2 = stmonji.Substring(sKazu + 1)
                 stmonji = monkotas(I + 6) : sKazu = stmonji.IndexOf("\") : somon3 = stmonji.Substring(0, sKazu) : somon4 = stmonji.Substring(sKazu + 1)
@@ -1652,6 +1654,7 @@ Public Class Form94
                 End If
             Next
             ShiosuuL = 1040
+            gyou2(0, 90 + ShiosuuL, mondai(0), 25)
             For I = 1 To 4
                 stmonji = mondai(I + 6) : sKazu = stmonji.IndexOf("\") : somon1 = stmonji.Substring(0, sKazu) : somon2 = stmonji.Substring(sKazu + 1)
                 stmonji = monkotas(I + 6) : sKazu = stmonji.IndexOf("\") : somon3 = stmonji.Substring(0, sKazu) : somon4 = stmonji.Substring(sKazu + 1)
@@ -1743,6 +1746,7 @@ Public Class Form94
                 End If
             Next
             ShiosuuL = 1040
+            gyou2(0, 90 + ShiosuuL, mondai(0), 25)
             For I = 1 To 4
                 stmonji = mondai(I + 6) : sKazu = stmonji.IndexOf("\") : somon1 = stmonji.Substring(0, sKazu) : somon2 = stmonji.Substring(sKazu + 1)
                 stmonji = monkotas(I + 6) : sKazu = stmonji.IndexOf("\") : somon3 = stmonji.Substring(0, sKazu) : somon4 = stmonji.Substring(sKazu + 1)
