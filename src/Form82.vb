@@ -2048,6 +2048,7 @@ Public Class Form82
 
             ' The second pass draws the answer sheet 1040 pixels lower.
             kaisuu = 1040 + 0
+            gyou2(0, 90 + kaisuu, mondai(0), 25)
 
             For i = 1 To 10
 
@@ -2158,6 +2159,7 @@ Public Class Form82
                 End If
             Next
             kaisuu = 1040 + 0
+            gyou2(0, 90 + kaisuu, mondai(0), 25)
             For i = 1 To 10
                 nazo = mondai(i)
                 k = nazo.IndexOf("\")
@@ -2234,8 +2236,7 @@ Public Class Form82
                 End If
             Next
         End If
-        ' Like the moniti(1) = 5 layout, but the heading is repeated on the answer sheet and the
-        ' answer pair sits at +350.
+        ' Like the moniti(1) = 5 layout, but the answer pair sits at +350.
         If moniti(1) = 7 Then
             gyou2(0, 90 + kaisuu, mondai(0), 25)
             For i = 1 To 10
