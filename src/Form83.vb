@@ -1638,6 +1638,7 @@ Public Class Form83
             Next
 
             xi = 1000 + 40
+            gyou2(0, 60 + 30 + xi, mondai(0), 25)
             For i = 1 To 6
                 stmondai = mondai(i)
                 bunkai = stmondai.IndexOf("\")
@@ -1738,6 +1739,7 @@ Public Class Form83
             Next
 
             xi = 1000 + 40
+            gyou2(0, 60 + 30 + xi, mondai(0), 25)
             For i = 1 To 6
                 stmondai = mondai(i)
                 bunkai = stmondai.IndexOf("\")
