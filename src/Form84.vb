@@ -1649,6 +1649,7 @@ Public Class Form84
                 End If
             Next
             ya = 1040
+            gyou2(0, 90 + ya, mondai(0), 25) '単元名1
 
             For ss = 1 To 4
                 seisuuK1 = mondai(ss + 6)
@@ -1762,6 +1763,7 @@ Public Class Form84
                 End If
             Next
             ya = 1040
+            gyou2(0, 90 + ya, mondai(0), 25) '単元名1
 
             For ss = 1 To 4
                 seisuuK1 = mondai(ss + 6)
