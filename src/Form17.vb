@@ -1050,7 +1050,7 @@ Public Class Form17
 
         If moniti(1) = 4 Then
 
-            gyou2(0, 90, mondai(0), 20)
+            gyou2(0, 90 + as1, mondai(0), 20)
             For ini = 1 To 4
                 NUM1 = ""
                 STR1 = ""
