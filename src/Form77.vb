@@ -1568,7 +1568,6 @@ ByVal e As PrintPageEventArgs)
 
 
 		ii = 1040
-		gyou2(0, 90 + ii, mondai(0), 25)
 		' Layout 3 puts answers on the question's own row, jj px to the right: 300 by default, 350
 		' if moniti(2) is 2 and 420 if it is 3.
 		If moniti(1) = 3 Then
