@@ -32,4 +32,39 @@ Public Class Chapter7Tests
     Public Sub SecondHalfSheetShowsProblemsSevenToTen()
         AssertSecondHalfSheetShowsProblemsSevenToTen("Button1", "Button11")
     End Sub
+
+    ''' <summary>
+    ''' Mon11 (Button15) with a coefficient of -1, e.g. y=-x+3 [x]: the first working line is already
+    ''' the answer, so no further line follows (a blank one then the answer again was drawn).
+    ''' </summary>
+    <Fact>
+    Public Sub SolvingWithCoefficientMinusOneEndsAtTheFirstLine()
+        Dim f = Shown(), seen = 0
+        For n = 1 To 100
+            Click(f, "Button15")
+            For i = 1 To 10
+                If Text.RegularExpressions.Regex.IsMatch(f.monst(i), "=-[a-z][+-]") Then
+                    seen += 1
+                    Assert.Equal(CStr(f.mkota(i)), CStr(f.stkota(i)))
+                    Assert.True(f.stkota(i + 10) = "" AndAlso f.stkota(i + 20) = "", f.monst(i) & ": " & f.stkota(i + 10) & " / " & f.stkota(i + 20))
+                End If
+            Next
+            If seen >= 3 Then Exit For
+        Next
+        Assert.True(seen > 0)
+    End Sub
+
+    ''' <summary>Form77 (Button14) heads its answer page with the instructions once, as its question page.</summary>
+    <Fact>
+    Public Sub AnswerPageHeaderIsTheQuestionPageHeader()
+        Dim f = Shown()
+        For Each b In {"Button1", "Button2"}
+            Click(f, b)
+            Click(f, "Button14")
+            Dim img = CType(Picture(_2年小テスト.My.MyProject.Forms.Form77), Bitmap)
+            Dim question = Pixels(img.Clone(New Rectangle(0, 95, 1310, 80), img.PixelFormat))
+            Dim answer = Pixels(img.Clone(New Rectangle(0, 95 + 1040, 1310, 80), img.PixelFormat))
+            Assert.True(question.SequenceEqual(answer), b)
+        Next
+    End Sub
 End Class
