@@ -53,18 +53,4 @@ Public Class Chapter7Tests
         Next
         Assert.True(seen > 0)
     End Sub
-
-    ''' <summary>Form77 (Button14) heads its answer page with the instructions once, as its question page.</summary>
-    <Fact>
-    Public Sub AnswerPageHeaderIsTheQuestionPageHeader()
-        Dim f = Shown()
-        For Each b In {"Button1", "Button2"}
-            Click(f, b)
-            Click(f, "Button14")
-            Dim img = CType(Picture(_2年小テスト.My.MyProject.Forms.Form77), Bitmap)
-            Dim question = Pixels(img.Clone(New Rectangle(0, 95, 1310, 80), img.PixelFormat))
-            Dim answer = Pixels(img.Clone(New Rectangle(0, 95 + 1040, 1310, 80), img.PixelFormat))
-            Assert.True(question.SequenceEqual(answer), b)
-        Next
-    End Sub
 End Class

@@ -48,12 +48,11 @@ Public Class Chapter8Tests
     End Sub
 
     ''' <summary>
-    ''' 6問 (Form86) and 4問 (Form87) sheets of 連立 sets in layouts 5 and 6 head the answer half with the
-    ''' instructions, as the question half; in layout 5 the third working line of each question is the
-    ''' chosen problem's own, so blanking the unchosen problems' third lines changes nothing.
+    ''' 6問 (Form86) and 4問 (Form87) sheets of 連立 sets in layout 5 show the chosen problem's own third
+    ''' working line, so blanking the unchosen problems' third lines changes nothing.
     ''' </summary>
     <Fact>
-    Public Sub ChosenProblemSheetsHeadTheAnswerHalfAndShowTheChosenWorking()
+    Public Sub ChosenProblemSheetsShowTheChosenWorking()
         Dim f = Shown()
         Dim boxes = {"TextBox3", "TextBox4", "TextBox5", "TextBox6", "TextBox7", "TextBox8"}, chosen = {1, 2, 5, 6, 9, 10}
         Dim kept = boxes.Select(Function(b) Ctl(f, b).Text).ToArray()
@@ -63,21 +62,15 @@ Public Class Chapter8Tests
             For k = 0 To 5
                 Ctl(f, boxes(k)).Text = chosen(k).ToString
             Next
-            For Each b In {"Button6", "Button11"}
-                For Each p In sheets
-                    Click(f, b)
-                    Click(f, p.Key)
-                    Dim img = Picture(p.Value.Invoke()), drawn = Pixels(img)
-                    Dim heading = Ink(img, New Rectangle(0, 95, 700, 40))
-                    Assert.True(heading > 0 AndAlso Ink(img, New Rectangle(0, 1135, 700, 40)) = heading, b & " " & p.Key & ": answer heading")
-                    If b = "Button6" Then
-                        For Each n In {3, 4, 7, 8}
-                            f.stkota(n + 20) = ""
-                        Next
-                        Click(f, p.Key)
-                        Assert.True(drawn.SequenceEqual(Pixels(Picture(p.Value.Invoke()))), p.Key & ": third working lines")
-                    End If
+            For Each p In sheets
+                Click(f, "Button6")
+                Click(f, p.Key)
+                Dim drawn = Pixels(Picture(p.Value.Invoke()))
+                For Each n In {3, 4, 7, 8}
+                    f.stkota(n + 20) = ""
                 Next
+                Click(f, p.Key)
+                Assert.True(drawn.SequenceEqual(Pixels(Picture(p.Value.Invoke()))), p.Key & ": third working lines")
             Next
         Finally
             For k = 0 To 5

@@ -325,4 +325,21 @@ Public MustInherit Class ChapterTests
             Assert.True(FractionInk(s, "#45/23#", denominator) = FractionInk(s, "#1/23#", denominator), s.Name & ": denominator")
         Next
     End Sub
+
+    ''' <summary>
+    ''' Each print sheet heads its answer half (from y 1040) with the instruction line, as it heads its
+    ''' question half, in every layout the type buttons give.
+    ''' </summary>
+    <Fact>
+    Public Sub PrintSheetsHeadTheAnswerHalfAsTheQuestionHalf()
+        Dim f = Shown()
+        For Each b In ProblemButtons
+            Click(f, b)
+            For k = 0 To 4
+                Click(f, PrintButtons(k))
+                Dim img = Picture(sheets(k)()), heading = Ink(img, New Rectangle(0, 95, 700, 40))
+                Assert.True(heading > 0 AndAlso Ink(img, New Rectangle(0, 1135, 700, 40)) = heading, b & " " & PrintButtons(k) & " layout " & f.miti(1))
+            Next
+        Next
+    End Sub
 End Class
