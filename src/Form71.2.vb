@@ -590,6 +590,16 @@ Partial Public Class Form71
                                                                                                                                  j7,
                                                                                                                                  23 + yy - 12 + 2
                                                                                                                                  )
+                                                                                                                ElseIf q.Substring(j7, 1) = "~" Then
+                                                                                                                    g.DrawString("3",
+                                                                                                                                 fntt,
+                                                                                                                                 Brushes.Black,
+                                                                                                                                 xx + i + 5 +
+                                                                                                                                 f + j4 +
+                                                                                                                                 15 *
+                                                                                                                                 j7,
+                                                                                                                                 23 + yy - 12 + 2
+                                                                                                                                 )
                                                                                                                 Else
                                                                                                                     If q.Substring(j7, 1) = "ß" Then
                                                                                                                         g.DrawString("√",
