@@ -508,7 +508,7 @@ Partial Public Class Form91
             If h = 1 Then
                 If f > 0 Then
                     st12 = "+" & f.ToString
-                Else
+                ElseIf f < 0 Then
                     st12 = f.ToString
                 End If
             Else

@@ -77,4 +77,22 @@ Public Class Chapter9Tests
             Next
         End Try
     End Sub
+
+    ''' <summary>
+    ''' 連立方程式4 (fractional, Button16) with a second equation y = ax (no constant): its scaled
+    ''' working line ends with the x term, with no bare "0" after it (not "35x-45=8x0").
+    ''' </summary>
+    <Fact>
+    Public Sub FractionalPairWorkingLeavesOutAZeroConstant()
+        Dim f = Shown()
+        Dim noConstant = 0
+        For run = 1 To 30
+            Click(f, "Button16")
+            For i = 1 To 10
+                Assert.DoesNotMatch("x0", CStr(f.stkota(i)))
+                If CStr(f.monst(i)).EndsWith("x") Then noConstant += 1 : Assert.EndsWith("x", CStr(f.stkota(i)).Split("\"c)(1))
+            Next
+        Next
+        Assert.True(noConstant > 0, "連立方程式4 drew no zero constant")
+    End Sub
 End Class
