@@ -155,17 +155,17 @@ Partial Public Class Form101
     'すうじをかくにんしたりつたえたりするぷろぐらむ
     Private Sub Button2_Click(sender As Object, e As EventArgs) Handles Button2.Click
         ' Slots 1..6 match the question number, and slot 0 is unused. The key filter lets only
-        ' digits in, so values are not negative, but an empty box makes CInt throw and too many
-        ' digits overflow Integer.
+        ' digits in, so values are not negative. An empty box, pasted text or too many digits for
+        ' an Integer gets the message, and no sheet is made.
         Dim tarr(6) As Integer
 
         '指定数を取得
-        tarr(1) = CInt(Me.TextBox1.Text)
-        tarr(2) = CInt(Me.TextBox2.Text)
-        tarr(3) = CInt(Me.TextBox3.Text)
-        tarr(4) = CInt(Me.TextBox4.Text)
-        tarr(5) = CInt(Me.TextBox5.Text)
-        tarr(6) = CInt(Me.TextBox6.Text)
+        If Not Integer.TryParse(Me.TextBox1.Text, tarr(1)) Then MessageBox.Show("1～81の数字を入力して下さい。") : Exit Sub
+        If Not Integer.TryParse(Me.TextBox2.Text, tarr(2)) Then MessageBox.Show("1～81の数字を入力して下さい。") : Exit Sub
+        If Not Integer.TryParse(Me.TextBox3.Text, tarr(3)) Then MessageBox.Show("1～81の数字を入力して下さい。") : Exit Sub
+        If Not Integer.TryParse(Me.TextBox4.Text, tarr(4)) Then MessageBox.Show("1～81の数字を入力して下さい。") : Exit Sub
+        If Not Integer.TryParse(Me.TextBox5.Text, tarr(5)) Then MessageBox.Show("1～81の数字を入力して下さい。") : Exit Sub
+        If Not Integer.TryParse(Me.TextBox6.Text, tarr(6)) Then MessageBox.Show("1～81の数字を入力して下さい。") : Exit Sub
 
         '疑問符切り替え
         hireinum = 0 : Eqnum = 0
@@ -248,13 +248,14 @@ Partial Public Class Form101
                     lb3 = moji1.IndexOf(sw2)
                     hensuu1 = moji1.Substring(0, lb3)
                     hensuu2 = moji1.Substring(lb3 + 1)
+                    If CInt(hensuu1) > CInt(hensuu2) Then hensuu2 = hensuu1 : hensuu1 = moji1.Substring(lb3 + 1)
 
                     saisyouti = CInt(hensuu1)
 
                     ' hensuu1 and hensuu2 are strings here, and the bound works through implicit
                     ' string-to-number conversion, so non-numeric text throws. "3^7" runs 7 - 3 +
-                    ' 1 = 5 times and stores 3,4,5,6,7 in order. A range written high to low
-                    ' stores nothing.
+                    ' 1 = 5 times and stores 3,4,5,6,7 in order. A range written high to low,
+                    ' such as "7^3", has its ends swapped above and stores the same values.
                     For kaisuu0 As Double = 1 To hensuu2 - hensuu1 + 1
                         srsu(syoukount + 1) = saisyouti
                         syoukount += 1
@@ -284,6 +285,7 @@ Partial Public Class Form101
                     lb3 = moji2.IndexOf(sw2)
                     hensuu1 = CStr(Int32.Parse(moji2.Substring(0, lb3)))
                     hensuu2 = CStr(Int32.Parse(moji2.Substring(lb3 + 1)))
+                    If CInt(hensuu1) > CInt(hensuu2) Then hensuu2 = hensuu1 : hensuu1 = CStr(Int32.Parse(moji2.Substring(lb3 + 1)))
                     saisyouti = CInt(hensuu1)
 
                     For kaisuu0 As Double = 1 To hensuu2 - hensuu1 + 1
@@ -350,6 +352,7 @@ Partial Public Class Form101
                     lb3 = moji1.IndexOf(sw2)
                     hensuu1 = moji1.Substring(0, lb3)
                     hensuu2 = moji1.Substring(lb3 + 1)
+                    If CInt(hensuu1) > CInt(hensuu2) Then hensuu2 = hensuu1 : hensuu1 = moji1.Substring(lb3 + 1)
 
                     saisyouti = CInt(hensuu1)
 
@@ -378,6 +381,7 @@ Partial Public Class Form101
                     lb3 = moji2.IndexOf(sw2)
                     hensuu1 = CStr(Int32.Parse(moji2.Substring(0, lb3)))
                     hensuu2 = CStr(Int32.Parse(moji2.Substring(lb3 + 1)))
+                    If CInt(hensuu1) > CInt(hensuu2) Then hensuu2 = hensuu1 : hensuu1 = CStr(Int32.Parse(moji2.Substring(lb3 + 1)))
                     saisyouti = CInt(hensuu1)
 
                     For kaisuu0 As Double = 1 To hensuu2 - hensuu1 + 1
@@ -435,6 +439,7 @@ Partial Public Class Form101
                     lb3 = moji1.IndexOf(sw2)
                     hensuu1 = moji1.Substring(0, lb3)
                     hensuu2 = moji1.Substring(lb3 + 1)
+                    If CInt(hensuu1) > CInt(hensuu2) Then hensuu2 = hensuu1 : hensuu1 = moji1.Substring(lb3 + 1)
 
                     saisyouti = CInt(hensuu1)
 
@@ -463,6 +468,7 @@ Partial Public Class Form101
                     lb3 = moji2.IndexOf(sw2)
                     hensuu1 = CStr(Int32.Parse(moji2.Substring(0, lb3)))
                     hensuu2 = CStr(Int32.Parse(moji2.Substring(lb3 + 1)))
+                    If CInt(hensuu1) > CInt(hensuu2) Then hensuu2 = hensuu1 : hensuu1 = CStr(Int32.Parse(moji2.Substring(lb3 + 1)))
                     saisyouti = CInt(hensuu1)
 
                     For kaisuu0 As Double = 1 To hensuu2 - hensuu1 + 1
@@ -520,6 +526,7 @@ Partial Public Class Form101
                     lb3 = moji1.IndexOf(sw2)
                     hensuu1 = moji1.Substring(0, lb3)
                     hensuu2 = moji1.Substring(lb3 + 1)
+                    If CInt(hensuu1) > CInt(hensuu2) Then hensuu2 = hensuu1 : hensuu1 = moji1.Substring(lb3 + 1)
 
                     saisyouti = CInt(hensuu1)
 
@@ -548,6 +555,7 @@ Partial Public Class Form101
                     lb3 = moji2.IndexOf(sw2)
                     hensuu1 = CStr(Int32.Parse(moji2.Substring(0, lb3)))
                     hensuu2 = CStr(Int32.Parse(moji2.Substring(lb3 + 1)))
+                    If CInt(hensuu1) > CInt(hensuu2) Then hensuu2 = hensuu1 : hensuu1 = CStr(Int32.Parse(moji2.Substring(lb3 + 1)))
                     saisyouti = CInt(hensuu1)
 
                     For kaisuu0 As Double = 1 To hensuu2 - hensuu1 + 1
@@ -605,6 +613,7 @@ Partial Public Class Form101
                     lb3 = moji1.IndexOf(sw2)
                     hensuu1 = moji1.Substring(0, lb3)
                     hensuu2 = moji1.Substring(lb3 + 1)
+                    If CInt(hensuu1) > CInt(hensuu2) Then hensuu2 = hensuu1 : hensuu1 = moji1.Substring(lb3 + 1)
 
                     saisyouti = CInt(hensuu1)
 
@@ -633,6 +642,7 @@ Partial Public Class Form101
                     lb3 = moji2.IndexOf(sw2)
                     hensuu1 = CStr(Int32.Parse(moji2.Substring(0, lb3)))
                     hensuu2 = CStr(Int32.Parse(moji2.Substring(lb3 + 1)))
+                    If CInt(hensuu1) > CInt(hensuu2) Then hensuu2 = hensuu1 : hensuu1 = CStr(Int32.Parse(moji2.Substring(lb3 + 1)))
                     saisyouti = CInt(hensuu1)
 
                     For kaisuu0 As Double = 1 To hensuu2 - hensuu1 + 1
@@ -690,6 +700,7 @@ Partial Public Class Form101
                     lb3 = moji1.IndexOf(sw2)
                     hensuu1 = moji1.Substring(0, lb3)
                     hensuu2 = moji1.Substring(lb3 + 1)
+                    If CInt(hensuu1) > CInt(hensuu2) Then hensuu2 = hensuu1 : hensuu1 = moji1.Substring(lb3 + 1)
 
                     saisyouti = CInt(hensuu1)
 
@@ -718,6 +729,7 @@ Partial Public Class Form101
                     lb3 = moji2.IndexOf(sw2)
                     hensuu1 = CStr(Int32.Parse(moji2.Substring(0, lb3)))
                     hensuu2 = CStr(Int32.Parse(moji2.Substring(lb3 + 1)))
+                    If CInt(hensuu1) > CInt(hensuu2) Then hensuu2 = hensuu1 : hensuu1 = CStr(Int32.Parse(moji2.Substring(lb3 + 1)))
                     saisyouti = CInt(hensuu1)
 
                     For kaisuu0 As Double = 1 To hensuu2 - hensuu1 + 1
