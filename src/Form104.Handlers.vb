@@ -122,15 +122,15 @@ Partial Public Class Form104
     End Sub
 
     Private Sub Button2_Click(sender As Object, e As EventArgs) Handles Button2.Click
-        ' Index 0 is unused, so mon6(i) lines up with problem i. Assigning box text to an Integer
-        ' relies on implicit conversion, and an empty or non-numeric box throws here.
+        ' Index 0 is unused, so mon6(i) lines up with problem i. An empty or non-numeric box gets
+        ' the message, and no sheet is made.
         Dim mon6(6) As Integer
-        mon6(1) = TextBox1.Text
-        mon6(2) = TextBox2.Text
-        mon6(3) = TextBox3.Text
-        mon6(4) = TextBox4.Text
-        mon6(5) = TextBox5.Text
-        mon6(6) = TextBox6.Text
+        If Not Integer.TryParse(TextBox1.Text, mon6(1)) Then MessageBox.Show("201～208の数字を入力して下さい。") : Exit Sub
+        If Not Integer.TryParse(TextBox2.Text, mon6(2)) Then MessageBox.Show("201～208の数字を入力して下さい。") : Exit Sub
+        If Not Integer.TryParse(TextBox3.Text, mon6(3)) Then MessageBox.Show("201～208の数字を入力して下さい。") : Exit Sub
+        If Not Integer.TryParse(TextBox4.Text, mon6(4)) Then MessageBox.Show("201～208の数字を入力して下さい。") : Exit Sub
+        If Not Integer.TryParse(TextBox5.Text, mon6(5)) Then MessageBox.Show("201～208の数字を入力して下さい。") : Exit Sub
+        If Not Integer.TryParse(TextBox6.Text, mon6(6)) Then MessageBox.Show("201～208の数字を入力して下さい。") : Exit Sub
 
         Dim i As Integer
         ' The counts start over on every generation.
@@ -233,6 +233,7 @@ Partial Public Class Form104
                     kukaku = han.IndexOf("^")
                     kaketux = han.Substring(0, kukaku)
                     kaketux2 = han.Substring(kukaku + 1)
+                    If CInt(kaketux) > CInt(kaketux2) Then kaketux2 = kaketux : kaketux = han.Substring(kukaku + 1)
                     start = kaketux
                     ' kaketux and kaketux2 are strings here, and the arithmetic relies on
                     ' late-bound conversion to numbers. The number of values is b - a + 1; for
@@ -261,6 +262,7 @@ Partial Public Class Form104
                     kukaku = text1.IndexOf("^")
                     kaketux = Integer.Parse(text1.Substring(0, kukaku))
                     kaketux2 = Integer.Parse(text1.Substring(kukaku + 1))
+                    If CInt(kaketux) > CInt(kaketux2) Then kaketux2 = kaketux : kaketux = Integer.Parse(text1.Substring(kukaku + 1))
                     start = kaketux
                     xy3 = kaketux2 - kaketux + 1
                     For xy4 = 1 To xy3
@@ -306,6 +308,7 @@ Partial Public Class Form104
                     kukaku = han.IndexOf("^")
                     kaketux = han.Substring(0, kukaku)
                     kaketux2 = han.Substring(kukaku + 1)
+                    If CInt(kaketux) > CInt(kaketux2) Then kaketux2 = kaketux : kaketux = han.Substring(kukaku + 1)
                     start = kaketux
                     yz1 = kaketux2 - kaketux + 1
                     For yz2 = 1 To yz1
@@ -328,6 +331,7 @@ Partial Public Class Form104
                     kukaku = text1.IndexOf("^")
                     kaketux = Integer.Parse(text1.Substring(0, kukaku))
                     kaketux2 = Integer.Parse(text1.Substring(kukaku + 1))
+                    If CInt(kaketux) > CInt(kaketux2) Then kaketux2 = kaketux : kaketux = Integer.Parse(text1.Substring(kukaku + 1))
                     start = kaketux
                     yz3 = kaketux2 - kaketux + 1
                     For yz4 = 1 To yz3
@@ -369,6 +373,7 @@ Partial Public Class Form104
                     kukaku = han.IndexOf("^")
                     kaketux = han.Substring(0, kukaku)
                     kaketux2 = han.Substring(kukaku + 1)
+                    If CInt(kaketux) > CInt(kaketux2) Then kaketux2 = kaketux : kaketux = han.Substring(kukaku + 1)
                     start = kaketux
                     zw1 = kaketux2 - kaketux + 1
                     For zw2 = 1 To zw1
@@ -391,6 +396,7 @@ Partial Public Class Form104
                     kukaku = text1.IndexOf("^")
                     kaketux = Integer.Parse(text1.Substring(0, kukaku))
                     kaketux2 = Integer.Parse(text1.Substring(kukaku + 1))
+                    If CInt(kaketux) > CInt(kaketux2) Then kaketux2 = kaketux : kaketux = Integer.Parse(text1.Substring(kukaku + 1))
                     start = kaketux
                     zw3 = kaketux2 - kaketux + 1
                     For zw4 = 1 To zw3
@@ -432,6 +438,7 @@ Partial Public Class Form104
                     kukaku = han.IndexOf("^")
                     kaketux = han.Substring(0, kukaku)
                     kaketux2 = han.Substring(kukaku + 1)
+                    If CInt(kaketux) > CInt(kaketux2) Then kaketux2 = kaketux : kaketux = han.Substring(kukaku + 1)
                     start = kaketux
                     xy1 = kaketux2 - kaketux + 1
                     For xy2 = 1 To xy1
@@ -454,6 +461,7 @@ Partial Public Class Form104
                     kukaku = text1.IndexOf("^")
                     kaketux = Integer.Parse(text1.Substring(0, kukaku))
                     kaketux2 = Integer.Parse(text1.Substring(kukaku + 1))
+                    If CInt(kaketux) > CInt(kaketux2) Then kaketux2 = kaketux : kaketux = Integer.Parse(text1.Substring(kukaku + 1))
                     start = kaketux
                     xy3 = kaketux2 - kaketux + 1
                     For xy4 = 1 To xy3
@@ -494,6 +502,7 @@ Partial Public Class Form104
                     kukaku = han.IndexOf("^")
                     kaketux = han.Substring(0, kukaku)
                     kaketux2 = han.Substring(kukaku + 1)
+                    If CInt(kaketux) > CInt(kaketux2) Then kaketux2 = kaketux : kaketux = han.Substring(kukaku + 1)
                     start = kaketux
                     xy1 = kaketux2 - kaketux + 1
                     For xy2 = 1 To xy1
@@ -516,6 +525,7 @@ Partial Public Class Form104
                     kukaku = text1.IndexOf("^")
                     kaketux = Integer.Parse(text1.Substring(0, kukaku))
                     kaketux2 = Integer.Parse(text1.Substring(kukaku + 1))
+                    If CInt(kaketux) > CInt(kaketux2) Then kaketux2 = kaketux : kaketux = Integer.Parse(text1.Substring(kukaku + 1))
                     start = kaketux
                     xy3 = kaketux2 - kaketux + 1
                     For xy4 = 1 To xy3
@@ -557,6 +567,7 @@ Partial Public Class Form104
                     kukaku = han.IndexOf("^")
                     kaketux = han.Substring(0, kukaku)
                     kaketux2 = han.Substring(kukaku + 1)
+                    If CInt(kaketux) > CInt(kaketux2) Then kaketux2 = kaketux : kaketux = han.Substring(kukaku + 1)
                     start = kaketux
                     xy1 = kaketux2 - kaketux + 1
                     For xy2 = 1 To xy1
@@ -579,6 +590,7 @@ Partial Public Class Form104
                     kukaku = text1.IndexOf("^")
                     kaketux = Integer.Parse(text1.Substring(0, kukaku))
                     kaketux2 = Integer.Parse(text1.Substring(kukaku + 1))
+                    If CInt(kaketux) > CInt(kaketux2) Then kaketux2 = kaketux : kaketux = Integer.Parse(text1.Substring(kukaku + 1))
                     start = kaketux
                     xy3 = kaketux2 - kaketux + 1
                     For xy4 = 1 To xy3
