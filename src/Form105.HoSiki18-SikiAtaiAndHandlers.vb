@@ -1006,14 +1006,14 @@ Partial Public Class Form105
         Dim modty(6) As Integer
 
 
-        ' Text converts implicitly to Integer, so an empty box raises an exception here and no
-        ' problems are built. The KeyPress filter limits typed input to digits.
-        modty(1) = TextBox1.Text
-        modty(2) = TextBox2.Text
-        modty(3) = TextBox3.Text
-        modty(4) = TextBox4.Text
-        modty(5) = TextBox5.Text
-        modty(6) = TextBox6.Text
+        ' An empty or non-numeric box gets the message, and no problems are built. The KeyPress
+        ' filter limits typed input to digits.
+        If Not Integer.TryParse(TextBox1.Text, modty(1)) Then System.Windows.Forms.MessageBox.Show("301～319の数字を入力して下さい。") : Exit Sub
+        If Not Integer.TryParse(TextBox2.Text, modty(2)) Then System.Windows.Forms.MessageBox.Show("301～319の数字を入力して下さい。") : Exit Sub
+        If Not Integer.TryParse(TextBox3.Text, modty(3)) Then System.Windows.Forms.MessageBox.Show("301～319の数字を入力して下さい。") : Exit Sub
+        If Not Integer.TryParse(TextBox4.Text, modty(4)) Then System.Windows.Forms.MessageBox.Show("301～319の数字を入力して下さい。") : Exit Sub
+        If Not Integer.TryParse(TextBox5.Text, modty(5)) Then System.Windows.Forms.MessageBox.Show("301～319の数字を入力して下さい。") : Exit Sub
+        If Not Integer.TryParse(TextBox6.Text, modty(6)) Then System.Windows.Forms.MessageBox.Show("301～319の数字を入力して下さい。") : Exit Sub
 
         Dim ik As Integer
 
@@ -1090,6 +1090,7 @@ Retry1:
                     hpos = rkar.IndexOf("^")
                     hajime = rkar.Substring(0, hpos)
                     owari = rkar.Substring(hpos + 1)
+                    If CInt(hajime) > CInt(owari) Then owari = hajime : hajime = rkar.Substring(hpos + 1)
                     simo = hajime
                     hval = CDbl(owari) - CDbl(hajime) + 1
                     ' Stores start, start+1 … end in the next free slots. For 8^12, hval = 12 - 8
@@ -1116,6 +1117,7 @@ Retry1:
                     ' raises a FormatException here.
                     hajime = Integer.Parse(coma0.Substring(0, hpos))
                     owari = Integer.Parse(coma0.Substring(hpos + 1))
+                    If CInt(hajime) > CInt(owari) Then owari = hajime : hajime = Integer.Parse(coma0.Substring(hpos + 1))
                     simo = hajime
                     lval = CDbl(owari) - CDbl(hajime) + 1
                     For kval = 1 To lval
@@ -1161,6 +1163,7 @@ Retry1:
                     hpos = rkar.IndexOf("^")
                     hajime = rkar.Substring(0, hpos)
                     owari = rkar.Substring(hpos + 1)
+                    If CInt(hajime) > CInt(owari) Then owari = hajime : hajime = rkar.Substring(hpos + 1)
                     simo = hajime
                     hval = CDbl(owari) - CDbl(hajime) + 1
                     For kval = 1 To hval
@@ -1182,6 +1185,7 @@ Retry1:
                     hpos = coma0.IndexOf("^")
                     hajime = Integer.Parse(coma0.Substring(0, hpos))
                     owari = Integer.Parse(coma0.Substring(hpos + 1))
+                    If CInt(hajime) > CInt(owari) Then owari = hajime : hajime = Integer.Parse(coma0.Substring(hpos + 1))
                     simo = hajime
                     lval = CDbl(owari) - CDbl(hajime) + 1
                     For kval = 1 To lval
@@ -1222,6 +1226,7 @@ Retry1:
                     hpos = rkar.IndexOf("^")
                     hajime = rkar.Substring(0, hpos)
                     owari = rkar.Substring(hpos + 1)
+                    If CInt(hajime) > CInt(owari) Then owari = hajime : hajime = rkar.Substring(hpos + 1)
                     simo = hajime
                     hval = CDbl(owari) - CDbl(hajime) + 1
                     For kval = 1 To hval
@@ -1243,6 +1248,7 @@ Retry1:
                     hpos = coma0.IndexOf("^")
                     hajime = Integer.Parse(coma0.Substring(0, hpos))
                     owari = Integer.Parse(coma0.Substring(hpos + 1))
+                    If CInt(hajime) > CInt(owari) Then owari = hajime : hajime = Integer.Parse(coma0.Substring(hpos + 1))
                     simo = hajime
                     lval = CDbl(owari) - CDbl(hajime) + 1
                     For kval = 1 To lval
@@ -1283,6 +1289,7 @@ Retry1:
                     hpos = rkar.IndexOf("^")
                     hajime = rkar.Substring(0, hpos)
                     owari = rkar.Substring(hpos + 1)
+                    If CInt(hajime) > CInt(owari) Then owari = hajime : hajime = rkar.Substring(hpos + 1)
                     simo = hajime
                     hval = CDbl(owari) - CDbl(hajime) + 1
                     For kval = 1 To hval
@@ -1304,6 +1311,7 @@ Retry1:
                     hpos = coma0.IndexOf("^")
                     hajime = Integer.Parse(coma0.Substring(0, hpos))
                     owari = Integer.Parse(coma0.Substring(hpos + 1))
+                    If CInt(hajime) > CInt(owari) Then owari = hajime : hajime = Integer.Parse(coma0.Substring(hpos + 1))
                     simo = hajime
                     lval = CDbl(owari) - CDbl(hajime) + 1
                     For kval = 1 To lval
@@ -1344,6 +1352,7 @@ Retry1:
                     hpos = rkar.IndexOf("^")
                     hajime = rkar.Substring(0, hpos)
                     owari = rkar.Substring(hpos + 1)
+                    If CInt(hajime) > CInt(owari) Then owari = hajime : hajime = rkar.Substring(hpos + 1)
                     simo = hajime
                     hval = CDbl(owari) - CDbl(hajime) + 1
                     For kval = 1 To hval
@@ -1365,6 +1374,7 @@ Retry1:
                     hpos = coma0.IndexOf("^")
                     hajime = Integer.Parse(coma0.Substring(0, hpos))
                     owari = Integer.Parse(coma0.Substring(hpos + 1))
+                    If CInt(hajime) > CInt(owari) Then owari = hajime : hajime = Integer.Parse(coma0.Substring(hpos + 1))
                     simo = hajime
                     lval = CDbl(owari) - CDbl(hajime) + 1
                     For kval = 1 To lval
@@ -1405,6 +1415,7 @@ Retry1:
                     hpos = rkar.IndexOf("^")
                     hajime = rkar.Substring(0, hpos)
                     owari = rkar.Substring(hpos + 1)
+                    If CInt(hajime) > CInt(owari) Then owari = hajime : hajime = rkar.Substring(hpos + 1)
                     simo = hajime
                     hval = CDbl(owari) - CDbl(hajime) + 1
                     For kval = 1 To hval
@@ -1426,6 +1437,7 @@ Retry1:
                     hpos = coma0.IndexOf("^")
                     hajime = Integer.Parse(coma0.Substring(0, hpos))
                     owari = Integer.Parse(coma0.Substring(hpos + 1))
+                    If CInt(hajime) > CInt(owari) Then owari = hajime : hajime = Integer.Parse(coma0.Substring(hpos + 1))
                     simo = hajime
                     lval = CDbl(owari) - CDbl(hajime) + 1
                     For kval = 1 To lval
