@@ -172,14 +172,14 @@ Partial Public Class Form111
         '3/12
         Dim monidou(6) As Integer
 
-        ' Text is converted implicitly. An empty box throws InvalidCastException, and a value too
-        ' large for Integer throws OverflowException.
-        monidou(1) = TextBox1.Text
-        monidou(2) = TextBox2.Text
-        monidou(3) = TextBox3.Text
-        monidou(4) = TextBox4.Text
-        monidou(5) = TextBox5.Text
-        monidou(6) = TextBox6.Text
+        ' An empty box, or a value that is not a number or too large for Integer, gets the
+        ' message, and no sheet is made.
+        If Not Integer.TryParse(TextBox1.Text, monidou(1)) Then MessageBox.Show("1～81，301～319の数字を入力して下さい。") : Exit Sub
+        If Not Integer.TryParse(TextBox2.Text, monidou(2)) Then MessageBox.Show("1～81，301～319の数字を入力して下さい。") : Exit Sub
+        If Not Integer.TryParse(TextBox3.Text, monidou(3)) Then MessageBox.Show("1～81，301～319の数字を入力して下さい。") : Exit Sub
+        If Not Integer.TryParse(TextBox4.Text, monidou(4)) Then MessageBox.Show("1～81，301～319の数字を入力して下さい。") : Exit Sub
+        If Not Integer.TryParse(TextBox5.Text, monidou(5)) Then MessageBox.Show("1～81，301～319の数字を入力して下さい。") : Exit Sub
+        If Not Integer.TryParse(TextBox6.Text, monidou(6)) Then MessageBox.Show("1～81，301～319の数字を入力して下さい。") : Exit Sub
         Dim t As Integer
 
         For t = 1 To 6
@@ -265,14 +265,15 @@ Partial Public Class Form111
                     cntp = st0.IndexOf("^")
                     st3 = st0.Substring(0, cntp)
                     st4 = st0.Substring(cntp + 1)
+                    If CInt(st3) > CInt(st4) Then st4 = st3 : st3 = st0.Substring(cntp + 1)
 
                     ' st3 and st4 are strings here, converted to numbers implicitly. Non-numeric
                     ' text throws InvalidCastException.
                     s1 = st3
 
 
-                    ' When b is less than a, the count st4 - st3 + 1 is zero or negative and the
-                    ' loop adds nothing.
+                    ' A range written high to low, such as 7^3, has its ends swapped above, so
+                    ' the loop stores 3 to 7 as for 3^7.
                     For s2 = 1 To st4 - st3 + 1   '連番数
                         arr1(cnt0 + 1) = s1
                         cnt0 = cnt0 + 1
@@ -298,6 +299,7 @@ Partial Public Class Form111
                     ' strings again in the arithmetic below.
                     st3 = Integer.Parse(strLine1.Substring(0, cntp))
                     st4 = Integer.Parse(strLine1.Substring(cntp + 1))
+                    If CInt(st3) > CInt(st4) Then st4 = st3 : st3 = Integer.Parse(strLine1.Substring(cntp + 1))
 
                     s1 = st3
                     For s2 = 1 To st4 - st3 + 1   '連番数
@@ -352,6 +354,7 @@ Partial Public Class Form111
                     cntp = st0.IndexOf("^")
                     st3 = st0.Substring(0, cntp)
                     st4 = st0.Substring(cntp + 1)
+                    If CInt(st3) > CInt(st4) Then st4 = st3 : st3 = st0.Substring(cntp + 1)
 
                     s1 = st3
 
@@ -378,6 +381,7 @@ Partial Public Class Form111
                     st3 = Integer.Parse(strLine1.Substring(0, cntp))
 
                     st4 = Integer.Parse(strLine1.Substring(cntp + 1))
+                    If CInt(st3) > CInt(st4) Then st4 = st3 : st3 = Integer.Parse(strLine1.Substring(cntp + 1))
 
                     s1 = st3
                     For s2 = 1 To st4 - st3 + 1   '連番数
@@ -430,6 +434,7 @@ Partial Public Class Form111
                     cntp = st0.IndexOf("^")
                     st3 = st0.Substring(0, cntp)
                     st4 = st0.Substring(cntp + 1)
+                    If CInt(st3) > CInt(st4) Then st4 = st3 : st3 = st0.Substring(cntp + 1)
 
                     s1 = st3
 
@@ -456,6 +461,7 @@ Partial Public Class Form111
                     st3 = Integer.Parse(strLine1.Substring(0, cntp))
 
                     st4 = Integer.Parse(strLine1.Substring(cntp + 1))
+                    If CInt(st3) > CInt(st4) Then st4 = st3 : st3 = Integer.Parse(strLine1.Substring(cntp + 1))
 
 
                     s1 = st3
@@ -510,6 +516,7 @@ Partial Public Class Form111
                     cntp = st0.IndexOf("^")
                     st3 = st0.Substring(0, cntp)
                     st4 = st0.Substring(cntp + 1)
+                    If CInt(st3) > CInt(st4) Then st4 = st3 : st3 = st0.Substring(cntp + 1)
 
 
                     s1 = st3
@@ -536,6 +543,7 @@ Partial Public Class Form111
                     cntp = strLine1.IndexOf("^")
                     st3 = Integer.Parse(strLine1.Substring(0, cntp))
                     st4 = Integer.Parse(strLine1.Substring(cntp + 1))
+                    If CInt(st3) > CInt(st4) Then st4 = st3 : st3 = Integer.Parse(strLine1.Substring(cntp + 1))
 
                     s1 = st3
                     For s2 = 1 To st4 - st3 + 1   '連番数
@@ -587,6 +595,7 @@ Partial Public Class Form111
                     cntp = st0.IndexOf("^")
                     st3 = st0.Substring(0, cntp)
                     st4 = st0.Substring(cntp + 1)
+                    If CInt(st3) > CInt(st4) Then st4 = st3 : st3 = st0.Substring(cntp + 1)
 
                     s1 = st3
                     For s2 = 1 To st4 - st3 + 1   '連番数
@@ -613,6 +622,7 @@ Partial Public Class Form111
                     cntp = strLine1.IndexOf("^")
                     st3 = Integer.Parse(strLine1.Substring(0, cntp))
                     st4 = Integer.Parse(strLine1.Substring(cntp + 1))
+                    If CInt(st3) > CInt(st4) Then st4 = st3 : st3 = Integer.Parse(strLine1.Substring(cntp + 1))
 
                     s1 = st3
                     For s2 = 1 To st4 - st3 + 1   '連番数
@@ -665,6 +675,7 @@ Partial Public Class Form111
                     cntp = st0.IndexOf("^")
                     st3 = st0.Substring(0, cntp)
                     st4 = st0.Substring(cntp + 1)
+                    If CInt(st3) > CInt(st4) Then st4 = st3 : st3 = st0.Substring(cntp + 1)
 
 
                     s1 = st3
@@ -691,6 +702,7 @@ Partial Public Class Form111
                     cntp = strLine1.IndexOf("^")
                     st3 = Integer.Parse(strLine1.Substring(0, cntp))
                     st4 = Integer.Parse(strLine1.Substring(cntp + 1))
+                    If CInt(st3) > CInt(st4) Then st4 = st3 : st3 = Integer.Parse(strLine1.Substring(cntp + 1))
 
                     s1 = st3
                     For s2 = 1 To st4 - st3 + 1   '連番数
