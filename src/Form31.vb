@@ -3074,11 +3074,17 @@ Public Class Form31
     End Sub
 
     ''' <summary>
-    ''' Checks the six question-number boxes (TextBox3–8). Each filled box must hold 1 to 10, and
-    ''' empty boxes are let through. At the first bad value the box is cleared and focused, and
+    ''' Checks the six question-number boxes (TextBox3–8). Each box must hold 1 to 10, and an
+    ''' empty box gets the same message. At the first bad value the box is cleared and focused, and
     ''' nothing is copied or opened.
     ''' </summary>
     Private Sub Button13_Click(sender As Object, e As EventArgs) Handles Button13.Click '選択6問印刷
+        ' A blank box gets the same message, since the sheet reads every box as a number.
+        If TextBox3.Text = "" Or TextBox4.Text = "" Or TextBox5.Text = "" Or TextBox6.Text = "" Or
+                TextBox7.Text = "" Or TextBox8.Text = "" Then
+            MessageBox.Show("1～10の数字を入力して下さい。")
+            Exit Sub
+        End If
         If TextBox3.Text <> "" Then
             ' A number beyond the Integer range, such as eleven or more digits, or text that is
             ' not a number, fails the check like any other value outside 1 to 10.
@@ -3130,8 +3136,7 @@ Public Class Form31
                 Exit Sub
             End If
         End If
-        ' Same copy as the other print buttons, taken only after every filled box has passed the
-        ' check.
+        ' Same copy as the other print buttons, taken only after every box has passed the check.
         For x = 0 To 10
             mondai(x) = monst(x)
             monkotas(x) = mkota(x)
@@ -3164,9 +3169,14 @@ Public Class Form31
 
     ''' <summary>
     ''' Same check as the six-question button, on the four boxes TextBox3–6. A new Form37 opens only
-    ''' when all filled boxes hold 1 to 10.
+    ''' when all four boxes hold 1 to 10.
     ''' </summary>
     Private Sub Button14_Click(sender As Object, e As EventArgs) Handles Button14.Click     '選択4問選択印刷
+        ' A blank box gets the same message, since the sheet reads every box as a number.
+        If TextBox3.Text = "" Or TextBox4.Text = "" Or TextBox5.Text = "" Or TextBox6.Text = "" Then
+            MessageBox.Show("1～10の数字を入力して下さい。")
+            Exit Sub
+        End If
         If TextBox3.Text <> "" Then
             If OutOfRange(TextBox3.Text) Then
                 MessageBox.Show("1～10の数字を入力して下さい。")
