@@ -337,11 +337,17 @@ Partial Public Class Form51
     Private Sub Button13_Click(sender As Object, e As EventArgs) Handles Button13.Click
         Dim num As Integer
 
+        ' A blank box gets the same message, since the sheet reads every box as a number.
+        If TextBox3.Text = "" Or TextBox4.Text = "" Or TextBox5.Text = "" Or TextBox6.Text = "" Or
+                TextBox7.Text = "" Or TextBox8.Text = "" Then
+            MessageBox.Show("1～10の数字を入力して下さい。")
+            Exit Sub
+        End If
         If TextBox3.Text <> "" Then
 
 
-            ' An empty box is allowed. A value outside 1-10 is cleared and focused, and that stops
-            ' the click before the data is copied.
+            ' A value outside 1-10 is cleared and focused, and that stops the click before the data
+            ' is copied.
             If Not Integer.TryParse(TextBox3.Text, num) OrElse num < 1 OrElse num > 10 Then
                 MessageBox.Show("1～10の数字を入力して下さい。")
                 TextBox3.Text = ""
@@ -435,6 +441,11 @@ Partial Public Class Form51
     ''' </summary>
     Private Sub Button14_Click(sender As Object, e As EventArgs) Handles Button14.Click
         Dim num As Integer
+        ' A blank box gets the same message, since the sheet reads every box as a number.
+        If TextBox3.Text = "" Or TextBox4.Text = "" Or TextBox5.Text = "" Or TextBox6.Text = "" Then
+            MessageBox.Show("1～10の数字を入力して下さい。")
+            Exit Sub
+        End If
         If TextBox3.Text <> "" Then
 
 
