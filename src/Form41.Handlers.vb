@@ -111,11 +111,17 @@ Partial Public Class Form41
     End Sub
 
     ''' <summary>
-    ''' A blank box is accepted, and a filled box must hold a number from 1 to 10. The first box
-    ''' that fails is cleared and focused, and nothing is copied or opened.
+    ''' Every box must hold a number from 1 to 10, and a blank box gets the same message. The first
+    ''' box that fails is cleared and focused, and nothing is copied or opened.
     ''' </summary>
     Private Sub Button13_Click(sender As Object, e As EventArgs) Handles Button13.Click
         Dim num As Integer
+        ' A blank box gets the same message, since the sheet reads every box as a number.
+        If TextBox3.Text = "" Or TextBox4.Text = "" Or TextBox5.Text = "" Or TextBox6.Text = "" Or
+                TextBox7.Text = "" Or TextBox8.Text = "" Then
+            MessageBox.Show("1～10の数字を入力して下さい。")
+            Exit Sub
+        End If
         If TextBox3.Text <> "" Then
             If Not Integer.TryParse(TextBox3.Text, num) OrElse num < 1 OrElse num > 10 Then
                 MessageBox.Show("1～10の数字を入力して下さい。")
@@ -197,6 +203,11 @@ Partial Public Class Form41
     ''' </summary>
     Private Sub Button14_Click(sender As Object, e As EventArgs) Handles Button14.Click
         Dim num As Integer
+        ' A blank box gets the same message, since the sheet reads every box as a number.
+        If TextBox3.Text = "" Or TextBox4.Text = "" Or TextBox5.Text = "" Or TextBox6.Text = "" Then
+            MessageBox.Show("1～10の数字を入力して下さい。")
+            Exit Sub
+        End If
         If TextBox3.Text <> "" Then
             If Not Integer.TryParse(TextBox3.Text, num) OrElse num < 1 OrElse num > 10 Then
                 MessageBox.Show("1～10の数字を入力して下さい。")
