@@ -431,8 +431,14 @@ Partial Public Class Form11
 
     Private Sub Button13_Click(sender As Object, e As EventArgs) Handles Button13.Click
         Dim num As Integer
-        ' An empty box skips its check. Each filled box must be 1 to 10, and the first bad box is
-        ' cleared and focused before anything is opened.
+        ' Each box must be 1 to 10, and the first bad box is cleared and focused before anything
+        ' is opened.
+        ' A blank box gets the same message, since the sheet reads every box as a number.
+        If TextBox3.Text = "" Or TextBox4.Text = "" Or TextBox5.Text = "" Or TextBox6.Text = "" Or
+                TextBox7.Text = "" Or TextBox8.Text = "" Then
+            MessageBox.Show("1～10の数字を入力して下さい。")
+            Exit Sub
+        End If
         If TextBox3.Text <> "" Then
 
             If Not Integer.TryParse(TextBox3.Text, num) OrElse num < 1 OrElse num > 10 Then
@@ -506,6 +512,11 @@ Partial Public Class Form11
     Private Sub Button14_Click(sender As Object, e As EventArgs) Handles Button14.Click
         Dim num As Integer
         ' Only TextBox3 to TextBox6 are checked here, while Button13 checks through TextBox8.
+        ' A blank box gets the same message, since the sheet reads every box as a number.
+        If TextBox3.Text = "" Or TextBox4.Text = "" Or TextBox5.Text = "" Or TextBox6.Text = "" Then
+            MessageBox.Show("1～10の数字を入力して下さい。")
+            Exit Sub
+        End If
         If TextBox3.Text <> "" Then
 
             If Not Integer.TryParse(TextBox3.Text, num) OrElse num < 1 OrElse num > 10 Then
