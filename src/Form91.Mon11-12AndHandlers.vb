@@ -815,8 +815,14 @@ Partial Public Class Form91
 
     Private Sub Button13_Click(sender As Object, e As EventArgs) Handles Button13.Click
         Dim num As Integer
-        ' An empty box is allowed and skipped. A filled box must hold a value from 1 to 10, and
-        ' the first failing box stops the handler before anything is copied or opened.
+        ' Each box must hold a value from 1 to 10, and the first failing box stops the handler
+        ' before anything is copied or opened.
+        ' A blank box gets the same message, since the sheet reads every box as a number.
+        If TextBox3.Text = "" Or TextBox4.Text = "" Or TextBox5.Text = "" Or TextBox6.Text = "" Or
+                TextBox7.Text = "" Or TextBox8.Text = "" Then
+            MessageBox.Show("1～10の数字を入力して下さい。")
+            Exit Sub
+        End If
         If TextBox3.Text <> "" Then
             If Not Int32.TryParse(TextBox3.Text, num) OrElse num < 1 OrElse num > 10 Then
                 MessageBox.Show("1～10の数字を入力して下さい。")
