@@ -3,8 +3,13 @@ Partial Public Class Form91
 
     Private Sub Button14_Click(sender As Object, e As EventArgs) Handles Button14.Click
         Dim num As Integer
-        ' Blank boxes are skipped; a filled box that is not a whole number from 1 to 10, pasted
-        ' text included, gets the range message.
+        ' A box that is not a whole number from 1 to 10, pasted text included, gets the range
+        ' message.
+        ' A blank box gets the same message, since the sheet reads every box as a number.
+        If TextBox3.Text = "" Or TextBox4.Text = "" Or TextBox5.Text = "" Or TextBox6.Text = "" Then
+            MessageBox.Show("1～10の数字を入力して下さい。")
+            Exit Sub
+        End If
         If TextBox3.Text <> "" Then
             If Not Integer.TryParse(TextBox3.Text, num) OrElse num < 1 OrElse num > 10 Then
                 MessageBox.Show("1～10の数字を入力して下さい。")
