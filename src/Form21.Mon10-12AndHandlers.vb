@@ -607,8 +607,14 @@ MessageBoxIcon.Information)
 
     Private Sub Button13_Click(sender As Object, e As EventArgs) Handles Button13.Click
         Dim num As Integer
-        ' An empty box is allowed and skipped. A filled box must hold a problem number from 1 to
-        ' 10. On the first bad value, the box is cleared and focused and nothing is opened.
+        ' Each box must hold a problem number from 1 to 10. On the first bad value, the box is
+        ' cleared and focused and nothing is opened.
+        ' A blank box gets the same message, since the sheet reads every box as a number.
+        If TextBox3.Text = "" Or TextBox4.Text = "" Or TextBox5.Text = "" Or TextBox6.Text = "" Or
+                TextBox7.Text = "" Or TextBox8.Text = "" Then
+            MessageBox.Show("1～10の数字を入力して下さい。")
+            Exit Sub
+        End If
         If TextBox3.Text <> "" Then
             If Not Integer.TryParse(TextBox3.Text, num) OrElse num < 1 OrElse num > 10 Then
                 MessageBox.Show("1～10の数字を入力して下さい。")
@@ -686,6 +692,11 @@ MessageBoxIcon.Information)
         Dim num As Integer
         ' Only the first four boxes are checked here. TextBox7 and TextBox8 are not read before
         ' Form27 opens.
+        ' A blank box gets the same message, since the sheet reads every box as a number.
+        If TextBox3.Text = "" Or TextBox4.Text = "" Or TextBox5.Text = "" Or TextBox6.Text = "" Then
+            MessageBox.Show("1～10の数字を入力して下さい。")
+            Exit Sub
+        End If
         If TextBox3.Text <> "" Then
             If Not Integer.TryParse(TextBox3.Text, num) OrElse num < 1 OrElse num > 10 Then
                 MessageBox.Show("1～10の数字を入力して下さい。")
