@@ -260,11 +260,12 @@ Public MustInherit Class ChapterTests
         Assert.True(Ink(img, New Rectangle(44, 199, 8, 3)) > 0, "overline")
     End Sub
 
-    ''' <summary>A number box holding 11 digits or pasted text gets the 1～10 message and is emptied (Integer.Parse crashed).</summary>
+    ''' <summary>A number box holding 11 digits or pasted text gets the 1～10 message and is emptied (Integer.Parse crashed); so does an empty one (its sheet crashed on load).</summary>
     <Fact>
     Public Sub NumberBoxesRefuseNonNumbersWithTheRangeMessage()
         Dim f = Shown()
-        For Each t In {({"Button13", "TextBox3", "99999999999"}), ({"Button13", "TextBox8", "x"}), ({"Button14", "TextBox6", "1.5"})}
+        For Each t In {({"Button13", "TextBox3", "99999999999"}), ({"Button13", "TextBox8", "x"}), ({"Button14", "TextBox6", "1.5"}),
+                       ({"Button13", "TextBox5", ""}), ({"Button14", "TextBox4", ""})}
             Dim box = Ctl(f, t(1)), kept = box.Text
             box.Text = t(2)
             Assert.Equal("1～10の数字を入力して下さい。", CatchMessage(Sub() Click(f, t(0))))

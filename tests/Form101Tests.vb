@@ -216,4 +216,39 @@ Public Class Form101Tests
     Public Sub EquationWorkingShowsEachSolvedValueOnceAndWellFormed()
         CheckEquationWorking(Shown())
     End Sub
+
+    ''' <summary>A type box left empty gets the front end's message instead of throwing.</summary>
+    Friend Shared Sub CheckEmptyTypeBox(f As Form, type As Integer, message As String)
+        For k = 1 To 6
+            f.Controls.Find("TextBox" & k, True)(0).Text = If(k = 4, "", type.ToString())
+        Next
+        Assert.Equal(message, CatchMessage(Sub() CType(f.Controls.Find("Button2", True)(0), Button).PerformClick()))
+    End Sub
+
+    ''' <summary>
+    ''' Ranges written high to low, before a comma and last ("low+2^low,low+4^low+3"), draw from
+    ''' low to low+4 as written low to high.
+    ''' </summary>
+    Friend Shared Sub CheckReversedRanges(f As Form, lows As Integer())
+        For k = 0 To 5
+            f.Controls.Find("TextBox" & (9 + k), True)(0).Text = (lows(k) + 2) & "^" & lows(k) & "," & (lows(k) + 4) & "^" & (lows(k) + 3)
+        Next
+        Dim seen As New HashSet(Of Integer)
+        For run = 1 To 20
+            CType(f.Controls.Find("Button7", True)(0), Button).PerformClick()
+            For k = 0 To 5
+                Dim v = CInt(f.Controls.Find("Label" & (16 + k), True)(0).Text) - lows(k)
+                Assert.InRange(v, 0, 4)
+                seen.Add(v)
+            Next
+        Next
+        Assert.Equal(5, seen.Count)
+    End Sub
+
+    <Fact>
+    Public Sub EmptyTypeBoxGetsTheMessageAndReversedRangesDraw()
+        Dim f = Shown()
+        CheckEmptyTypeBox(f, 1, "1～81の数字を入力して下さい。")
+        CheckReversedRanges(f, {1, 10, 20, 30, 40, 77})
+    End Sub
 End Class

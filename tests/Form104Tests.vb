@@ -198,4 +198,11 @@ Public Class Form104Tests
             Next
         Next
     End Sub
+
+    <Fact>
+    Public Sub EmptyTypeBoxGetsTheMessageAndReversedRangesDraw()
+        Dim f = Shown()
+        Form101Tests.CheckEmptyTypeBox(f, 201, "201～208の数字を入力して下さい。")
+        Form101Tests.CheckReversedRanges(f, {201, 202, 203, 204, 201, 204})
+    End Sub
 End Class

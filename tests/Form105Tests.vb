@@ -214,4 +214,12 @@ Public Class Form105Tests
             Next
         Next
     End Sub
+
+    <Fact>
+    Public Sub EmptyTypeBoxGetsTheMessageAndReversedRangesDraw()
+        Dim f = _2年小テスト.My.MyProject.Forms.Form105
+        f.Show()
+        Form101Tests.CheckEmptyTypeBox(f, 301, "301～319の数字を入力して下さい。")
+        Form101Tests.CheckReversedRanges(f, {301, 305, 310, 315, 301, 310})
+    End Sub
 End Class

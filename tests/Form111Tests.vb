@@ -168,4 +168,12 @@ Public Class Form111Tests
             Assert.False(Inked(sheet, x, 405, x + 45, 445), "number below its row at x " & x)
         Next
     End Sub
+
+    <Fact>
+    Public Sub EmptyTypeBoxGetsTheMessageAndReversedRangesDraw()
+        Dim f = _2年小テスト.My.MyProject.Forms.Form111
+        f.Show()
+        Form101Tests.CheckEmptyTypeBox(f, 301, "1～81，301～319の数字を入力して下さい。")
+        Form101Tests.CheckReversedRanges(f, {1, 20, 40, 60, 301, 310})
+    End Sub
 End Class

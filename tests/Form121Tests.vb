@@ -86,4 +86,11 @@ Public Class Form121Tests
             Assert.Equal(0, Inked(sheet, x, 405, x + 45, 445))
         Next
     End Sub
+
+    <Fact>
+    Public Sub EmptyTypeBoxGetsTheMessage()
+        Dim f = _2年小テスト.My.MyProject.Forms.Form121
+        f.Show()
+        Form101Tests.CheckEmptyTypeBox(f, 301, "1～81，301～319の数字を入力して下さい。")
+    End Sub
 End Class
