@@ -284,6 +284,12 @@ Partial Public Class Form101
                 kyx = ""
             End If
         End If
+        ' With kyx and kxz both empty, kxy closes the numerator and drops its "× "; when x is 1
+        ' too, the numerator reads 1.
+        If kxz = "" And kyx = "" Then
+            kxy = kxy.Replace("× ", "")
+            If x = 1 Then kxy = "1"
+        End If
         ' With kzx and kzz both empty, kyz closes the denominator. y = 1 gives "1", so the
         ' denominator is never an empty string.
         If kzz = "" And kzx = "" Then
@@ -562,6 +568,12 @@ Partial Public Class Form101
                 kyx = ""
             End If
         End If
+        ' With kyx and kxz both empty, kxy closes the numerator and drops its "× "; when x is 1
+        ' too, the numerator reads 1.
+        If kxz = "" And kyx = "" Then
+            kxy = kxy.Replace("× ", "")
+            If x = 1 Then kxy = "1"
+        End If
 
         If kzz = "" And kzx = "" Then
             kyz = y.ToString
@@ -830,6 +842,12 @@ Partial Public Class Form101
             If a = 1 Then
                 kyx = ""
             End If
+        End If
+        ' With kyx and kxz both empty, kxy closes the numerator and drops its "× "; when x is 1
+        ' too, the numerator reads 1.
+        If kxz = "" And kyx = "" Then
+            kxy = kxy.Replace("× ", "")
+            If x = 1 Then kxy = "1"
         End If
 
         If kzz = "" And kzx = "" Then
