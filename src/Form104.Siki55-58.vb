@@ -329,6 +329,12 @@ Partial Public Class Form104
             End If
             If bb = 1 Then ra2 = ""
         End If
+        ' With ra2 and ra3 both empty, ra1 closes the numerator and drops its "× "; when aa is 1
+        ' too, the numerator reads 1.
+        If ra3 = "" And ra2 = "" Then
+            ra1 = ra1.Replace("× ", "")
+            If aa = 1 Then ra1 = "1"
+        End If
         ' When ee is 1, rb1 becomes "1" so that the denominator is never empty.
         If rb2 = "" And rb11 = "" Then
             rb1 = ee.ToString & "^"
@@ -615,6 +621,12 @@ Partial Public Class Form104
             End If
             If bb = 1 Then ra2 = ""
         End If
+        ' With ra2 and ra3 both empty, ra1 closes the numerator and drops its "× "; when aa is 1
+        ' too, the numerator reads 1.
+        If ra3 = "" And ra2 = "" Then
+            ra1 = ra1.Replace("× ", "")
+            If aa = 1 Then ra1 = "1"
+        End If
         ' When ee is 1, rb1 becomes "1" so that the denominator is never empty.
         If rb2 = "" And rb11 = "" Then
             rb1 = ee.ToString
@@ -899,6 +911,12 @@ Partial Public Class Form104
                 ra2 = bb.ToString & "~"
             End If
             If bb = 1 Then ra2 = ""
+        End If
+        ' With ra2 and ra3 both empty, ra1 closes the numerator and drops its "× "; when aa is 1
+        ' too, the numerator reads 1.
+        If ra3 = "" And ra2 = "" Then
+            ra1 = ra1.Replace("× ", "")
+            If aa = 1 Then ra1 = "1"
         End If
         If rb2 = "" And rb11 = "" Then
             rb1 = ee.ToString
