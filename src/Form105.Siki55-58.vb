@@ -312,6 +312,14 @@ Partial Public Class Form105
                 mozi6 = ""
             End If
         End If
+        ' With mozi6 and mozi8 both empty, mozi4 closes the numerator and drops its "× "; when a
+        ' is 1 too, the numerator reads 1.
+        If mozi8 = "" And mozi6 = "" Then
+            mozi4 = mozi4.Replace("× ", "")
+            If a = 1 Then
+                mozi4 = "1"
+            End If
+        End If
         ' When neither f nor h contributes, e is the whole denominator, so its piece loses the
         ' separator but keeps the ^ marker.
         If mozi9 = "" And mozi7 = "" Then
@@ -626,6 +634,14 @@ Partial Public Class Form105
                 mozi6 = ""
             End If
         End If
+        ' With mozi6 and mozi8 both empty, mozi4 closes the numerator and drops its "× "; when a
+        ' is 1 too, the numerator reads 1.
+        If mozi8 = "" And mozi6 = "" Then
+            mozi4 = mozi4.Replace("× ", "")
+            If a = 1 Then
+                mozi4 = "1"
+            End If
+        End If
         ' e is not squared in this method, so a lone e is written plainly.
         If mozi9 = "" And mozi7 = "" Then
             mozi5 = e.ToString
@@ -925,6 +941,14 @@ Partial Public Class Form105
             End If
             If b = 1 Then
                 mozi6 = ""
+            End If
+        End If
+        ' With mozi6 and mozi8 both empty, mozi4 closes the numerator and drops its "× "; when a
+        ' is 1 too, the numerator reads 1.
+        If mozi8 = "" And mozi6 = "" Then
+            mozi4 = mozi4.Replace("× ", "")
+            If a = 1 Then
+                mozi4 = "1"
             End If
         End If
         If mozi9 = "" And mozi7 = "" Then
