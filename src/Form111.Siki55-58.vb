@@ -372,6 +372,14 @@ Partial Public Class Form111
                 sv1 = ""
             End If
         End If
+        ' With sv1 and sv0 both empty, sst1 closes the numerator and drops its "× "; when spow1 is
+        ' 1 too, the numerator reads 1.
+        If sv0 = "" And sv1 = "" Then
+            sst1 = sst1.Replace("× ", "")
+            If spow1 = 1 Then
+                sst1 = "1"
+            End If
+        End If
 
 
         ' When both later denominator factors are empty, sst2 is last and loses its separator; a
@@ -729,6 +737,14 @@ Partial Public Class Form111
                 sv1 = ""
             End If
         End If
+        ' With sv1 and sv0 both empty, sst1 closes the numerator and drops its "× "; when spow1 is
+        ' 1 too, the numerator reads 1.
+        If sv0 = "" And sv1 = "" Then
+            sst1 = sst1.Replace("× ", "")
+            If spow1 = 1 Then
+                sst1 = "1"
+            End If
+        End If
 
 
         If sv3 = "" And sv2 = "" Then
@@ -1074,6 +1090,14 @@ Partial Public Class Form111
             End If
             If spow3 = 1 Then
                 sv1 = ""
+            End If
+        End If
+        ' With sv1 and sv0 both empty, sst1 closes the numerator and drops its "× "; when spow1 is
+        ' 1 too, the numerator reads 1.
+        If sv0 = "" And sv1 = "" Then
+            sst1 = sst1.Replace("× ", "")
+            If spow1 = 1 Then
+                sst1 = "1"
             End If
         End If
 
