@@ -311,6 +311,14 @@ Partial Public Class Form51
                     r6 = ""
                 End If
             End If
+            ' With r6 and r1 both empty, r4 closes the numerator and drops its "× "; when a is 1 too,
+            ' the numerator reads 1.
+            If r1 = "" And r6 = "" Then
+                r4 = r4.Replace("× ", "")
+                If a = 1 Then
+                    r4 = "1"
+                End If
+            End If
             ' When only e is left in the denominator, its trailing × is dropped.
             If r2 = "" And r = "" Then
                 r5 = e.ToString
@@ -632,6 +640,14 @@ Partial Public Class Form51
                 End If
                 If b = 1 Then
                     r6 = ""
+                End If
+            End If
+            ' With r6 and r1 both empty, r4 closes the numerator and drops its "× "; when a is 1 too,
+            ' the numerator reads 1.
+            If r1 = "" And r6 = "" Then
+                r4 = r4.Replace("× ", "")
+                If a = 1 Then
+                    r4 = "1"
                 End If
             End If
             If r2 = "" And r = "" Then
