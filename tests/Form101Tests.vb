@@ -216,4 +216,27 @@ Public Class Form101Tests
     Public Sub EquationWorkingShowsEachSolvedValueOnceAndWellFormed()
         CheckEquationWorking(Shown())
     End Sub
+
+    ''' <summary>
+    ''' Siki55 to Siki57: when the two factors after the first have numerator 1, the first piece
+    ''' closes the working's numerator: no "× " is left after it, and it reads 1 rather than nothing.
+    ''' </summary>
+    Friend Shared Sub CheckThreeFactorWorkingNumerator(f As Object)
+        For Each n In {55, 56, 57}
+            Dim hits = 0
+            For run = 1 To 2000
+                f.SikiAtai(n)
+                If Form51Tests.OnesAfterFirst(CStr(f.monst0)) Then
+                    hits += 1
+                    Assert.DoesNotMatch("^×|#/|× [×/]", CStr(f.stkota0))
+                End If
+            Next
+            Assert.True(hits > 0, "Siki" & n & " drew no numerators of 1")
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub ThreeFactorWorkingNumeratorEndsWithAFactor()
+        CheckThreeFactorWorkingNumerator(Shown())
+    End Sub
 End Class

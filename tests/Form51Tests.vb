@@ -86,6 +86,13 @@ Public Class Form51Tests
         Next
     End Sub
 
+    ' True when the factors of a three-factor product other than the one in x (or a) both have
+    ' numerator 1, so the working's numerator holds only the first factor's piece.
+    Friend Shared Function OnesAfterFirst(problem As String) As Boolean
+        Return problem.Split("×"c).Where(Function(s) Not (s.Contains("x") Or s.Contains("a"))).
+            All(Function(s) Not s.Contains("-") AndAlso Value(s).N = 1)
+    End Function
+
     ' True when some pixel in the band is not white.
     Friend Shared Function Inked(img As Image, top As Integer, bottom As Integer) As Boolean
         Dim b = CType(img, Bitmap)
@@ -114,6 +121,27 @@ Public Class Form51Tests
         CheckTen(f.monst, f.mkota, f.stkota, shape)
         Assert.Equal(22, f.miti(1))
         Assert.True(Inked(f.PictureBox1.Image, 60, 600))
+    End Sub
+
+    ' Mon8 and Mon9: with numerators of 1 after the first factor, the working's numerator ends
+    ' with the first factor, not with "× ", and reads 1 rather than nothing.
+    <Fact>
+    Public Sub FractionProductWorkingNumeratorEndsWithAFactor()
+        Dim f = _2年小テスト.My.MyProject.Forms.Form51
+        f.Show()
+        For Each kind In {"Button8", "Button9"}
+            Dim hits = 0
+            For run = 1 To 60
+                Click(f, kind)
+                For i = 1 To 10
+                    If OnesAfterFirst(f.monst(i)) Then
+                        hits += 1
+                        Assert.DoesNotMatch("^×|#/|× [×/]", f.stkota(i))
+                    End If
+                Next
+            Next
+            Assert.True(hits > 0, kind & " drew no numerators of 1")
+        Next
     End Sub
 
     <Fact>
