@@ -345,7 +345,7 @@ Partial Public Class Form101
                     x03 = a.ToString
                 End If
             End If
-            stkota0 = x03 + x05 + x07 + "×" + monst03 + "^" + monst04 + monst05 + "^"
+            stkota0 = x03 + x05 + x07 + "×" + monst03 + monst04 + monst05
         End If
 
 
@@ -662,7 +662,7 @@ Partial Public Class Form101
                     x03 = a.ToString
                 End If
             End If
-            stkota0 = x03 + x05 + x07 + "×" + monst03 + "^" + monst04 + monst05 + "^"
+            stkota0 = x03 + x05 + x07 + "×" + monst03 + "^" + monst04 + "^" + monst05
         End If
 
 
@@ -971,6 +971,12 @@ Partial Public Class Form101
             End If
             If b = 1 Then x05 = ""
         End If
+        ' When b and c are both 1, a's piece ends the numerator, so it loses its "× "; an a of 1
+        ' is written as "1" so that the numerator is never empty.
+        If x07 = "" And x05 = "" Then
+            x03 = x03.Replace("× ", "")
+            If a = 1 Then x03 = "1"
+        End If
         ' When e and f are both 1, d is the whole denominator. A d of 1 is printed as "1" so the
         ' fraction still has something under the bar.
         If x08 = "" And x06 = "" Then
@@ -984,7 +990,7 @@ Partial Public Class Form101
         ' When every denominator is 1, the fraction form is replaced by the coefficients followed
         ' by a single "×" and the letters.
         If (d = 1) And (e = 1) And (f = 1) Then
-            stkota0 = x03 + x05 + x07 + "×" + monst03 + "^" + monst04 + monst05 + "^"
+            stkota0 = x03 + x05 + x07 + "×" + monst03 + "~" + monst04 + monst05 + "^"
         End If
 
 
