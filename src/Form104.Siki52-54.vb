@@ -344,7 +344,7 @@ Partial Public Class Form104
                     knm1 = "" + a.ToString
                 End If
             End If
-            stkota0 = knm1 + knm2 + s4 + "×" + s1 + "^" + s2 + s3 + "^"
+            stkota0 = knm1 + knm2 + s4 + "×" + s1 + s2 + s3
         End If
 
         stkota1 = mkota0
@@ -674,7 +674,7 @@ Partial Public Class Form104
                     End If
                 End If
 
-                stkota0 = knm1 + knm2 + s4 + "×" + s1 + "^" + s2 + s3 + "^"
+                stkota0 = knm1 + knm2 + s4 + "×" + s1 + "^" + s2 + "^" + s3
             End If
         End If
 
@@ -984,6 +984,14 @@ Partial Public Class Form104
                 knm2 = ""
             End If
         End If
+        ' When b and c are both 1, knm1 ends the numerator, so it loses its "× "; an a of 1 is
+        ' written as "1" so that the numerator is never empty.
+        If s4 = "" And knm2 = "" Then
+            knm1 = knm1.Replace("× ", "")
+            If (a = 1) Then
+                knm1 = "1"
+            End If
+        End If
 
         ' When S7 is the only denominator left, it keeps its power marker. If e is 1, it becomes
         ' just "1" so that the fraction still has a denominator.
@@ -1002,7 +1010,7 @@ Partial Public Class Form104
         ' When every denominator is 1, the fraction is dropped and the coefficients multiply the
         ' letters directly.
         If (e = 1) And (f = 1) And (h = 1) Then
-            stkota0 = knm1 + knm2 + s4 + "×" + s1 + "^" + s2 + s3 + "^"
+            stkota0 = knm1 + knm2 + s4 + "×" + s1 + "~" + s2 + s3 + "^"
         End If
 
         stkota1 = mkota0
