@@ -364,7 +364,7 @@ Partial Public Class Form105
                 End If
             End If
 
-            stkota0 = sa & sb & sc & "×" & sa1 & "^" & sb1 & sc1 & "^"
+            stkota0 = sa & sb & sc & "×" & sa1 & sb1 & sc1
         End If
 
 
@@ -707,7 +707,7 @@ Partial Public Class Form105
                     End If
                 End If
 
-                stkota0 = sa & sb & sc & "×" & sa1 & "^" & sb1 & sc1 & "^"
+                stkota0 = sa & sb & sc & "×" & sa1 & "^" & sb1 & "^" & sc1
             End If
         End If
 
@@ -1035,6 +1035,14 @@ Partial Public Class Form105
                 sb = ""
             End If
         End If
+        ' When b and c are both 1, sa ends the numerator, so it loses its "× "; an a of 1 is
+        ' written as "1" so that the numerator is never empty.
+        If sc = "" And sb = "" Then
+            sa = sa.Replace("× ", "")
+            If a = 1 Then
+                sa = "1"
+            End If
+        End If
         ' With both later denominators empty, e squared stands alone as the denominator. When e is
         ' 1 it is shown as "1" instead, so the fraction still has a denominator.
         If sg = "" And sb3 = "" Then
@@ -1055,7 +1063,7 @@ Partial Public Class Form105
         ' When all denominators are 1, the fraction form is replaced by the plain product followed
         ' by the letters.
         If e = 1 And f = 1 And h = 1 Then
-            stkota0 = sa & sb & sc & "×" & sa1 & "^" & sb1 & sc1 & "^"
+            stkota0 = sa & sb & sc & "×" & sa1 & "~" & sb1 & sc1 & "^"
         End If
         stkota1 = mkota0
         stkota2 = ""
