@@ -384,7 +384,7 @@ Partial Public Class Form111
                     stsuu1 = mona.ToString
                 End If
             End If
-            stkota0 = stsuu1 + stsuu2 + stsuu3 + "×" + t0 + "^" + str1 + str2 + "^"
+            stkota0 = stsuu1 + stsuu2 + stsuu3 + "×" + t0 + str1 + str2
         End If
 
         ' stkota1 repeats the simplified answer, and stkota2 is cleared on every call.
@@ -746,7 +746,7 @@ Partial Public Class Form111
                     End If
                 End If
 
-                stkota0 = stsuu1 + stsuu2 + stsuu3 + "×" + t0 + "^" + str1 + str2 + "^"
+                stkota0 = stsuu1 + stsuu2 + stsuu3 + "×" + t0 + "^" + str1 + "^" + str2
             End If
         End If
 
@@ -1081,6 +1081,14 @@ Partial Public Class Form111
                 stsuu2 = ""
             End If
         End If
+        ' When monb and monc are both 1, stsuu1 ends the numerator, so it loses its "× "; a mona
+        ' of 1 is written as "1" so that the numerator is never empty.
+        If stsuu3 = "" And stsuu2 = "" Then
+            stsuu1 = stsuu1.Replace("× ", "")
+            If mona = 1 Then
+                stsuu1 = "1"
+            End If
+        End If
 
 
         If stsuu4 = "" And tex2 = "" Then
@@ -1098,7 +1106,7 @@ Partial Public Class Form111
         ' When all denominators are 1 the fraction is dropped. The separators were already fixed
         ' above, so no rebuild is needed.
         If sina = 1 And sinb = 1 And sinc = 1 Then
-            stkota0 = stsuu1 + stsuu2 + stsuu3 + "×" + t0 + "^" + str1 + str2 + "^"
+            stkota0 = stsuu1 + stsuu2 + stsuu3 + "×" + t0 + "~" + str1 + str2 + "^"
         End If
 
         stkota1 = mkota0
