@@ -216,4 +216,31 @@ Public Class Form101Tests
     Public Sub EquationWorkingShowsEachSolvedValueOnceAndWellFormed()
         CheckEquationWorking(Shown())
     End Sub
+
+    ''' <summary>
+    ''' Siki52 to Siki54, three monomials multiplied: with every reduced denominator 1 the step is
+    ''' a plain product whose letters carry the answer's powers (xyz, x^y^z, x~yz^); and in Siki54
+    ''' with the yz and xz coefficients both 1 the coefficients of the step neither end in "× "
+    ''' nor vanish.
+    ''' </summary>
+    Friend Shared Sub CheckThreeMonomialProductWorking(f As Object)
+        For Each n In {52, 53, 54}
+            Dim plain = 0, ones = 0
+            For run = 1 To 3000
+                f.SikiAtai(n)
+                Dim st = CStr(f.stkota0)
+                Assert.DoesNotMatch("^×|#/|× [/×]", st)
+                If CStr(f.monst0).Split("×"c).Count(Function(t) Text.RegularExpressions.Regex.IsMatch(t, "^(#1/\d#)?[a-z]{2}$")) = 2 Then ones += 1
+                If st.Contains("#") Then Continue For
+                plain += 1
+                Assert.Equal(CStr(f.mkota0).TrimStart("-0123456789".ToCharArray()), st.Substring(st.LastIndexOf("×"c) + 1))
+            Next
+            Assert.True(plain > 0 And (n < 54 Or ones > 0), "Siki" & n & " drew no unit denominators or unit coefficients")
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub ThreeMonomialProductWorkingMatchesTheAnswer()
+        CheckThreeMonomialProductWorking(Shown())
+    End Sub
 End Class

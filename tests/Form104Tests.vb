@@ -178,6 +178,11 @@ Public Class Form104Tests
         Form101Tests.CheckEquationWorking(Shown())
     End Sub
 
+    <Fact>
+    Public Sub ThreeMonomialProductWorkingMatchesTheAnswer()
+        Form101Tests.CheckThreeMonomialProductWorking(Shown())
+    End Sub
+
     ' Siki36 to Siki38, a monomial ÷ a monomial: the written-out numerator of the working holds the
     ' dividend's letters as often as the dividend has them, also when its coefficient is 1 or -1
     ' (x× x× y was written for xy).

@@ -147,6 +147,13 @@ Public Class Form105Tests
         Form101Tests.CheckEquationWorking(f)
     End Sub
 
+    <Fact>
+    Public Sub ThreeMonomialProductWorkingMatchesTheAnswer()
+        Dim f = _2年小テスト.My.MyProject.Forms.Form105
+        f.Show()
+        Form101Tests.CheckThreeMonomialProductWorking(f)
+    End Sub
+
     ''' <summary>The four front ends that make every calculation type through SikiAtai.</summary>
     Shared Function FrontEnds() As Object()
         Return {_2年小テスト.My.MyProject.Forms.Form101, _2年小テスト.My.MyProject.Forms.Form104, _2年小テスト.My.MyProject.Forms.Form105, _2年小テスト.My.MyProject.Forms.Form111}

@@ -150,6 +150,13 @@ Public Class Form111Tests
     End Sub
 
     <Fact>
+    Public Sub ThreeMonomialProductWorkingMatchesTheAnswer()
+        Dim f = _2年小テスト.My.MyProject.Forms.Form111
+        f.Show()
+        Form101Tests.CheckThreeMonomialProductWorking(f)
+    End Sub
+
+    <Fact>
     Public Sub QuizSheetNumbersAVerticalDivisionOnItsOwnRow()
         ' Types 5 and 8 are drawn as a vertical division. Their numbers (3) and (4) go on the row
         ' the division is drawn on, raised 20 + 50 px like it (y 330), not 70 px below (y 400).
