@@ -179,8 +179,10 @@ Public Class Form104Tests
     End Sub
 
     <Fact>
-    Public Sub ThreeFactorWorkingNumeratorEndsWithAFactor()
-        Form101Tests.CheckThreeFactorWorkingNumerator(Shown())
+    Public Sub ThreeFactorProductWorkingIsWellFormedAndMatchesTheAnswer()
+        Dim f = Shown()
+        Form101Tests.CheckThreeFactorWorkingNumerator(f)
+        Form101Tests.CheckThreeMonomialProductWorking(f)
     End Sub
 
     ' Siki36 to Siki38, a monomial ÷ a monomial: the written-out numerator of the working holds the

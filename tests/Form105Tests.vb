@@ -148,10 +148,11 @@ Public Class Form105Tests
     End Sub
 
     <Fact>
-    Public Sub ThreeFactorWorkingNumeratorEndsWithAFactor()
+    Public Sub ThreeFactorProductWorkingIsWellFormedAndMatchesTheAnswer()
         Dim f = _2年小テスト.My.MyProject.Forms.Form105
         f.Show()
         Form101Tests.CheckThreeFactorWorkingNumerator(f)
+        Form101Tests.CheckThreeMonomialProductWorking(f)
     End Sub
 
     ''' <summary>The four front ends that make every calculation type through SikiAtai.</summary>

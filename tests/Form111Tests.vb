@@ -150,10 +150,11 @@ Public Class Form111Tests
     End Sub
 
     <Fact>
-    Public Sub ThreeFactorWorkingNumeratorEndsWithAFactor()
+    Public Sub ThreeFactorProductWorkingIsWellFormedAndMatchesTheAnswer()
         Dim f = _2年小テスト.My.MyProject.Forms.Form111
         f.Show()
         Form101Tests.CheckThreeFactorWorkingNumerator(f)
+        Form101Tests.CheckThreeMonomialProductWorking(f)
     End Sub
 
     <Fact>
