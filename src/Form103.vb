@@ -1055,6 +1055,7 @@ lab2:
                             End If
                         End If
                     Next
+                    If tigi = 6 Then g3.DrawLine(pen1b, tigi1 + sx, yy - 11, If(mx > 0, mx, sy + 5) + sx, yy - 11)
 
                     For i As Integer = 0 To moji2.Length - 1
 
