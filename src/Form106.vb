@@ -906,6 +906,7 @@ tugi:
                         If spp2 = 6 Then If bp.Substring(n2, 1) = "+" Or bp.Substring(n2, 1) = "-" Then kp = spp + 5 - 14
 
                     Next
+                    If spp2 = 6 Then g3.DrawLine(pen1b, kakkop + spw, yy - 11, If(kp > 0, kp, spp + 5) + spw, yy - 11)
                     For n2 = 0 To bp2.Length - 1
                         If bp2.Substring(n2, 1) >= "a" And bp2.Substring(n2, 1) <= "z" Then
                             g3.DrawString(bp2.Substring(n2, 1), fonttype3, Brushes.Black, xx + hp + 5 + 15 * n2, 23 + yy - 12 - 5 + 2)
