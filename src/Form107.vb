@@ -813,6 +813,7 @@ Public Class Form107
                             End If
                         End If
                     Next
+                    If y2 = 6 Then g3.DrawLine(pen1b, x2n + kaikomi, yy - 11, If(x3 > 0, x3, x1 + 5) + kaikomi, yy - 11)
 
                     For i1 = 0 To ss2.Length - 1
                         If ss2.Substring(i1, 1) >= "a" And ss2.Substring(i1, 1) <= "z" Then
