@@ -861,6 +861,7 @@ Public Class Form108
                                         End If
                                     End If
                                 Next
+                                If l = 6 Then g3.DrawLine(pen1b, lu + hh, yy - 11, If(mm > 0, mm, ixx + 5) + hh, yy - 11)
                                 For ik = 0 To s2.Length - 1
                                     If (s2.Substring(ik, 1) >= "a" And s2.Substring(ik, 1) <= "z") Then
                                         g3.DrawString(s2.Substring(ik, 1), fonttype3, Brushes.Black, xx + at + 5 + (15) * ik, 23 + yy - 12 - 5 + 2)
