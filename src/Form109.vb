@@ -800,6 +800,7 @@ Public Class Form109
                                 End If
                             End If
                         Next i
+                        If iti = 6 Then g3.DrawLine(pen1b, kk + warimod, yy - 11, If(kugiri > 0, kugiri, mariL + 5) + warimod, yy - 11)
                         For i = 0 To memory2.Length - 1
                             If memory2.Substring(i, 1) >= "a" And memory2.Substring(i, 1) <= "z" Then
                                 g3.DrawString(memory2.Substring(i, 1), fonttype3, Brushes.Black, xx + k + 5 + 15 * i, 23 + yy - 12 - 5 + 2)
