@@ -814,6 +814,7 @@ Public Class Form112
                                 End If
                             End If
                         Next
+                        If j = 6 Then g3.DrawLine(pen1b, k + p, yy - 11, If(m > 0, m, i + 5) + p, yy - 11)
                         For c = 0 To st2.Length - 1
                             If st2.Substring(c, 1) >= "a" And st2.Substring(c, 1) <= "z" Then
                                 g3.DrawString(st2.Substring(c, 1), fonttype3, Brushes.Black, xx + a + 5 + 15 * c, 23 + yy - 12 - 5 + 2)
