@@ -978,6 +978,7 @@ Public Class Form113
                                         End If
                                     End If
                                 Next
+                                If m = 6 Then g3.DrawLine(pen1b, k + shift, yy - 11, If(o > 0, o, j + 5) + shift, yy - 11)
 
 
                                 For idx = 0 To a2.Length - 1
