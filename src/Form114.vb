@@ -947,6 +947,7 @@ Public Class Form114
                                 End If
                             End If
                         Next a
+                        If shu = 6 Then g3.DrawLine(pen1b, rei + rs, yy - 12 + 1, If(shu1 > 0, shu1, ls2 + 5) + rs, yy - 12 + 1)
 
 
                         For a = 0 To fn.Length - 1
