@@ -1012,6 +1012,7 @@ Public Class Form122
                                                                                                         End If
                                                                                                     End If
                                                                                                 Next
+                                                                                                If yo = 6 Then g3.DrawLine(pen1b, kyou + hk5, yb - 11, If(tiza > 0, tiza, xai + 5) + hk5, yb - 11)
 
                                                                                                 For ar3 = 0 To str_hk.Length - 1
                                                                                                     If str_hk.Substring(ar3, 1) >= "a" And str_hk.Substring(ar3, 1) <= "z" Then
