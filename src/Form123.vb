@@ -829,6 +829,7 @@ Public Class Form123
                                     End If
                                 End If
                             Next
+                            If space7 = 6 Then g3.DrawLine(pen1b, space8 + space10, yy - 11, If(space5 > 0, space5, space2 + 5) + space10, yy - 11)
                             For j = 0 To stw.Length - 1
                                 If stw.Substring(j, 1) >= "a" And stw.Substring(j, 1) <= "z" Then
                                     g3.DrawString(stw.Substring(j, 1), fonttype3, Brushes.Black, xx + mjl + 5 + 15 * j, 23 + yy - 12 - 5 + 2)
