@@ -796,6 +796,7 @@ Public Class Form124
                                 End If
                             End If
                         Next
+                        If i2 = 6 Then g3.DrawLine(pen1b, i3 + keta, yy - 11, If(ketamax > 0, ketamax, px + 5) + keta, yy - 11)
                         For k As Integer = 0 To s3.Length - 1
                             If s3.Substring(k, 1) >= "a" And s3.Substring(k, 1) <= "z" Then
                                 g3.DrawString(s3.Substring(k, 1), fonttype3, Brushes.Black, xx + i + 5 + 15 * k, 23 + yy - 12 - 5 + 2)
