@@ -1026,6 +1026,7 @@ Public Class Form125
                                                                                                         End If
                                                                                                     End If
                                                                                                 Next
+                                                                                                If gxx = 6 Then g3.DrawLine(pen1b, bgx1 + bb, yy - 11, If(gbox1moji > 0, gbox1moji, gx + 5) + bb, yy - 11)
 
                                                                                                 ' Denominator characters here are either letters in
                                                                                                 ' fonttype3, 3 pixels higher, or anything else in
