@@ -952,6 +952,7 @@ Public Class Form127
                                     End If
                             End Select
                         Next
+                        If hirue = 6 Then g3.DrawLine(pen1b, gyy + xw, yy - 11, If(maxhirue > 0, maxhirue, myjijinx + 5) + xw, yy - 11)
 
                         For cout = 0 To make2.Length - 1
                             If make2.Substring(cout, 1) >= "a" And make2.Substring(cout, 1) <= "z" Then
