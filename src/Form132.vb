@@ -778,6 +778,7 @@ Public Class Form132
                                 End If 'qの位置でプラスマイナスが指定されている場合横線が書かれないことを保証している・Show3はマイナスの手前で止まることを保証
                             End If
                         Next
+                        If hikaridouki = 6 Then g3.DrawLine(pen1b, sc + sb, yy - 11, If(Show3 > 0, Show3, hikari + 5) + sb, yy - 11)
                         For Show1 = 0 To bb.Length - 1
                             If bb.Substring(Show1, 1) >= "a" And bb.Substring(Show1, 1) <= "z" Then
                                 g3.DrawString(bb.Substring(Show1, 1), fonttype3, Brushes.Black, xx + H + 5 + 15 * Show1, 23 + yy - 12 - 5 + 2) '●●
