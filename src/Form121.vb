@@ -99,12 +99,12 @@ Partial Public Class Form121
         Dim num As Integer
         ' A box left empty or holding text that is not a number gets the message before any slot
         ' is filled, since Atai takes an Integer.
-        If Not Integer.TryParse(TextBox1.Text, num) Then MessageBox.Show("1～81，301～319の数字を入力して下さい。") : Exit Sub
-        If Not Integer.TryParse(TextBox2.Text, num) Then MessageBox.Show("1～81，301～319の数字を入力して下さい。") : Exit Sub
-        If Not Integer.TryParse(TextBox3.Text, num) Then MessageBox.Show("1～81，301～319の数字を入力して下さい。") : Exit Sub
-        If Not Integer.TryParse(TextBox4.Text, num) Then MessageBox.Show("1～81，301～319の数字を入力して下さい。") : Exit Sub
-        If Not Integer.TryParse(TextBox5.Text, num) Then MessageBox.Show("1～81，301～319の数字を入力して下さい。") : Exit Sub
-        If Not Integer.TryParse(TextBox6.Text, num) Then MessageBox.Show("1～81，301～319の数字を入力して下さい。") : Exit Sub
+        If Not Integer.TryParse(TextBox1.Text, num) Then MessageBox.Show("1～81，201～208，301～319の数字を入力して下さい。") : Exit Sub
+        If Not Integer.TryParse(TextBox2.Text, num) Then MessageBox.Show("1～81，201～208，301～319の数字を入力して下さい。") : Exit Sub
+        If Not Integer.TryParse(TextBox3.Text, num) Then MessageBox.Show("1～81，201～208，301～319の数字を入力して下さい。") : Exit Sub
+        If Not Integer.TryParse(TextBox4.Text, num) Then MessageBox.Show("1～81，201～208，301～319の数字を入力して下さい。") : Exit Sub
+        If Not Integer.TryParse(TextBox5.Text, num) Then MessageBox.Show("1～81，201～208，301～319の数字を入力して下さい。") : Exit Sub
+        If Not Integer.TryParse(TextBox6.Text, num) Then MessageBox.Show("1～81，201～208，301～319の数字を入力して下さい。") : Exit Sub
         Atai(1, TextBox1.Text)
         Atai(2, TextBox2.Text)
         Atai(3, TextBox3.Text)

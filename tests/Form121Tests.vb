@@ -91,6 +91,6 @@ Public Class Form121Tests
     Public Sub EmptyTypeBoxGetsTheMessage()
         Dim f = _2年小テスト.My.MyProject.Forms.Form121
         f.Show()
-        Form101Tests.CheckEmptyTypeBox(f, 301, "1～81，301～319の数字を入力して下さい。")
+        Form101Tests.CheckEmptyTypeBox(f, 301, "1～81，201～208，301～319の数字を入力して下さい。")
     End Sub
 End Class
